@@ -1,0 +1,65 @@
+using System;
+
+using AeccEarthWorkPlan.Properties;
+
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.AutoCAD.Runtime;
+
+namespace AeccEarthWorkPlan
+{
+
+    /// <summary>
+    /// Wraps one object opened in its own transaction. Disposing always commits, so edits made
+    /// through DbObject are kept.
+    /// </summary>
+    public class EWPObjectReadWrite<ObjectType> : IDisposable where ObjectType : DBObject
+    {
+        Transaction transaction;
+        bool disposed;
+        ~EWPObjectReadWrite()
+        {
+            Dispose(false);
+        }
+
+        public ObjectType DbObject { get; private set; }
+
+        public void Dispose()
+        {
+            Dispose(true);
+            GC.SuppressFinalize(this);
+        }
+
+        private void Dispose(bool disposing)
+        {
+            if ( disposed )
+                return;
+
+            try
+            {
+                if (transaction != null)
+                {
+                    transaction.Commit();
+                }
+            }
+            catch (Autodesk.AutoCAD.Runtime.Exception exception)
+            {
+                // A failed commit is rethrown with the same ErrorStatus, and the finally still
+                // runs.
+                throw new Autodesk.AutoCAD.Runtime.Exception(exception.ErrorStatus, "Transation commit failed.", exception);
+            }
+            finally
+            {
+                // From the finalizer only the commit runs; the transaction is disposed only on an
+                // explicit Dispose.
+                if (disposing)
+                {
+                    if (transaction != null)
+                    {
+                        transaction.Dispose();
+                    }
+                }
+            }
+            disposed = true;
+        }
+    }
+}

@@ -1,0 +1,8 @@
+namespace AeccEarthWorkPlan
+{
+    /// <summary>
+    /// Handler signature for events that carry a PropertySpecEventArgs payload.
+    /// </summary>
+    public delegate void PropertySpecEventHandler(object sender, PropertySpecEventArgs e);
+    
+}

@@ -1,0 +1,57 @@
+Partial Class PondForm
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents UpdateBut As System.Windows.Forms.Button
+    Public WithEvents AutoRefreshCheck As System.Windows.Forms.CheckBox
+    Public WithEvents CrestLen As System.Windows.Forms.TextBox
+    Public WithEvents Dia As System.Windows.Forms.TextBox
+    Public WithEvents RouteBut As System.Windows.Forms.Button
+    Public WithEvents _ActiveCheck_7 As System.Windows.Forms.CheckBox
+    Public WithEvents _ActiveCheck_6 As System.Windows.Forms.CheckBox
+    Public WithEvents _ActiveCheck_5 As System.Windows.Forms.CheckBox
+    Public WithEvents _ActiveCheck_4 As System.Windows.Forms.CheckBox
+    Public WithEvents _WeirOption_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _WeirOption_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _WeirOption_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _WeirOption_3 As System.Windows.Forms.RadioButton
+    Public WithEvents SliderLabelMax As System.Windows.Forms.Label
+    Public WithEvents SliderLabelMin As System.Windows.Forms.Label
+    Public WithEvents _Label3_0 As System.Windows.Forms.Label
+    Public WithEvents _Label3_1 As System.Windows.Forms.Label
+    Public WithEvents _Label3_2 As System.Windows.Forms.Label
+    Public WithEvents _Label3_3 As System.Windows.Forms.Label
+    Public WithEvents SliderLabel As System.Windows.Forms.Label
+    Public WithEvents _Label4_0 As System.Windows.Forms.Label
+    Public WithEvents SSPanel1 As System.Windows.Forms.GroupBox
+    Public WithEvents _Label1_4 As System.Windows.Forms.Label
+    Public WithEvents TPic As Hydrographs.HydroPictureBox
+    Public WithEvents INFLOWHYD As System.Windows.Forms.ComboBox
+    Public WithEvents PToolsComputeBut As System.Windows.Forms.Button
+    Public WithEvents _Label1_3 As System.Windows.Forms.Label
+    Public WithEvents _Label1_2 As System.Windows.Forms.Label
+    Public WithEvents _Label1_0 As System.Windows.Forms.Label
+    Public WithEvents FrameTools As System.Windows.Forms.GroupBox
+    Public WithEvents PondToolsFrame As System.Windows.Forms.GroupBox
+    Public WithEvents _SSTab1_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents _GraphsOptionButs_0 As System.Windows.Forms.Button
+    Public WithEvents _Structures_13 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_12 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_11 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_0 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_1 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_2 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_3 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_4 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_5 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_6 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_7 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_8 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_9 As System.Windows.Forms.CheckBox
+    Public WithEvents _Structures_10 As System.Windows.Forms.CheckBox
+    Public WithEvents _Label2_1 As System.Windows.Forms.Label
+    Public WithEvents _Label2_0 As System.Windows.Forms.Label
+    Public WithEvents GraphPanel As System.Windows.Forms.Panel
+    Public WithEvents Pic As Hydrographs.HydroPictureBox
+    Public WithEvents _SSTab1_TabPage3 As System.Windows.Forms.TabPage
+    Public WithEvents Notes As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,54 @@
+Partial Class mainmen1
+    Inherits System.Windows.Forms.UserControl
+
+    Public WithEvents _BAR_1 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents BAR3 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents _BAR2_0 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents _BAR1_0 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents _BAR21_0 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents BAR22 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents DIVERTBUT As System.Windows.Forms.Button
+    Public WithEvents RESBUT As System.Windows.Forms.Button
+    Public WithEvents PONDBUT As System.Windows.Forms.Button
+    Public WithEvents REACHBUT As System.Windows.Forms.Button
+    Public WithEvents ADDBUT As System.Windows.Forms.Button
+    Public WithEvents RATBUT As System.Windows.Forms.Button
+    Public WithEvents SCSBUT As System.Windows.Forms.Button
+    Public WithEvents DELETEBUT As System.Windows.Forms.Button
+    Public WithEvents INSERTBUT As System.Windows.Forms.Button
+    Public WithEvents AUTOBUT As System.Windows.Forms.Button
+    Public WithEvents PLOTBUT As System.Windows.Forms.Button
+    Public WithEvents EDITBUT As System.Windows.Forms.Button
+    Public WithEvents CODEBUT As System.Windows.Forms.Button
+    Public WithEvents IDFBUT As System.Windows.Forms.Button
+    Public WithEvents PRINTBUT As System.Windows.Forms.Button
+    Public WithEvents SAVEBUT As System.Windows.Forms.Button
+    Public WithEvents OPENBUT As System.Windows.Forms.Button
+    Public WithEvents Panel3D1 As System.Windows.Forms.StatusStrip
+    Public WithEvents ProgressBar As System.Windows.Forms.ToolStripProgressBar
+    Public WithEvents FILENAME As System.Windows.Forms.ToolStripStatusLabel
+    Public WithEvents IDFFILENAME As System.Windows.Forms.ToolStripStatusLabel
+    Public WithEvents PanelX As System.Windows.Forms.ToolStripStatusLabel
+    Public WithEvents PanelY As System.Windows.Forms.ToolStripStatusLabel
+    Public WithEvents SCALEPANEL As System.Windows.Forms.Panel
+    Public WithEvents REDRAW As System.Windows.Forms.Button
+    Public WithEvents ZOOMOUTBUT As System.Windows.Forms.Button
+    Public WithEvents ZOOMBUT As System.Windows.Forms.Button
+    Public WithEvents QPRINTBUT As System.Windows.Forms.Button
+    Public WithEvents GridPanel As System.Windows.Forms.Panel
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents VScroll_Renamed As VScrollBar
+    Friend WithEvents HSCROLL_Renamed As HScrollBar
+    Friend WithEvents MNUAPPEARCON As System.Windows.Forms.ContextMenuStrip
+    Public WithEvents MNUModelCON As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MNURECONFIGCON As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MNUHYDNUMBERSCON As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MNUHYDDESCRCON As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MNUHydArrowCON As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MNUTOOLBOXCON As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MNUTOOLLCON As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MNUTOOLRCON As System.Windows.Forms.ToolStripMenuItem
+End Class
