@@ -1,0 +1,2 @@
+using Xunit;
+namespace CsTests { public class Smoke { [Fact] public void Runs() { Assert.True(true); } } }
