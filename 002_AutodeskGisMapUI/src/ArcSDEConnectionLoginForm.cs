@@ -378,7 +378,7 @@ namespace Autodesk.Gis.Map.UI
 			if ( _ResourceMgr == null )
             {
 				// Created on first use and then reused. GetString returns null for a missing key.
-				_ResourceMgr = new System.Resources.ResourceManager( "Autodesk.Gis.Map.UI.SelveRiaControl", GetType().Assembly );
+				_ResourceMgr = new System.Resources.ResourceManager( "Autodesk.Gis.Map.UI.AcMapManagedUIFormsControl", GetType().Assembly );
             }
 			return _ResourceMgr.GetString( key );
 		}

@@ -5,7 +5,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Public Class MainMenu
     Inherits System.Windows.Forms.UserControl
 
-    Private Const HMDFfactor As Single = 0.075    '11/28/06 Height multiplication factor to make dbl lines if Font < 10
+    ' Private Const HMDFfactor As Single = 0.075    '11/28/06 Height multiplication factor to make dbl lines if Font < 10
 
 
 

@@ -5,7 +5,7 @@ Imports UnitConvert.UnitConvert
 Partial Public Class MainMenu
     Inherits System.Windows.Forms.UserControl
 
-    Const HMDFfactor As Single = 0.075
+    ' Const HMDFfactor As Single = 0.075
 
     Public Sub InletReport()
         ' Drawing stays off while every cell is filled and is turned back on only at the end of

@@ -6,7 +6,7 @@ Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility
 Partial Public Class MainMenu
 	Inherits System.Windows.Forms.UserControl
 
-    Public Shared Property Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+    ' Public Shared Property Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
 
     Public Sub PrintHydPCurvePlot()
         Dim IncH, IncK, XINCREMENT, XINCSCAL, XINCV As Single

@@ -3,7 +3,7 @@ Option Explicit On
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Public Class MainMenu
 	Inherits System.Windows.Forms.UserControl
-	Const HMDFfactor As Single = 0.075 'actual proportion is .0706
+	' Const HMDFfactor As Single = 0.075 'actual proportion is .0706
 	''' <summary>
 	''' Builds the 19-row input grid for section sc: a header row, then rows 1-18 with labels, units
 	''' and stored values. Missing defaults are written back into the section arrays.

@@ -5,8 +5,8 @@ Imports System.Runtime.InteropServices
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Public Class MainMenu
 	Inherits System.Windows.Forms.UserControl
-	Public Shared Property Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
-    Private Declare Function InternetAutodial Lib "wininet.dll" (ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
+	' Public Shared Property Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+    ' Private Declare Function InternetAutodial Lib "wininet.dll" (ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
     Sub MNUNew_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUNew.Click
         Dim SaveQuestion As MsgBoxResult
         If INeedSaved = True Then

@@ -9,8 +9,8 @@ Partial Public Class MainMenu
 #Region "Windows 窗体设计器生成的代码 "
 #End Region
 
-	Const HMDFfactor As Single = 0.075 'Header Margin Detail Footer
-    Private Declare Function Rectangle Lib "gdi32" (ByVal hDC As Integer, ByVal nRectLeft As Integer, ByVal nRectTop As Integer, ByVal nRectRight As Integer, ByVal nRectBottom As Integer) As Boolean
+	' Const HMDFfactor As Single = 0.075 'Header Margin Detail Footer
+    ' Private Declare Function Rectangle Lib "gdi32" (ByVal hDC As Integer, ByVal nRectLeft As Integer, ByVal nRectTop As Integer, ByVal nRectRight As Integer, ByVal nRectBottom As Integer) As Boolean
 
     Public Sub HydGridSet()
         Dim r As Short

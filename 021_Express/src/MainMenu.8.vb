@@ -14,7 +14,7 @@ Partial Public Class MainMenu
 
 #Region "GLOBAL CONSTANT AND VARIABLE DEFINITIONS"
 
-    Const HMDFfactor As Single = 0.075
+    ' Const HMDFfactor As Single = 0.075
 
 #End Region
 

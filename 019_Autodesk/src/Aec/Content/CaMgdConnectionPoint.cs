@@ -5,7 +5,7 @@ namespace Autodesk.Aec.Content{
     /// Non-owning wrapper around a native connection point. Both cleanup paths are empty, so the
     /// native object must outlive it.
     /// </summary>
-    public class CaMgdConnectionPoint: IDisposable
+    public partial class CaMgdConnectionPoint: IDisposable
     {
         #region Creation from C++/CLI braces
 

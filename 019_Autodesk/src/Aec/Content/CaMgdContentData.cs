@@ -242,7 +242,7 @@ namespace Autodesk.Aec.Content {
      * @library CAMgdContentData.dll
      *
      */
-      public class CaMgdFilterFactory {
+      public partial class CaMgdFilterFactory {
 
       /**
        * Constructor of CaMgdFilterFactory class.

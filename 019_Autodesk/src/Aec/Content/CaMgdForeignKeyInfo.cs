@@ -6,7 +6,7 @@ namespace Autodesk.Aec.Content
     /// Wraps a native foreign key info without owning it. Both cleanup paths are empty, so
     /// disposing never frees it, and the native object must outlive this wrapper.
     /// </summary>
-    public class CaMgdForeignKeyInfo: IDisposable
+    public partial class CaMgdForeignKeyInfo: IDisposable
     {
         #region Creation from C++/CLI braces
 

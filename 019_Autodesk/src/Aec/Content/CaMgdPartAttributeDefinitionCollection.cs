@@ -5,7 +5,7 @@ namespace Autodesk.Aec.Content{
     /// Wraps a native attribute definition collection it does not own. Both cleanup paths are
     /// empty, so disposing never frees the native object, and it must outlive this wrapper.
     /// </summary>
-    public class CaMgdPartAttributeDefinitionCollection : IDisposable
+    public partial class CaMgdPartAttributeDefinitionCollection : IDisposable
     {
         // Create From caMgdPartAttributeDefinitionCollection, Class does not provide delete.
         public unsafe CaMgdPartAttributeDefinitionCollection(CaPartAttributeDefinitionCollection* caPartAttributeDefinitionCollection)

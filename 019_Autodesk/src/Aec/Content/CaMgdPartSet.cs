@@ -3,7 +3,7 @@ namespace Autodesk.Aec.Content{
     /// <summary>
     /// Owns the native part set. Disposing runs the native destructor and then frees its memory.
     /// </summary>
-    public class CaMgdPartSet : IDisposable
+    public partial class CaMgdPartSet : IDisposable
     {
         #region Creation from C++/CLI braces
 

@@ -1,7 +1,7 @@
 using System;
 
 namespace Autodesk.Aec.Content{
-    public class CaMgdReferenceDataSet : IDisposable
+    public partial class CaMgdReferenceDataSet : IDisposable
     {
         // Create a new native reference data set from the column definitions.
         public unsafe CaMgdReferenceDataSet(CaMgdPartAttributeDefinitionCollection columnDef)

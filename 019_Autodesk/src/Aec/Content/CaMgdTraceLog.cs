@@ -5,7 +5,7 @@ namespace Autodesk.Aec.Content{
     /// A single process-wide wrapper around the native trace log instance. Disposing releases
     /// nothing native.
     /// </summary>
-    public class CaMgdTraceLog : IDisposable
+    public partial class CaMgdTraceLog : IDisposable
     {
         private static CaMgdTraceLog s_instance = null;
         private static object s_obj = new Object();

@@ -2,9 +2,9 @@ using System;
 using System.Runtime.ExceptionServices;
 
 
-namespace Autodesk.Gardenia.Content
+namespace Autodesk.Aec.Content
 {
-    public class CaMgdCatalog : IDisposable
+    public partial class CaMgdCatalog : IDisposable
     {
         private unsafe CaCatalog* m_pCatalog;
         public unsafe CaMgdCatalog(CaCatalog* pCatalog)
@@ -55,7 +55,7 @@ namespace Autodesk.Gardenia.Content
         #endregion
     }
 
-    public class CaMgdCatalogService : IDisposable
+    public partial class CaMgdCatalogService : IDisposable
     {
         public static unsafe CaMgdCatalogService Instance
         {
@@ -124,7 +124,7 @@ namespace Autodesk.Gardenia.Content
         #endregion
     }
 
-    public class CaMgdIFilter : IDisposable
+    public partial class CaMgdIFilter : IDisposable
     {
         public unsafe CaMgdIFilter(CaIFilter* caIFilter)
         {
@@ -173,7 +173,7 @@ namespace Autodesk.Gardenia.Content
         #endregion
     }
 
-    public class CaMgdFilters : IDisposable
+    public partial class CaMgdFilters : IDisposable
     {
         public unsafe CaMgdFilters()
         {

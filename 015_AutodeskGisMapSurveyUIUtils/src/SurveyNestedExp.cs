@@ -1,0 +1,154 @@
+using System.ComponentModel;
+using Autodesk.Gis.Map.Survey.Resources;
+
+namespace Autodesk.Gis.Map.Survey.UI.Utils
+{
+    /// <summary>Property-grid wrapper of the application that wrote a survey project.</summary>
+    [TypeConverter(typeof(PropertySorterConverter))]
+    public class SurveyApplicationExp : SurveyBaseExp
+    {
+        private object objToExp;
+
+        public SurveyApplicationExp(object val)
+        {
+            objToExp = val;
+        }
+
+        public override object SurveyObject
+        {
+            get { return objToExp; }
+        }
+
+        public override string ToString()
+        {
+            return this["Name"].ToString();
+        }
+
+        [GlobalizedDescription("SurveyApplicationNameDesc")]
+        [TypeConverter(typeof(StringDataConverter))]
+        [ReadOnly(false)]
+        [PropertyOrder(0)]
+        public SurveyProperty Name
+        {
+            get { return base["Name"]; }
+            set { base["Name"] = value; }
+        }
+
+        [GlobalizedDescription("SurveyApplicationManufacturerDesc")]
+        [TypeConverter(typeof(StringDataConverter))]
+        [ReadOnly(false)]
+        [PropertyOrder(1)]
+        public SurveyProperty Manufacturer
+        {
+            get { return base["Manufacturer"]; }
+            set { base["Manufacturer"] = value; }
+        }
+
+        [GlobalizedDescription("SurveyApplicationVersionDesc")]
+        [TypeConverter(typeof(StringDataConverter))]
+        [ReadOnly(false)]
+        [PropertyOrder(2)]
+        public SurveyProperty Version
+        {
+            get { return base["Version"]; }
+            set { base["Version"] = value; }
+        }
+    }
+
+    /// <summary>Property-grid wrapper of the coordinate system of a survey project.</summary>
+    [TypeConverter(typeof(PropertySorterConverter))]
+    public class SurveyCoordinateSystemExp : SurveyBaseExp
+    {
+        private object objToExp;
+
+        public SurveyCoordinateSystemExp(object val)
+        {
+            objToExp = val;
+        }
+
+        public override object SurveyObject
+        {
+            get { return objToExp; }
+        }
+
+        public override string ToString()
+        {
+            return this["Name"].ToString();
+        }
+
+        [GlobalizedDescription("SurveyCoordinateSystemNameDesc")]
+        [TypeConverter(typeof(StringDataConverter))]
+        [ReadOnly(false)]
+        [PropertyOrder(0)]
+        public SurveyProperty Name
+        {
+            get { return base["Name"]; }
+            set { base["Name"] = value; }
+        }
+
+        [GlobalizedDescription("SurveyCoordinateSystemDescriptionDesc")]
+        [TypeConverter(typeof(StringDataConverter))]
+        [ReadOnly(false)]
+        [PropertyOrder(1)]
+        public SurveyProperty Description
+        {
+            get { return base["Description"]; }
+            set { base["Description"] = value; }
+        }
+    }
+
+    /// <summary>Property-grid wrapper of the units of a survey project.</summary>
+    [TypeConverter(typeof(PropertySorterConverter))]
+    public class SurveyUnitsExp : SurveyBaseExp
+    {
+        private object objToExp;
+
+        public SurveyUnitsExp(object val)
+        {
+            objToExp = val;
+        }
+
+        public override object SurveyObject
+        {
+            get { return objToExp; }
+        }
+
+        public override string ToString()
+        {
+            return string.Empty;
+        }
+
+        [GlobalizedDescription("SurveyUnitsElevationUnitDesc")]
+        [TypeConverter(typeof(EnumStringConverter))]
+        [CollectionString("meter, kilometer, feet, miles", false)]
+        [ReadOnly(false)]
+        [PropertyOrder(0)]
+        public SurveyProperty ElevationUnit
+        {
+            get { return base["ElevationUnit"]; }
+            set { base["ElevationUnit"] = value; }
+        }
+
+        [GlobalizedDescription("SurveyUnitsLinearUnitDesc")]
+        [TypeConverter(typeof(EnumStringConverter))]
+        [CollectionString("foot, USSurveyFoot, inch, mile, millimeter, centimeter, meter, kilometer", false)]
+        [ReadOnly(false)]
+        [PropertyOrder(1)]
+        public SurveyProperty LinearUnit
+        {
+            get { return base["LinearUnit"]; }
+            set { base["LinearUnit"] = value; }
+        }
+
+        [GlobalizedDescription("SurveyUnitsAngularUnitDesc")]
+        [TypeConverter(typeof(EnumStringConverter))]
+        [CollectionString("radians, grads, \"decimal degrees\", \"decimal dd.mm.ss\"", false)]
+        [ReadOnly(false)]
+        [PropertyOrder(2)]
+        public SurveyProperty AngularUnit
+        {
+            get { return base["AngularUnit"]; }
+            set { base["AngularUnit"] = value; }
+        }
+    }
+}

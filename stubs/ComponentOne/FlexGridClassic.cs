@@ -1,0 +1,542 @@
+// Stand-in for the ComponentOne classic FlexGrid (C1.Win.C1FlexGrid.Classic.C1FlexGridClassic): a grid of text cells
+// with fixed rows/columns, a current cell (Row, Col) that Text, ComboList and the Cell* properties act on, and in-place
+// editing (text box, drop-down list, or a "..." cell button) that raises BeforeEdit / AfterEdit / CellButtonClick.
+// Cells are shown in a DataGridView; sizes given in twips as in the classic grid.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Printing;
+using System.IO;
+using System.Text;
+using System.Windows.Forms;
+
+namespace C1.Win.C1FlexGrid.Classic
+{
+    public enum AlignmentSettings
+    {
+        flexAlignLeftTop, flexAlignLeftCenter, flexAlignLeftBottom, flexAlignCenterTop, flexAlignCenterCenter,
+        flexAlignCenterBottom, flexAlignRightTop, flexAlignRightCenter, flexAlignRightBottom, flexAlignGeneral
+    }
+    public enum EditableSettings { flexEDNone, flexEDKbd, flexEDKbdMouse }
+    public enum RedrawSettings { flexRDNone, flexRDDirect, flexRDBuffered }
+    public enum MergeSettings { flexMergeNever, flexMergeFree, flexMergeRestrictRows, flexMergeRestrictColumns, flexMergeRestrictAll, flexMergeFixedOnly, flexMergeSpill, RestrictRows = 2, Free = 1, Never = 0 }
+    public enum OutlineBarSettings { None, Complete, Simple, Symbols, CompleteLeaf, SymbolsLeaf }
+    public enum ExplorerBarSettings { None, Sort, Move, SortMove, SortShow, SortShowMove, MoveShow }
+    public enum AllowUserResizeSettings { None, Columns, Rows, Both, ColumnsUniform, RowsUniform, BothUniform }
+    public enum CellPropertySettings
+    {
+        flexcpText, flexcpTextStyle, flexcpAlignment, flexcpPicture, flexcpPictureAlignment, flexcpChecked,
+        flexcpBackColor, flexcpForeColor, flexcpFloodPercent, flexcpFloodColor, flexcpFont, flexcpFontName,
+        flexcpFontSize, flexcpFontBold, flexcpFontItalic, flexcpFontUnderline, flexcpFontStrikethru, flexcpFontWidth,
+        flexcpValue, flexcpTextDisplay, flexcpData, flexcpCustomFormat, flexcpLeft, flexcpTop, flexcpWidth, flexcpHeight
+    }
+
+    /// <summary>An indexed value of the grid (ColWidth(i), RowHeight(i), ...), read and written through the default indexer.</summary>
+    public class GridIndexed<T>
+    {
+        readonly Func<int, T> get; readonly Action<int, T> set;
+        public GridIndexed(Func<int, T> get, Action<int, T> set) { this.get = get; this.set = set; }
+        public T this[int index] { get { return get(index); } set { set(index, value); } }
+    }
+
+    public class GridMatrix
+    {
+        readonly C1FlexGridClassic g;
+        public GridMatrix(C1FlexGridClassic g) { this.g = g; }
+        public string this[int row, int col] { get { return g.GetCellText(row, col); } set { g.SetCellText(row, col, value); } }
+    }
+
+    public class GridCells
+    {
+        readonly C1FlexGridClassic g;
+        public GridCells(C1FlexGridClassic g) { this.g = g; }
+        public object this[CellPropertySettings setting, int row, int col] { get { return g.GetCell(setting, row, col); } set { g.SetCell(setting, row, col, row, col, value); } }
+        public object this[CellPropertySettings setting, int row1, int col1, int row2, int col2] { get { return g.GetCell(setting, row1, col1); } set { g.SetCell(setting, row1, col1, row2, col2, value); } }
+    }
+
+    public partial class C1FlexGridClassic : UserControl, System.ComponentModel.ISupportInitialize
+    {
+        readonly DataGridView view = new DataGridView();
+        readonly Dictionary<int, int> colWidth = new Dictionary<int, int>();
+        readonly Dictionary<int, bool> mergeRow = new Dictionary<int, bool>(), mergeCol = new Dictionary<int, bool>();
+        readonly Dictionary<int, AlignmentSettings> colAlign = new Dictionary<int, AlignmentSettings>(), fixedAlign = new Dictionary<int, AlignmentSettings>();
+        readonly Dictionary<string, string> comboLists = new Dictionary<string, string>();
+        int row, col, fixedRows = 1, fixedCols = 1, rowSel, colSel;
+        Control editor; Button cellButton; int editRow = -1, editCol = -1;
+        bool settingCurrent;
+
+        public event RowColEventHandler BeforeEdit;
+        public event RowColEventHandler AfterEdit;
+        public event RowColEventHandler CellButtonClick;
+        public event EventHandler EnterCell;
+
+        public C1FlexGridClassic()
+        {
+            view.Dock = DockStyle.Fill;
+            view.ColumnHeadersVisible = false;
+            view.RowHeadersVisible = false;
+            view.AllowUserToAddRows = false;
+            view.AllowUserToDeleteRows = false;
+            view.AllowUserToResizeRows = false;
+            view.ReadOnly = true;
+            view.MultiSelect = false;
+            view.SelectionMode = DataGridViewSelectionMode.CellSelect;
+            view.EditMode = DataGridViewEditMode.EditProgrammatically;
+            view.BackgroundColor = SystemColors.Window;
+            view.ColumnCount = 2;
+            view.RowCount = 50;
+            foreach (DataGridViewColumn c in view.Columns) c.SortMode = DataGridViewColumnSortMode.NotSortable;
+            Controls.Add(view);
+            ApplyFixedStyle();
+            view.CurrentCellChanged += (s, e) =>
+            {
+                if (settingCurrent || view.CurrentCell == null) return;
+                row = view.CurrentCell.RowIndex; col = view.CurrentCell.ColumnIndex; rowSel = row; colSel = col;
+                EnterCell?.Invoke(this, EventArgs.Empty);
+            };
+            view.CellClick += (s, e) => OnClick(EventArgs.Empty);
+            view.CellDoubleClick += (s, e) => { if (e.RowIndex >= 0 && e.ColumnIndex >= 0) StartEdit(e.RowIndex, e.ColumnIndex, null); };
+            view.KeyDown += (s, e) =>
+            {
+                if (view.CurrentCell == null) return;
+                if (e.KeyCode == Keys.F2 || e.KeyCode == Keys.Enter) { StartEdit(view.CurrentCell.RowIndex, view.CurrentCell.ColumnIndex, null); e.Handled = true; }
+            };
+            view.KeyPress += (s, e) =>
+            {
+                if (view.CurrentCell == null || char.IsControl(e.KeyChar)) return;
+                StartEdit(view.CurrentCell.RowIndex, view.CurrentCell.ColumnIndex, e.KeyChar.ToString());
+                e.Handled = true;
+            };
+            view.Scroll += (s, e) => FinishEdit(true);
+        }
+
+        public void BeginInit() { }
+        public void EndInit() { }
+
+        // ---------- shape ----------
+        public int Rows
+        {
+            get { return view.RowCount; }
+            set { FinishEdit(true); view.RowCount = Math.Max(0, value); ApplyFixedStyle(); }
+        }
+
+        public int Cols
+        {
+            get { return view.ColumnCount; }
+            set
+            {
+                FinishEdit(true);
+                int rows = view.RowCount;
+                view.ColumnCount = Math.Max(0, value);
+                foreach (DataGridViewColumn c in view.Columns) c.SortMode = DataGridViewColumnSortMode.NotSortable;
+                if (view.RowCount != rows && view.ColumnCount > 0) view.RowCount = rows;
+                foreach (var kv in colWidth) if (kv.Key < view.ColumnCount) view.Columns[kv.Key].Width = kv.Value;
+                ApplyFixedStyle();
+            }
+        }
+
+        public int FixedRows { get { return fixedRows; } set { fixedRows = value; ApplyFixedStyle(); } }
+        public int FixedCols { get { return fixedCols; } set { fixedCols = value; ApplyFixedStyle(); } }
+
+        void ApplyFixedStyle()
+        {
+            for (int r = 0; r < view.RowCount; r++)
+                for (int c = 0; c < view.ColumnCount; c++)
+                {
+                    var cell = view.Rows[r].Cells[c];
+                    bool fix = r < fixedRows || c < fixedCols;
+                    cell.Style.BackColor = fix ? SystemColors.Control : Color.Empty;
+                }
+            if (view.ColumnCount > 0 && fixedCols > 0 && fixedCols <= view.ColumnCount) view.Columns[fixedCols - 1].Frozen = true;
+            if (view.RowCount > 0 && fixedRows > 0 && fixedRows <= view.RowCount) view.Rows[fixedRows - 1].Frozen = true;
+        }
+
+        // ---------- current cell ----------
+        public int Row
+        {
+            get { return row; }
+            set { row = value; rowSel = value; SyncCurrent(); }
+        }
+
+        public int Col
+        {
+            get { return col; }
+            set { col = value; colSel = value; SyncCurrent(); }
+        }
+
+        public int RowSel { get { return rowSel; } set { rowSel = value; } }
+        public int ColSel { get { return colSel; } set { colSel = value; } }
+
+        void SyncCurrent()
+        {
+            if (row < 0 || col < 0 || row >= view.RowCount || col >= view.ColumnCount) return;
+            settingCurrent = true;
+            try { if (view.Rows[row].Visible && view.Columns[col].Visible) view.CurrentCell = view.Rows[row].Cells[col]; }
+            catch (Exception) { }
+            finally { settingCurrent = false; }
+        }
+
+        public override string Text
+        {
+            get { return GetCellText(row, col); }
+            set { SetCellText(row, col, value); }
+        }
+
+        public GridMatrix TextMatrix { get { return new GridMatrix(this); } }
+        public GridCells Cell { get { return new GridCells(this); } }
+
+        internal string GetCellText(int r, int c)
+        {
+            if (r < 0 || c < 0 || r >= view.RowCount || c >= view.ColumnCount) return "";
+            return Convert.ToString(view.Rows[r].Cells[c].Value) ?? "";
+        }
+
+        internal void SetCellText(int r, int c, string text)
+        {
+            if (r < 0 || c < 0) return;
+            if (r >= view.RowCount) Rows = r + 1;
+            if (c >= view.ColumnCount) Cols = c + 1;
+            view.Rows[r].Cells[c].Value = text;
+        }
+
+        internal object GetCell(CellPropertySettings s, int r, int c)
+        {
+            if (r < 0 || c < 0 || r >= view.RowCount || c >= view.ColumnCount) return null;
+            var cell = view.Rows[r].Cells[c];
+            switch (s)
+            {
+                case CellPropertySettings.flexcpText: case CellPropertySettings.flexcpTextDisplay: case CellPropertySettings.flexcpValue: return GetCellText(r, c);
+                case CellPropertySettings.flexcpBackColor: return cell.Style.BackColor;
+                case CellPropertySettings.flexcpForeColor: return cell.Style.ForeColor;
+                case CellPropertySettings.flexcpFontBold: return cell.Style.Font != null && cell.Style.Font.Bold;
+                case CellPropertySettings.flexcpData: return cell.Tag;
+                default: return null;
+            }
+        }
+
+        internal void SetCell(CellPropertySettings s, int r1, int c1, int r2, int c2, object value)
+        {
+            for (int r = Math.Min(r1, r2); r <= Math.Max(r1, r2); r++)
+                for (int c = Math.Min(c1, c2); c <= Math.Max(c1, c2); c++)
+                {
+                    if (s == CellPropertySettings.flexcpText || s == CellPropertySettings.flexcpValue) { SetCellText(r, c, Convert.ToString(value)); continue; }
+                    if (r >= view.RowCount || c >= view.ColumnCount) continue;
+                    var st = view.Rows[r].Cells[c].Style;
+                    switch (s)
+                    {
+                        case CellPropertySettings.flexcpBackColor: st.BackColor = ToColor(value); break;
+                        case CellPropertySettings.flexcpForeColor: st.ForeColor = ToColor(value); break;
+                        case CellPropertySettings.flexcpFontBold: st.Font = new Font(st.Font ?? view.Font, Convert.ToBoolean(value) ? FontStyle.Bold : FontStyle.Regular); break;
+                        case CellPropertySettings.flexcpAlignment: st.Alignment = ToAlign((AlignmentSettings)Convert.ToInt32(value)); break;
+                        case CellPropertySettings.flexcpData: view.Rows[r].Cells[c].Tag = value; break;
+                    }
+                }
+        }
+
+        static Color ToColor(object v)
+        {
+            if (v is Color) return (Color)v;
+            return ColorTranslator.FromOle(Convert.ToInt32(v));
+        }
+
+        IEnumerable<DataGridViewCell> Selected()
+        {
+            for (int r = Math.Min(row, rowSel); r <= Math.Max(row, rowSel); r++)
+                for (int c = Math.Min(col, colSel); c <= Math.Max(col, colSel); c++)
+                    if (r >= 0 && c >= 0 && r < view.RowCount && c < view.ColumnCount) yield return view.Rows[r].Cells[c];
+        }
+
+        public bool CellFontBold
+        {
+            get { var c = Current(); return c != null && c.Style.Font != null && c.Style.Font.Bold; }
+            set { foreach (var c in Selected()) c.Style.Font = new Font(c.Style.Font ?? view.Font, value ? FontStyle.Bold : FontStyle.Regular); }
+        }
+
+        public Color CellForeColor
+        {
+            get { var c = Current(); return c == null ? Color.Empty : c.Style.ForeColor; }
+            set { foreach (var c in Selected()) c.Style.ForeColor = value; }
+        }
+
+        public Color CellBackColor
+        {
+            get { var c = Current(); return c == null ? Color.Empty : c.Style.BackColor; }
+            set { foreach (var c in Selected()) c.Style.BackColor = value; }
+        }
+
+        public AlignmentSettings CellAlignment
+        {
+            get { return AlignmentSettings.flexAlignGeneral; }
+            set { foreach (var c in Selected()) c.Style.Alignment = ToAlign(value); }
+        }
+
+        DataGridViewCell Current()
+        {
+            if (row < 0 || col < 0 || row >= view.RowCount || col >= view.ColumnCount) return null;
+            return view.Rows[row].Cells[col];
+        }
+
+        static DataGridViewContentAlignment ToAlign(AlignmentSettings a)
+        {
+            switch (a)
+            {
+                case AlignmentSettings.flexAlignLeftTop: return DataGridViewContentAlignment.TopLeft;
+                case AlignmentSettings.flexAlignLeftBottom: return DataGridViewContentAlignment.BottomLeft;
+                case AlignmentSettings.flexAlignCenterTop: return DataGridViewContentAlignment.TopCenter;
+                case AlignmentSettings.flexAlignCenterCenter: return DataGridViewContentAlignment.MiddleCenter;
+                case AlignmentSettings.flexAlignCenterBottom: return DataGridViewContentAlignment.BottomCenter;
+                case AlignmentSettings.flexAlignRightTop: return DataGridViewContentAlignment.TopRight;
+                case AlignmentSettings.flexAlignRightCenter: return DataGridViewContentAlignment.MiddleRight;
+                case AlignmentSettings.flexAlignRightBottom: return DataGridViewContentAlignment.BottomRight;
+                default: return DataGridViewContentAlignment.MiddleLeft;
+            }
+        }
+
+        // ---------- rows and columns (twips) ----------
+        static int TwipsToPixels(double twips) { return (int)Math.Round(twips / 15.0); }
+
+        public GridIndexed<int> ColWidth
+        {
+            get
+            {
+                return new GridIndexed<int>(i => i < view.ColumnCount ? view.Columns[i].Width * 15 : 0,
+                    (i, v) => { int px = Math.Max(2, TwipsToPixels(v)); colWidth[i] = px; if (i < view.ColumnCount) view.Columns[i].Width = px; });
+            }
+        }
+
+        public GridIndexed<int> RowHeight
+        {
+            get
+            {
+                return new GridIndexed<int>(i => i < view.RowCount ? view.Rows[i].Height * 15 : 0,
+                    (i, v) => { if (i < view.RowCount) view.Rows[i].Height = Math.Max(3, TwipsToPixels(v)); });
+            }
+        }
+
+        public int get_RowHeight(int index) { return RowHeight[index]; }
+        public int get_ColWidth(int index) { return ColWidth[index]; }
+
+        public GridIndexed<AlignmentSettings> ColAlignment
+        {
+            get
+            {
+                return new GridIndexed<AlignmentSettings>(i => colAlign.TryGetValue(i, out var a) ? a : AlignmentSettings.flexAlignGeneral,
+                    (i, v) =>
+                    {
+                        colAlign[i] = v;
+                        if (i < view.ColumnCount) view.Columns[i].DefaultCellStyle.Alignment = ToAlign(v);
+                    });
+            }
+        }
+
+        public GridIndexed<AlignmentSettings> FixedAlignment
+        {
+            get
+            {
+                return new GridIndexed<AlignmentSettings>(i => fixedAlign.TryGetValue(i, out var a) ? a : AlignmentSettings.flexAlignGeneral,
+                    (i, v) =>
+                    {
+                        fixedAlign[i] = v;
+                        for (int r = 0; r < Math.Min(fixedRows, view.RowCount); r++) if (i < view.ColumnCount) view.Rows[r].Cells[i].Style.Alignment = ToAlign(v);
+                    });
+            }
+        }
+
+        public GridIndexed<bool> MergeRow { get { return new GridIndexed<bool>(i => mergeRow.TryGetValue(i, out var b) && b, (i, v) => mergeRow[i] = v); } }
+        public GridIndexed<bool> MergeCol { get { return new GridIndexed<bool>(i => mergeCol.TryGetValue(i, out var b) && b, (i, v) => mergeCol[i] = v); } }
+
+        public void Clear()
+        {
+            FinishEdit(false);
+            foreach (DataGridViewRow r in view.Rows)
+                foreach (DataGridViewCell c in r.Cells) { c.Value = null; c.Style = new DataGridViewCellStyle(); c.Tag = null; }
+            ApplyFixedStyle();
+        }
+
+        // ---------- editing ----------
+        public EditableSettings Editable { get; set; } = EditableSettings.flexEDKbdMouse;
+
+        /// <summary>The choices of the current cell's editor: "" a text box, "a|b|c" a drop-down list, "..." a cell button.</summary>
+        public string ComboList
+        {
+            get { return comboLists.TryGetValue(row + "," + col, out var s) ? s : ""; }
+            set { comboLists[row + "," + col] = value ?? ""; }
+        }
+
+        /// <summary>Opens the editor on a cell, as the user's double click, F2, Enter or typing does.</summary>
+        public void StartEdit(int r, int c, string typed)
+        {
+            FinishEdit(true);
+            if (Editable == EditableSettings.flexEDNone || r < fixedRows || c < fixedCols || r >= view.RowCount || c >= view.ColumnCount) return;
+            var args = new RowColEventArgs(r, c);
+            BeforeEdit?.Invoke(this, args);
+            if (args.Cancel) return;
+            row = r; col = c; SyncCurrent();
+            string list = comboLists.TryGetValue(r + "," + c, out var l) ? l : "";
+            Rectangle rect = view.GetCellDisplayRectangle(c, r, false);
+            editRow = r; editCol = c;
+            if (list.EndsWith("..."))
+            {
+                cellButton = new Button { Text = "...", Bounds = new Rectangle(rect.Right - 22, rect.Top, 22, rect.Height) };
+                cellButton.Click += (s, e) => { int rr = editRow, cc = editCol; FinishEdit(true); CellButtonClick?.Invoke(this, new RowColEventArgs(rr, cc)); };
+                view.Controls.Add(cellButton);
+                cellButton.Focus();
+                if (list == "...") { editor = null; return; }
+                list = list.Substring(0, list.Length - 3);
+            }
+            if (list.Length > 0)
+            {
+                var cb = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Bounds = rect, Font = view.Font };
+                foreach (var item in list.Split('|')) cb.Items.Add(item);
+                cb.SelectedItem = GetCellText(r, c);
+                cb.SelectionChangeCommitted += (s, e) => FinishEdit(true);
+                cb.KeyDown += EditorKeyDown;
+                cb.Leave += (s, e) => FinishEdit(true);
+                editor = cb;
+            }
+            else
+            {
+                var tb = new TextBox { Bounds = rect, Text = typed ?? GetCellText(r, c), Font = view.Font, BorderStyle = BorderStyle.None };
+                tb.KeyDown += EditorKeyDown;
+                tb.Leave += (s, e) => FinishEdit(true);
+                editor = tb;
+            }
+            view.Controls.Add(editor);
+            editor.Focus();
+            if (editor is TextBox t) t.SelectionStart = t.Text.Length;
+            if (editor is ComboBox cbx && typed == null) try { cbx.DroppedDown = true; } catch (Exception) { }
+        }
+
+        void EditorKeyDown(object sender, KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab) { e.Handled = true; FinishEdit(true); view.Focus(); }
+            else if (e.KeyCode == Keys.Escape) { e.Handled = true; FinishEdit(false); view.Focus(); }
+        }
+
+        /// <summary>Closes the editor; with commit the text goes into the cell and AfterEdit is raised.</summary>
+        public void FinishEdit(bool commit)
+        {
+            if (cellButton != null) { var b = cellButton; cellButton = null; view.Controls.Remove(b); b.Dispose(); }
+            if (editor == null) { editRow = editCol = -1; return; }
+            var ed = editor; editor = null;
+            int r = editRow, c = editCol; editRow = editCol = -1;
+            string text = ed is ComboBox cb ? Convert.ToString(cb.SelectedItem ?? cb.Text) : ed.Text;
+            view.Controls.Remove(ed);
+            ed.Dispose();
+            if (!commit) return;
+            SetCellText(r, c, text);
+            row = r; col = c;
+            AfterEdit?.Invoke(this, new RowColEventArgs(r, c));
+        }
+
+        /// <summary>Puts text into a cell as a user's edit does (BeforeEdit, the text, AfterEdit).</summary>
+        public bool EditCell(int r, int c, string text)
+        {
+            var args = new RowColEventArgs(r, c);
+            BeforeEdit?.Invoke(this, args);
+            if (args.Cancel) return false;
+            SetCellText(r, c, text);
+            row = r; col = c;
+            AfterEdit?.Invoke(this, new RowColEventArgs(r, c));
+            return true;
+        }
+
+        // ---------- settings held for the designer ----------
+        public RedrawSettings Redraw { get; set; } = RedrawSettings.flexRDDirect;
+        public MergeSettings MergeCells { get; set; }
+        public AllowUserResizeSettings AllowUserResizing { get; set; }
+        public ExplorerBarSettings ExplorerBar { get; set; }
+        public OutlineBarSettings OutlineBar { get; set; }
+        public HighLightEnum HighLight { get; set; } = HighLightEnum.WithFocus;
+        public FocusRectEnum FocusRect { get; set; } = FocusRectEnum.Light;
+        public double AutoSearchDelay { get; set; }
+        public bool ExtendLastCol { get; set; }
+        public bool AllowBigSelection { get; set; } = true;
+        public bool AllowSelection { get; set; } = true;
+        public Color GridColorFixed { get; set; }
+        public Color SheetBorder { get; set; }
+        public Color TreeColor { get; set; }
+        public Color BackColorSel { get { return view.DefaultCellStyle.SelectionBackColor; } set { view.DefaultCellStyle.SelectionBackColor = value; } }
+        public Image NodeClosedPicture { get; set; }
+        public Image NodeOpenPicture { get; set; }
+        public int OutlineCol { get; set; }
+        public string StyleInfo { get; set; }
+        public GridTree Tree { get; } = new GridTree();
+        public GridPrinter PrintParameters { get; } = new GridPrinter();
+
+        /// <summary>The grid control that shows the cells.</summary>
+        public DataGridView View { get { return view; } }
+
+        // ---------- files and printing ----------
+        public void SaveGrid(string fileName, FileFormatEnum format, FileFlags flags = FileFlags.None)
+        {
+            char sep = format == FileFormatEnum.TextTab ? '\t' : ',';
+            bool fixedToo = (flags & FileFlags.IncludeFixedCells) != 0;
+            var sb = new StringBuilder();
+            for (int r = fixedToo ? 0 : fixedRows; r < view.RowCount; r++)
+            {
+                var parts = new List<string>();
+                for (int c = fixedToo ? 0 : fixedCols; c < view.ColumnCount; c++)
+                {
+                    string t = GetCellText(r, c);
+                    if (sep == ',' && (t.Contains(",") || t.Contains("\"") || t.Contains("\n"))) t = "\"" + t.Replace("\"", "\"\"") + "\"";
+                    parts.Add(t);
+                }
+                sb.Append(string.Join(sep.ToString(), parts)).Append("\r\n");
+            }
+            File.WriteAllText(fileName, sb.ToString());
+        }
+
+        /// <summary>Prints the cells as a table under a title; without a printer the page is saved as a PNG image.</summary>
+        public bool PrintGrid(string docName, bool showDialog = false, int orientation = 0, int marginLR = 100, int marginTB = 100)
+        {
+            var pd = PrintParameters.PrintDocument;
+            pd.DocumentName = docName;
+            pd.PrintController = new StandardPrintController();
+            PrintPageEventHandler h = (s, e) => { DrawTable(e.Graphics, new Rectangle(marginLR, marginTB, 850 - 2 * marginLR, 1100 - 2 * marginTB), docName); e.HasMorePages = false; };
+            bool havePrinter = false;
+            try { havePrinter = PrinterSettings.InstalledPrinters.Count > 0; } catch (Exception) { }
+            if (havePrinter)
+            {
+                pd.PrintPage += h;
+                try { pd.Print(); return true; } catch (Exception) { } finally { pd.PrintPage -= h; }
+            }
+            using (var bmp = new Bitmap(850, 1100))
+            {
+                bmp.SetResolution(100, 100);
+                using (var g = Graphics.FromImage(bmp)) { g.Clear(Color.White); DrawTable(g, new Rectangle(marginLR, marginTB, 850 - 2 * marginLR, 1100 - 2 * marginTB), docName); }
+                LastPrintFile = Path.Combine(Path.GetTempPath(), "grid_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".png");
+                bmp.Save(LastPrintFile, System.Drawing.Imaging.ImageFormat.Png);
+            }
+            return true;
+        }
+
+        /// <summary>The image the last PrintGrid wrote where no printer was at hand.</summary>
+        public string LastPrintFile { get; private set; }
+
+        void DrawTable(Graphics g, Rectangle area, string title)
+        {
+            using (var f = new Font(Font.FontFamily, 9f))
+            using (var fb = new Font(Font.FontFamily, 11f, FontStyle.Bold))
+            {
+                float y = area.Top;
+                g.DrawString(title ?? "", fb, Brushes.Black, area.Left, y);
+                y += fb.GetHeight(g) * 1.5f;
+                int total = 0; for (int c = 0; c < view.ColumnCount; c++) total += Math.Max(1, view.Columns[c].Width);
+                float sx = total > 0 ? (float)area.Width / total : 1f, lh = f.GetHeight(g) * 1.3f;
+                for (int r = 0; r < view.RowCount && y < area.Bottom; r++)
+                {
+                    float x = area.Left;
+                    for (int c = 0; c < view.ColumnCount; c++)
+                    {
+                        float w = Math.Max(1, view.Columns[c].Width) * sx;
+                        g.DrawRectangle(Pens.Gray, x, y, w, lh);
+                        g.DrawString(GetCellText(r, c), (r < fixedRows ? fb : f), Brushes.Black, new RectangleF(x + 2, y + 1, w - 4, lh - 2));
+                        x += w;
+                    }
+                    y += lh;
+                }
+            }
+        }
+    }
+}
