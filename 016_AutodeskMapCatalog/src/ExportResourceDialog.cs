@@ -247,9 +247,10 @@ namespace Autodesk.Map.Catalog
             {
                 _exportFilter = new ResourceExportFilter();
                 // The category flags are true only in all-items mode, so they never combine with
-                // IsExportSelected being true; the layer box is not carried into the filter.
+                // IsExportSelected being true.
                 _exportFilter.IsExportFeatureSource = _cbFeatureSource.Checked && _rbAllItems.Checked;
                 _exportFilter.IsExportObjectClass = _cbObjectClass.Checked && _rbAllItems.Checked;
+                _exportFilter.IsExportLayer = _cbLayer.Checked && _rbAllItems.Checked;
                 _exportFilter.IsExportSelected = _rbSelectedItem.Checked;
 
                 DialogResult = DialogResult.OK;

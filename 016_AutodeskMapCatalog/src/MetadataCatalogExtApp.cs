@@ -7,6 +7,7 @@ using Autodesk.AutoCAD.EditorInput;
 using Autodesk.AutoCAD.Geometry;
 using Autodesk.AutoCAD.Runtime;
 using Autodesk.AutoCAD.Windows;
+using Autodesk.Gis.Map.UI;
 using Autodesk.Map.Metadata;
 
 namespace Autodesk.Map.Catalog
@@ -147,7 +148,7 @@ namespace Autodesk.Map.Catalog
 
                 // Each prompt is asked only if the previous one returned OK; after a cancel the
                 // remaining names stay null and SelectData is still called with them.
-                PromptResult dlgResult=  ed.GetString(ResourceMgr.Instance.GetString("MetadataCatalogExtApp.EnterFeatureNamePrompt "));
+                PromptResult dlgResult=  ed.GetString(ResourceMgr.Instance.GetString("MetadataCatalogExtApp.EnterFeatureNamePrompt"));
                 if(PromptStatus.OK == dlgResult.Status)
                 {
                     strFeatureName = dlgResult.StringResult;
@@ -203,7 +204,7 @@ namespace Autodesk.Map.Catalog
                 }
                 else
                 {
-                    MetadataViewerUtils.PushError(ResourceMgr.Instance.GetString("MetadtaViewer.MetadataServiceInitializationFail"));
+                    MetadataViewerUtils.PushError(ResourceMgr.Instance.GetString("MetadataViewer.MetadataServiceInitializationFail"));
                     return;
                 }
             }

@@ -116,7 +116,7 @@ Partial Public Class MainMenu
             Drawarea.Clear(Pic1.BackColor)
             Drawarea.DrawImage(oldImage, 0, 0)
 
-            drawArea.DrawRectangle(RedPen, eventArgs.X - Pic1.Width / 4, eventArgs.Y - Pic1.Height / 4, Pic1.Width / 2, Pic1.Height / 2)
+            drawArea.DrawRectangle(RedPen, eventArgs.X - Pic1.Width \ 4, eventArgs.Y - Pic1.Height \ 4, Pic1.Width \ 2, Pic1.Height \ 2)
 
             Pic1.Image = ImaBuf
 

@@ -113,7 +113,7 @@ Partial Public Class DialogBase
                 SaveFileDialog1.InitialDirectory = "c:\"
             Else
                 file = New FileInfo(doc.Database.Filename)
-                SaveFileDialog1.InitialDirectory = file.Directory.Name
+                SaveFileDialog1.InitialDirectory = file.DirectoryName
             End If
         End If
         ' The .trvx filter comes first, so it is the default, and AddExtension appends its
@@ -168,7 +168,7 @@ Partial Public Class DialogBase
             ' back to c:\.
             Try
                 file = New FileInfo(doc.Database.Filename)
-                OpenFileDialog1.InitialDirectory = file.Directory.Name
+                OpenFileDialog1.InitialDirectory = file.DirectoryName
             Catch
                 OpenFileDialog1.InitialDirectory = "c:\"
             End Try

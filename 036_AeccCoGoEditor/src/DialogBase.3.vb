@@ -572,6 +572,7 @@ Partial Public Class DialogBase
                 AdjustementDropDownList.Items.Add(My.Resources.AECCTRT_STR_TRANSIT_RULE)
                 AdjustementDropDownList.Items.Add(My.Resources.AECCTRT_STR_CRANDALL_RULE)
                 AdjustementDropDownList.Items.Add(My.Resources.AECCTRT_STR_ROTATE_AND_SCALE_TO_KNOWN_LINE)
+                AdjustementDropDownList.Items.Add(My.Resources.AECCTRT_STR_LEAST_SQUARES)
                 AdjustementDropDownList.SelectedIndex = iIndex
                 AdjustementDropDownList.Enabled = True
             Case 1 ' only the unknowns option

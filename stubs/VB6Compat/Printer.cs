@@ -100,7 +100,9 @@ namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
             Line(false, x1, y1, false, x2, y2, color, box, fill);
         }
 
-        public void Line(bool relativeStart, float x1, float y1, bool relativeEnd, float x2, float y2, int color = -1, bool box = false, bool fill = false)
+        public void Line(float x2, float y2) { Line(true, 0f, 0f, false, x2, y2, -1, false, false); }
+
+        public void Line(bool relativeStart, float x1, float y1, bool relativeEnd, float x2, float y2, int color, bool box, bool fill = false)
         {
             if (relativeStart) { x1 += CurrentX; y1 += CurrentY; }
             if (relativeEnd) { x2 += x1; y2 += y1; }
@@ -126,7 +128,7 @@ namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
             Circle(false, x, y, radius, color, startAngle, endAngle, aspect);
         }
 
-        public void Circle(bool relativeStart, float x, float y, float radius, int color = -1, float startAngle = float.NaN, float endAngle = float.NaN, float aspect = 1.0f)
+        public void Circle(bool relativeStart, float x, float y, float radius, int color, float startAngle, float endAngle, float aspect)
         {
             if (relativeStart) { x += CurrentX; y += CurrentY; }
             float cx = DevX(x), cy = DevY(y), rx = Math.Abs(DevW(radius)), ry = rx;

@@ -80,7 +80,7 @@ namespace Autodesk.Gis.Map.Platform.ModelingService
 	/// a connection string. This interface extends the OSGeo.Connection class to include
 	/// additional methods.
 	/// </summary>
-	public partial class Connection : OSGeo.FDO.Runtime.Disposable, OSGeo.FDO.Connections.IConnection, IConnection
+	public partial class Connection : OSGeo.FDO.Runtime.Disposable, OSGeo.FDO.Connections.IConnection, global::Autodesk.ModelingService.IConnection
 	{
 		/// <summary>
 		/// Creates a Connection instance that is a cover for an unmanaged

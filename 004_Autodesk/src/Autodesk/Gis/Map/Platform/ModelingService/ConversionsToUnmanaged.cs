@@ -108,7 +108,7 @@ namespace Autodesk.Gis.Map.Platform.ModelingService
 		/// Same cast as the FDO connection helper, but the pointer is treated as the modeling
 		/// service connection interface instead.
 		/// </summary>
-		internal static unsafe IAcMsConnection* ToIAcMsConnection(IConnection iConnection)
+		internal static unsafe IAcMsConnection* ToIAcMsConnection(global::Autodesk.ModelingService.IConnection iConnection)
 		{
 			if (null == iConnection)
 			{
