@@ -29,7 +29,7 @@ namespace Autodesk.Aec.Content.CatalogEditor
             // Initialize Trace Log
             CaMgdTraceLog.Instance.SetLogFile(Path.Combine(Path.GetTempPath(), TRACE_LOG_FILE));
             // Tracing is set up before anything else so that start-up failures below are logged.
-            CaMgdTraceLog.Instance.SetPriority(CaMgdSyslogLevel.LOG_INFO);
+            CaMgdTraceLog.Instance.SetPriority(CaMgdSyslogLevel.eSLL_INFO);
             CaMgdTraceLog.Instance.EnableTrace(true);
             CaMgdTraceLog.Instance.Crit("[Module: CatalogEditor]: Content Catalog Editor Application Starts...");
 

@@ -142,11 +142,11 @@ namespace Autodesk.Aec.Content.CatalogEditor
                     // means imperial.
                     if (catalogViewModel.StartupOptViewModel.StartupBehaviorOption == StartupBehaviorOption.NewMetricOption)
                     {
-                        newCatalogFileDialogDataContext.Unit = CaMgdUnitSystem.UnitSystemMetric;
+                        newCatalogFileDialogDataContext.Unit = CaMgdUnitSystem.kMillimeter;
                     }
                     else
                     {
-                        newCatalogFileDialogDataContext.Unit = CaMgdUnitSystem.UnitSystemImperial;
+                        newCatalogFileDialogDataContext.Unit = CaMgdUnitSystem.kInch;
                     }
                     NewCatalogFile( newCatalogFileDialogDataContext);
                     break;
@@ -663,13 +663,13 @@ namespace Autodesk.Aec.Content.CatalogEditor
                 // the folder.
                 tempDataFolder = Path.Combine(tempDataFolder, fileName);
 
-                if (newCatalogFileDialogDataContext.Unit == CaMgdUnitSystem.UnitSystemImperial)
+                if (newCatalogFileDialogDataContext.Unit == CaMgdUnitSystem.kInch)
                 {
                     // The overwrite flag lets a stale file with the same name be replaced. The
                     // search loop above has already skipped existing names.
                     File.Copy(EditorHelper.TemplateImperialCatalog, tempDataFolder, true);
                 }
-                else if (newCatalogFileDialogDataContext.Unit == CaMgdUnitSystem.UnitSystemMetric)
+                else if (newCatalogFileDialogDataContext.Unit == CaMgdUnitSystem.kMillimeter)
                 {
                     File.Copy(EditorHelper.TemplateMetricCatalog, tempDataFolder, true);
                 }

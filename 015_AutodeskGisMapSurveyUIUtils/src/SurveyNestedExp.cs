@@ -1,5 +1,4 @@
 using System.ComponentModel;
-using Autodesk.Gis.Map.Survey.Resources;
 
 namespace Autodesk.Gis.Map.Survey.UI.Utils
 {
@@ -24,7 +23,6 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
             return this["Name"].ToString();
         }
 
-        [GlobalizedDescription("SurveyApplicationNameDesc")]
         [TypeConverter(typeof(StringDataConverter))]
         [ReadOnly(false)]
         [PropertyOrder(0)]
@@ -34,7 +32,6 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
             set { base["Name"] = value; }
         }
 
-        [GlobalizedDescription("SurveyApplicationManufacturerDesc")]
         [TypeConverter(typeof(StringDataConverter))]
         [ReadOnly(false)]
         [PropertyOrder(1)]
@@ -44,7 +41,6 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
             set { base["Manufacturer"] = value; }
         }
 
-        [GlobalizedDescription("SurveyApplicationVersionDesc")]
         [TypeConverter(typeof(StringDataConverter))]
         [ReadOnly(false)]
         [PropertyOrder(2)]
@@ -76,7 +72,6 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
             return this["Name"].ToString();
         }
 
-        [GlobalizedDescription("SurveyCoordinateSystemNameDesc")]
         [TypeConverter(typeof(StringDataConverter))]
         [ReadOnly(false)]
         [PropertyOrder(0)]
@@ -86,7 +81,6 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
             set { base["Name"] = value; }
         }
 
-        [GlobalizedDescription("SurveyCoordinateSystemDescriptionDesc")]
         [TypeConverter(typeof(StringDataConverter))]
         [ReadOnly(false)]
         [PropertyOrder(1)]

@@ -143,7 +143,7 @@ Partial Module FileModule
 		
 		
 		' Must follow the ChType read, because the radio index is looked up from it.
-		Call SaveVariables(UNIT.CHANNEL, MainMenu.GetCurrentInstance.GetRadioIndex(UNIT.CHANNEL, ChType(Sc)))
+		Call SaveVariables(eDataToApply.Channel, MainMenu.GetCurrentInstance.GetRadioIndex(eDataToApply.Channel, ChType(Sc)))
 		
 		' Inlet Data
 		Input(1, FileTitle)
@@ -187,7 +187,7 @@ Partial Module FileModule
 		Input(1, FileTitle)
 		Input(1, InlMaxD(Sc).Value)
 		MainMenu.GetCurrentInstance.ProgressBar.Value = 60
-		Call SaveVariables(UNIT.INLET, MainMenu.GetCurrentInstance.GetRadioIndex(UNIT.INLET, InlType(Sc)))
+		Call SaveVariables(eDataToApply.Inlet, MainMenu.GetCurrentInstance.GetRadioIndex(eDataToApply.Inlet, InlType(Sc)))
 		
 		'Upstream Data
 		Input(1, FileTitle)
@@ -277,7 +277,7 @@ Partial Module FileModule
 		
 		MainMenu.GetCurrentInstance.ProgressBar.Value = 80
 		' Must follow the HydType read, because the radio index is looked up from it.
-		Call SaveVariables(UNIT.HYDROGRAPH, MainMenu.GetCurrentInstance.GetRadioIndex(UNIT.HYDROGRAPH, HydType(Sc)))
+		Call SaveVariables(eDataToApply.Hydrology, MainMenu.GetCurrentInstance.GetRadioIndex(eDataToApply.Hydrology, HydType(Sc)))
 		
 		' Weir Data
 		
@@ -314,7 +314,7 @@ Partial Module FileModule
 		Input(1, FileTitle)
 		Input(1, WeirKnownD(Sc).Value)
 		MainMenu.GetCurrentInstance.ProgressBar.Value = 90
-		Call SaveVariables(UNIT.WEIR, MainMenu.GetCurrentInstance.GetRadioIndex(UNIT.WEIR, WeirType(Sc)))
+		Call SaveVariables(eDataToApply.Weir, MainMenu.GetCurrentInstance.GetRadioIndex(eDataToApply.Weir, WeirType(Sc)))
 		
 		' IDF Data
 		Input(1, FileTitle)

@@ -318,7 +318,7 @@ Partial Friend Class IDFCOEFF
                 Me.Refresh()
                 IDFCOEFF_Activated()
                 Msg = My.Resources.ExpressApp_Printing_complete_
-                MsgBox(Msg, MsgBoxStyle.Information, My.Resources.ExpressApp_Talvavan_Express)
+                MsgBox(Msg, MsgBoxStyle.Information, My.Resources.ExpressApp_Hydraflow_Express)
                 ' Leaves before CancelErr so a successful print does not rerun the cleanup path.
                 Exit Sub
             End If

@@ -174,7 +174,7 @@ Partial Public Class MainMenu
                 SX1 = XMINV - 2 * SCX
                 SX2 = SX1 + (SY1 - SY2) * ((VB6.PixelsToTwipsX(Pic1.Width)) / (VB6.PixelsToTwipsY(Pic1.Height)))
                 Pic1.Scale((SX1), (SY1), (SX2), (SY2))
-                SX1 = -(Pic1.ScaleX(0.12 * VB6.PixelsToTwipsX(Pic1.Width), VB.ScaleConstants.vbTwips, VB.ScaleConstants.vbUser))
+                SX1 = -(Pic1.ScaleX(0.12 * VB6.PixelsToTwipsX(Pic1.Width), VB6Constants.vbTwips, VB6Constants.vbUser))
                 SX2 = SX1 + (SY1 - SY2) * ((VB6.PixelsToTwipsX(Pic1.Width)) / (VB6.PixelsToTwipsY(Pic1.Height)))
             End If
             SetScroll()

@@ -33,7 +33,7 @@ Partial Public Class MainMenu
         Activate_Renamed = False
 
         Select Case Task
-            Case CULVERT_RADIO
+            Case TskCULV
 
                 ' Clearing the flag first means an input error leaves the culvert result marked
                 ' not current.
@@ -414,7 +414,7 @@ Partial Public Class MainMenu
                     DiagBut.Enabled = True
                 End If
                 Activate_Renamed = False
-            Case CHANNEL_RADIO
+            Case TskCHAN
 
                 ChCurrentCalc(Sc) = False
                 Grid.Col = 2
@@ -815,7 +815,7 @@ EndCalc:
                     Tips.Text = vbNullString
                 End If
                 Activate_Renamed = False
-            Case INLET_RADIO
+            Case TskINLT
 
                 InCurrentCalc(Sc) = False
                 Grid.Col = 2
@@ -1100,7 +1100,7 @@ EndInCalc:
                     Tips.Text = vbNullString
                 End If
                 Activate_Renamed = False
-            Case HYD_RADIO
+            Case TskHYDR
 
                 HydCurrentCalc(Sc) = False
                 ' DUR is the time step in minutes. It is fixed at 1 for every run, and STDUR in
@@ -1441,7 +1441,7 @@ EndHyd4:
                     Tips.Text = vbNullString
                 End If
                 Activate_Renamed = False
-            Case WEIR_RADIO
+            Case TskWEIR
 
                 WeirCurrentCalc(Sc) = False
                 Grid.Col = 2

@@ -18,8 +18,8 @@ Partial Public Class MainMenu
         ' Sc indexes every per-basin array, so it is kept within 1..Max.
         If Sc = 0 Then Sc = 1
         If Sc > Max Then Sc = Max
-        If HydType(Sc) = ExpressEnums.EnumHydType.ExpressApp_Null Then HydType(Sc) = ExpressEnums.EnumHydType.ExpressApp_Rational
-        If TcMethod(Sc) = ExpressEnums.EnumTcMethod.Null Then TcMethod(Sc) = ExpressEnums.EnumTcMethod.MainMenu_User
+        If HydType(Sc) = ExpressEnums.EnumHydType.[NONE] Then HydType(Sc) = ExpressEnums.EnumHydType.ExpressApp_Rational
+        If TcMethod(Sc) = ExpressEnums.EnumTcMethod.[NONE] Then TcMethod(Sc) = ExpressEnums.EnumTcMethod.MainMenu_User
 
         ' SCS cannot use the FAA Tc method and Rational cannot use Lag, so a mismatched method
         ' falls back to User.

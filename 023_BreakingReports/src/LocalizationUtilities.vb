@@ -4,7 +4,22 @@ Public Class LocalizationUtilities
     ''' <summary>
     ''' Built once from the Windows user locale, not from the thread's current culture.
     ''' </summary>
-    Private Shared m_ciOld As New CultureInfo(GetUserDefaultLCID)
+    Private Shared m_ciOld As CultureInfo = UserCulture()
+    Private Const WM_SETTINGCHANGE As Integer = &H1A
+
+    ''' <summary>The user's locale; where the system call is missing, the thread's culture.</summary>
+    Private Shared Function UserCulture() As CultureInfo
+        Try
+            Return New CultureInfo(GetUserDefaultLCID)
+        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+            Return CultureInfo.CurrentCulture
+        End Try
+    End Function
+
+    ''' <summary>A change of the user's regional settings is taken up by the next report.</summary>
+    Public Shared Sub UpdateCachedCultureInfo(ByVal m As Message)
+        If m.Msg = WM_SETTINGCHANGE Then m_ciOld = UserCulture()
+    End Sub
     Public Shared Function ConsiderLocalSettings(ByVal numberString As String) As String
         Dim thisString As String
         Dim decimalSeparator As String = m_ciOld.NumberFormat.NumberDecimalSeparator

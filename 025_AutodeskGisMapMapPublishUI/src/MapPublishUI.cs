@@ -27,8 +27,11 @@ namespace Autodesk.Gis.Map.MapPublish.UI
 		/// <summary>
 		/// Used to open the published map URL with the shell's default handler.
 		/// </summary>
-		[DllImport("shell32.dll")]
-		static extern IntPtr ShellExecute(IntPtr hwnd, string lpOperation, string lpFile, string lpParameters, string lpDirectory, IntPtr nShowCmd);
+		static IntPtr ShellExecute(IntPtr hwnd, string lpOperation, string lpFile, string lpParameters, string lpDirectory, IntPtr nShowCmd)
+		{
+			System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(lpFile) { UseShellExecute = true });
+			return IntPtr.Zero;
+		}
 
 
         #region Publish MapGuide

@@ -120,7 +120,7 @@ Partial Class ADDSCS
         Me.Label7 = New System.Windows.Forms.Label()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.Frame3D1 = New System.Windows.Forms.GroupBox()
-        Me.Pic = New Hydrographs.HydroPictureBox()
+        Me.Pic = New Express.HydroPictureBox()
         Me.Panel3D2 = New System.Windows.Forms.Panel()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.TPEAK = New System.Windows.Forms.Label()
@@ -525,11 +525,11 @@ Partial Class ADDSCS
         Me.Pic.CurrentX = 0!
         Me.Pic.CurrentY = 0!
         Me.Pic.Cursor = System.Windows.Forms.Cursors.Default
-        Me.Pic.DrawMode = Hydrographs.HydroPictureBox.DrawModeConstants.vbCopyPen
-        Me.Pic.DrawStyle = Hydrographs.HydroPictureBox.DrawStyleConstants.vbSolid
+        Me.Pic.DrawMode = Express.HydroPictureBox.DrawModeConstants.vbCopyPen
+        Me.Pic.DrawStyle = Express.HydroPictureBox.DrawStyleConstants.vbSolid
         Me.Pic.DrawWidth = 1
         Me.Pic.FillColor = 0
-        Me.Pic.FillStyle = Hydrographs.HydroPictureBox.FillStyleConstants.vbFSTransparent
+        Me.Pic.FillStyle = Express.HydroPictureBox.FillStyleConstants.vbFSTransparent
         Me.Pic.FontBold = False
         Me.Pic.FontItalic = False
         Me.Pic.FontName = "Arial"
@@ -542,7 +542,7 @@ Partial Class ADDSCS
         Me.Pic.NetForeColor = System.Drawing.Color.Black
         Me.Pic.ScaleHeight = 720.0!
         Me.Pic.ScaleLeft = 0!
-        Me.Pic.ScaleMode = Hydrographs.HydroPictureBox.ScaleModeConstants.Twips
+        Me.Pic.ScaleMode = Express.HydroPictureBox.ScaleModeConstants.Twips
         Me.Pic.ScaleTop = 0!
         Me.Pic.ScaleWidth = 1440.0!
         Me.Pic.TabStop = False

@@ -24,7 +24,7 @@ Partial Class PondForm
     Public WithEvents _Label4_0 As System.Windows.Forms.Label
     Public WithEvents SSPanel1 As System.Windows.Forms.GroupBox
     Public WithEvents _Label1_4 As System.Windows.Forms.Label
-    Public WithEvents TPic As Hydrographs.HydroPictureBox
+    Public WithEvents TPic As Express.HydroPictureBox
     Public WithEvents INFLOWHYD As System.Windows.Forms.ComboBox
     Public WithEvents PToolsComputeBut As System.Windows.Forms.Button
     Public WithEvents _Label1_3 As System.Windows.Forms.Label
@@ -51,7 +51,7 @@ Partial Class PondForm
     Public WithEvents _Label2_1 As System.Windows.Forms.Label
     Public WithEvents _Label2_0 As System.Windows.Forms.Label
     Public WithEvents GraphPanel As System.Windows.Forms.Panel
-    Public WithEvents Pic As Hydrographs.HydroPictureBox
+    Public WithEvents Pic As Express.HydroPictureBox
     Public WithEvents _SSTab1_TabPage3 As System.Windows.Forms.TabPage
     Public WithEvents Notes As System.Windows.Forms.Label
 End Class

@@ -35,7 +35,7 @@ Partial Class ReportLayoutForm
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.EditToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.listAvailable = New System.Windows.Forms.ListBox()
-        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser()
+        Me.WebBrowser1 = New AeccCoGoEditor.ReportBrowser()
         Me.buttonRowDown = New System.Windows.Forms.Button()
         Me.buttonRowUp = New System.Windows.Forms.Button()
         Me.dgColumns = New System.Windows.Forms.DataGridView()
@@ -313,7 +313,7 @@ Partial Class ReportLayoutForm
     Friend WithEvents buttonAdd As System.Windows.Forms.Button
     Friend WithEvents listUsed As System.Windows.Forms.ListBox
     Friend WithEvents listAvailable As System.Windows.Forms.ListBox
-    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser1 As AeccCoGoEditor.ReportBrowser
     Friend WithEvents ContextMenuStrip1 As ContextMenuStrip
     Friend WithEvents EditToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents buttonRowDown As Button

@@ -32,7 +32,7 @@ Partial Class TraverseReports
         Me.ReportSettingsButton = New System.Windows.Forms.ToolStripButton()
         Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument()
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
-        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser()
+        Me.WebBrowser1 = New AeccCoGoEditor.ReportBrowser()
         Me.ToolStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -133,7 +133,7 @@ Partial Class TraverseReports
     Friend WithEvents SaveAsButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser1 As AeccCoGoEditor.ReportBrowser
     Friend WithEvents ReportSettingsButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
 End Class

@@ -100,12 +100,14 @@ namespace AcMapFeatureEntityTooltipsManager
         private bool _isDefault;
 
         /// <summary>
-        /// PInvoke to get primary feature class property names
+        /// Gets the primary feature class property names from the map host
         /// </summary>
         /// <returns></returns>
-        [DllImport("ManagedInternal.dll", CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        private static extern bool GetPrimaryFeatureClassPropertyNames(string layerName, bool flag, [In, Out, MarshalAs(UnmanagedType.LPArray, ArraySubType = UnmanagedType.LPWStr)]
-        string[] propNames, ref Int32 size);
+        private static bool GetPrimaryFeatureClassPropertyNames(string layerName, bool flag, [In, Out, MarshalAs(UnmanagedType.LPArray, ArraySubType = UnmanagedType.LPWStr)]
+        string[] propNames, ref Int32 size)
+        {
+            return ManagedInternal.LayerHelper.GetPrimaryFeatureClassPropertyNames(layerName, flag, propNames, ref size);
+        }
 
         #endregion
 

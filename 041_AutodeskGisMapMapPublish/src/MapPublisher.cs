@@ -10,7 +10,7 @@ namespace Autodesk.Gis.Map.MapPublish
 	/// The map publisher: tells which kind of failure an exception from publishing is, and where
 	/// its help file is.
 	/// </summary>
-	public class MapPublisher
+	public partial class MapPublisher
 	{
 		private const string HelpFileName = "MapPublish.chm";
 

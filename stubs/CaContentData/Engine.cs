@@ -64,10 +64,13 @@ namespace CaContentEngine
             var type = catalog.Data.PartType(part.Industry, part.PartType);
             if (type == null) return CaErrorStatus.eInvalidArg;
             var copy = Copy(part);
-            var id = new Value(catalog.Data.NextId++);
-            copy.Get(PId).V = id.V;
-            part.Get(PId).V = id.V;
-            foreach (var cp in copy.ConnectionPoints) cp.Get(PId).V = id.V;
+            // A part without a size id gets a new one; the connection points carry their part's id.
+            if (copy.Get(PId).V == null || Convert.ToString(copy.Get(PId).V) == string.Empty)
+            {
+                copy.Get(PId).V = Guid.NewGuid().ToString();
+                part.Get(PId).V = copy.Get(PId).V;
+            }
+            foreach (var cp in copy.ConnectionPoints) cp.Get(PId).V = copy.Get(PId).V;
             type.Parts.Add(copy);
             return CaErrorStatus.eOk;
         }

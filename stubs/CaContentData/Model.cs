@@ -56,6 +56,7 @@ namespace CaContentEngine
         [XmlAttribute] public string Description;
         [XmlAttribute] public int Type;
         [XmlAttribute] public int Unit;
+        [XmlAttribute] public int UnitType;
         [XmlAttribute] public bool IsRequired;
         [XmlAttribute] public bool IsReadOnly;
         [XmlAttribute] public bool IsReferenceKey;

@@ -24,6 +24,21 @@ public static unsafe class NativeMethods
     public static object CaContentValue_get(CaContentValue* p) { var v = Handle.Get<Value>(p); return v == null ? null : v.V; }
     public static void CaContentValue_reset(CaContentValue* p) { Handle.Get<Value>(p).V = null; }
     public static void CaContentValue_assignFrom(CaContentValue* p, CaContentValue* from) { Handle.Get<Value>(p).V = CaContentValue_get(from); }
+    public static void CaContentValue_parse(CaContentValue* p, string text, IFormatProvider format)
+    {
+        var v = Handle.Get<Value>(p);
+        if (string.IsNullOrEmpty(text)) { v.V = null; return; }
+        long l; double d; bool b;
+        var style = System.Globalization.NumberStyles.Any;
+        if (v.V is string) v.V = text;
+        else if (v.V is long) v.V = long.Parse(text, style, format);
+        else if (v.V is double) v.V = double.Parse(text, style, format);
+        else if (v.V is bool) v.V = bool.Parse(text);
+        else if (long.TryParse(text, System.Globalization.NumberStyles.Integer, format, out l)) v.V = l;
+        else if (double.TryParse(text, System.Globalization.NumberStyles.Float, format, out d)) v.V = d;
+        else if (bool.TryParse(text, out b)) v.V = b;
+        else v.V = text;
+    }
     public static void CaContentValue_delete(CaContentValue* p) { Handle.Destroy(p); }
 
     // ---- attribute definitions

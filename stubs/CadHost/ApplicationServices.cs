@@ -26,6 +26,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
         }
         public Database Database { get; }
         public Editor Editor { get; }
+        public Autodesk.AutoCAD.Windows.Window Window => Core.Application.MainWindow;
         public string Name { get; set; }
         public bool IsNamedDrawing => System.IO.File.Exists(Name);
         public bool IsReadOnly { get; set; }
@@ -220,7 +221,9 @@ namespace Autodesk.AutoCAD.Windows
     /// <summary>The host's main window: a handle that owner arguments take.</summary>
     public partial class Window : System.Windows.Forms.IWin32Window
     {
-        public IntPtr Handle => IntPtr.Zero;
+        /// <summary>The handle of a form that is never shown, so that a form it owns opens under Mono (which looks the owner up by its handle).</summary>
+        public IntPtr Handle => (window ?? (window = new System.Windows.Forms.Form { ShowInTaskbar = false })).Handle;
+        private static System.Windows.Forms.Form window;
         public string Text { get; set; } = "CAD host";
         public bool Visible { get; set; } = true;
         public System.Drawing.Point Location { get; set; }

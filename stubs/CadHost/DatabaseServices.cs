@@ -266,7 +266,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
     }
 
-    public partial class DBObject : RXObject
+    public partial class DBObject : Autodesk.AutoCAD.GraphicsInterface.Drawable
     {
         public ObjectId ObjectId { get; internal set; }
         public ObjectId Id => ObjectId;

@@ -11,20 +11,23 @@ using Autodesk.AutoCAD.Geometry;
 
 namespace Autodesk.AutoCAD.GraphicsInterface
 {
+    /// <summary>What the host can draw: every database object.</summary>
+    public partial class Drawable : Autodesk.AutoCAD.Runtime.RXObject { }
+
     public enum TransientDrawingMode { DirectTopmost = 0, DirectShortTerm = 1, Highlight = 2, Main = 3, Contrast = 4 }
 
     /// <summary>The host's transient graphics: what is shown, kept in a list (nothing is rendered).</summary>
     public partial class TransientManager
     {
         public static TransientManager CurrentTransientManager { get; } = new TransientManager();
-        public List<DBObject> Transients { get; } = new List<DBObject>();
-        public bool AddTransient(DBObject drawable, TransientDrawingMode mode, int subDrawingMode, IntegerCollection viewportNumbers)
+        public List<Drawable> Transients { get; } = new List<Drawable>();
+        public bool AddTransient(Drawable drawable, TransientDrawingMode mode, int subDrawingMode, IntegerCollection viewportNumbers)
         {
             Transients.Add(drawable);
             return true;
         }
-        public bool EraseTransient(DBObject drawable, IntegerCollection viewportNumbers) => Transients.Remove(drawable);
-        public void UpdateTransient(DBObject drawable, IntegerCollection viewportNumbers) { }
+        public bool EraseTransient(Drawable drawable, IntegerCollection viewportNumbers) => Transients.Remove(drawable);
+        public void UpdateTransient(Drawable drawable, IntegerCollection viewportNumbers) { }
     }
 }
 
@@ -36,6 +39,80 @@ namespace Autodesk.AutoCAD.Geometry
         public double AngleOnPlane(Plane plane) { double a = Math.Atan2(Y, X); return a < 0 ? a + 2 * Math.PI : a; }
     }
 
+    public partial struct Vector2d
+    {
+        public Vector2d RotateBy(double angle) => new Vector2d(X * Math.Cos(angle) - Y * Math.Sin(angle), X * Math.Sin(angle) + Y * Math.Cos(angle));
+        public static Vector2d operator /(Vector2d v, double d) => new Vector2d(v.X / d, v.Y / d);
+    }
+
+    public partial struct Point3d
+    {
+        public Point3d RotateBy(double angle, Vector3d axis, Point3d center) => Matrix3d.Rotation(angle, axis, center).Apply(this);
+    }
+
+    /// <summary>A bounded 2d line from a point along a vector.</summary>
+    public partial class LineSegment2d
+    {
+        public LineSegment2d(Point2d start, Point2d end) { StartPoint = start; EndPoint = end; }
+        public LineSegment2d(Point2d start, Vector2d direction) : this(start, start + direction) { }
+        public Point2d StartPoint { get; }
+        public Point2d EndPoint { get; }
+    }
+
+    /// <summary>A bounded 3d line between two points.</summary>
+    public partial class LineSegment3d
+    {
+        public LineSegment3d(Point3d start, Point3d end) { StartPoint = start; EndPoint = end; }
+        public Point3d StartPoint { get; }
+        public Point3d EndPoint { get; }
+
+        /// <summary>The point both segments pass through (in plan), or none when they are parallel or miss.</summary>
+        public Point3d[] IntersectWith(LineSegment3d other)
+        {
+            Vector3d d1 = EndPoint - StartPoint, d2 = other.EndPoint - other.StartPoint, w = other.StartPoint - StartPoint;
+            double den = d1.X * d2.Y - d1.Y * d2.X;
+            if (Math.Abs(den) < 1e-12) return new Point3d[0];
+            double t = (w.X * d2.Y - w.Y * d2.X) / den, u = (w.X * d1.Y - w.Y * d1.X) / den;
+            const double eps = 1e-12;
+            if (t < -eps || t > 1 + eps || u < -eps || u > 1 + eps) return new Point3d[0];
+            return new[] { StartPoint + d1 * t };
+        }
+    }
+
+    /// <summary>A full 2d circle (an arc of 2 pi) and its intersections with lines and circles.</summary>
+    public partial class CircularArc2d
+    {
+        public CircularArc2d(Point2d center, double radius) { Center = center; Radius = radius; }
+        public Point2d Center { get; }
+        public double Radius { get; }
+
+        public Point2d[] IntersectWith(LineSegment2d line)
+        {
+            Vector2d d = line.EndPoint - line.StartPoint, f = line.StartPoint - Center;
+            double a = d.DotProduct(d), b = 2 * f.DotProduct(d), c = f.DotProduct(f) - Radius * Radius;
+            double disc = b * b - 4 * a * c;
+            if (a == 0 || disc < 0) return new Point2d[0];
+            var result = new List<Point2d>();
+            double sq = Math.Sqrt(disc);
+            foreach (double t in disc == 0 ? new[] { -b / (2 * a) } : new[] { (-b - sq) / (2 * a), (-b + sq) / (2 * a) })
+                if (t >= -1e-12 && t <= 1 + 1e-12) result.Add(line.StartPoint + d * t);
+            return result.ToArray();
+        }
+
+        public Point2d[] IntersectWith(CircularArc2d other)
+        {
+            double dist = Center.GetDistanceTo(other.Center);
+            if (dist == 0 || dist > Radius + other.Radius || dist < Math.Abs(Radius - other.Radius)) return new Point2d[0];
+            double a = (Radius * Radius - other.Radius * other.Radius + dist * dist) / (2 * dist);
+            double h = Math.Sqrt(Math.Max(0, Radius * Radius - a * a));
+            Vector2d u = Center.GetVectorTo(other.Center) / dist;
+            Point2d m = Center + u * a;
+            if (h == 0) return new[] { m };
+            Vector2d n = new Vector2d(-u.Y, u.X) * h;
+            return new[] { m + n, m - n };
+        }
+    }
+
     public partial class IntegerCollection : List<int>
     {
         public IntegerCollection() { }
@@ -45,6 +122,51 @@ namespace Autodesk.AutoCAD.Geometry
 
 namespace Autodesk.AutoCAD.DatabaseServices
 {
+    /// <summary>A 2d polyline of the older kind: its vertex points.</summary>
+    public partial class Polyline2d : Curve
+    {
+        public List<Point3d> Vertices { get; } = new List<Point3d>();
+        public override Point3d StartPoint { get => Vertices.Count > 0 ? Vertices[0] : Point3d.Origin; set { } }
+        public override Point3d EndPoint { get => Vertices.Count > 0 ? Vertices[Vertices.Count - 1] : Point3d.Origin; set { } }
+    }
+
+    /// <summary>A 3d polyline: its vertex points.</summary>
+    public partial class Polyline3d : Curve
+    {
+        public List<Point3d> Vertices { get; } = new List<Point3d>();
+        public override Point3d StartPoint { get => Vertices.Count > 0 ? Vertices[0] : Point3d.Origin; set { } }
+        public override Point3d EndPoint { get => Vertices.Count > 0 ? Vertices[Vertices.Count - 1] : Point3d.Origin; set { } }
+    }
+
+    public partial class Polyline
+    {
+        /// <summary>Takes the vertices (and closure, layer, colour) of a 2d or 3d polyline.</summary>
+        public void ConvertFrom(Entity entity, bool transferId)
+        {
+            var points = entity is Polyline2d p2 ? p2.Vertices : entity is Polyline3d p3 ? p3.Vertices : null;
+            if (points == null) throw new Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput, "Not a polyline");
+            Reset(false, 0);
+            foreach (var p in points) AddVertexAt(NumberOfVertices, p.Convert2d(), 0, 0, 0);
+            if (points.Count > 0) Elevation = points[0].Z;
+            Closed = ((Curve)entity).Closed;
+            SetPropertiesFrom(entity);
+        }
+
+        /// <summary>Drops the vertices; with reuse the polyline keeps room for that many.</summary>
+        public void Reset(bool reuse, int vertices)
+        {
+            while (NumberOfVertices > 0) RemoveVertexAt(NumberOfVertices - 1);
+        }
+    }
+
+    /// <summary>A view of the drawing: its centre and size.</summary>
+    public partial class ViewTableRecord : SymbolTableRecord
+    {
+        public Point2d CenterPoint { get; set; }
+        public double Height { get; set; } = 10;
+        public double Width { get; set; } = 10;
+    }
+
     public enum UnitsValue
     {
         Undefined = 0, Inches = 1, Feet = 2, Miles = 3, Millimeters = 4, Centimeters = 5, Meters = 6, Kilometers = 7,
@@ -54,6 +176,82 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
 namespace Autodesk.AutoCAD.Runtime
 {
+    public enum AngularUnitFormat { Current = -1, Degrees = 0, DegreesMinutesSeconds = 1, Grads = 2, Radians = 3, SurveyorUnits = 4 }
+
+    /// <summary>
+    /// The host's angle text: angles are radians counter-clockwise from the X axis. Degrees give
+    /// "12.5000"; degrees-minutes-seconds give "12d5'3.5\"" (precision 0 whole degrees, 1-2 minutes,
+    /// 3-4 seconds, then one more decimal of seconds each); surveyor units give a quadrant bearing
+    /// "N 45d30'0\" E" in the same precision.
+    /// </summary>
+    public static partial class Converter
+    {
+        public static string AngleToString(double value) => AngleToString(value, AngularUnitFormat.Degrees, 4);
+        public static string AngleToString(double value, AngularUnitFormat format, int precision)
+        {
+            var ci = System.Globalization.CultureInfo.InvariantCulture;
+            double deg = value * 180.0 / Math.PI;
+            switch (format)
+            {
+                case AngularUnitFormat.Radians: return value.ToString("F" + Math.Max(0, precision), ci) + "r";
+                case AngularUnitFormat.Grads: return (deg / 0.9).ToString("F" + Math.Max(0, precision), ci) + "g";
+                case AngularUnitFormat.DegreesMinutesSeconds: return Dms(Normalize(deg), precision);
+                case AngularUnitFormat.SurveyorUnits:
+                    {
+                        double azimuth = Normalize(90.0 - deg);   // clockwise from north
+                        string ns = azimuth <= 90 || azimuth >= 270 ? "N" : "S";
+                        string ew = azimuth < 180 ? "E" : "W";
+                        double b = azimuth <= 90 ? azimuth : azimuth <= 180 ? 180 - azimuth : azimuth <= 270 ? azimuth - 180 : 360 - azimuth;
+                        string text = Dms(b, precision);
+                        return ns + " " + text + " " + ew;
+                    }
+                default: return Normalize(deg).ToString("F" + Math.Max(0, precision), ci);
+            }
+        }
+        private static double Normalize(double deg) { deg %= 360.0; if (deg < 0) deg += 360.0; return deg; }
+        private static string Dms(double deg, int precision)
+        {
+            var ci = System.Globalization.CultureInfo.InvariantCulture;
+            if (precision <= 0) return Math.Round(deg).ToString(ci) + "d";
+            if (precision <= 2)
+            {
+                double step = precision == 1 ? 10 : 1;
+                double minutes = Math.Round(deg * 60 / step) * step;
+                return Math.Floor(minutes / 60).ToString(ci) + "d" + (minutes % 60).ToString(ci) + "'";
+            }
+            int decimals = Math.Max(0, precision - 4);
+            double seconds = precision == 3 ? Math.Round(deg * 360) * 10 : Math.Round(deg * 3600, decimals);
+            double d = Math.Floor(seconds / 3600 + 1e-12), m = Math.Floor((seconds - d * 3600) / 60 + 1e-12), sec = seconds - d * 3600 - m * 60;
+            if (sec < 0) sec = 0;
+            return d.ToString(ci) + "d" + m.ToString(ci) + "'" + sec.ToString("0." + new string('#', decimals), ci).TrimEnd('.') + "\"";
+        }
+        public static double StringToAngle(string value) => StringToAngle(value, AngularUnitFormat.Degrees);
+        public static double StringToAngle(string value, AngularUnitFormat format)
+        {
+            var ci = System.Globalization.CultureInfo.InvariantCulture;
+            string t = value.Trim();
+            switch (format)
+            {
+                case AngularUnitFormat.Radians: return double.Parse(t.TrimEnd('r', 'R'), ci);
+                case AngularUnitFormat.Grads: return double.Parse(t.TrimEnd('g', 'G'), ci) * 0.9 * Math.PI / 180.0;
+                case AngularUnitFormat.Degrees: return double.Parse(t, ci) * Math.PI / 180.0;
+                default:
+                    {
+                        var m = System.Text.RegularExpressions.Regex.Match(t, @"^\s*([NS])?\s*(\d+(?:\.\d*)?)\s*[d°]?\s*(?:(\d+(?:\.\d*)?)\s*')?\s*(?:(\d+(?:\.\d*)?)\s*"")?\s*([EW])?\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+                        if (!m.Success) throw new Autodesk.AutoCAD.Runtime.Exception(ErrorStatus.InvalidInput, "Invalid angle: " + value);
+                        double deg = double.Parse(m.Groups[2].Value, ci) + (m.Groups[3].Success ? double.Parse(m.Groups[3].Value, ci) / 60 : 0) + (m.Groups[4].Success ? double.Parse(m.Groups[4].Value, ci) / 3600 : 0);
+                        if (m.Groups[1].Success && m.Groups[5].Success)
+                        {
+                            bool north = char.ToUpperInvariant(m.Groups[1].Value[0]) == 'N', east = char.ToUpperInvariant(m.Groups[5].Value[0]) == 'E';
+                            double azimuth = north ? (east ? deg : 360 - deg) : (east ? 180 - deg : 180 + deg);
+                            deg = Normalize(90 - azimuth);
+                        }
+                        return deg * Math.PI / 180.0;
+                    }
+            }
+        }
+    }
+
     /// <summary>Conversion factors between drawing units.</summary>
     public static partial class UnitsConverter
     {
@@ -83,8 +281,55 @@ namespace Autodesk.AutoCAD.Runtime
     }
 }
 
+namespace Autodesk.AutoCAD.GraphicsSystem
+{
+    /// <summary>The document's graphics system: the size of its display.</summary>
+    public partial class Manager
+    {
+        public System.Drawing.Size DeviceIndependentDisplaySize { get; set; } = new System.Drawing.Size(1024, 768);
+    }
+}
+
+namespace Autodesk.AutoCAD.ApplicationServices
+{
+    public partial class Document
+    {
+        public Autodesk.AutoCAD.GraphicsSystem.Manager GraphicsManager { get; } = new Autodesk.AutoCAD.GraphicsSystem.Manager();
+    }
+}
+
+namespace Autodesk.AutoCAD.ApplicationServices.Core
+{
+    public static partial class Application
+    {
+        public static void UpdateScreen() { }
+    }
+}
+
+namespace Autodesk.AutoCAD.EditorInput
+{
+    public partial class Editor
+    {
+        private ViewTableRecord currentView = new ViewTableRecord();
+        public ViewTableRecord GetCurrentView() => currentView;
+        public void SetCurrentView(ViewTableRecord view) => currentView = view;
+    }
+}
+
 namespace Autodesk.AutoCAD.Interop
 {
+    /// <summary>The drawing's database seen through automation; a document is one.</summary>
+    public partial class AcadDatabase
+    {
+        internal virtual Database DatabaseObject => null;
+        public Autodesk.AutoCAD.Interop.Common.AcadModelSpace ModelSpace => new Autodesk.AutoCAD.Interop.Common.AcadModelSpace(DatabaseObject);
+    }
+
+    public partial class AcadDocument : AcadDatabase
+    {
+        internal override Database DatabaseObject => Document.Database;
+    }
+
     public partial interface IAcadApplication
     {
         AcadDocument ActiveDocument { get; }

@@ -314,6 +314,12 @@ namespace C1.Win.C1FlexGrid.Classic
         }
 
         public int get_RowHeight(int index) { return RowHeight[index]; }
+        public void set_RowHeight(int index, int value) { RowHeight[index] = value; }
+        public void set_ColWidth(int index, int value) { ColWidth[index] = value; }
+        public void set_ColAlignment(int index, AlignmentSettings value) { ColAlignment[index] = value; }
+        public void set_FixedAlignment(int index, AlignmentSettings value) { FixedAlignment[index] = value; }
+        public void set_MergeCol(int index, bool value) { MergeCol[index] = value; }
+        public void set_MergeRow(int index, bool value) { MergeRow[index] = value; }
         public int get_ColWidth(int index) { return ColWidth[index]; }
 
         public GridIndexed<AlignmentSettings> ColAlignment

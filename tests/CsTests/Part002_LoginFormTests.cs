@@ -6,6 +6,10 @@ using OSGeo.FDO.ClientServices;
 using OSGeo.FDO.Connections;
 using Xunit;
 
+// Windows Forms under Mono must not build windows on several threads at once (libgdiplus crashes),
+// so the test classes of this assembly run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace CsTests
 {
     public class Part002_LoginFormTests

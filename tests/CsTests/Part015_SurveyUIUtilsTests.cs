@@ -158,5 +158,33 @@ namespace CsTests
             settings.LinearUnit = (SurveyProperty)unit.Converter.ConvertFromInvariantString("");
             Assert.False(settings.IsUnitsValid);
         }
+
+        [Fact]
+        public void IOCancelHandler_FollowsTheProgressDialogsCancelButton()
+        {
+            using (Autodesk.Gis.Map.UI.ProgressIndicator progress = new Autodesk.Gis.Map.UI.ProgressIndicator { ShowCancel = true })
+            {
+                IOCancelHandler handler = new IOCancelHandler(progress);
+                progress.Start("Import", "Reading points", 0);
+                Assert.False(handler.IsOperationCanceled);
+
+                Form dialog = Application.OpenForms[Application.OpenForms.Count - 1];
+                Assert.Equal("Import", dialog.Text);
+                ((Button)dialog.Controls[1]).PerformClick();
+                Assert.True(handler.IsOperationCanceled);
+
+                progress.End();
+                handler.ReleaseProgress();
+                Assert.True(handler.IsOperationCanceled);
+            }
+        }
+
+        [Fact]
+        public void CoordinateSystemComboboxItem_LabelsBySource()
+        {
+            Assert.Equal("UTM33 (drawing)", new CoordinateSystemComboboxItem("UTM33", CoordinateSystemType.DWG).ToString());
+            Assert.Equal("UTM33 (last used)", new CoordinateSystemComboboxItem("UTM33", CoordinateSystemType.LastUsed).ToString());
+            Assert.Equal("UTM33 (data store)", new CoordinateSystemComboboxItem("UTM33", CoordinateSystemType.DataStore).ToString());
+        }
     }
 }

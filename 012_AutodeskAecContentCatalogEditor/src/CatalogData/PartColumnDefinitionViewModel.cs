@@ -268,10 +268,10 @@ namespace Autodesk.Aec.Content.CatalogEditor.CatalogData
             switch (attrType)
             {
                 // treat all string type (such as URL, UNC path etc as string)
-                case CaMgdContentAttributeType.CaMgdContentAttributeType_Double: DataType = UIDataType.DATA_DOUBLE; break;
-                case CaMgdContentAttributeType.CaMgdContentAttributeType_Integer: DataType = UIDataType.DATA_INT; break;
-                case CaMgdContentAttributeType.CaMgdContentAttributeType_AutoCADColor: break;
-                case CaMgdContentAttributeType.CaMgdContentAttributeType_Bool: DataType = UIDataType.DATA_BOOLEAN; break;
+                case CaMgdContentAttributeType.eDouble: DataType = UIDataType.DATA_DOUBLE; break;
+                case CaMgdContentAttributeType.eInteger: DataType = UIDataType.DATA_INT; break;
+                case CaMgdContentAttributeType.eAutoCADColor: break;
+                case CaMgdContentAttributeType.eBoolean: DataType = UIDataType.DATA_BOOLEAN; break;
             }
         }
         

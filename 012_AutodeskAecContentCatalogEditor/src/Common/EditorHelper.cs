@@ -616,7 +616,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.Common
 
             switch (caMgdAttrDef.AttributeType)
             {
-                case CaMgdContentAttributeType.Real:
+                case CaMgdContentAttributeType.eDouble:
                     if (!string.IsNullOrEmpty(value))
                     {
                         // Parsed with the current culture, so "1,5" is read as 1.5 under a
@@ -625,7 +625,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.Common
                     }
 
                     break;
-                case CaMgdContentAttributeType.Integer:
+                case CaMgdContentAttributeType.eInteger:
                     if (!string.IsNullOrEmpty(value))
                     {
                         // NumberStyles.Any accepts group separators, so "1,000" gives 1000 under
@@ -635,10 +635,10 @@ namespace Autodesk.Aec.Content.CatalogEditor.Common
                     }
 
                     break;
-                case CaMgdContentAttributeType.String:
+                case CaMgdContentAttributeType.eString:
                     defValue = new CaMgdContentValue(value);
                     break;
-                case CaMgdContentAttributeType.YesNo:
+                case CaMgdContentAttributeType.eBoolean:
                     if (!string.IsNullOrEmpty(value))
                     {
                         // Only "True" or "False" are accepted, in any letter case.
@@ -668,18 +668,18 @@ namespace Autodesk.Aec.Content.CatalogEditor.Common
                 NumberFormatInfo currenTCulture = CultureInfo.CurrentCulture.NumberFormat;
                 switch (attrType)
                 {
-                    case CaMgdContentAttributeType.Real:
+                    case CaMgdContentAttributeType.eDouble:
                         // "G" with the current culture mirrors the parsing in
                         // StringToCaMgdContentValue, so the text can be parsed back.
                         caMgdAttrValue = mgdValue.AsReal().ToString("G", currenTCulture);
                         break;
-                    case CaMgdContentAttributeType.Integer:
+                    case CaMgdContentAttributeType.eInteger:
                         caMgdAttrValue = mgdValue.AsInt64().ToString("G", currenTCulture);
                         break;
-                    case CaMgdContentAttributeType.String:
+                    case CaMgdContentAttributeType.eString:
                         caMgdAttrValue = mgdValue.AsString();
                         break;
-                    case CaMgdContentAttributeType.YesNo:
+                    case CaMgdContentAttributeType.eBoolean:
                         // Gives "True" or "False", which bool.Parse accepts again.
                         caMgdAttrValue = mgdValue.AsBool().ToString();
                         break;

@@ -30,7 +30,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
             // Column definitions depend on the industry, so the same point may show different
             // columns per industry.
             this.connectionPoint = connectionPoint;
-            DataGridColumnDefinitionCollection columnDefCollection = catalogMediator.GetConnectionPointDefinition(industry);
+            CaMgdPartAttributeDefinitionCollection columnDefCollection = catalogMediator.GetConnectionPointDefinition(industry);
             this.properties = new PropertiesViewModel(connectionPoint, columnDefCollection);
             // The subscription ties this row's lifetime to the properties container; there is no
             // unsubscribe.

@@ -49,15 +49,15 @@ Public Class ReportConverter
 
     ''' <summary>The word processor opens the HTML and saves it as its own document.</summary>
     Private Shared Sub ConvertToDoc(ByVal htmlPath As String, ByVal savePath As String)
-        Dim word As Object = CreateObject("Word.Application")
+        Dim word As New Microsoft.Office.Interop.Word.Application()
         Try
-            word.DisplayAlerts = False
-            Dim doc As Object = word.Documents.Open(htmlPath, False, True)
+            word.DisplayAlerts = Microsoft.Office.Interop.Word.WdAlertLevel.wdAlertsNone
+            Dim doc As Microsoft.Office.Interop.Word.Document = word.Documents.Open(htmlPath, False, True)
             If File.Exists(savePath) Then File.Delete(savePath)
-            doc.SaveAs(savePath, 0)
-            doc.Close()
+            doc.SaveAs(savePath, Microsoft.Office.Interop.Word.WdSaveFormat.wdFormatDocument)
+            CType(doc, Microsoft.Office.Interop.Word._Document).Close()
         Finally
-            word.Quit()
+            CType(word, Microsoft.Office.Interop.Word._Application).Quit()
         End Try
     End Sub
 

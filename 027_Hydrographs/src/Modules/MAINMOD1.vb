@@ -2,57 +2,26 @@
 ''' The global data of Hydrographs: the model of hydrographs indexed by hydrograph number (0 to
 ''' DX), return period (1 to IDF) and time step (0 to PN), the ponds (0 to MaxPonds) and the
 ''' display, print and unit settings. mainmen1.InitializeAtStartUp sizes the arrays.
-''' The time of concentration and TR-55 segment arrays (TC, SHEET*, SHALLOW*, CHANNEL*), the
-''' current hydrograph HN and the IDF coefficients are Express's, whose TR55, FAA and IDFCOEFF
-''' dialogs write them.
+''' The IDF coefficients (B1..F100, MIN5..MIN60) are Express's, whose IDFCOEFF dialog edits them.
 ''' </summary>
 Public Module MAINMOD1
 
-    'Current hydrograph, shared with Express's TR55 and FAA dialogs.
-    Public Property HN() As Short
-        Get
-            Return Express.HydroShared.HN
-        End Get
-        Set(ByVal value As Short)
-            Express.HydroShared.HN = value
-        End Set
-    End Property
-
-    Public Property IDF() As Short
-        Get
-            Return Express.Module1.IDF
-        End Get
-        Set(ByVal value As Short)
-            Express.Module1.IDF = value
-        End Set
-    End Property
-
-    Public Property IDFTITLE() As String
-        Get
-            Return Express.Module1.IDFTITLE
-        End Get
-        Set(ByVal value As String)
-            Express.Module1.IDFTITLE = value
-        End Set
-    End Property
-
-    Public Property TC() As Short()
-        Get
-            Return Express.Module1.TC
-        End Get
-        Set(ByVal value As Short())
-            Express.Module1.TC = value
-        End Set
-    End Property
+    Public HN As Short
+    Public IDF As Short
+    Public IDFTITLE As String
+    Public IDFFILN As String = String.Empty
+    Public IDFType As EnumIDFType
+    Public NOAA As Short
+    Public H35 As Short
 
     Public Function HHVal(ByVal str As String) As Single
         Return Express.Module1.HHVal(str)
     End Function
 
-    ''' <summary>VB6-style Format, shared with Express.</summary>
+    ''' <summary>The VB6 Format function of the upgraded code.</summary>
     Public NotInheritable Class HHVB6
         Public Shared Function Format(ByVal Expression As Object, Optional ByVal Style As String = "") As String
-            Return Express.HHVB6.Format(Expression, Style)
+            Return Microsoft.VisualBasic.Compatibility.VB6.Support.Format(Expression, Style)
         End Function
     End Class
 
@@ -170,7 +139,6 @@ Public Module MAINMOD1
     Public PRECIPTITLE As String = String.Empty
     Public CDSFILN As String = String.Empty
     Public CDSTITLE As String
-    Public IDFType As EnumIDFType
     Public SCSP() As IntensityInhr2Cmhr
     Public SCS6() As IntensityInhr2Cmhr
     Public HUFFP(,) As IntensityInhr2Cmhr
@@ -224,7 +192,21 @@ Public Module MAINMOD1
     Public RN() As Short
     Public InterRN() As Short
     Public PondConnect() As Boolean
+    Public TC() As Single
     Public TPU As Single
+    'TR-55 segments 1 to 3 of each hydrograph
+    Public SHEETNV(,) As Single
+    Public SHEETFL(,) As LengthFt2M
+    Public SHEETPRECIP(,) As LengthIn2MM
+    Public SHEETSLOPE(,) As Single
+    Public SHALLOWFL(,) As LengthFt2M
+    Public SHALLOWSLOPE(,) As Single
+    Public SHALLOWVEL(,) As String
+    Public CHANNELAREA(,) As AreaSqft2Sqm
+    Public CHANNELWP(,) As LengthFt2M
+    Public CHANNELSLOPE(,) As Single
+    Public CHANNELNV(,) As Single
+    Public CHANNELFL(,) As LengthFt2M
     Public TBU As Single
     Public QPU As FlowCfs2Cms
 

@@ -226,10 +226,10 @@ namespace Autodesk.Aec.Content.CatalogEditor.EditReference.ViewModel
                     {
                         switch (column.CaMgdPartAttributeDefinition.AttributeType)
                         {
-                            case CaMgdContentAttributeType.Double:
+                            case CaMgdContentAttributeType.eDouble:
                                 rowInfo[column.Name] = "0";
                                 break;
-                            case CaMgdContentAttributeType.Int:
+                            case CaMgdContentAttributeType.eInteger:
                                 rowInfo[column.Name] = "0";
                                 break;
                             // Required columns of any other type start as the text "<unknown>", so

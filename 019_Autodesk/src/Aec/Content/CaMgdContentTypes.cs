@@ -29,7 +29,7 @@ namespace Autodesk.Aec.Content
 
     public enum CaMgdUnitSystem
     {
-        kAmbiguousUnitSystem = 0, kInch, kMillimeter
+        kInch = 0, kMillimeter = 1, kAmbiguousUnitSystem = 2
     }
 
     public enum CaMgdMeasuringUnitType
@@ -41,7 +41,7 @@ namespace Autodesk.Aec.Content
     {
         eUnitless = 0,
         eInch, eFoot, eMillimeter, eCentimeter, eMeter,
-        eRadian, eDegree, eGrad, eGon, eGrade, eMil,
+        eRadian, eDegree, eGrad, eGon, eGrade, eMil6400,
         eCelsius, eFahrenheit,
         ePsi, eBar, eKPa, ePound, eKilogram
     }

@@ -22,6 +22,18 @@ namespace Autodesk.Aec.Content
 
         public unsafe CaContentValue* Value => m_value;
 
+        /// <summary>Makes the value null.</summary>
+        public unsafe void Reset() { NativeMethods.CaContentValue_reset(m_value); }
+        /// <summary>
+        /// Sets the value from text: parsed as the type the value holds, or, for a null value, as
+        /// the first of integer, real, boolean that fits, else kept as text. Empty text makes the
+        /// value null. isLocalized parses numbers in the current culture instead of the invariant one.
+        /// </summary>
+        public unsafe void Reset(string value, bool isLocalized)
+        {
+            NativeMethods.CaContentValue_parse(m_value, value, isLocalized ? System.Globalization.CultureInfo.CurrentCulture : System.Globalization.CultureInfo.InvariantCulture);
+        }
+
         public unsafe bool IsNull() { return NativeMethods.CaContentValue_get(m_value) == null; }
         public unsafe double AsReal() { return Convert.ToDouble(NativeMethods.CaContentValue_get(m_value)); }
         public unsafe long AsInt64() { return Convert.ToInt64(NativeMethods.CaContentValue_get(m_value)); }
@@ -66,6 +78,7 @@ namespace Autodesk.Aec.Content
         public unsafe string TableName => NativeMethods.CaPartAttributeDefinition_get(m_definition).TableName;
         public unsafe CaMgdContentAttributeType AttributeType => (CaMgdContentAttributeType)NativeMethods.CaPartAttributeDefinition_get(m_definition).Type;
         public unsafe int Unit => NativeMethods.CaPartAttributeDefinition_get(m_definition).Unit;
+        public unsafe CaMgdMeasuringUnitType UnitType => (CaMgdMeasuringUnitType)NativeMethods.CaPartAttributeDefinition_get(m_definition).UnitType;
         public unsafe bool IsRequired => NativeMethods.CaPartAttributeDefinition_get(m_definition).IsRequired;
         public unsafe bool IsReadOnly => NativeMethods.CaPartAttributeDefinition_get(m_definition).IsReadOnly;
         public unsafe bool IsReferenceKey => NativeMethods.CaPartAttributeDefinition_get(m_definition).IsReferenceKey;
@@ -116,6 +129,11 @@ namespace Autodesk.Aec.Content
         public unsafe CaPart* Value => m_part;
         public unsafe string Industry => NativeMethods.CaPart_industry(m_part);
         public unsafe string PartType => NativeMethods.CaPart_partType(m_part);
+
+        /// <summary>The part's size id (PID column) as text.</summary>
+        public string PartSize => this[CaMgdSchemaConstants.PId].AsString();
+        public string PartFamilyName => this[CaMgdSchemaConstants.PartFamilyName].AsString();
+        public string PartFamilyId => this[CaMgdSchemaConstants.PartFamilyId].AsString();
 
         /// <summary>The value of a column; setting copies the given value into the part.</summary>
         public unsafe CaMgdContentValue this[string columnName]

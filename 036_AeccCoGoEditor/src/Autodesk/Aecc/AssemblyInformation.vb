@@ -5,7 +5,7 @@ Imports AcadApp = Autodesk.AutoCAD.ApplicationServices.Application
 Imports Autodesk.Aecc.Interop.Land
 
 
-Namespace Autodesk.Aecc
+Namespace Global.Autodesk.Aecc
 Friend Module AssemblyInformation
     Public Const Comments = ""
     Public Const CompanyName = "Fabrikam, Inc."
