@@ -746,7 +746,7 @@ namespace AeccEarthWorkPlan
 			b.Image =Image.FromHbitmap  (bm.GetHbitmap ());		
 		}
 
-		private void b_Click_LayerSelection(object sender, System.EventArgs e)
+		private void b_Click_LineType(object sender, System.EventArgs e)
 		{
 			Autodesk.AutoCAD.Windows.ColorDialog colorDlg=new Autodesk.AutoCAD.Windows.ColorDialog();
 			colorDlg.IncludeByBlockByLayer=true;

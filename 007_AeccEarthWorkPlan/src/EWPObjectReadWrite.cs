@@ -16,6 +16,13 @@ namespace AeccEarthWorkPlan
     {
         Transaction transaction;
         bool disposed;
+        /// <summary>Starts a transaction on the object's database and opens the object in it.</summary>
+        public EWPObjectReadWrite(ObjectId objectId, OpenMode openMode)
+        {
+            transaction = objectId.Database.TransactionManager.StartTransaction();
+            DbObject = (ObjectType)transaction.GetObject(objectId, openMode);
+        }
+
         ~EWPObjectReadWrite()
         {
             Dispose(false);

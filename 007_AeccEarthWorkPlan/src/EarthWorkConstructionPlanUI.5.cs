@@ -429,6 +429,9 @@ namespace AeccEarthWorkPlan
                 oHorTable.TitleSuppressed = true;
                 oHorTable.HeaderSuppressed = true;
                 oHorTable.UnmergeCells(0, 0, 0, nCellRows + 1);
+                AcadEntity oHorTableEntity = (AcadEntity)oHorTable;
+                EO_General.SetXData(ref oHorTableEntity, sXDataName);
+                oHorTable = (AcadTable)oHorTableEntity;
                 // The last row holds only the captions, so it gets the 2-text-height cell height
                 // instead of YSpace.
                 oHorTable.SetRowHeight(nCellColumn + 1, (double)(nTextHeight * 2));

@@ -6,3 +6,11 @@ namespace AeccEarthWorkPlan
     public delegate void PropertySpecEventHandler(object sender, PropertySpecEventArgs e);
     
 }
+
+namespace AeccEarthWorkPlan
+{
+    /// <summary>The payload of PropertySpecEventHandler.</summary>
+    public class PropertySpecEventArgs : System.EventArgs
+    {
+    }
+}

@@ -45,7 +45,7 @@ namespace AeccEarthWorkPlan
             int i;
             // Columns are added only when names exist. m_nNameCount is the last index, -1 when
             // none.
-            if ((m_nNameCount > 0)) 
+            if ((m_nNameCount >= 0)) 
             {
                 GetCaptions();
 

@@ -338,10 +338,10 @@ namespace Autodesk.Aec.Content.CatalogEditor
                 }
 
                 // open catalog
-                bool isNew = false;
+                bool isReadOnly = false;
                 // OpenCatalog reports failure through its return value or by throwing. Both paths
                 // show the same message and drop the file from the recent list.
-                if(catalogViewModel.OpenCatalog(ref isNew, dbFile))
+                if(catalogViewModel.OpenCatalog(ref isReadOnly, dbFile))
                 {
                     // window title
                     string fileName = string.Format(Autodesk.Aec.Content.CatalogEditor.Properties.Resources.TitelMainWindowNewFileFormat, Autodesk.Aec.Content.CatalogEditor.Properties.Resources.TitleMainWindow, Path.GetFullPath(dbFile));

@@ -28,17 +28,6 @@ namespace Autodesk.Gis.Map.Survey
         }
     }
 
-    /// <summary>A description looked up in the survey strings; the id itself when there is none.</summary>
-    [AttributeUsage(AttributeTargets.All)]
-    public class GlobalizedDescriptionAttribute : DescriptionAttribute
-    {
-        public GlobalizedDescriptionAttribute(string descResId)
-        {
-            string text = LocalizedStrings.GetString(descResId);
-            DescriptionValue = string.IsNullOrEmpty(text) ? descResId : text;
-        }
-    }
-
     /// <summary>The place of a property inside its category (see PropertySorterConverter).</summary>
     [AttributeUsage(AttributeTargets.Property)]
     public class PropertyOrderAttribute : Attribute

@@ -84,9 +84,9 @@ namespace Autodesk.Map.Catalog.Resource.MapSession
             // nodes.
             _items.Clear();
 
-            // The child nodes are added only while the storage is Closed. In any other state the
+            // The child nodes are added only while the storage is Opened. In any other state the
             // list stays empty.
-            if (_storage.State == ResourceStorageState.Closed)
+            if (_storage.State == ResourceStorageState.Opened)
             {
                 // The children reuse the session's protocol, host and local path, and replace the
                 // path part with their node name.

@@ -92,9 +92,9 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
             // Focus moves to the same kind of control it was on; if focus was on neither kind,
             // nothing is focused.
             if (Keyboard.FocusedElement is TextBox)
-                ctrl = Utils.FindVisualChild<TextBox>(listViewItem);
+                ctrl = WpfUtils.FindVisualChild<TextBox>(listViewItem);
             else if (Keyboard.FocusedElement is CheckBox)
-                ctrl = Utils.FindVisualChild<CheckBox>(listViewItem);
+                ctrl = WpfUtils.FindVisualChild<CheckBox>(listViewItem);
 
             if (ctrl != null)
                 ctrl.Focus();
@@ -250,7 +250,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
         {
             //find if the textbox has parent (listview item) if not set it selected. 
             //It happens when item is selecting with tab
-            var item = Utils.FindVisualParent<ListViewItem>(e.OriginalSource as UIElement);
+            var item = WpfUtils.FindVisualParent<ListViewItem>(e.OriginalSource as UIElement);
             // Selects the row whose cell received focus, so the Move Up and Move Down buttons act
             // on the row being edited.
             if (item != null)

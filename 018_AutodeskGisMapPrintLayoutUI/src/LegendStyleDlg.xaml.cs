@@ -12,7 +12,7 @@ using System.Windows.Controls;
 
 namespace Autodesk.Gis.Map.PrintLayout.UI
 {
-    public partial class LegendStyleDlg : Window
+    public partial class LegendStyleDlg : System.Windows.Window
     {
         /// <summary>
         /// The dialog edits this view model; the domain object is written only on OK, through

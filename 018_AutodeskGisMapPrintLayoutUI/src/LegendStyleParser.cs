@@ -828,7 +828,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
             {
                 // The media colour string includes alpha, so white becomes "0xFFFFFFFF". GetColor
                 // keeps only the low 24 bits, so reading the value back still gives white.
-                colorString = Utils.AcadColor2MediaColor(acColor).ToString().Replace("#", "0x");
+                colorString = WpfUtils.AcadColor2MediaColor(acColor).ToString().Replace("#", "0x");
             }
             return colorString;
         }

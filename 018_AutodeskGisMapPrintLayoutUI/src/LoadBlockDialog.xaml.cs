@@ -49,10 +49,10 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
         {
             // The current-drawing entry is added once; afterwards its collection is cleared and
             // replaced on each refresh.
-            if (!MRUList.Keys.Contains(Resources.CurrentDrawing))
+            if (!MRUList.Keys.Contains(Properties.Resources.CurrentDrawing))
             {
                 //Create a collection entry for current drawing blocks
-                MRUList.Add(Resources.CurrentDrawing, _currentDrawingBlocks);
+                MRUList.Add(Properties.Resources.CurrentDrawing, _currentDrawingBlocks);
             }
 
             //Refresh the current drawing blocks collection in the cache
@@ -60,7 +60,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
 
             //Set the most recent entry in the cache for the current drawing blocks collection
             if (_currentDrawingBlocks != null)
-                MRUList[Resources.CurrentDrawing] = _currentDrawingBlocks;
+                MRUList[Properties.Resources.CurrentDrawing] = _currentDrawingBlocks;
 
             //List the MRU collection of particular draiwng files hashed by the filename as a key.
             cmbFileName.ItemsSource = MRUList.Keys;
@@ -111,7 +111,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                     // the dialog returns quietly.
                     if ((int)Autodesk.AutoCAD.Runtime.ErrorStatus.NotDwgFile == (int)exep.ErrorStatus)
                     {
-                        MessageBox.Show(Resources.UnsupportedFileFormat, "", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                        MessageBox.Show(Properties.Resources.UnsupportedFileFormat, "", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                     }
                 }
                 catch (Exception)
@@ -175,8 +175,8 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
         private void RefreshCurrentDrawingCollection()
         {
             // If the current drawing is not open, remove still clear the collection.
-            if (MRUList != null && MRUList.Keys.Contains(Resources.CurrentDrawing))
-                MRUList[Resources.CurrentDrawing].Clear();
+            if (MRUList != null && MRUList.Keys.Contains(Properties.Resources.CurrentDrawing))
+                MRUList[Properties.Resources.CurrentDrawing].Clear();
 
             // Get the database of the current drawing
             Autodesk.AutoCAD.DatabaseServices.Database db = Utils.ActiveDocument.Database;

@@ -169,7 +169,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                                 // 
                                 // Assign it an instance of BitmapImage.
                                 // 
-                                BitmapImage iGeneric = Utils.GetBitmapImage(pathSnapShot);
+                                BitmapImage iGeneric = WpfUtils.GetBitmapImage(pathSnapShot);
                                 PrintLayoutElementViewModel newPLE = new PrintLayoutElementViewModel();
                                 newPLE.Image = iGeneric;
                                 newPLE.BlockName = blkRef.Name;
@@ -773,7 +773,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                 UnitsValue fromDwgUnits = Utils.GetBlockUnits(blockRefBtrId);
                 // Converts the block's division length from the block definition's units into the
                 // display units before it is scaled to map size.
-                double bld = AutoCAD.DatabaseServices.UnitsConverter.GetConversionFactor(fromDwgUnits, displayUnits);
+                double bld = UnitsConverter.GetConversionFactor(fromDwgUnits, displayUnits);
                 divValueInDwgUnits *= bld;
                 // Turns the length into the value shown in the dialog. For example, a 10 m
                 // division with meter display units and a map scale of 1000 gives 10 / 1000 =
@@ -983,7 +983,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                 // 
                 // Assign it an instance of BitmapImage.
                 // 
-                BitmapImage iGeneric = Utils.GetBitmapImage(pathSnapShot);
+                BitmapImage iGeneric = WpfUtils.GetBitmapImage(pathSnapShot);
                 // The transaction commits only after a snapshot exists. If no snapshot was
                 // produced, the early return disposes it uncommitted.
                 tr.Commit();

@@ -10,6 +10,8 @@ using Autodesk.Gis.Map.PrintLayout.UI.Toolbar;
 using Autodesk.Gis.Map.PrintLayout.UI.CIP;
 using Autodesk.Gis.Map.Platform.Internal;
 
+[assembly: ExtensionApplication(typeof(Autodesk.Gis.Map.PrintLayout.UI.PrintLayoutUIPlugin))]
+
 namespace Autodesk.Gis.Map.PrintLayout.UI
 {
     public class PrintLayoutUIPlugin : IExtensionApplication

@@ -56,4 +56,6 @@ Friend Module APIs
     Public Const SRCCOPY As Integer = &HCC0020
 
     Public Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
+
+    Public Declare Function GdiFloodFill Lib "gdi32" Alias "FloodFill" (ByVal hDC As Integer, ByVal x As Integer, ByVal y As Integer, ByVal crColor As Integer) As Integer
 End Module

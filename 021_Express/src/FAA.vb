@@ -14,7 +14,7 @@ Friend Class FAA
         Slope = AddRow(My.Resources.MainMenu_Slope_______, VB6Format(SHALLOWSLOPE(Sc, 1)))(0)
         RunoffC = AddRow(My.Resources.MainMenu_Runoff_Coeff__C____, VB6Format(CN(Sc)))(0)
         ComputedTc = AddLabel(My.Resources.MainMenu_Tc__min____)
-        AddButton(My.Resources.ExpressApp_Print, Sub(s, e) PrintIt())
+        AddButton("Print", Sub(s, e) PrintIt())
     End Sub
 
     Private Shared Function VB6Format(ByVal v As Single) As String
@@ -23,11 +23,11 @@ Friend Class FAA
 
     Private Function Compute() As Boolean
         If HHVal(FlowLength.Text) <= 0 Then
-            MsgBox(My.Resources.FAA_Flow_Length_must_be_greaterthan_0, MsgBoxStyle.Exclamation, My.Resources.ExpressApp_Data_Error)
+            MsgBox(My.Resources.ExpressApp_Flow_Length_must_be_greater_than_0, MsgBoxStyle.Exclamation, My.Resources.ExpressApp_Data_Error)
             Return False
         End If
         If HHVal(Slope.Text) <= 0 Then
-            MsgBox(My.Resources.FAA_Slope_must_be_greaterthan_0, MsgBoxStyle.Exclamation, My.Resources.ExpressApp_Data_Error)
+            MsgBox(My.Resources.ExpressApp_Slope_must_be_greater_than_0, MsgBoxStyle.Exclamation, My.Resources.ExpressApp_Data_Error)
             Return False
         End If
         If HHVal(RunoffC.Text) <= 0 Or HHVal(RunoffC.Text) >= 1 Then

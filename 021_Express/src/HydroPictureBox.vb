@@ -172,6 +172,8 @@ Public Class HydroPictureBox
     End Sub
 
     Public Overridable Sub CreateHydroScreenGraphics()
+        ' Without the Windows GDI (under Mono) the screen drawing goes to the bitmap, which shows the same result.
+        If Not GdiAvailable Then CreateHydroGraphics() : Return
         If m_isInitialized Then
             ' Only G is released here. The bitmap shown as Image stays until EndDraw replaces it.
             G.Dispose()
@@ -811,6 +813,7 @@ Public Class HydroPictureBox
     ''' </summary>
     Public ReadOnly Property hdc As IntPtr
         Get
+            If Not GdiAvailable Then Return HandleToken()
             If Me.m_hdc = IntPtr.Zero Then
                 Me.m_hdc = G.GetHdc()
             End If
@@ -827,6 +830,7 @@ Public Class HydroPictureBox
     End Sub
 
     Public Overridable Sub EndDraw()
+        If Not Me.m_IsScreenMode Then Me.Invalidate()
         ' Only screen drawing needs copying. In bitmap mode, Image already holds the drawing.
         If Me.m_IsScreenMode Then
             If (Me.Width <> 0 And Me.Height <> 0) = True Then

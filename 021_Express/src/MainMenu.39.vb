@@ -41,6 +41,9 @@ Partial Public Class MainMenu
         BUTTON(3) = Button4
         BUTTON(4) = Button5
         BUTTON(5) = ButtonUnits
+        ' Row height of the input and result grids and height of the drawing area, in twips.
+        GridRowHt = 300
+        Pic1Ht = CSng(VB6.PixelsToTwipsY(Screen.PrimaryScreen.WorkingArea.Height) * 0.55)
         If String.IsNullOrEmpty(Task) Then
             Task = CStr(TskCULV)
             PreTabIndex = 0
@@ -400,4 +403,23 @@ Partial Public Class MainMenu
     End Sub
 #End Region
 
+End Class
+
+''' <summary>
+''' Hands the host form's activation to MainMenu: each time its form comes to the front (at the start and after
+''' every dialog) the screen of the current task is laid out and redrawn, and the form shows MainMenu's title.
+''' </summary>
+Partial Public Class MainMenu
+    Private m_host As Form
+
+    Private Sub MainMenu_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ParentChanged
+        If m_host IsNot Nothing Then RemoveHandler m_host.Activated, AddressOf Host_Activated
+        m_host = Me.ParentForm
+        If m_host IsNot Nothing Then AddHandler m_host.Activated, AddressOf Host_Activated
+    End Sub
+
+    Private Sub Host_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+        MainMenu_Activated(Me, e)
+        If m_host IsNot Nothing Then m_host.Text = Me.Text
+    End Sub
 End Class

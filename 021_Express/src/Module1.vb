@@ -771,9 +771,10 @@ Module Module1
     End Sub
 
 
-    Public Declare Function FloodFill Lib "gdi32" Alias "FloodFill" _
-        (ByVal hDC As Integer, ByVal x As Integer, ByVal y As Integer, _
+    Public Function FloodFill(ByVal hDC As Integer, ByVal x As Integer, ByVal y As Integer, _
         ByVal crColor As Integer) As Integer
+        Return HydroPictureBox.FloodFillHdc(hDC, x, y, crColor)
+    End Function
     ''' <summary>
     ''' These are shared scratch fields for the culvert routines. T is written by several routines
     ''' (as an angle for circles, a depth for boxes and arches), so calling one routine between

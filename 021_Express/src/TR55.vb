@@ -1,3 +1,4 @@
+Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 ''' <summary>
 ''' Tc by the TR-55 method for hydrograph Sc: up to three segments each of sheet flow, shallow concentrated flow and
 ''' channel flow. The inputs are kept in the SHEET*, SHALLOW* and CHANNEL* arrays; TC gets the total travel time.
@@ -40,7 +41,7 @@ Friend Class TR55
         ChN = Row(My.Resources.MainMenu_n_value___, Function(i) CHANNELNV(Sc, i))
         ChL = Row(String.Format(My.Resources.TR55_ShallowChannelFlowLength_Text, UnitFeet), Function(i) CHANNELFL(Sc, i).Value)
         Result = AddLabel(My.Resources.TR55_Time_of_conc___Tc___)
-        AddButton(My.Resources.ExpressApp_Print, Sub(s, e) PrintIt())
+        AddButton("Print", Sub(s, e) PrintIt())
     End Sub
 
     Private Function Compute() As Boolean

@@ -28,7 +28,6 @@ using Autodesk.Gis.Map.Workflow.ComponentModel;
 using Autodesk.Gis.Map.DisplayManagement;
 using Autodesk.Gis.Map.Utilities;
 using Autodesk.Gis.Map.Workflow.Manager.PrintLayout;
-using AcMapRibbonWrapper;
 using WorkflowTestManager;
 using OSGeo.MapGuide;
 using Autodesk.Gis.Map.Platform.Utils;

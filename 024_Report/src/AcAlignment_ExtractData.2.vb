@@ -170,10 +170,10 @@ NextCurve:
                                 Dim dArcDir As Double = GetElementDirection(objArc1, True)
                                 'Round off to six decimal place because the difference at this decimal
                                 'place is minimal
-                                Dim dArc3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dArcDir), 6)
+                                Dim dArc3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dArcDir, AngleUnit.Radians), 6)
                                 ' dAngleCurve is the exit direction of whatever was written last:
                                 ' a single line, a single arc, or a group's last sub-entity.
-                                Dim dLine3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dAngleCurve), 6)
+                                Dim dLine3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dAngleCurve, AngleUnit.Radians), 6)
                                 Dim dDifD3 As Double = 0
                                 dDifD3 = Math.Abs(dArc3 - dLine3)
                                 Dim isRadial3 As Boolean = False
@@ -242,15 +242,15 @@ NextCurve:
                                     ' with Clockwise. Only the line directions matter, because the
                                     ' intersection extends both lines.
                                     If objArc1.Clockwise Then
-                                        curveTangentLocationAngle = ConvertAngle.toRadians(-90)
-                                        curveTangentLocationAngle2 = ConvertAngle.toRadians(90)
+                                        curveTangentLocationAngle = ConvertAngle.toRadians(-90, AngleUnit.DecimalDegrees)
+                                        curveTangentLocationAngle2 = ConvertAngle.toRadians(90, AngleUnit.DecimalDegrees)
                                     Else
-                                        curveTangentLocationAngle = ConvertAngle.toRadians(90)
-                                        curveTangentLocationAngle2 = ConvertAngle.toRadians(-90)
+                                        curveTangentLocationAngle = ConvertAngle.toRadians(90, AngleUnit.DecimalDegrees)
+                                        curveTangentLocationAngle2 = ConvertAngle.toRadians(-90, AngleUnit.DecimalDegrees)
 
                                     End If
-                                    pS2 = Geometry.Point_Angle_Distance(objArc1.StartPoint, objArc1.CenterPoint, curveTangentLocationAngle, curveTangentLength)
-                                    pE2 = Geometry.Point_Angle_Distance(objArc1.EndPoint, objArc1.CenterPoint, curveTangentLocationAngle2, curveTangentLength)
+                                    pS2 = Geometry.Point_Angle_Distance(objArc1.StartPoint, objArc1.CenterPoint, curveTangentLocationAngle, curveTangentLength, AngleUnit.Radians)
+                                    pE2 = Geometry.Point_Angle_Distance(objArc1.EndPoint, objArc1.CenterPoint, curveTangentLocationAngle2, curveTangentLength, AngleUnit.Radians)
 
                                     Dim e1 As New Line(New Point3d(objArc1.StartPoint.X, objArc1.StartPoint.Y, 0), New Point3d(pS2.X, pS2.Y, 0))
                                     Pl = New Line(New Point3d(objArc1.EndPoint.X, objArc1.EndPoint.Y, 0), New Point3d(pE2.X, pE2.Y, 0))
@@ -343,11 +343,11 @@ NextCurve:
                             'station equations
                             If bFirstEntityList = False Then
                                 Dim dLineDir As Double = GetElementDirection(objLine1, True)
-                                Dim dLine3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dLineDir), 6)
+                                Dim dLine3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dLineDir, AngleUnit.Radians), 6)
 
                                 ' A line compares against dDirectionAhead, which only single arcs
                                 ' set, rather than against dAngleCurve.
-                                Dim dArc3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dDirectionAhead), 6)
+                                Dim dArc3 As Double = Math.Round(Geometry.AngleToDecimalDegrees(dDirectionAhead, AngleUnit.Radians), 6)
                                 Dim dDifD3 As Double = 0
                                 dDifD3 = Math.Abs(dLine3 - dArc3)
                                 Dim isRadial3 As Boolean = False

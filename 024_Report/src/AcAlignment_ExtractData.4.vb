@@ -158,10 +158,10 @@ Partial Friend Class AcAlignment_ExtractData
                 arr(4) = ""
                 firstTime = False
             Else
-                arr(3) = FormatDistSettings(ReportUtilities.CalcDist(arr(5), arr(6), prevY, prevX))
+                arr(3) = FormatDistSettings(Geometry.CalcDist(arr(5), arr(6), prevY, prevX))
                 ' If CalcDirRad measures counterclockwise from east, π/2 − a gives a
                 ' clockwise-from-north value; for example, due east (0) becomes π/2.
-                arr(4) = FormatDirSettings(Math.PI / 2 - ReportUtilities.CalcDirRad(prevY, prevX, arr(5), arr(6)))
+                arr(4) = FormatDirSettings(Math.PI / 2 - Geometry.CalcDirRad(prevY, prevX, arr(5), arr(6)))
                 prevX = arr(6)
                 prevY = arr(5)
             End If
@@ -181,9 +181,9 @@ cNext:
         Dim x As Double
         Dim y As Double
         align.PointLocation(dSta, 0, x, y)
-        Dim pt1 As New Geometry.Point2d(x, y)
+        Dim pt1 As New Autodesk.AutoCAD.Geometry.Point2d(x, y)
         align.PointLocation(dSta + 9.999999E-07, 0, x, y)
-        Dim pt As New Geometry.Point2d(x, y)
+        Dim pt As New Autodesk.AutoCAD.Geometry.Point2d(x, y)
 
         ' Vector angle is measured counterclockwise from +X, in the range 0 to 2π.
         GetDirection = pt1.GetVectorTo(pt).Angle
@@ -191,31 +191,31 @@ cNext:
     End Function
     Private Shared Function GetElementDirection(ByVal ent As Object, Optional ByVal bStart As Boolean = False) As Double
         Dim dRet As Double = 0
-        Dim ptStart As New Geometry.Point2d
-        Dim ptEnd As New Geometry.Point2d
+        Dim ptStart As New Autodesk.AutoCAD.Geometry.Point2d
+        Dim ptEnd As New Autodesk.AutoCAD.Geometry.Point2d
 
         Select Case ent.EntityType
             Case Autodesk.Civil.DatabaseServices.AlignmentEntityType.Line
                 Dim lin As Autodesk.Civil.DatabaseServices.AlignmentLine = ent
                 If bStart = True Then
-                    ptStart = New Geometry.Point2d(lin.StartPoint.X, lin.StartPoint.Y)
-                    ptEnd = New Geometry.Point2d(lin.EndPoint.X, lin.EndPoint.Y)
+                    ptStart = New Autodesk.AutoCAD.Geometry.Point2d(lin.StartPoint.X, lin.StartPoint.Y)
+                    ptEnd = New Autodesk.AutoCAD.Geometry.Point2d(lin.EndPoint.X, lin.EndPoint.Y)
                 Else
                     ' With bStart False the vector runs from end to start, so the result points
                     ' backward along the line.
-                    ptEnd = New Geometry.Point2d(lin.StartPoint.X, lin.StartPoint.Y)
-                    ptStart = New Geometry.Point2d(lin.EndPoint.X, lin.EndPoint.Y)
+                    ptEnd = New Autodesk.AutoCAD.Geometry.Point2d(lin.StartPoint.X, lin.StartPoint.Y)
+                    ptStart = New Autodesk.AutoCAD.Geometry.Point2d(lin.EndPoint.X, lin.EndPoint.Y)
                 End If
                 dRet = ptStart.GetVectorTo(ptEnd).Angle
 
             Case Autodesk.Civil.DatabaseServices.AlignmentEntityType.Arc
                 Dim arc As Autodesk.Civil.DatabaseServices.AlignmentArc = ent
                 If bStart = True Then
-                    ptStart = New Geometry.Point2d(arc.CenterPoint.X, arc.CenterPoint.Y)
-                    ptEnd = New Geometry.Point2d(arc.StartPoint.X, arc.StartPoint.Y)
+                    ptStart = New Autodesk.AutoCAD.Geometry.Point2d(arc.CenterPoint.X, arc.CenterPoint.Y)
+                    ptEnd = New Autodesk.AutoCAD.Geometry.Point2d(arc.StartPoint.X, arc.StartPoint.Y)
                 Else
-                    ptStart = New Geometry.Point2d(arc.CenterPoint.X, arc.CenterPoint.Y)
-                    ptEnd = New Geometry.Point2d(arc.EndPoint.X, arc.EndPoint.Y)
+                    ptStart = New Autodesk.AutoCAD.Geometry.Point2d(arc.CenterPoint.X, arc.CenterPoint.Y)
+                    ptEnd = New Autodesk.AutoCAD.Geometry.Point2d(arc.EndPoint.X, arc.EndPoint.Y)
                 End If
                 ' The tangent is the radius direction turned by π/2: minus for clockwise, plus
                 ' otherwise. The result is not normalised; a radius angle of 0 on a clockwise arc
@@ -236,9 +236,9 @@ cNext:
         Dim x As Double
         Dim y As Double
         align.PointLocation(dStation, 0, x, y)
-        Dim pt1 As New Geometry.Point2d(x, y)
+        Dim pt1 As New Autodesk.AutoCAD.Geometry.Point2d(x, y)
         align.PointLocation(dStation + delta, 0, x, y)
-        Dim pt As New Geometry.Point2d(x, y)
+        Dim pt As New Autodesk.AutoCAD.Geometry.Point2d(x, y)
         MsgBox("return")
 
         ' The vector runs from the point at dStation + delta back to dStation, so for a positive

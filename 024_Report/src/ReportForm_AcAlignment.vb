@@ -319,14 +319,14 @@ Friend Class ReportForm_AcAlignment
             rw.TrEnd()
 
             ' Extract the station data for the given station range.
-            AlignSta_ExtractData.ExtractData(oAlign, stationStart, stationEnd)
+            AcAlignment_ExtractData.ExtractData(oAlign, stationStart, stationEnd)
 
             ' Output all the data rows into the table.
             Dim nC As Integer = 0
             Dim objDataArr As Object()
 
             ' Loop through the extracted data to fill the table.
-            For Each objDataArr In AlignSta_ExtractData.AlignDataArr.Values
+            For Each objDataArr In AcAlignment_ExtractData.AlignDataArr.Values
                 ' The first Nothing entry ends the table, and any entries after it are dropped.
                 If (objDataArr Is Nothing) Then Exit For
 

@@ -29,8 +29,16 @@ namespace Autodesk.Gis.Map.MapPublish.UI
 		/// </summary>
 		static IntPtr ShellExecute(IntPtr hwnd, string lpOperation, string lpFile, string lpParameters, string lpDirectory, IntPtr nShowCmd)
 		{
-			System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(lpFile) { UseShellExecute = true });
-			return IntPtr.Zero;
+			try
+			{
+				System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(lpFile) { UseShellExecute = true });
+				return (IntPtr)33;
+			}
+			catch (System.ComponentModel.Win32Exception)
+			{
+				// As the shell does, a failure is told by the result (2: no handler found), not thrown.
+				return (IntPtr)2;
+			}
 		}
 
 

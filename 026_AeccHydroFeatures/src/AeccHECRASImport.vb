@@ -23,27 +23,27 @@ Public Class AeccHECRASImport
             ' choices.
             C3DFuncs.AddSite(m_DefaultSiteName)
 
-            Dim SiteList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.C3D_SITE, Nothing, Nothing)
+            Dim SiteList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.kSites, Nothing, Nothing)
             FSiteList.Items.AddRange(SiteList)
             FSiteList.Items.Add(C3DFuncs.GetNoneName)
             ' Selecting an item raises SelectedIndexChanged, which decides whether Browse is
             ' enabled.
             FSiteList.SelectedIndex = 0
 
-            Dim AlignStyleList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.C3D_ALIGNMENT_STYLE, Nothing, Nothing)
+            Dim AlignStyleList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.kAlignmentStyles, Nothing, Nothing)
             FAlignStyleList.Items.AddRange(AlignStyleList)
             ' If a list is empty, index 0 throws, and the catch skips every list after it.
             FAlignStyleList.SelectedIndex = 0
 
-            Dim AlignLabelList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.C3D_ALIGNMENT_LABEL_STYLE, Nothing, Nothing)
+            Dim AlignLabelList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.kAlignmentLabelSet, Nothing, Nothing)
             FAlignLabelSetList.Items.AddRange(AlignLabelList)
             FAlignLabelSetList.SelectedIndex = 0
 
-            Dim ProfStyleList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.C3D_PROFILE_STYLE, Nothing, Nothing)
+            Dim ProfStyleList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.kProfileStyles, Nothing, Nothing)
             ProfileStyle.Items.AddRange(ProfStyleList)
             ProfileStyle.SelectedIndex = 0
 
-            Dim ProfLabelList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.C3D_PROFILE_LABEL_STYLE, Nothing, Nothing)
+            Dim ProfLabelList As String() = C3DFuncs.LoadC3DObjectList(C3DFuncs.eC3DObjectType.kProfileLabelSet, Nothing, Nothing)
             FProfileLabelSetList.Items.AddRange(ProfLabelList)
             FProfileLabelSetList.SelectedIndex = 0
 

@@ -21,14 +21,14 @@ Public Class AlignToHECRAS
 #Region "Form Functions"
     Private Sub AlignToHECRAS_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ''This gets the first list of C3D surfaces
-        Dim SurfList() As String = LoadC3DObjectList(eC3DObjectType.OBJ_SURFACE, Nothing, Nothing)
+        Dim SurfList() As String = LoadC3DObjectList(eC3DObjectType.kSurfaces, Nothing, Nothing)
         If SurfList.Length > 0 Then
             SurfaceCB.Items.AddRange(SurfList)
             SurfaceCB.SelectedIndex = 0
         End If
         
         SiteCB.Items.Clear()
-        Dim SiteList() As String = LoadC3DObjectList(eC3DObjectType.OBJ_SITE, Nothing, Nothing)
+        Dim SiteList() As String = LoadC3DObjectList(eC3DObjectType.kSites, Nothing, Nothing)
         If SiteList.Length > 0 Then
             SiteCB.Items.AddRange(SiteList)
             ' Setting SelectedIndex raises SiteCB_SelectedIndexChanged, which fills the reach list
@@ -46,7 +46,7 @@ Public Class AlignToHECRAS
         If Not SiteCB.Items.Contains(NoneSite) Then SiteCB.Items.Add(NoneSite)
         If SiteCB.Text = NoneSite Then
             ReachAlignCB.Items.Clear()
-            Dim AlignList() As String = LoadC3DObjectList(eC3DObjectType.OBJ_ALIGNMENT, Nothing, Nothing)
+            Dim AlignList() As String = LoadC3DObjectList(eC3DObjectType.kAlignments, Nothing, Nothing)
             If AlignList.Length > 0 Then
                 ReachAlignCB.Items.AddRange(AlignList)
                 ReachAlignCB.SelectedIndex = 0
@@ -198,7 +198,7 @@ Public Class AlignToHECRAS
     ''' </summary>
     Private Sub SurfaceCB_DropDown(sender As Object, e As EventArgs) Handles SurfaceCB.DropDown
         SurfaceCB.Items.Clear()
-        Dim SurfList() As String = LoadC3DObjectList(eC3DObjectType.OBJ_SURFACE, Nothing, Nothing)
+        Dim SurfList() As String = LoadC3DObjectList(eC3DObjectType.kSurfaces, Nothing, Nothing)
         If SurfList.Length = 0 Then
             MsgBox(My.Resources.AeccHF_NoSurfaces_Exiting, vbExclamation, Application.ProductName)
             Me.Close()
@@ -211,7 +211,7 @@ Public Class AlignToHECRAS
     End Sub
     Private Sub SiteCB_SelectedIndexChanged(sender As Object, e As EventArgs) Handles SiteCB.SelectedIndexChanged
         ReachAlignCB.Items.Clear()
-        Dim AlignList() As String = LoadC3DObjectList(eC3DObjectType.OBJ_ALIGNMENT, SiteCB.Text, Nothing)
+        Dim AlignList() As String = LoadC3DObjectList(eC3DObjectType.kAlignments, SiteCB.Text, Nothing)
         If AlignList.Length > 0 Then
             ReachAlignCB.Items.AddRange(AlignList)
             ReachAlignCB.SelectedIndex = 0
@@ -221,7 +221,7 @@ Public Class AlignToHECRAS
         If (Not (ReachAlignCB.Text Is Nothing)) Then
             SectGrpCB.Items.Clear()
             Export.Enabled = False
-            Dim SectionViewGroupList() As String = LoadC3DObjectList(eC3DObjectType.OBJ_SECTIONGROUP, SiteCB.Text, ReachAlignCB.Text)
+            Dim SectionViewGroupList() As String = LoadC3DObjectList(eC3DObjectType.kSampleLineGroup, SiteCB.Text, ReachAlignCB.Text)
             If SectionViewGroupList.Length > 0 Then
                 SectGrpCB.Items.AddRange(SectionViewGroupList)
                 SectGrpCB.SelectedIndex = 0

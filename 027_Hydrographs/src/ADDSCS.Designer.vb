@@ -542,7 +542,7 @@ Partial Class ADDSCS
         Me.Pic.NetForeColor = System.Drawing.Color.Black
         Me.Pic.ScaleHeight = 720.0!
         Me.Pic.ScaleLeft = 0!
-        Me.Pic.ScaleMode = Express.HydroPictureBox.ScaleModeConstants.Twips
+        Me.Pic.ScaleMode = Express.HydroPictureBox.ScaleModeConstants.vbTwips
         Me.Pic.ScaleTop = 0!
         Me.Pic.ScaleWidth = 1440.0!
         Me.Pic.TabStop = False

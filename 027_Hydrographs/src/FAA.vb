@@ -129,6 +129,7 @@ Friend Class FAA
 			OPr = mainmen1.Printer
 			FontScale = 1
 			PLineWidth = 3
+			TR55ToExpress()
 			FAAPrint()
 			mainmen1.Printer.EndDoc()
 			

@@ -269,11 +269,11 @@ Partial Friend Class HYDPLOT
         Me.Pic.CurrentY = 0.0!
         Me.Pic.Cursor = System.Windows.Forms.Cursors.Default
         resources.ApplyResources(Me.Pic, "Pic")
-        Me.Pic.DrawMode = Hydrographs.SetupConstants.PenModeConstants.vbCopyPen
-        Me.Pic.DrawStyle = Hydrographs.SetupConstants.DrawStyleConstants.vbSolid
+        Me.Pic.DrawMode = Global.Hydrographs.SetupConstants.PenModeConstants.vbCopyPen
+        Me.Pic.DrawStyle = Global.Hydrographs.SetupConstants.DrawStyleConstants.vbSolid
         Me.Pic.DrawWidth = 1
-        Me.Pic.FillColor = Hydrographs.SetupConstants.FillColorConstants.vbBlack
-        Me.Pic.FillStyle = Hydrographs.SetupConstants.FillStyleConstants.vbFSTransparent
+        Me.Pic.FillColor = Global.Hydrographs.SetupConstants.FillColorConstants.vbBlack
+        Me.Pic.FillStyle = Global.Hydrographs.SetupConstants.FillStyleConstants.vbFSTransparent
         Me.Pic.FontBold = False
         Me.Pic.FontItalic = False
         Me.Pic.FontName = "Arial"

@@ -25,7 +25,12 @@ Module PRINTMOD
     Private Declare Function SetBkMode Lib "gdi32" (ByVal hDC As Integer, ByVal nBkMode As Integer) As Integer
 
     Sub ConfigPrinter(ByRef OPr As Printing.Compatibility.VB6.Printer)
-        graphics = PrinterSelect.PrinterSettingsProperty.CreateMeasurementGraphics()
+        Try
+            graphics = PrinterSelect.PrinterSettingsProperty.CreateMeasurementGraphics()
+        Catch ex As NotImplementedException
+            ' Mono's printer settings give no measurement graphics; the screen measures the text.
+            graphics = Drawing.Graphics.FromImage(New Drawing.Bitmap(1, 1))
+        End Try
         ' Measurements must come back in pixels because TextWidthInPrinter and TextHeightInPrinter
         ' convert from pixels.
         graphics.PageUnit = Drawing.GraphicsUnit.Pixel

@@ -326,7 +326,7 @@ Partial Friend Class PondForm
 		OutletClearBut.Enabled = True
 	End Sub
 	
-	Private Sub GridCulv_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub GridCulv_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GridCulv.Leave
 		LastFocus = String.Empty
         OutletClearBut.Enabled = False
     End Sub
@@ -398,7 +398,7 @@ Partial Friend Class PondForm
 		OutletClearBut.Enabled = True
 	End Sub
 	
-	Private Sub GridExfil_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub GridExfil_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GridExfil.Leave
 		LastFocus = String.Empty
         OutletClearBut.Enabled = False
     End Sub

@@ -228,7 +228,7 @@ Partial Friend Class PondForm
         End If
     End Sub
 
-    Private Sub GridResults_Leave(eventSender As Object, eventArgs As EventArgs)
+    Private Sub GridResults_Leave(eventSender As Object, eventArgs As EventArgs) Handles GridResults.Leave
         LastFocus = ""
         OutletClearBut.Enabled = False
     End Sub
@@ -258,7 +258,7 @@ Partial Friend Class PondForm
 
     End Sub
 
-    Private Sub GridTw_Leave(eventSender As Object, eventArgs As EventArgs)
+    Private Sub GridTw_Leave(eventSender As Object, eventArgs As EventArgs) Handles GridTw.Leave
         LastFocus = ""
         OutletClearBut.Enabled = False
 

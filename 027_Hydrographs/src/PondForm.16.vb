@@ -48,7 +48,7 @@ Partial Class PondForm
         OutletClearBut.Enabled = True
     End Sub
 
-    Private Sub GridWeir_Leave(ByVal eventSender As System.Object, ByVal eventArgs As EventArgs)
+    Private Sub GridWeir_Leave(ByVal eventSender As System.Object, ByVal eventArgs As EventArgs) Handles GridWeir.Leave
         LastFocus = String.Empty
         OutletClearBut.Enabled = False
     End Sub

@@ -8,6 +8,11 @@ Partial Class PondForm
         ImLoading = True
         Label3 = New System.Collections.Generic.List(Of System.Windows.Forms.Label)
         Label3.Add(New System.Windows.Forms.Label())
+        ' The option buttons and check boxes raise their events while InitializeComponent sets them.
+        CulvOption = New System.Collections.Generic.List(Of System.Windows.Forms.RadioButton)
+        WeirOption = New System.Collections.Generic.List(Of System.Windows.Forms.RadioButton)
+        ActiveCheck = New System.Collections.Generic.List(Of System.Windows.Forms.CheckBox)
+        Structures = New System.Collections.Generic.List(Of System.Windows.Forms.CheckBox)
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()

@@ -16,8 +16,8 @@ Imports C1.Win.C1FlexGrid.Classic
 	''' Declared without bounds, so this is Nothing until assigned, separate from the numbered
 	''' _SectionBut_ fields.
 	''' </summary>
-	Public SectionBut() As System.Windows.Forms.RadioButton
-	Public GraphsOptionButs() As System.Windows.Forms.Button
+	Public SectionBut(3) As System.Windows.Forms.RadioButton
+	Public GraphsOptionButs(0) As System.Windows.Forms.Button
 	Friend WithEvents FlexGrid As C1FlexGridClassic
 	' Local Variables
 	Dim Points As Short

@@ -41,7 +41,7 @@ Partial Class STORM
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel
         Me.Label1 = New System.Windows.Forms.Label
         Me.TIM2 = New System.Windows.Forms.ComboBox
-        Me.Pic = New Hydrographs.HydroPictureBox
+        Me.Pic = New Express.HydroPictureBox
         Me.CDSNAME = New System.Windows.Forms.Label
         Me.CMDialog1Open = New System.Windows.Forms.OpenFileDialog
         Me.CMDialog1Save = New System.Windows.Forms.SaveFileDialog

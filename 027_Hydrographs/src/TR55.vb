@@ -386,6 +386,7 @@ Friend Class TR55
         OPR = mainmen1.Printer
         FontScale = 1
         PLineWidth = 3
+        TR55ToExpress()
         PRINTTR55.TR55PRINT()
         mainmen1.Printer.EndDoc()
         ' The completion message appears only for real printing, not for a preview.

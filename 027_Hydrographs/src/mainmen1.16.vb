@@ -263,7 +263,7 @@ Partial Public Class mainmen1
                         End If
                     Next J
                     If Not Grid.Text = String.Empty Then
-                        Grid.Text = Left(Grid.Text, Len(Grid.Text) - 2)
+                        Grid.Text = Strings.Left(Grid.Text, Len(Grid.Text) - 2)
                     Else
                     End If
                 Case 8, 10

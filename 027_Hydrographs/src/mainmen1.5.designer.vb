@@ -32,7 +32,7 @@ Partial Class mainmen1
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.SCALEPANEL = New System.Windows.Forms.Panel()
         Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel()
-        Me.Picture1 = New Hydrographs.HydroPictureBox()
+        Me.Picture1 = New Express.HydroPictureBox()
         Me._Image1_99 = New System.Windows.Forms.PictureBox()
         Me._Image1_98 = New System.Windows.Forms.PictureBox()
         Me._Image1_97 = New System.Windows.Forms.PictureBox()

@@ -231,16 +231,25 @@ Partial Public Class mainmen1
     ''' Passed as uAction to SystemParametersInfo to ask for the work area.
     ''' </summary>
     Private Const SPI_GETWORKAREA As Short = 48
-    Private Declare Function InitCommonControls Lib "comctl32.dll" () As Integer
+    ' The common controls of Windows Forms, in managed code (comctl32 is not there under Mono).
+    Private Function InitCommonControls() As Integer
+        Application.EnableVisualStyles()
+        Return 1
+    End Function
     ''' <summary>
     ''' Returns the system double-click interval in milliseconds, so compare it with
     ''' TimeSpan.TotalMilliseconds, not with Ticks, which count 100-nanosecond units.
     ''' </summary>
-    Private Declare Function GetDoubleClickTime Lib "user32" () As Integer 'gets doubleclick time
+    Private Function GetDoubleClickTime() As Integer 'gets doubleclick time
+        Return SystemInformation.DoubleClickTime
+    End Function
     ''' <summary>
     ''' Returns nonzero on success and zero on failure; dwReserved must be 0.
     ''' </summary>
-    Private Declare Function InternetAutodial Lib "wininet.dll" (ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
+    ' Dialling up is the system's job; the connection is taken as there.
+    Private Function InternetAutodial(ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
+        Return 1
+    End Function
     ''' <summary>
     ''' Also returns nonzero on success; dwReserved must be 0.
     ''' </summary>

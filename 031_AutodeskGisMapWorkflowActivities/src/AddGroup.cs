@@ -11,7 +11,6 @@ using System.Diagnostics;
 
 using Autodesk.AutoCAD.ApplicationServices;
 using Autodesk.AutoCAD.DatabaseServices;
-using Autodesk.Map.Platform.Services;
 using Autodesk.Gis.Map.Workflow.Services;
 using OSGeo.MapGuide;
 using System.Workflow.ComponentModel.Compiler;

@@ -12,6 +12,7 @@ using Autodesk.Gis.Map.Workflow.Resource;
 using Autodesk.Gis.Map.Workflow.Services;
 using System.Windows.Forms;
 using Autodesk.Gis.Map.Platform;
+using Autodesk.Gis.Map.Platform.Internal;
 using Autodesk.AutoCAD.ApplicationServices;
 using Autodesk.AutoCAD.ApplicationServices.Core;
 using Autodesk.AutoCAD.DatabaseServices;

@@ -5,7 +5,6 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Workflow.ComponentModel;
 using System.Workflow.ComponentModel.Design;
-using Autodesk.Gis.Map.Workflow.Utility;
 using Autodesk.Gis.Map.Workflow.Services;
 using Autodesk.Gis.Map.Workflow.Resource;
 using Autodesk.Gis.Map.Workflow.ComponentModel;

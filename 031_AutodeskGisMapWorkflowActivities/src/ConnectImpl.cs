@@ -8,10 +8,7 @@ using Autodesk.Gis.Map.Platform;
 using Autodesk.Gis.Map.Platform.Utils;
 using Autodesk.Gis.Map.Workflow.ComponentModel;
 using Autodesk.Gis.Map.Workflow.Resource;
-using Autodesk.Gis.Map.ObjectData;
 
-using Autodesk.Map.Platform.PlatformResource;
-using Autodesk.Map.Platform.ResourceEngine.MapGuideProvider;
 
 using OSGeo.MapGuide;
 
@@ -129,7 +126,6 @@ namespace Autodesk.Gis.Map.Workflow.Activities
                 int i = 0;
                 foreach (string key in connectionParameters.Keys)
                 {
-                    ps[i] = key;
                     string val = connectionParameters[key] as string;
                     // Only the "File" value is expanded; other values are passed through as
                     // stored, and values that are not strings become null.
@@ -139,11 +135,12 @@ namespace Autodesk.Gis.Map.Workflow.Activities
                         val = Environment.ExpandEnvironmentVariables(val);
                     }
 
-                    // "@RememberPassword" is excluded from the connection string, and i does not
-                    // advance, so its key slot is overwritten by the next key or left in place at
-                    // the end.
+                    // "@RememberPassword" is excluded from the connection string: neither its key
+                    // nor its value is written, and i does not advance, so only trailing slots stay
+                    // null.
                     if (key != "@RememberPassword")
                     {
+                        ps[i] = key;
                         ps[i + 1] = val;
                         i = i + 2;
                     }

@@ -1,13 +1,9 @@
 using System;
 using Autodesk.Gis.Map.Platform.Utils;
 using System.Data.Odbc;
-using Autodesk.Gis.Map.ObjectData;
 using Autodesk.Gis.Map.Platform;
 using OSGeo.FDO.Connections;
 using OSGeo.MapGuide;
-using OSGeo.FDO.Geometries;
-using OSGeo.FDO.Schemas;
-using OSGeo.FDO.Expressions;
 using System.Windows.Forms;
 using System.Data.OleDb;
 using OSGeo.FDO.Commands.Schema;

@@ -6,7 +6,6 @@ using Autodesk.Gis.Map.Platform;
 using Autodesk.Gis.Map.Workflow.ComponentModel;
 using Autodesk.Gis.Map.Workflow.Services;
 using Autodesk.Gis.Map.Workflow.Resource;
-using Autodesk.Gis.Map.Workflow.Utility;
 using OSGeo.MapGuide;
 
 namespace Autodesk.Gis.Map.Workflow.Activities

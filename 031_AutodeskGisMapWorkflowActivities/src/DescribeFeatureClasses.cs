@@ -173,7 +173,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
                         }
                     }
                 }
-                catch (Exception e)
+                catch (System.Exception e)
                 {
                 }
             }

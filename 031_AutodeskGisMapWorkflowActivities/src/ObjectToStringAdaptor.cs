@@ -1,5 +1,6 @@
 using System;
 using System.Workflow.ComponentModel;
+using System.Workflow.ComponentModel.Design;
 using Autodesk.Gis.Map.Workflow.ComponentModel;
 using Autodesk.Gis.Map.Workflow.Resource;
 using Autodesk.Gis.Map.Workflow.Infrastructure;

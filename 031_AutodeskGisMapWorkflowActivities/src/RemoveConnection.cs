@@ -18,7 +18,6 @@ using Autodesk.Gis.Map.Workflow.Resource;
 using Autodesk.Gis.Map.Workflow.Services;
 
 using OSGeo.MapGuide;
-using Autodesk.Gis.Map.ObjectModels;
 using Autodesk.Gis.Map.Platform;
 using Autodesk.Gis.Map.Platform.Utils;
 using Autodesk.AutoCAD;
@@ -27,8 +26,6 @@ using Autodesk.AutoCAD.Runtime;
 using Autodesk.AutoCAD.ApplicationServices;
 using AcadDocument = Autodesk.AutoCAD.ApplicationServices.Document;
 
-using DrawingRecordDefinition = Autodesk.Gis.Map.Platform.DrawingRecordDefinition;
-using ObjectClassDefinition = Autodesk.Gis.Map.Platform.ObjectClassDefinition;
 
 using System.ComponentModel;
 using System.ComponentModel.Design;

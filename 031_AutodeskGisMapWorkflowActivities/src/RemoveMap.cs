@@ -9,6 +9,7 @@ using Autodesk.Gis.Map.Workflow.Resource;
 using Autodesk.Gis.Map.Workflow.ComponentModel;
 using Autodesk.Gis.Map.Workflow.Services;
 using Autodesk.Gis.Map.Platform;
+using Autodesk.Gis.Map.Platform.Internal;
 
 namespace Autodesk.Gis.Map.Workflow.Activities
 {

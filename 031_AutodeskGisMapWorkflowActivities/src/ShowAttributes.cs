@@ -12,7 +12,6 @@ using System.Data;
 using Autodesk.Gis.Map.Workflow.Resource;
 using Autodesk.Gis.Map.Platform.Utils;
 using Autodesk.AutoCAD.ApplicationServices;
-using Autodesk.Gis.Map.ObjectData;
 using Autodesk.Gis.Map.Workflow.ComponentModel;
 using Autodesk.Gis.Map.Workflow.Services;
 using Autodesk.Gis.Map.Workflow.Services.Utilities;

@@ -20,6 +20,31 @@ namespace Autodesk.Gis.Map.PointCloud.UI
         private const string StrMapConnect = "_MAPCONNECT\n";
 
         /// <summary>
+        /// Adds the grid outputs of the rows to the current map: outputs that share a folder
+        /// through one raster feature source over that folder, each other output through its own.
+        /// </summary>
+        public static List<MgLayerBase> AddToMap(IEnumerable<DataGridItem> datumViewList)
+        {
+            List<string> dirList;
+            List<DataGridItem> fileList;
+            var layers = new List<MgLayerBase>();
+            GetDirAndFileList(datumViewList, out dirList, out fileList);
+            if (dirList == null)
+            {
+                return layers;
+            }
+            foreach (var dir in dirList)
+            {
+                layers.AddRange(AddToMap(ConnectToRasterFolder(dir)));
+            }
+            foreach (var item in fileList)
+            {
+                layers.AddRange(AddToMap(ConnectToRasterFile(item.OutputFile, item.CS)));
+            }
+            return layers;
+        }
+
+        /// <summary>
         /// Group up item with the same directory in the list
         /// </summary>
         /// <param name="datumViewList"></param>

@@ -2,7 +2,6 @@ using System;
 using System.Drawing;
 using System.Windows.Controls;
 using Autodesk.AutoCAD.Runtime;
-using Autodesk.AutoCAD.Runtime.SystemObjects;
 using Autodesk.AutoCAD.Windows;
 using AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application;
 using Autodesk.AutoCAD.EditorInput;
@@ -62,21 +61,21 @@ namespace Autodesk.Gis.Map.PointCloud.UI
         public void Initialize()
         {
             // if Map core Module is not loaded, load it
-            if (!DynamicLinker.IsModuleLoaded(m_MainModuleName))
+            if (!SystemObjects.DynamicLinker.IsModuleLoaded(m_MainModuleName))
             {
                 // b_MainAppLoaded stays false when the module was already loaded, so Terminate
                 // never unloads a module some other code loaded.
-                DynamicLinker.LoadModule(m_MainModuleName, true, true);
-                b_MainAppLoaded = DynamicLinker.IsModuleLoaded(m_MainModuleName);
+                SystemObjects.DynamicLinker.LoadModule(m_MainModuleName, true, true);
+                b_MainAppLoaded = SystemObjects.DynamicLinker.IsModuleLoaded(m_MainModuleName);
             }
         }
         //-----------------------------------------------------------------------------
         public void Terminate()
         {
             // unload main module
-            if (b_MainAppLoaded && DynamicLinker.IsModuleLoaded(m_MainModuleName))
+            if (b_MainAppLoaded && SystemObjects.DynamicLinker.IsModuleLoaded(m_MainModuleName))
             {
-                DynamicLinker.UnloadModule(m_MainModuleName, true);
+                SystemObjects.DynamicLinker.UnloadModule(m_MainModuleName, true);
             }
         }
         /// <summary>

@@ -9,7 +9,6 @@ using System.Windows.Media.Animation;
 using System.Collections.ObjectModel;
 using System.IO;
 using System.Windows.Controls.Primitives;
-using Microsoft.Windows.Controls;
 using Autodesk.Gis.Map.PointCloud.Manager;
 using Autodesk.Gis.Map.PointCloud.UI.Properties;
 
@@ -86,7 +85,7 @@ namespace Autodesk.Gis.Map.PointCloud.UI
         }
 
         //sort the list item
-        public void Sorting(Microsoft.Windows.Controls.DataGridSortingEventArgs eventArgs)
+        public void Sorting(System.Windows.Controls.DataGridSortingEventArgs eventArgs)
         {
             List<DataGridItem> viewItemList = new List<DataGridItem>();
             foreach (DataGridItem item in this)

@@ -53,7 +53,11 @@ Public Class ReportBrowser
                     Case "title", "head" : bSkip = Not bEnd
                     Case "table" : If bEnd Then FlushTable(rows, sb) : rows = Nothing Else rows = New List(Of List(Of String))
                     Case "tr" : If Not bEnd AndAlso rows IsNot Nothing Then rows.Add(New List(Of String))
-                    Case "td", "th" : If Not bEnd AndAlso rows IsNot Nothing AndAlso rows.Count > 0 Then rows(rows.Count - 1).Add("")
+                    Case "td", "th"
+                        If Not bEnd AndAlso rows IsNot Nothing Then
+                            If rows.Count = 0 Then rows.Add(New List(Of String))
+                            rows(rows.Count - 1).Add("")
+                        End If
                     Case "h1", "h2", "h3", "h4", "p", "br", "div" : sb.AppendLine()
                 End Select
             ElseIf Not bSkip Then
@@ -61,7 +65,8 @@ Public Class ReportBrowser
                 If rows IsNot Nothing AndAlso rows.Count > 0 AndAlso rows(rows.Count - 1).Count > 0 Then
                     Dim row As List(Of String) = rows(rows.Count - 1)
                     row(row.Count - 1) &= sText
-                ElseIf rows Is Nothing Then
+                ElseIf rows Is Nothing OrElse sText.Trim() <> "" Then
+                    ' Text in a table outside its cells (a caption heading) goes before the table.
                     sb.Append(sText)
                 End If
             End If
@@ -99,16 +104,17 @@ Public Class ReportBrowser
             doc.Print()
             Return
         End If
-        ' No printer: each page is drawn at 100 dpi, the unit of a page's Graphics, and saved.
+        ' No printer: each letter-size page is drawn at 100 dpi, the unit of a page's Graphics,
+        ' and saved.
         Dim iPage As Integer = 0
-        Dim bounds As Rectangle = doc.DefaultPageSettings.Bounds
-        Dim margins As Margins = doc.DefaultPageSettings.Margins
+        Dim bounds As New Rectangle(0, 0, 850, 1100)
+        Dim margins As New Margins(100, 100, 100, 100)
         Dim bMore As Boolean = True
         While bMore
             iPage += 1
             Using bmp As New Bitmap(bounds.Width, bounds.Height), g As Graphics = Graphics.FromImage(bmp)
                 g.Clear(Color.White)
-                Dim e As New PrintPageEventArgs(g, New Rectangle(margins.Left, margins.Top, bounds.Width - margins.Left - margins.Right, bounds.Height - margins.Top - margins.Bottom), bounds, doc.DefaultPageSettings)
+                Dim e As New PrintPageEventArgs(g, New Rectangle(margins.Left, margins.Top, bounds.Width - margins.Left - margins.Right, bounds.Height - margins.Top - margins.Bottom), bounds, Nothing)
                 PrintPage(doc, e)
                 bMore = e.HasMorePages
                 Dim sFile As String = Path.Combine(Path.GetTempPath(), "TraverseReport" & iPage & ".png")

@@ -1872,7 +1872,7 @@ Public Class Traverse
             ' CreateText replaces any existing file with that name.
             sw = System.IO.File.CreateText(sFileName)
 
-            If fi.Extension = "trv" Then
+            If fi.Extension.ToLower() = ".trv" Then
 
                 sw.WriteLine("""" + "Record Data file" + """")
 

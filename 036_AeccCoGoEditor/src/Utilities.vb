@@ -773,7 +773,7 @@ ValidAngle:
                     ElseIf angleFormat = AngleFormatType.DegreesMinutesSeconds OrElse angleFormat = AngleFormatType.DMSNESNWSE OrElse angleFormat = AngleFormatType.DegreeMinMinute Then
 
                         Dim dDegree As Double = Math.Floor(Double.Parse(sInputAngle))
-                        Dim dMinute As Double = Math.Floor((Double.Parse(sInputAngle) - dDegree) * 100.0)
+                        Dim dMinute As Double = Math.Floor(Math.Round((Double.Parse(sInputAngle) - dDegree) * 100.0, 9))
                         Dim dSecond As Double = (Double.Parse(sInputAngle) - dDegree - dMinute / 100.0) * 10000.0
 
                         dDegrees = (dDegree + dMinute / 60.0 + dSecond / 3600.0) * Math.PI / 180

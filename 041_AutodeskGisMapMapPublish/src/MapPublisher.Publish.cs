@@ -109,7 +109,7 @@ namespace Autodesk.Gis.Map.MapPublish
 					XElement webLayout = new XElement("WebLayout", new XElement("Map", new XElement("ResourceId", mapId),
 						new XElement("InitialView", new XElement("CenterX", view.CenterX.ToString(CultureInfo.InvariantCulture)),
 							new XElement("CenterY", view.CenterY.ToString(CultureInfo.InvariantCulture)), new XElement("Scale", view.CurrentScale.ToString(CultureInfo.InvariantCulture)))));
-					if (Add(configuration, resources, webLayoutId, webLayout.ToString(), log, mgpLog))
+					if (Add(configuration, resources, webLayoutId, webLayout.ToString(), log, mgpLog) || configuration.Connection.NewResourceInfo(webLayoutId).Exists)
 						log.WebLayoutList.Add(webLayoutId);
 				}
 				if (cancelRequested)

@@ -30,7 +30,7 @@ namespace CaContentEngine
         {
             return new PartData
             {
-                Industry = part.Industry, PartType = part.PartType, ImageFile = part.ImageFile,
+                Industry = part.Industry, PartType = part.PartType,
                 Values = part.Values.Select(v => new NamedValue { Name = v.Name, Value = v.Value.Clone() }).ToList(),
                 ConnectionPoints = part.ConnectionPoints.Select(cp => new RowData { Values = cp.Values.Select(v => new NamedValue { Name = v.Name, Value = v.Value.Clone() }).ToList() }).ToList()
             };
@@ -72,7 +72,43 @@ namespace CaContentEngine
             }
             foreach (var cp in copy.ConnectionPoints) cp.Get(PId).V = copy.Get(PId).V;
             type.Parts.Add(copy);
+
+            // The family's image and drawing are taken from the editor's work folder.
+            foreach (var kind in new[] { new[] { "img", ".PNG" }, new[] { "dwg", ".DWG" } })
+            {
+                string family = Convert.ToString(copy.Get("PartFamilyID").V);
+                if (string.IsNullOrEmpty(tempFolder) || string.IsNullOrEmpty(family)) break;
+                string source = Path.Combine(tempFolder, kind[0], family + kind[1]);
+                string target = PartFile(catalog.Data, copy, kind[0], kind[1]);
+                if (File.Exists(source) && target != null)
+                {
+                    Directory.CreateDirectory(Path.GetDirectoryName(target));
+                    File.Copy(source, target, true);
+                }
+            }
             return CaErrorStatus.eOk;
+        }
+
+        /// <summary>The folder beside a catalog file that holds its images and drawings ("X.sqlite" has "X").</summary>
+        public static string FilesFolder(string catalogFile)
+        {
+            return Path.Combine(Path.GetDirectoryName(catalogFile), Path.GetFileNameWithoutExtension(catalogFile));
+        }
+
+        /// <summary>A part family's file of the given kind (img / dwg), named after its PartFamilyID.</summary>
+        public static string PartFile(CatalogData data, PartData part, string kind, string extension)
+        {
+            string family = Convert.ToString(part.Get("PartFamilyID").V);
+            if (string.IsNullOrEmpty(family) || string.IsNullOrEmpty(data.FilePath)) return null;
+            return Path.Combine(FilesFolder(data.FilePath), kind, family + extension);
+        }
+
+        public static void CopyFolder(string from, string to)
+        {
+            if (!Directory.Exists(from) || string.Equals(Path.GetFullPath(from), Path.GetFullPath(to), StringComparison.OrdinalIgnoreCase)) return;
+            Directory.CreateDirectory(to);
+            foreach (var file in Directory.GetFiles(from)) File.Copy(file, Path.Combine(to, Path.GetFileName(file)), true);
+            foreach (var dir in Directory.GetDirectories(from)) CopyFolder(dir, Path.Combine(to, Path.GetFileName(dir)));
         }
 
         public static CaErrorStatus Update(Catalog catalog, PartData part)

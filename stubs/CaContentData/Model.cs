@@ -81,7 +81,6 @@ namespace CaContentEngine
     {
         [XmlAttribute] public string Industry;
         [XmlAttribute] public string PartType;
-        [XmlAttribute] public string ImageFile;
         [XmlElement("ConnectionPoint")] public List<RowData> ConnectionPoints = new List<RowData>();
     }
 
@@ -147,6 +146,10 @@ namespace CaContentEngine
             {
                 var c = (CatalogData)serializer.Deserialize(s);
                 c.FilePath = path;
+                // Each column knows the table it belongs to.
+                foreach (var table in c.ReferenceTables)
+                    foreach (var column in table.Columns)
+                        column.TableName = table.Name;
                 return c;
             }
         }

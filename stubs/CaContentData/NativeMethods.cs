@@ -130,7 +130,12 @@ public static unsafe class NativeMethods
     public static CaErrorStatus CaCatalogService_cloneCatalog(CaCatalogService* p, string target, CaCatalog* source, CaCatalog** result)
     {
         *result = null;
-        try { Handle.Get<Catalog>(source).Data.Save(target); }
+        try
+        {
+            var data = Handle.Get<Catalog>(source).Data;
+            data.Save(target);
+            Engine.CopyFolder(Engine.FilesFolder(data.FilePath), Engine.FilesFolder(target));
+        }
         catch (UnauthorizedAccessException) { return CaErrorStatus.eAccessDenied; }
         catch (IOException) { return CaErrorStatus.eSharingViolation; }
         return CaCatalogService_loadCatalog(p, target, false, result);
@@ -211,10 +216,7 @@ public static unsafe class NativeMethods
     }
     public static string CaCatalog_imageFilePath(CaCatalog* p, CaPart* part)
     {
-        var data = D(p);
-        var pd = Handle.Get<PartData>(part);
-        if (string.IsNullOrEmpty(pd.ImageFile) || string.IsNullOrEmpty(data.FilePath)) return null;
-        return Path.Combine(Path.GetDirectoryName(data.FilePath), "img", pd.ImageFile);
+        return Engine.PartFile(D(p), Handle.Get<PartData>(part), "img", ".PNG");
     }
     public static Dictionary<int, string> CaCatalog_enums(CaCatalog* p, CaPartAttributeDefinition* definition)
     {

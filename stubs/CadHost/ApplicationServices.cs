@@ -86,7 +86,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
             }
             set { active = value; DocumentActivated?.Invoke(this, new DocumentCollectionEventArgs(value)); }
         }
-        public Document CurrentDocument => MdiActiveDocument;
+        public Document CurrentDocument { get => MdiActiveDocument; set => MdiActiveDocument = value; }
         public int Count => documents.Count;
         public bool IsApplicationContext => false;
         public bool DocumentActivationEnabled { get; set; } = true;
@@ -96,9 +96,9 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public Document Open(string fileName, bool forReadOnly) => Open(fileName, forReadOnly, null);
         public Document Open(string fileName, bool forReadOnly, string password)
         {
-            var db = new Database(false, true);
+            var db = new Database(true, false);
             db.ReadDwgFile(fileName, System.IO.FileShare.Read, true, password);
-            var doc = new Document(new Database(true, false), fileName) { IsReadOnly = forReadOnly };
+            var doc = new Document(db, fileName) { IsReadOnly = forReadOnly };
             documents.Add(doc); DocumentCreated?.Invoke(this, new DocumentCollectionEventArgs(doc));
             MdiActiveDocument = doc;
             return doc;
@@ -158,7 +158,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void UpdateScreen() { }
         public static event EventHandler Idle { add => Core.Application.Idle += value; remove => Core.Application.Idle -= value; }
         public static event EventHandler QuitWillStart { add => Core.Application.QuitWillStart += value; remove => Core.Application.QuitWillStart -= value; }
-        public static event BeginQuitEventHandler BeginQuit { add => Core.Application.BeginQuit += value; remove => Core.Application.BeginQuit -= value; }
+        public static event EventHandler BeginQuit { add => Core.Application.BeginQuit += value; remove => Core.Application.BeginQuit -= value; }
         public static event SystemVariableChangedEventHandler SystemVariableChanged { add => Core.Application.SystemVariableChanged += value; remove => Core.Application.SystemVariableChanged -= value; }
     }
 
@@ -182,7 +182,7 @@ namespace Autodesk.AutoCAD.ApplicationServices.Core
             ["INSUNITS"] = (short)0, ["MEASUREMENT"] = (short)0, ["CVPORT"] = (short)2, ["VIEWSIZE"] = 10.0, ["VIEWCTR"] = new Autodesk.AutoCAD.Geometry.Point3d(0, 0, 0),
             ["SCREENSIZE"] = new Autodesk.AutoCAD.Geometry.Point2d(1024, 768), ["TEXTSIZE"] = 2.5, ["PDMODE"] = (short)0, ["CANNOSCALEVALUE"] = 1.0,
             ["ROAMABLEROOTPREFIX"] = System.IO.Path.GetTempPath(), ["LOCALROOTPREFIX"] = System.IO.Path.GetTempPath(), ["MYDOCUMENTSPREFIX"] = System.IO.Path.GetTempPath(),
-            ["PRODUCT"] = "CAD", ["ACADVER"] = "24.0", ["SDI"] = (short)0, ["NOMUTT"] = (short)0, ["ERRNO"] = (short)0
+            ["PRODUCT"] = "CAD", ["ACADVER"] = "24.0", ["SDI"] = (short)0, ["NOMUTT"] = (short)0, ["ERRNO"] = (short)0, ["CMDACTIVE"] = (short)0
         };
         public static object GetSystemVariable(string name)
         {
@@ -206,7 +206,7 @@ namespace Autodesk.AutoCAD.ApplicationServices.Core
         public static void InvokeHelp(string helpFile, string helpTopic) => HostInput.Write("Help: " + helpFile + (string.IsNullOrEmpty(helpTopic) ? "" : " #" + helpTopic));
         public static event EventHandler Idle;
         public static event EventHandler QuitWillStart;
-        public static event BeginQuitEventHandler BeginQuit;
+        public static event EventHandler BeginQuit;
         public static event SystemVariableChangedEventHandler SystemVariableChanged;
         internal static void RaiseIdle() => Idle?.Invoke(null, EventArgs.Empty);
         internal static void RaiseQuit() { BeginQuit?.Invoke(null, EventArgs.Empty); QuitWillStart?.Invoke(null, EventArgs.Empty); }

@@ -12,7 +12,7 @@ using Autodesk.AutoCAD.Runtime;
 namespace Autodesk.AutoCAD.DatabaseServices
 {
     public enum OpenMode { ForRead = 0, ForWrite = 1, ForNotify = 2 }
-    public enum DwgVersion { Current = 33, MC0To0 = 0, AC1015 = 23, AC1021 = 27, AC1024 = 29, AC1027 = 31, AC1032 = 33, Newest = 33 }
+    public enum DwgVersion { Current = 33, MC0To0 = 0, AC1015 = 23, AC1800 = 25, AC1021 = 27, AC1024 = 29, AC1027 = 31, AC1032 = 33, Newest = 33 }
     public enum FindFileHint { Default = 0, FontFile = 1, CompiledShapeFile = 2, TrueTypeFontFile = 3, EmbeddedImageFile = 4, XRefDrawing = 5, PatternFile = 6 }
     public enum LineWeight { ByLineWeightDefault = -3, ByBlock = -2, ByLayer = -1, LineWeight000 = 0, LineWeight005 = 5, LineWeight009 = 9, LineWeight013 = 13, LineWeight015 = 15, LineWeight018 = 18, LineWeight020 = 20, LineWeight025 = 25, LineWeight030 = 30, LineWeight035 = 35, LineWeight040 = 40, LineWeight050 = 50, LineWeight053 = 53, LineWeight060 = 60, LineWeight070 = 70, LineWeight080 = 80, LineWeight090 = 90, LineWeight100 = 100, LineWeight106 = 106, LineWeight120 = 120, LineWeight140 = 140, LineWeight158 = 158, LineWeight200 = 200, LineWeight211 = 211 }
 
@@ -111,7 +111,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Add(TypedValue value) => values.Add(value);
         public void Add(object value) => values.Add((TypedValue)value);
         public TypedValue[] AsArray() => values.ToArray();
-        public IEnumerator<TypedValue> GetEnumerator() => values.GetEnumerator();
+        public ResultBufferEnumerator GetEnumerator() => new ResultBufferEnumerator(values);
+        IEnumerator<TypedValue> IEnumerable<TypedValue>.GetEnumerator() => values.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => values.GetEnumerator();
         public override string ToString() => "(" + string.Join(" ", values) + ")";
     }
@@ -308,7 +309,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
         public void ReleaseExtensionDictionary() => ExtensionDictionary = ObjectId.Null;
         public void Erase() => Erase(true);
-        public virtual void Erase(bool erasing) { IsErased = erasing; }
+        public virtual void Erase(bool erasing) { IsErased = erasing; Database?.RaiseObjectErased(this, erasing); }
         public void UpgradeOpen() => OpenedForWrite = true;
         public void DowngradeOpen() => OpenedForWrite = false;
         public void UpgradeFromNotify() { }

@@ -263,16 +263,8 @@ namespace Autodesk.AutoCAD.EditorInput
         private readonly TypedValue[] values;
         public SelectionFilter(TypedValue[] value) { values = value ?? new TypedValue[0]; }
         public TypedValue[] GetFilter() => values;
-        /// <summary>Whether an entity passes the filter's type (0) and layer (8) codes; operators group nothing here.</summary>
-        internal bool Accepts(Entity e)
-        {
-            foreach (var v in values)
-            {
-                if (v.TypeCode == 0 && !Wildcard(e.ObjectId.ObjectClass?.DxfName ?? "", v.Value as string)) return false;
-                if (v.TypeCode == 8 && !Wildcard(e.Layer, v.Value as string)) return false;
-            }
-            return true;
-        }
+        /// <summary>Whether an entity passes the filter's type (0) and layer (8) codes, grouped by its -4 operators.</summary>
+        internal bool Accepts(Entity e) => AcceptsGrouped(e);
         private static bool Wildcard(string text, string patterns)
         {
             if (patterns == null) return true;

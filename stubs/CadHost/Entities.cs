@@ -12,7 +12,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
 {
     public partial class Entity : DBObject
     {
-        private string layer = "0";
+        private string layer = CurrentLayerName();
         public string Layer { get => layer; set => layer = value; }
         public ObjectId LayerId
         {
@@ -42,11 +42,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void List() { }
     }
 
-    public partial struct Transparency
-    {
-        public Transparency(byte alpha) { Alpha = alpha; }
-        public byte Alpha { get; }
-    }
 
     public partial class DBObjectCollection : List<DBObject>, IDisposable
     {
@@ -340,7 +335,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         private SymbolTableRecord Find(string name)
             => records.Where(r => !r.IsErased).Select(r => (SymbolTableRecord)r.GetObject(OpenMode.ForRead)).FirstOrDefault(r => string.Equals(r.Name, name, StringComparison.OrdinalIgnoreCase));
         public ObjectId this[string name] => Find(name)?.ObjectId ?? throw new Autodesk.AutoCAD.Runtime.Exception(ErrorStatus.KeyNotFound, name);
-        public IEnumerator<ObjectId> GetEnumerator() => records.Where(r => !r.IsErased).ToList().GetEnumerator();
+        public SymbolTableEnumerator GetEnumerator() => new SymbolTableEnumerator(records.Where(r => !r.IsErased).ToList());
+        IEnumerator<ObjectId> IEnumerable<ObjectId>.GetEnumerator() => GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
         public SymbolTable IncludingErased => this;
     }
@@ -374,7 +370,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Autodesk.AutoCAD.ApplicationServices.Core.Application.NoteAppended(id);
             return id;
         }
-        public IEnumerator<ObjectId> GetEnumerator() => entities.Where(e => !e.IsErased).ToList().GetEnumerator();
+        public BlockTableRecordEnumerator GetEnumerator() => new BlockTableRecordEnumerator(entities.Where(e => !e.IsErased).ToList());
+        IEnumerator<ObjectId> IEnumerable<ObjectId>.GetEnumerator() => GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
         public BlockTableRecord IncludingErased => this;
         public bool IsLayout => Name.StartsWith("*Model_Space", StringComparison.OrdinalIgnoreCase) || Name.StartsWith("*Paper_Space", StringComparison.OrdinalIgnoreCase);

@@ -49,6 +49,8 @@ namespace Autodesk.AutoCAD.Interop
                 case Polyline p: return new AcadLWPolyline(p);
                 case Line l: return new AcadLine(l);
                 case DBText t: return new AcadText(t);
+                case Table t: return new AcadTable(t);
+                case AlignedDimension d: return new AcadDimAligned(d);
                 case Entity e: return new AcadEntity(e);
                 default: return new AcadObject(o);
             }
@@ -83,7 +85,7 @@ namespace Autodesk.AutoCAD.Interop
         public void Regen(int which) { }
         public object GetVariable(string name) => Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable(name);
         public void SetVariable(string name, object value) => Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable(name, value);
-        public object Database => this;
+        public AcadDatabase Database => this;
     }
 }
 

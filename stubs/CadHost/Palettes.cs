@@ -27,7 +27,7 @@ namespace Autodesk.AutoCAD.Windows
         public int Height { get; }
     }
     public delegate void PaletteSetSizeEventHandler(object sender, PaletteSetSizeEventArgs e);
-    public delegate void PaletteSetHelpEventHandler(object sender, EventArgs e);
+    public delegate void PaletteSetHelpEventHandler(object sender, PaletteSetHelpEventArgs e);
 
     public partial class Palette
     {

@@ -3,6 +3,7 @@
 // sample lines).
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using Autodesk.AutoCAD.Geometry;
 
 namespace Autodesk.AutoCAD.DatabaseServices
@@ -49,5 +50,70 @@ namespace Autodesk.AutoCAD.DatabaseServices
             int n = NumberOfVertices; int segs = n < 2 ? 0 : Closed ? n : n - 1;
             for (int i = 0; i < segs; i++) yield return new[] { GetPoint2dAt(i), GetPoint2dAt((i + 1) % n) };
         }
+    }
+}
+
+namespace Autodesk.AutoCAD.DatabaseServices
+{
+    public partial class Entity
+    {
+        /// <summary>A new entity is on the working drawing's current layer, as in the host.</summary>
+        private static string CurrentLayerName()
+        {
+            try
+            {
+                var db = HostApplicationServices.WorkingDatabase;
+                return db == null || !db.Clayer.IsValid ? "0" : ((LayerTableRecord)db.Clayer.GetObject(OpenMode.ForRead)).Name;
+            }
+            catch (System.Exception) { return "0"; }
+        }
+    }
+}
+
+namespace Autodesk.AutoCAD.EditorInput
+{
+    public partial class SelectionFilter
+    {
+        /// <summary>The filter's items, all of which must hold; "&lt;or" ... "or&gt;", "&lt;and" ... "and&gt;" and "&lt;not" ... "not&gt;" group them.</summary>
+        private bool AcceptsGrouped(Autodesk.AutoCAD.DatabaseServices.Entity e)
+        {
+            int i = 0;
+            return Group(e, ref i, "and", null);
+        }
+
+        private bool Group(Autodesk.AutoCAD.DatabaseServices.Entity e, ref int i, string op, string end)
+        {
+            var results = new List<bool>();
+            while (i < values.Length)
+            {
+                var v = values[i++];
+                if (v.TypeCode == -4)
+                {
+                    var s = ((v.Value as string) ?? "").Trim().ToLowerInvariant();
+                    if (s.StartsWith("<")) { var inner = s.Substring(1); results.Add(Group(e, ref i, inner, inner + ">")); continue; }
+                    if (s == end) break;
+                    continue;
+                }
+                if (v.TypeCode == 0) results.Add(Wildcard(e.ObjectId.ObjectClass?.DxfName ?? "", v.Value as string));
+                else if (v.TypeCode == 8) results.Add(Wildcard(e.Layer, v.Value as string));
+            }
+            switch (op)
+            {
+                case "or": return results.Count == 0 || results.Any(r => r);
+                case "not": return !results.All(r => r);
+                case "xor": return results.Count(r => r) == 1;
+                default: return results.All(r => r);
+            }
+        }
+    }
+}
+
+namespace Autodesk.AutoCAD.Runtime
+{
+    public partial class RXClass
+    {
+        /// <summary>DXF names of classes that other host stand-ins (the civil host) define.</summary>
+        private static readonly System.Collections.Concurrent.ConcurrentDictionary<Type, string> DxfNames = new System.Collections.Concurrent.ConcurrentDictionary<Type, string>();
+        public static void RegisterDxfName(Type type, string dxfName) => DxfNames[type] = dxfName;
     }
 }

@@ -69,7 +69,8 @@ namespace Autodesk.AutoCAD.Runtime
         OK = 0, NotImplementedYet = 1, InvalidInput = 3, InvalidObjectId = 5, KeyNotFound = 12, NullObjectId = 13,
         NotApplicable = 14, WrongObjectType = 15, WasErased = 20, WasOpenedForWrite = 21, NotOpenForWrite = 22,
         DuplicateKey = 43, InvalidIndex = 56, InvalidLayer = 60, FileNotFound = 84, FilerError = 123,
-        DuplicateRecordName = 118, NoActiveTransactions = 234, UserBreak = 300, NotInDatabase = 351
+        DuplicateRecordName = 118, NoActiveTransactions = 234, UserBreak = 300, NotInDatabase = 351,
+        NotThatKindOfClass = 35, DxfPartiallyRead = 119, NotDwgFile = 140
     }
 
     public partial class Exception : System.Exception
@@ -114,7 +115,7 @@ namespace Autodesk.AutoCAD.Runtime
                     case "AttributeReference": return "ATTRIB";
                     case "DBDictionary": return "DICTIONARY";
                     case "Xrecord": return "XRECORD";
-                    default: return Type.Name.ToUpperInvariant();
+                    default: return DxfNames.TryGetValue(Type, out var dxf) ? dxf : Type.Name.ToUpperInvariant();
                 }
             }
         }

@@ -41,7 +41,7 @@ namespace Autodesk.Civil.ApplicationServices
         public SettingsRoot Settings { get; }
 
         /// <summary>Ids of the live objects of type T in the drawing, in the order they were added.</summary>
-        internal ObjectIdCollection IdsOf<T>(Func<T, bool> where = null) where T : DBObject
+        internal ObjectIdCollection IdsOf<T>(Func<T, bool> where = null) where T : Autodesk.AutoCAD.DatabaseServices.DBObject
             => new ObjectIdCollection(Database.AllObjects.OfType<T>().Where(o => where == null || where(o)).Select(o => o.ObjectId).ToArray());
 
         public ObjectIdCollection GetSiteIds() => IdsOf<Site>();

@@ -67,3 +67,20 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         public ProfileLabelSetStyleCollection ProfileLabelSetStyles { get; }
     }
 }
+
+namespace Autodesk.Civil.DatabaseServices.Styles
+{
+    public partial class LabelStyleCollection
+    {
+        /// <summary>A collection over the styles' storage in the drawing's style tree.</summary>
+        protected LabelStyleCollection(AeccDbTreeOid treeOid) { TreeOid = treeOid; }
+        internal AeccDbTreeOid TreeOid { get; }
+    }
+}
+
+/// <summary>Stand-in for the civil host's native reference to a node of a drawing's object tree.</summary>
+public partial struct AeccDbTreeOid
+{
+    public AeccDbTreeOid(long id) { Id = id; }
+    public long Id { get; }
+}

@@ -1,7 +1,7 @@
 // Stand-in for the ComponentOne classic FlexGrid (C1.Win.C1FlexGrid.Classic.C1FlexGridClassic): a grid of text cells
 // with fixed rows/columns, a current cell (Row, Col) that Text, ComboList and the Cell* properties act on, and in-place
 // editing (text box, drop-down list, or a "..." cell button) that raises BeforeEdit / AfterEdit / CellButtonClick.
-// Cells are shown in a DataGridView; sizes given in twips as in the classic grid.
+// Cells are shown in a DataGridView; column widths and row heights are in pixels.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -18,11 +18,11 @@ namespace C1.Win.C1FlexGrid.Classic
         flexAlignCenterBottom, flexAlignRightTop, flexAlignRightCenter, flexAlignRightBottom, flexAlignGeneral
     }
     public enum EditableSettings { flexEDNone, flexEDKbd, flexEDKbdMouse }
-    public enum RedrawSettings { flexRDNone, flexRDDirect, flexRDBuffered }
+    public enum RedrawSettings { flexRDNone, flexRDDirect, flexRDBuffered, False = 0, Default = 1 }
     public enum MergeSettings { flexMergeNever, flexMergeFree, flexMergeRestrictRows, flexMergeRestrictColumns, flexMergeRestrictAll, flexMergeFixedOnly, flexMergeSpill, RestrictRows = 2, Free = 1, Never = 0 }
-    public enum OutlineBarSettings { None, Complete, Simple, Symbols, CompleteLeaf, SymbolsLeaf }
-    public enum ExplorerBarSettings { None, Sort, Move, SortMove, SortShow, SortShowMove, MoveShow }
-    public enum AllowUserResizeSettings { None, Columns, Rows, Both, ColumnsUniform, RowsUniform, BothUniform }
+    public enum OutlineBarSettings { flexOutlineBarNone = 0, None = 0, Complete, Simple, Symbols, CompleteLeaf, SymbolsLeaf }
+    public enum ExplorerBarSettings { flexExNone = 0, None = 0, Sort, Move, SortMove, SortShow, SortShowMove, MoveShow }
+    public enum AllowUserResizeSettings { flexResizeNone = 0, None = 0, Columns, Rows, Both, ColumnsUniform, RowsUniform, BothUniform }
     public enum CellPropertySettings
     {
         flexcpText, flexcpTextStyle, flexcpAlignment, flexcpPicture, flexcpPictureAlignment, flexcpChecked,
@@ -292,15 +292,15 @@ namespace C1.Win.C1FlexGrid.Classic
             }
         }
 
-        // ---------- rows and columns (twips) ----------
-        static int TwipsToPixels(double twips) { return (int)Math.Round(twips / 15.0); }
+        // ---------- rows and columns (pixels) ----------
+        static int ToPixels(double value) { return (int)Math.Round(value); }
 
         public GridIndexed<int> ColWidth
         {
             get
             {
-                return new GridIndexed<int>(i => i < view.ColumnCount ? view.Columns[i].Width * 15 : 0,
-                    (i, v) => { int px = Math.Max(2, TwipsToPixels(v)); colWidth[i] = px; if (i < view.ColumnCount) view.Columns[i].Width = px; });
+                return new GridIndexed<int>(i => i < view.ColumnCount ? view.Columns[i].Width : 0,
+                    (i, v) => { int px = Math.Max(2, ToPixels(v)); colWidth[i] = px; if (i < view.ColumnCount) view.Columns[i].Width = px; });
             }
         }
 
@@ -308,8 +308,8 @@ namespace C1.Win.C1FlexGrid.Classic
         {
             get
             {
-                return new GridIndexed<int>(i => i < view.RowCount ? view.Rows[i].Height * 15 : 0,
-                    (i, v) => { if (i < view.RowCount) view.Rows[i].Height = Math.Max(3, TwipsToPixels(v)); });
+                return new GridIndexed<int>(i => i < view.RowCount ? view.Rows[i].Height : 0,
+                    (i, v) => { if (i < view.RowCount) view.Rows[i].Height = Math.Max(3, ToPixels(v)); });
             }
         }
 

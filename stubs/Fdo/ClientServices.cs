@@ -76,7 +76,7 @@ namespace OSGeo.FDO.ClientServices
     }
 
     /// <summary>Stand-in: a provider connection that opens only with valid credentials.</summary>
-    public class Connection : IConnection
+    public partial class Connection : IConnection
     {
         private readonly ConnectionInfo _info;
         private ConnectionState _state = ConnectionState.ConnectionState_Closed;

@@ -61,26 +61,29 @@ namespace Autodesk.Map.Catalog.Resource
     {
         protected IResourceStorage _storage;
         protected ResourceURI _identifer;
-        protected GenericCollection<IComposite> _items = new GenericCollection<IComposite>();
+        protected GenericCollection<IComposite> _items;
         private string displayName;
-        private IComposite parent;
+        protected IComposite _parent;
         private bool initialized;
 
-        public Resource(ResourceType type, string displayName) { Type = type; this.displayName = displayName; }
+        public Resource(ResourceType type, string displayName) { _items = new ResourceItems(this); Type = type; this.displayName = displayName; }
         protected Resource(IResourceStorage storage, ResourceURI identifier, ResourceType type)
         {
-            _storage = storage; _identifer = identifier; Type = type; displayName = identifier?.Path;
+            _items = new ResourceItems(this); _storage = storage; _identifer = identifier; Type = type; displayName = identifier?.Path;
         }
-        public ResourceType Type { get; protected set; }
-        public ResourceURI Identifier => _identifer;
+        protected ResourceType _type;
+        public ResourceType Type { get => _type; protected set => _type = value; }
+        public ResourceURI Identifer => _identifer;
         public virtual string DisplayName { get => displayName; set => displayName = value; }
         public virtual bool HasChildren => Items.Count > 0;
-        public virtual bool IsAvailable => true;
+        protected bool _isAvailable = true;
+        public virtual bool IsAvailable { get => _isAvailable; set => _isAvailable = value; }
         public virtual GenericCollection<IComposite> Items { get { Initialize(); return _items; } }
-        public virtual IComposite Parent { get => parent; set => parent = value; }
+        public virtual IComposite Parent { get => _parent; set => _parent = value; }
         public virtual string GetCIPType() => Type.ToString();
         /// <summary>Runs OnInitialize once, the first time the children are asked for.</summary>
         public void Initialize() { if (initialized) return; initialized = true; OnInitialize(); }
+        public bool IsInitialized => initialized;
         protected virtual void OnInitialize() { }
         public Resource Add(Resource child) { child.Parent = this; _items.Add(child); return child; }
         public virtual void Dispose() { }

@@ -103,10 +103,11 @@ namespace Autodesk.Gis.ObjectModels.LayerDefinition
             else if (e.Name.LocalName == "GridLayerDefinition") BaseLayerDefinition = new GridLayerDefinition(e);
             else BaseLayerDefinition = new BaseLayerDefinitionType(e);
         }
-        public BaseLayerDefinitionType BaseLayerDefinition { get; }
+        public BaseLayerDefinitionType BaseLayerDefinition { get; set; }
         public string Version => (string)document.Root.Attribute("version");
         public string Serialize(bool indent)
         {
+            if (BaseLayerDefinition != null && BaseLayerDefinition.Element.Parent == null) document.Root.Add(BaseLayerDefinition.Element);
             BaseLayerDefinition?.Write();
             return document.Declaration == null ? document.ToString(indent ? SaveOptions.None : SaveOptions.DisableFormatting)
                 : document.Declaration + document.ToString(indent ? SaveOptions.None : SaveOptions.DisableFormatting);
@@ -147,7 +148,7 @@ namespace Autodesk.Gis.ObjectModels.FeatureSource
             }
         }
         public string Provider { get; set; } = "";
-        public Dictionary<string, string> Parameters { get; } = new Dictionary<string, string>();
+        public Dictionary<string, string> Parameters { get; set; } = new Dictionary<string, string>();
         public List<Extension> Extensions { get; } = new List<Extension>();
     }
 }

@@ -19,6 +19,23 @@ namespace Autodesk.Gis.Map
 
 namespace Autodesk.Gis.Map.Platform
 {
+    public partial class AcMapResourceService : MgResourceService { }
+
+    public static partial class AcMapCoreServiceType
+    {
+        public const int ResourceService = MgServiceType.ResourceService, FeatureService = MgServiceType.FeatureService;
+    }
+
+    /// <summary>The feature service of the map host, with the FDO connection behind each feature source.</summary>
+    public partial class AcMapFeatureService : MgFeatureService
+    {
+        public OSGeo.FDO.ClientServices.Connection GetFdoConnection(MgResourceIdentifier featureSource)
+        {
+            var def = new Autodesk.Gis.ObjectModels.FeatureSource.FeatureSource(Utils.Util.ResourceService.GetResourceContent(featureSource).ToString());
+            return (OSGeo.FDO.ClientServices.Connection)OSGeo.FDO.ClientServices.FeatureAccessManager.GetConnectionManager().CreateConnection(def.Provider);
+        }
+    }
+
     public partial class AcMapLayer : MgLayerBase
     {
         public AcMapLayer(MgResourceIdentifier layerDefinition, MgResourceService resourceService) : base(layerDefinition, resourceService) { }
@@ -44,7 +61,7 @@ namespace Autodesk.Gis.Map.Platform
 
     public static partial class AcMapServiceFactory
     {
-        private static readonly Dictionary<int, MgService> services = new Dictionary<int, MgService> { [MgServiceType.ResourceService] = new MgResourceService() };
+        private static readonly Dictionary<int, MgService> services = new Dictionary<int, MgService> { [MgServiceType.ResourceService] = new AcMapResourceService(), [MgServiceType.FeatureService] = new AcMapFeatureService() };
         public static MgService GetService(int serviceType) => services.TryGetValue(serviceType, out var s) ? s : null;
         public static void SetService(int serviceType, MgService service) => services[serviceType] = service;
     }
@@ -56,6 +73,8 @@ namespace Autodesk.Gis.Map.Platform.Utils
     {
         public static byte[] StringToBytes(string text) => Encoding.UTF8.GetBytes(text ?? "");
         public static MgResourceService ResourceService => (MgResourceService)Autodesk.Gis.Map.Platform.AcMapServiceFactory.GetService(MgServiceType.ResourceService);
+        public static MgFeatureService FeatureService => (MgFeatureService)Autodesk.Gis.Map.Platform.AcMapServiceFactory.GetService(MgServiceType.FeatureService);
+        public static Autodesk.AutoCAD.EditorInput.Editor AcadEditor => Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor;
     }
 }
 
@@ -89,3 +108,4 @@ namespace ManagedInternal
         }
     }
 }
+

@@ -1,11 +1,9 @@
 // Stand-in for the map host's publish dialogs (Autodesk.Gis.Publish.UI): plain Windows Forms forms for
 // the publish configuration (the active drawing's layers, destination, preview), the destination
-// folder and site logon, the progress of a publish and its result log. In the host runner each
-// dialog takes its answers from the host's input like a prompt (see DialogInput).
+// folder and site logon, the progress of a publish and its result log.
 using System;
 using System.Collections;
 using System.Drawing;
-using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Autodesk.AutoCAD.ApplicationServices;
@@ -15,47 +13,9 @@ using Autodesk.MapGuide.Studio.Site;
 
 namespace Autodesk.Gis.Publish.UI
 {
-    /// <summary>
-    /// Lets the host's input answer a dialog once it is shown: a line NAME=VALUE sets the control
-    /// named NAME (text, or yes/no for a check box); any other line clicks the button with that text.
-    /// The end of the input closes the dialog.
-    /// </summary>
-    internal static class DialogInput
+    /// <summary>Lays out the controls of the dialogs below.</summary>
+    internal static class DialogLayout
     {
-        public static void Attach(Form form)
-        {
-            form.Shown += (s, e) => form.BeginInvoke(new Action(() => Run(form)));
-        }
-
-        private static void Run(Form form)
-        {
-            HostInput.Write("Dialog: " + form.Text);
-            while (!form.IsDisposed && form.Visible && (!form.Modal || form.DialogResult == DialogResult.None))
-            {
-                var line = HostInput.ReadLine();
-                if (line == null) { form.Close(); return; }
-                line = line.Trim();
-                if (line.Length == 0) continue;
-                int eq = line.IndexOf('=');
-                var target = All(form).FirstOrDefault(c => eq > 0 && string.Equals(c.Name, line.Substring(0, eq), StringComparison.OrdinalIgnoreCase));
-                var button = All(form).OfType<Button>().FirstOrDefault(b => string.Equals(b.Text.Replace("&", ""), line, StringComparison.OrdinalIgnoreCase));
-                HostInput.Write("  " + (target is TextBox && ((TextBox)target).PasswordChar != '\0' ? line.Substring(0, eq + 1) + "***" : line));
-                if (target is CheckBox) ((CheckBox)target).Checked = "yes true 1 on".Split(' ').Contains(line.Substring(eq + 1).Trim().ToLowerInvariant());
-                else if (target != null) target.Text = line.Substring(eq + 1);
-                else if (button != null) button.PerformClick();
-                else HostInput.Write("Dialog " + form.Text + ": no control for \"" + line + "\"");
-            }
-        }
-
-        private static System.Collections.Generic.IEnumerable<Control> All(Control parent)
-        {
-            foreach (Control c in parent.Controls)
-            {
-                yield return c;
-                foreach (var d in All(c)) yield return d;
-            }
-        }
-
         public static Button AddButton(Form form, string text, int x, int y, EventHandler click)
         {
             var b = new Button { Text = text, Location = new Point(x, y), Width = 80 };
@@ -84,17 +44,16 @@ namespace Autodesk.Gis.Publish.UI
         {
             Text = "Publish to Map Server"; ClientSize = new Size(420, 330); FormBorderStyle = FormBorderStyle.FixedDialog;
             MinimizeBox = false; MaximizeBox = false; StartPosition = FormStartPosition.CenterScreen;
-            DialogInput.Add(this, new Label { Text = "Layers to publish:", AutoSize = true }, "layersLabel", 12, 12, 200);
-            layers = DialogInput.Add(this, new CheckedListBox { Height = 170, CheckOnClick = true }, "layers", 12, 32, 396);
-            DialogInput.Add(this, new Label { Text = "Destination folder:", AutoSize = true }, "folderLabel", 12, 214, 200);
-            folder = DialogInput.Add(this, new TextBox { ReadOnly = true }, "folder", 12, 234, 340);
-            DialogInput.AddButton(this, "...", 358, 232, (s, e) => SelectDestination()).Width = 50;
-            preview = DialogInput.Add(this, new CheckBox { Text = "Preview the map after publishing" }, "preview", 12, 262, 300);
-            DialogInput.AddButton(this, "Publish", 152, 295, (s, e) => Publish());
-            DialogInput.AddButton(this, "Close", 240, 295, (s, e) => Close());
-            DialogInput.AddButton(this, "Help", 328, 295, (s, e) => HelpButtonClicked?.Invoke(this, EventArgs.Empty));
-            DialogInput.Attach(this);
-        }
+            DialogLayout.Add(this, new Label { Text = "Layers to publish:", AutoSize = true }, "layersLabel", 12, 12, 200);
+            layers = DialogLayout.Add(this, new CheckedListBox { Height = 170, CheckOnClick = true }, "layers", 12, 32, 396);
+            DialogLayout.Add(this, new Label { Text = "Destination folder:", AutoSize = true }, "folderLabel", 12, 214, 200);
+            folder = DialogLayout.Add(this, new TextBox { ReadOnly = true }, "folder", 12, 234, 340);
+            DialogLayout.AddButton(this, "...", 358, 232, (s, e) => SelectDestination()).Width = 50;
+            preview = DialogLayout.Add(this, new CheckBox { Text = "Preview the map after publishing" }, "preview", 12, 262, 300);
+            DialogLayout.AddButton(this, "Publish", 152, 295, (s, e) => Publish());
+            DialogLayout.AddButton(this, "Close", 240, 295, (s, e) => Close());
+            DialogLayout.AddButton(this, "Help", 328, 295, (s, e) => HelpButtonClicked?.Invoke(this, EventArgs.Empty));
+                    }
 
         public bool UseCurrentConnection { get; set; }
         public bool IsMultiFileSupport { get; set; }
@@ -167,24 +126,23 @@ namespace Autodesk.Gis.Publish.UI
         {
             Text = "Select Destination Folder"; ClientSize = new Size(420, 360); FormBorderStyle = FormBorderStyle.FixedDialog;
             MinimizeBox = false; MaximizeBox = false; StartPosition = FormStartPosition.CenterParent;
-            DialogInput.Add(this, new Label { Text = "Site:" }, "siteLabel", 12, 15, 80);
-            site = DialogInput.Add(this, new ComboBox(), "site", 100, 12, 220);
-            DialogInput.Add(this, new Label { Text = "User name:" }, "userLabel", 12, 43, 80);
-            user = DialogInput.Add(this, new TextBox(), "user", 100, 40, 220);
-            DialogInput.Add(this, new Label { Text = "Password:" }, "passwordLabel", 12, 71, 80);
-            password = DialogInput.Add(this, new TextBox { PasswordChar = '*' }, "password", 100, 68, 220);
-            remember = DialogInput.Add(this, new CheckBox { Text = "Remember password" }, "remember", 100, 94, 220);
-            DialogInput.AddButton(this, "Go", 328, 10, (s, e) => Connect());
-            content = DialogInput.Add(this, new ListBox { Height = 130 }, "content", 12, 122, 396);
-            DialogInput.Add(this, new Label { Text = "Folder:" }, "folderLabel", 12, 261, 80);
-            folder = DialogInput.Add(this, new TextBox(), "folder", 100, 258, 308);
-            overwrite = DialogInput.Add(this, new CheckBox { Text = "Overwrite existing resources" }, "overwrite", 100, 282, 300);
-            message = DialogInput.Add(this, new Label { ForeColor = Color.Red }, "message", 12, 308, 396);
-            DialogInput.AddButton(this, "OK", 152, 328, (s, e) => Accept());
-            DialogInput.AddButton(this, "Cancel", 240, 328, (s, e) => { DialogResult = DialogResult.Cancel; });
-            DialogInput.AddButton(this, "Help", 328, 328, (s, e) => HelpButtonClicked?.Invoke(this, EventArgs.Empty));
-            DialogInput.Attach(this);
-        }
+            DialogLayout.Add(this, new Label { Text = "Site:" }, "siteLabel", 12, 15, 80);
+            site = DialogLayout.Add(this, new ComboBox(), "site", 100, 12, 220);
+            DialogLayout.Add(this, new Label { Text = "User name:" }, "userLabel", 12, 43, 80);
+            user = DialogLayout.Add(this, new TextBox(), "user", 100, 40, 220);
+            DialogLayout.Add(this, new Label { Text = "Password:" }, "passwordLabel", 12, 71, 80);
+            password = DialogLayout.Add(this, new TextBox { PasswordChar = '*' }, "password", 100, 68, 220);
+            remember = DialogLayout.Add(this, new CheckBox { Text = "Remember password" }, "remember", 100, 94, 220);
+            DialogLayout.AddButton(this, "Go", 328, 10, (s, e) => Connect());
+            content = DialogLayout.Add(this, new ListBox { Height = 130 }, "content", 12, 122, 396);
+            DialogLayout.Add(this, new Label { Text = "Folder:" }, "folderLabel", 12, 261, 80);
+            folder = DialogLayout.Add(this, new TextBox(), "folder", 100, 258, 308);
+            overwrite = DialogLayout.Add(this, new CheckBox { Text = "Overwrite existing resources" }, "overwrite", 100, 282, 300);
+            message = DialogLayout.Add(this, new Label { ForeColor = Color.Red }, "message", 12, 308, 396);
+            DialogLayout.AddButton(this, "OK", 152, 328, (s, e) => Accept());
+            DialogLayout.AddButton(this, "Cancel", 240, 328, (s, e) => { DialogResult = DialogResult.Cancel; });
+            DialogLayout.AddButton(this, "Help", 328, 328, (s, e) => HelpButtonClicked?.Invoke(this, EventArgs.Empty));
+                    }
 
         public Connection CurrentConnection { get; set; }
         public string Product { get; set; }
@@ -259,9 +217,9 @@ namespace Autodesk.Gis.Publish.UI
         {
             Text = "Publishing"; ClientSize = new Size(360, 100); FormBorderStyle = FormBorderStyle.FixedDialog;
             MinimizeBox = false; MaximizeBox = false; StartPosition = FormStartPosition.CenterScreen;
-            label = DialogInput.Add(this, new Label(), "progressLabel", 12, 12, 336);
-            bar = DialogInput.Add(this, new ProgressBar { Maximum = 100 }, "progress", 12, 38, 336);
-            DialogInput.AddButton(this, "Cancel", 268, 68, (s, e) => { DialogResult = DialogResult.Cancel; Hide(); });
+            label = DialogLayout.Add(this, new Label(), "progressLabel", 12, 12, 336);
+            bar = DialogLayout.Add(this, new ProgressBar { Maximum = 100 }, "progress", 12, 38, 336);
+            DialogLayout.AddButton(this, "Cancel", 268, 68, (s, e) => { DialogResult = DialogResult.Cancel; Hide(); });
         }
 
         public void StartPublish(int fileCount) { SetProgress(0, "Publishing " + fileCount + " file(s)", Text); }
@@ -290,11 +248,10 @@ namespace Autodesk.Gis.Publish.UI
         {
             Text = "Publish Results"; ClientSize = new Size(460, 300); FormBorderStyle = FormBorderStyle.FixedDialog;
             MinimizeBox = false; MaximizeBox = false; StartPosition = FormStartPosition.CenterParent;
-            text = DialogInput.Add(this, new TextBox { Multiline = true, ReadOnly = true, ScrollBars = ScrollBars.Vertical, Height = 240 }, "log", 12, 12, 436);
-            AcceptButton = DialogInput.AddButton(this, "OK", 280, 264, (s, e) => { DialogResult = DialogResult.OK; });
-            DialogInput.AddButton(this, "Help", 368, 264, (s, e) => HelpButtonClicked?.Invoke(this, EventArgs.Empty));
-            DialogInput.Attach(this);
-        }
+            text = DialogLayout.Add(this, new TextBox { Multiline = true, ReadOnly = true, ScrollBars = ScrollBars.Vertical, Height = 240 }, "log", 12, 12, 436);
+            AcceptButton = DialogLayout.AddButton(this, "OK", 280, 264, (s, e) => { DialogResult = DialogResult.OK; });
+            DialogLayout.AddButton(this, "Help", 368, 264, (s, e) => HelpButtonClicked?.Invoke(this, EventArgs.Empty));
+                    }
 
         public PublishLog Log { get; set; }
         public new event EventHandler HelpButtonClicked;

@@ -390,7 +390,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source
 				sb = sb + "[EXPORTSECTION]" + Environment.NewLine;
 				sb = sb + "ExistingXRefOperation=0" + Environment.NewLine;
 				sb = sb + "ExportDgnUnderlay=1" + Environment.NewLine;
-                if (vm.SelectedDgnConversionUnits == ViewModelEnum.DgnConversionUnits.MasterUnits)
+                if (vm.SelectedDgnConversionUnits == ViewModelEnum.DgnConversionUnits.Master)
                 {
                     sb = sb + "IsMasterUnits=1" + Environment.NewLine;
                 }
@@ -898,7 +898,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source
                     }
                 }
                 // Version7 gives a V7 file. Every other setting gives V8.
-                msApi.pApp.ActiveDesignFile.SaveAs(toDgnFile, true, (int)vm.SelectedDgnVersion == (int)ViewModelEnum.DgnVersion.Version7 ? 
+                msApi.pApp.ActiveDesignFile.SaveAs(toDgnFile, true, (int)vm.SelectedDgnVersion == (int)ViewModelEnum.DgnVersion.V7 ? 
                     Bentley.Interop.MicroStationDGN.MsdDesignFileFormat.msdDesignFileFormatV7 : Bentley.Interop.MicroStationDGN.MsdDesignFileFormat.msdDesignFileFormatV8);
 
                 Utils.QuitMicroStation(msApi, true);

@@ -544,7 +544,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.ViewModel
             string destFolder = DestinationFolder;
             if(string.IsNullOrEmpty(destFolder))
             {
-                destFolder = Settings.Default.SourceFolder;
+                destFolder = Properties.Settings.Default.SourceFolder;
             }
             while(destFolder.EndsWith(@"\"))
             {
@@ -601,7 +601,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.ViewModel
             }
             else
             {
-                throw new Exception(@"Error parameters in the GetSubFolderString method");
+                throw new System.Exception(@"Error parameters in the GetSubFolderString method");
             }
         }
 

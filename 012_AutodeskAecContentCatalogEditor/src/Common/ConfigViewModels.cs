@@ -342,19 +342,27 @@ namespace Autodesk.Aec.Content.CatalogEditor.Common
         public string Accessed { get { return this.File.LastAccessTime.ToString(CultureInfo.CurrentCulture); } }
     }
 
-    /// <summary>Shows an element for true and collapses it for false.</summary>
+    /// <summary>
+    /// Turns true into Visible and false into Collapsed, and a Visibility back into a bool (either
+    /// side may be the bool, e.g. a column's Visibility shown as a check box).
+    /// </summary>
     public class BoolToVisibilityConverter : IValueConverter
     {
         public static readonly BoolToVisibilityConverter Instance = new BoolToVisibilityConverter();
 
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
         {
+            if (value is Visibility)
+            {
+                return (Visibility)value == Visibility.Visible;
+            }
+
             return value is bool && (bool)value ? Visibility.Visible : Visibility.Collapsed;
         }
 
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
-            return value is Visibility && (Visibility)value == Visibility.Visible;
+            return this.Convert(value, targetType, parameter, culture);
         }
     }
 }

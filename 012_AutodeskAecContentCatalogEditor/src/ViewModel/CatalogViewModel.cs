@@ -892,7 +892,10 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
 
             if (vmCatalog == null || viewModel == null || dlg == null)
             {
-                dlg.DialogResult = false;
+                if (dlg != null)
+                {
+                    dlg.Dispatcher.Invoke(new Action(() => { dlg.DialogResult = false; }));
+                }
                 return;
             }
 

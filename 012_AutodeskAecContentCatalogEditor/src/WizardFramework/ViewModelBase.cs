@@ -75,8 +75,8 @@ namespace Autodesk.Aec.Content.WizardFramework.ViewModel
         private WizardPageViewModelBase currentPage;
         private int furthestValidPage;
 
-        /// <summary>Raised with true when the wizard finishes, false when it is cancelled.</summary>
-        public event System.EventHandler<bool> RequestClose;
+        /// <summary>Raised with true when the wizard finishes.</summary>
+        public event System.EventHandler RequestClose;
 
         public ObservableCollection<WizardPageViewModelBase> Pages
         {
@@ -147,11 +147,6 @@ namespace Autodesk.Aec.Content.WizardFramework.ViewModel
             get { return new RelayCommand(this.Finish, () => this.IsOnLastPage && this.currentPage.ValidatePage()); }
         }
 
-        public ICommand CancelCommand
-        {
-            get { return new RelayCommand(() => this.Close(false)); }
-        }
-
         public void MoveBack()
         {
             int index = this.pages.IndexOf(this.currentPage);
@@ -178,16 +173,16 @@ namespace Autodesk.Aec.Content.WizardFramework.ViewModel
         {
             if (this.currentPage != null && this.currentPage.ValidatePage() && this.currentPage.OnMoveNext())
             {
-                this.Close(true);
+                this.Close();
             }
         }
 
-        private void Close(bool finished)
+        private void Close()
         {
             var handler = this.RequestClose;
             if (handler != null)
             {
-                handler(this, finished);
+                handler(this, System.EventArgs.Empty);
             }
         }
     }

@@ -619,7 +619,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Commands
 
             // Unlike the north-arrow command, there is no check here for a scale bar already
             // linked to this viewport.
-            var vpId = Utils.SelectVPForElement(PrintLayoutElementType.NorthArrow);
+            var vpId = Utils.SelectVPForElement(PrintLayoutElementType.ScaleBar);
             AcMapScaleBar bar;
             try
             {

@@ -134,7 +134,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Controls
         /// </summary>
         private void HandleListBoxMouseEnter(object sender, MouseEventArgs e)
         {
-            var itemControl = Utils.FindVisualParent<ListBox>(e.OriginalSource as UIElement);
+            var itemControl = WpfUtils.FindVisualParent<ListBox>(e.OriginalSource as UIElement);
             if (itemControl != null)
                 Keyboard.Focus(itemControl);
         }

@@ -19,7 +19,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Converters
             {
                 ACColor = Utils.String2AcadColor(Utils.DefaultMapBackgroundColor);
             }
-            System.Windows.Media.Color mc = Utils.AcadColor2MediaColor(ACColor);
+            System.Windows.Media.Color mc = WpfUtils.AcadColor2MediaColor(ACColor);
             return mc;
         }
         public object ConvertBack(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
@@ -27,7 +27,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Converters
             Autodesk.AutoCAD.Colors.Color color = null;
             // Unboxing cast: the value must be a media Color or this throws.
             System.Windows.Media.Color mc = (System.Windows.Media.Color)value;
-            color = Utils.MediaColor2AcadColor(mc);
+            color = WpfUtils.MediaColor2AcadColor(mc);
             return color;
         }
     }

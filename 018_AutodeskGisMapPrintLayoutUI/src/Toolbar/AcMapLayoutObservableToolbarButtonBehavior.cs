@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Windows;
 using System.Windows.Controls;
-using Autodesk.Gis.Map.PrintLayout.Resources;
 
 namespace Autodesk.Gis.Map.PrintLayout.UI.Toolbar
 {

@@ -87,7 +87,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Toolbar
 					}
 				},
 				{
-					PrintLayoutElementType.Scalebar, new List<KeyValuePair<Expression<Func<AcMapLayoutToolbarCommands, RoutedUICommand>>, AcMapLayoutCommandFunc>>()
+					PrintLayoutElementType.ScaleBar, new List<KeyValuePair<Expression<Func<AcMapLayoutToolbarCommands, RoutedUICommand>>, AcMapLayoutCommandFunc>>()
 					{
 						new KeyValuePair<Expression<Func<AcMapLayoutToolbarCommands, RoutedUICommand>>, AcMapLayoutCommandFunc>(x => x.LinkScalebarCommand, HandleLinkeScalebar),
 						new KeyValuePair<Expression<Func<AcMapLayoutToolbarCommands, RoutedUICommand>>, AcMapLayoutCommandFunc>(x => x.ScalebarPropertyCommand, HandleScalebarProperty),

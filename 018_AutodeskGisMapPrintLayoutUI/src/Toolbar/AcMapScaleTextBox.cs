@@ -75,11 +75,11 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Toolbar
                        {
                            windowHandle.SetFocusByHandle();
                        }
-                       catch (Exception){  }
+                       catch (System.Exception){  }
  
                    }));
             }
-            catch(Exception){}
+            catch(System.Exception){}
         }
         
         /// <summary>

@@ -12,7 +12,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.ViewModels
         /// Null values are ignored, so a property cannot be cleared to null through this method.
         /// The event is raised only when Equals reports a change.
         /// </summary>
-        protected void SetValue<T>(ref T data, T value, string propName)
+        protected void SetValue<T>(ref T data, T value, [System.Runtime.CompilerServices.CallerMemberName] string propName = null)
         {
             if (value != null && !value.Equals(data))
             {

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Text;
 using System.Globalization;
 using Autodesk.Gis.Map.PrintLayout.UI.Properties;
-using Autodesk.Gis.Map.Platform.Internal.AcMapScaleBar;
+using static Autodesk.Gis.Map.Platform.Internal.AcMapScaleBar;
 using Autodesk.Gis.Map.PrintLayout.UI.ValidationRules;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.Gis.Map.PrintLayout.UI.Controls;

@@ -5,6 +5,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.ViewportCues
   using System.Linq;
   using System.Windows;
 
+  using Autodesk.AutoCAD.ApplicationServices;
   using Autodesk.AutoCAD.ApplicationServices.Core;
   using Autodesk.AutoCAD.DatabaseServices;
   using Autodesk.AutoCAD.Geometry;
@@ -327,7 +328,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.ViewportCues
     {
       // The handler is attached per database, so the map's own database is looked up and databases
       // without cues are ignored.
-      Database db = Interop.AcMapDisplayManagementService.GetDMMapFromMap(e.Map).Database;
+      Database db = Platform.Interop.AcMapDisplayManagementService.GetDMMapFromMap(e.Map).Database;
       if (!m_tmanMap.ContainsKey(db)) return;
       // Cues are matched by their current text against the name carried in the event arguments,
       // limited to viewports of this database; a cue whose text already differs is not touched.

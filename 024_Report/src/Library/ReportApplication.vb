@@ -28,9 +28,9 @@ Public Class ReportApplication
         End Get
     End Property
 
-    Public Shared ReadOnly Property AeccXDatabase() As AeccDatabase
+    Public Shared ReadOnly Property AeccXDatabase() As IAeccDatabase
         Get
-            Return CType(AeccXDocument.Database, AeccDatabase)
+            Return AeccXDocument.Database
         End Get
     End Property
 

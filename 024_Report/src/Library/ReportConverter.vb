@@ -67,7 +67,7 @@ Public Class ReportConverter
     ''' </summary>
     Public Shared Function HtmlToText(ByVal html As String) As String
         Dim s As String = Regex.Replace(html, "<(head|title|style|script)[^>]*>.*?</\1>", "", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-        s = Regex.Replace(s, "[\r\n]+", "")
+        s = Regex.Replace(s, "[\r\n]+\s*", "")
         s = Regex.Replace(s, "</t[dh]>\s*", vbTab, RegexOptions.IgnoreCase)
         s = Regex.Replace(s, "<(br|hr)\s*/?>|</(tr|p|div|h\d|table)>", vbCrLf, RegexOptions.IgnoreCase)
         s = Regex.Replace(s, "<[^>]+>", "")

@@ -110,7 +110,7 @@ Public Module MAINMOD1
     Public Minflow As Single
 
     'Print setup
-    Public OPr As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
+    Public OPr As Object
     Public Preview As Boolean
     Public PrintMono As Boolean
     Public PrintLandscape As Short
@@ -418,6 +418,137 @@ Public Module MAINMOD1
         Cursor.Current = c
     End Sub
 
+    ''' <summary>The hydrograph that flows into reservoir or reach x (drawn as the link into it).</summary>
+    Public Function DownStreamPond(ByVal x As Short) As Short
+        Return B(x)
+    End Function
+
+    ''' <summary>The hydrograph that diversion x splits (drawn as the link into it).</summary>
+    Public Function CDV(ByVal x As Short) As Short
+        Return a(x)
+    End Function
+
+    Public Function ArcSin(ByVal x As Double) As Double
+        Return Math.Asin(x)
+    End Function
+
+    ''' <summary>Empties pond p: its name, stage-storage table and outlets.</summary>
+    Public Sub DeletePond(ByVal p As Short)
+        Dim z, k As Short
+        If p <= 0 Or p > MaxPonds Then Exit Sub
+        RV(p) = String.Empty
+        For z = 0 To PondPts
+            STAG(z, p).EngValue = 0 : ELE(z, p).EngValue = 0 : DIS(z, p).EngValue = 0 : ACST(z, p).EngValue = 0
+            INST(z, p) = 0 : RiserHG(z, p) = 0 : KnownQ(z, p).EngValue = 0 : QEXFIL(z, p).EngValue = 0
+        Next z
+        For k = 1 To 4
+            CSR(k, p).EngValue = 0 : CSS(k, p).EngValue = 0 : CSN(k, p) = 0 : CSI(k, p).EngValue = 0
+            WSL(k, p).EngValue = 0 : WSEL(k, p).EngValue = 0 : WTYPE(k, p) = EnumWTYPE.NONE
+            ActiveCulv(k, p) = False : ActiveWeir(k, p) = False : CSM(k, p) = False : WSM(k, p) = False
+        Next k
+        EXFILRATE(p).EngValue = 0
+    End Sub
+
+    ''' <summary>
+    ''' Hands hydrograph HN's time of concentration worksheet to Express's TR-55/FAA printout, which
+    ''' reads Express's data of scenario Sc and draws on Express's printer: that printer becomes
+    ''' Hydrographs' printer, so the dialog's EndDoc prints the page.
+    ''' </summary>
+    Public Sub TR55ToExpress()
+        Dim sc As Short = Express.Module1.Sc
+        Dim k As Short
+        Express.MainMenu.Printer = mainmen1.Printer
+        If Express.Module1.SHEETNV Is Nothing OrElse Express.Module1.SHEETNV.GetUpperBound(0) < sc Then
+            ReDim Express.Module1.SHEETNV(sc, 3), Express.Module1.SHEETFL(sc, 3), Express.Module1.SHEETPRECIP(sc, 3), Express.Module1.SHEETSLOPE(sc, 3)
+            ReDim Express.Module1.SHALLOWFL(sc, 3), Express.Module1.SHALLOWSLOPE(sc, 3), Express.Module1.SHALLOWVEL(sc, 3)
+            ReDim Express.Module1.CHANNELAREA(sc, 3), Express.Module1.CHANNELWP(sc, 3), Express.Module1.CHANNELSLOPE(sc, 3), Express.Module1.CHANNELNV(sc, 3), Express.Module1.CHANNELFL(sc, 3)
+        End If
+        If Express.Module1.TC Is Nothing OrElse Express.Module1.TC.GetUpperBound(0) < sc Then ReDim Express.Module1.TC(sc), Express.Module1.CN(sc), Express.Module1.HydType(sc)
+        For k = 1 To 3
+            Express.Module1.SHEETNV(sc, k) = SHEETNV(HN, k)
+            Express.Module1.SHEETFL(sc, k).EngValue = SHEETFL(HN, k).EngValue
+            Express.Module1.SHEETPRECIP(sc, k).EngValue = SHEETPRECIP(HN, k).EngValue
+            Express.Module1.SHEETSLOPE(sc, k) = SHEETSLOPE(HN, k)
+            Express.Module1.SHALLOWFL(sc, k).EngValue = SHALLOWFL(HN, k).EngValue
+            Express.Module1.SHALLOWSLOPE(sc, k) = SHALLOWSLOPE(HN, k)
+            Express.Module1.SHALLOWVEL(sc, k) = If(SHALLOWVEL(HN, k) = My.Resources.HydroApp_Paved, Express.ExpressEnums.EnumSHALLOWVEL.ExpressApp_Paved, Express.ExpressEnums.EnumSHALLOWVEL.TR55_Unpaved)
+            Express.Module1.CHANNELAREA(sc, k).EngValue = CHANNELAREA(HN, k).EngValue
+            Express.Module1.CHANNELWP(sc, k).EngValue = CHANNELWP(HN, k).EngValue
+            Express.Module1.CHANNELSLOPE(sc, k) = CHANNELSLOPE(HN, k)
+            Express.Module1.CHANNELNV(sc, k) = CHANNELNV(HN, k)
+            Express.Module1.CHANNELFL(sc, k).EngValue = CHANNELFL(HN, k).EngValue
+        Next k
+        Express.Module1.TC(sc) = CShort(TC(HN))
+        Express.Module1.CN(sc) = CN(HN)
+        Select Case OGR(HN)
+            Case EnumOGR.HydroApp_Rational, EnumOGR.HydroApp_Dekalb : Express.Module1.HydType(sc) = Express.ExpressEnums.EnumHydType.ExpressApp_Rational
+            Case EnumOGR.HydroApp_Mod__Rational : Express.Module1.HydType(sc) = Express.ExpressEnums.EnumHydType.ExpressApp_Mod_Rational
+            Case Else : Express.Module1.HydType(sc) = Express.ExpressEnums.EnumHydType.ExpressApp_SCS
+        End Select
+        Express.Module1.HydName = HYDID(HN)
+    End Sub
+
+    ''' <summary>Express's forms that Hydrographs opens, one instance each as a default form.</summary>
+    Private idfCoeffForm As Express.IDFCOEFF
+    Private idfH35Form As Express.IDFH35
+    Private idfWestForm As Express.IDFWEST
+    Private downloadFormInstance As Express.DownloadForm
+
+    ''' <summary>Hands Hydrographs' IDF settings to Express's IDF editors, whose curves (B1..F100) are shared.</summary>
+    Private Sub IDFToExpress()
+        Express.Module1.IDF = IDF
+        Express.Module1.IDFType = CInt(IDFType)
+        Express.Module1.IDFTITLE = IDFTITLE
+        Express.Module1.IDFFILN = IDFFILN
+    End Sub
+
+    ''' <summary>Takes back what an IDF editor changed.</summary>
+    Private Sub IDFFromExpress(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        IDFType = CInt(Express.Module1.IDFType)
+        IDFTITLE = Express.Module1.IDFTITLE
+        IDFFILN = Express.Module1.IDFFILN
+    End Sub
+
+    Friend ReadOnly Property IDFCOEFF() As Express.IDFCOEFF
+        Get
+            If idfCoeffForm Is Nothing OrElse idfCoeffForm.IsDisposed Then
+                idfCoeffForm = New Express.IDFCOEFF()
+                AddHandler idfCoeffForm.FormClosed, AddressOf IDFFromExpress
+            End If
+            IDFToExpress()
+            Return idfCoeffForm
+        End Get
+    End Property
+
+    Friend ReadOnly Property IDFH35() As Express.IDFH35
+        Get
+            If idfH35Form Is Nothing OrElse idfH35Form.IsDisposed Then
+                idfH35Form = New Express.IDFH35()
+                AddHandler idfH35Form.FormClosed, AddressOf IDFFromExpress
+            End If
+            IDFToExpress()
+            Return idfH35Form
+        End Get
+    End Property
+
+    Friend ReadOnly Property IDFWEST() As Express.IDFWEST
+        Get
+            If idfWestForm Is Nothing OrElse idfWestForm.IsDisposed Then
+                idfWestForm = New Express.IDFWEST()
+                AddHandler idfWestForm.FormClosed, AddressOf IDFFromExpress
+            End If
+            IDFToExpress()
+            Return idfWestForm
+        End Get
+    End Property
+
+    Friend ReadOnly Property DownloadForm() As Express.DownloadForm
+        Get
+            If downloadFormInstance Is Nothing OrElse downloadFormInstance.IsDisposed Then downloadFormInstance = New Express.DownloadForm()
+            Return downloadFormInstance
+        End Get
+    End Property
+
 End Module
 
 ''' <summary>Return periods of the IDF columns 1 to 8.</summary>
@@ -473,4 +604,32 @@ Public Module VB6Compatability
     Public Function TwipsPerPixelY() As Single
         Return Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsPerPixelY()
     End Function
+End Module
+
+''' <summary>The VB6 drawing constants that the designers set on the plot boxes.</summary>
+Public Module SetupConstants
+    Public Enum PenModeConstants
+        vbBlackness = 1
+        vbCopyPen = 13
+        vbInvert = 6
+        vbXorPen = 7
+    End Enum
+    Public Enum DrawStyleConstants
+        vbSolid = 0
+        vbDash = 1
+        vbDot = 2
+    End Enum
+    Public Enum FillColorConstants
+        vbBlack = 0
+        vbWhite = &HFFFFFF
+    End Enum
+    Public Enum FillStyleConstants
+        vbFSSolid = 0
+        vbFSTransparent = 1
+    End Enum
+    ''' <summary>Printer.Orientation values.</summary>
+    Public Enum PrinterOrientationConstants
+        vbPRORPortrait = 1
+        vbPRORLandscape = 2
+    End Enum
 End Module

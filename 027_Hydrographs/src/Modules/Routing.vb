@@ -234,7 +234,7 @@ Public Module Routing
         Dim inflowHyd As Short = a(HN)
         Dim other As Short = B(HN)
         If inflowHyd <= 0 Or other <= 0 Then Exit Sub
-        Dim pond As Short = RN(inflowHyd)
+        Dim pond As Short = If(PondConnect(inflowHyd), InterRN(inflowHyd), RN(inflowHyd))
         For FI = 1 To IDF
             If ACTIVEP(FI) Then
                 ClearHyd(HN)
@@ -340,7 +340,7 @@ Public Module Routing
                     MEL(HN, FI).EngValue = ELE(z, pond).EngValue
                 End If
                 MaxRiser(HN, FI) = RiserHG(z, pond)
-                If QPK(HN, FI).EngValue > H(0, inflowHyd, FI) And QPK(HN, FI).EngValue > QPK(inflowHyd, FI).EngValue Then
+                If QPK(HN, FI).EngValue > QPK(inflowHyd, FI).EngValue Then
                     Msg = String.Format(My.Resources.pondcalc_Hydrograph_0____1__yr_return_period__Outflow__2_4__exceeds_inflow__3_4___This_is_a_warning_only__You_should_try_increasing_the_number_of_stage_points_or_decreasing_Time_Interval_of_inflow_hydrograph_, HN, RetPd(FI), QPK(HN, FI).EngValue, QPK(inflowHyd, FI).EngValue)
                     MsgBox(Msg, MsgBoxStyle.Information, My.Resources.pondcalc_Calculation_Warning)
                 End If

@@ -77,7 +77,7 @@ namespace Autodesk.Gis.Map.PointCloud.UI.UserControls
             }
         }
 
-        private void btnAddFiles_Click(object sender, RoutedEventArgs e)
+        internal void btnAddFiles_Click(object sender, RoutedEventArgs e)
         {
             string filter = Properties.Resources.GridSurfaceSourceFilter;
 

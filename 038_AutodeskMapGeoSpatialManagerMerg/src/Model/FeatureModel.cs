@@ -204,12 +204,12 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.Model
 
                 foreach (var edit in item)
                 {
-                    // Non-conflicted features still NotUsed are marked Used in this second pass
+                    // Non-conflicted features still None are marked Accept in this second pass
                     // only. This changes the caller's objects and raises PropertyChanged, while
                     // conflicted features keep their status.
-                    if (!edit.IsConflicted && edit.Status == MergeStateType.NotUsed)
+                    if (!edit.IsConflicted && edit.Status == MergeStateType.None)
                     {
-                        edit.Status = MergeStateType.Used;
+                        edit.Status = MergeStateType.Accept;
                     }
                     curActionInFc.Features.Add(edit);
                 }
@@ -310,13 +310,13 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.Model
             string name = string.Empty;
             switch (type)
             {
-                case EditStateType.N:
+                case EditStateType.New:
                     name = Resources.EditActionNameNew;
                     break;
-                case EditStateType.D:
+                case EditStateType.Deleted:
                     name = Resources.EditActionNameDeleted;
                     break;
-                case EditStateType.M:
+                case EditStateType.Modified:
                     name = Resources.EditActionNameModified;
                     break;
                 // Any other edit state is shown as a new feature.

@@ -6,24 +6,15 @@ using System.Windows.Input;
 using AcRx = Autodesk.AutoCAD.Runtime;
 using ACW = Autodesk.AutoCAD.Windows;
 using AcAp = Autodesk.AutoCAD.ApplicationServices;
-using ASE = Autodesk.AutoCAD.Customization.Extension;
 
-using AWF = AdWindows.Forms;
 using OSGeo.FDO.Expression;
 using FDO = OSGeo.FDO;
 using GP = Autodesk.Gis.Map.Platform;
 using SS = Autodesk.Gis.Map.Platform.SyncService;
-using ILS = Autodesk.Gis.Map.ILS;
 using Autodesk.Map.GeoSpatialManager.MergeTool.Model;
-using Autodesk.Gis.Map.DictProxy;
 using Autodesk.Map.GeoSpatialManager.MergeTool.Command;
-using FSPluginFDOCtl;
-using EN = Autodesk.Gis.Map.Core.EncodingSup;
-using GF = Autodesk.Gis.Map.Core.GeopalEncodingForFDO;
 using System.Drawing;
-using Autodesk.Map.ThirdParty.WinFormsAdv.Grid;
 using Autodesk.Map.GeoSpatialManager.MergeTool.CIP;
-using Autodesk.Map.ThirdParty.WinFormsAdv.Grid.NavigationBar;
 using System.Collections.ObjectModel;
 using Autodesk.Map.GeoSpatialManager.MergeTool.MVVM;
 using ManagedInternal.ErrorStackWrapper;
@@ -318,7 +309,7 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                     this.keepFeatureCommand = new DelegateCommand(
                         () =>
                         {
-                            this.SetSelectedItemsStatus(SS.MergeStateType.Keep);
+                            this.SetSelectedItemsStatus(SS.MergeStateType.Accept);
                         },
                         () =>
                         {
@@ -405,7 +396,7 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                                 // selection.
                                 List<FeatureModel> currentSelectfeature = new List<FeatureModel>(GenerateAllSelectedItems());
                                 if (!intf.CanSelectDeleted())
-                                    currentSelectfeature.RemoveAll(f => f.EditState == SS.EditStateType.esDeleted);
+                                    currentSelectfeature.RemoveAll(f => f.EditState == SS.EditStateType.Deleted);
 
                                 intf.ShowAttributes(currentSelectfeature);
                             }                           
@@ -437,7 +428,7 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                             {
                                 List<FeatureModel> currentSelectfeature = new List<FeatureModel>(GenerateAllSelectedItems());
                                 if (!intf.CanSelectDeleted())
-                                    currentSelectfeature.RemoveAll(f => f.EditState == SS.EditStateType.esDeleted);
+                                    currentSelectfeature.RemoveAll(f => f.EditState == SS.EditStateType.Deleted);
 
                                 intf.HighlightFeatures(currentSelectfeature);
                             }                            
@@ -489,7 +480,7 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                             {
                                 List<FeatureModel> currentSelectfeature = new List<FeatureModel>(GenerateAllSelectedItems());
                                 if (!intf.CanSelectDeleted())
-                                    currentSelectfeature.RemoveAll(f => f.EditState == SS.EditStateType.esDeleted);
+                                    currentSelectfeature.RemoveAll(f => f.EditState == SS.EditStateType.Deleted);
 
                                 intf.ZoomGoTo(currentSelectfeature);
                             }                           
@@ -542,11 +533,11 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                                         needRefreshMap = true;
                                         foreach (FeatureModel f in _currentShownFeatures)
                                         {
-                                            // Any conflicted feature still at Unknown stops the
+                                            // Any conflicted feature still at None stops the
                                             // check-in before anything is synchronized. The
                                             // progress indicator is ended first so the dialog is
                                             // not hidden behind it.
-                                            if (f.IsConflicted && f.Status == SS.MergeStateType.Unknown)
+                                            if (f.IsConflicted && f.Status == SS.MergeStateType.None)
                                             {
                                                 TaskDialog conflictDlg = new TaskDialog();
                                                 conflictDlg.WindowTitle = Properties.Resources.MergeToolConflictsTitle;
@@ -672,12 +663,12 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                         () =>
                         {
                             // Check-in is allowed only when at least one feature is shown and none
-                            // of the shown features is still at Unknown. An empty list never
+                            // of the shown features is still at None. An empty list never
                             // allows it.
                             bool result = false;
                             if (this._currentShownFeatures != null && this._currentShownFeatures.Count > 0)
                             {                                
-                                result = !this._currentShownFeatures.Any(o => o.Status == SS.MergeStateType.Unknown);
+                                result = !this._currentShownFeatures.Any(o => o.Status == SS.MergeStateType.None);
                             }
                             return result;
                         }
@@ -766,6 +757,7 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
             try
             {
                 this.DirtyFeatures = new List<FeatureModel>();
+                this.ConflictFeatureCount = 0;
                 IMergeUIClientInterface intf = MergeToolDialog.ClientService;
 
                 if (intf != null)
@@ -815,9 +807,9 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                         }
                         else if (reader.IsConflicted)
                         {
-                            if (reader.Conflict == SS.ConflictType.ctDeleted)
+                            if (reader.Conflict == SS.ConflictType.Deleted)
                                 fmodel.ErrorText = Properties.Resources.ConflictTypeDeleted;
-                            else if (reader.Conflict == SS.ConflictType.ctModified)
+                            else if (reader.Conflict == SS.ConflictType.Modified)
                                 fmodel.ErrorText = Properties.Resources.ConflictTypeModified;
                             else
                                 fmodel.ErrorText = Properties.Resources.ConflictTypeNone;
@@ -828,8 +820,6 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                         }
                         DirtyFeatures.Add(fmodel);
 
-                        // ConflictFeatureCount is a field that this method adds to. It is not
-                        // reset here before the features are counted.
                         if (reader.IsConflicted)
                             ConflictFeatureCount++;
                     }
@@ -1194,12 +1184,12 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                     // When the client cannot select deleted features, or there is no client, the
                     // selection needs at least one feature that is not deleted to count as valid.
                     if (!intf.CanSelectDeleted())
-                        result = selectedItems.Any(o => !(o.EditState == SS.EditStateType.esDeleted));
+                        result = selectedItems.Any(o => !(o.EditState == SS.EditStateType.Deleted));
                     else
                         result = selectedItems.Any();
                 }
                 else
-                    result = selectedItems.Any(o => !(o.EditState == SS.EditStateType.esDeleted));
+                    result = selectedItems.Any(o => !(o.EditState == SS.EditStateType.Deleted));
             }
             return result;
         }
@@ -1222,9 +1212,9 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
                 if (item.TreeNodeType == NodeType.Feature)
                 {
                     FeatureModel model = item as FeatureModel;
-                    // A conflicted feature cannot be set back to Unknown. Every other status is
+                    // A conflicted feature cannot be set back to None. Every other status is
                     // applied to it.
-                    if (model.IsConflicted == false || ((model.IsConflicted == true) && (status != SS.MergeStateType.Unknown)))
+                    if (model.IsConflicted == false || ((model.IsConflicted == true) && (status != SS.MergeStateType.None)))
                     {
                         model.Status = status;
 

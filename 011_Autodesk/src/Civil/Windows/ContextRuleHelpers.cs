@@ -521,7 +521,7 @@ namespace Autodesk.Civil.Windows
         //Checks whether all of the selected objects are all curbreturn object
         public static bool IsCurbReturnAlignment(Autodesk.AutoCAD.Windows.Data.Selection selection)
         {
-            return IsSpecificAlignment(selection, AlignmentType.Curbreturn);
+            return IsSpecificAlignment(selection, AlignmentType.CurbReturn);
         }
 
         //Checks whether all of the selected objects are all miscellaneous object
@@ -1033,7 +1033,7 @@ namespace Autodesk.Civil.Windows
 		                Alignment align = ribbonTrans.GetObject(objId, OpenMode.ForRead) as Alignment;
 		                if (align != null)
 		                {
-		                    if (align.AlignmentType == AlignmentType.Curbreturn)
+		                    if (align.AlignmentType == AlignmentType.CurbReturn)
 		                    {
 		                        if (IntersectionUtil.IsIXCRAlignment(align))
 		                        {
@@ -1055,7 +1055,7 @@ namespace Autodesk.Civil.Windows
 		                Profile prof = ribbonTrans.GetObject(objId, OpenMode.ForRead) as Profile;
 		                if (prof != null)
 		                {
-		                    if (prof.ProfileType == ProfileType.Curbreturn)
+		                    if (prof.ProfileType == ProfileType.CurbReturn)
 		                    {
 		                        if (IntersectionUtil.IsIXCRProfile(prof))
 		                        {
@@ -1538,7 +1538,7 @@ namespace Autodesk.Civil.Windows
                 {
                     foreach (IDataItem itemData in selection)
                     {
-                        DBObject obj = tr.GetObject(itemData.ObjectId, OpenMode.ForRead);
+                        Autodesk.AutoCAD.DatabaseServices.DBObject obj = tr.GetObject(itemData.ObjectId, OpenMode.ForRead);
                         string rxClassDXF = obj.GetRXClass().DxfName;
                         string parentClassDXF = obj.GetRXClass().MyParent.DxfName;
                         // An object passes if its own class or its direct parent class has the

@@ -25,7 +25,7 @@ using DataType = OSGeo.FDO.Schema.DataType;
 
 namespace Autodesk.Gis.Map.TextEdit.UI
 {
-    internal static class Utils
+    internal static partial class Utils
     {
         private static MgFeatureSchema _annotationSchema = null;
         private static char[] _invalidateNameChars = new[] { '\\', '<', '>', '/', '?', '"', ':', ';', '*', '|', ',', '`' };

@@ -40,6 +40,7 @@ namespace Autodesk.Civil.ContextTabRules
         private static MethodInfo methodContainsOnlyWithDerivedClass;
         private static MethodInfo methodContainsOnlyWithDerivedClassMgd;
         private static MethodInfo methodContainsOnlyWithoutDerivedClassMgd;
+        private static MethodInfo methodContainsOnlyWithoutDerivedClass;
         private static MethodInfo methodContainsSubassembliesOfSameAssembly;
         private static MethodInfo methodHasMoreThanOneTypes;
         private static MethodInfo methodHasParentAssembly;
@@ -188,6 +189,30 @@ namespace Autodesk.Civil.ContextTabRules
         }
 
         /// <summary>
+        /// The helper's ContainsOnlyWithoutDerivedClass, forwarded like its Mgd variant.
+        /// </summary>
+        public static bool ContainsOnlyWithoutDerivedClass(Selection selection, params string[] types)
+        {
+            if (ContextTabRuleForwarder.methodContainsOnlyWithoutDerivedClass == null)
+            {
+                if (ContextTabRuleForwarder.typeContextRuleHelpers == null)
+                {
+                    return false;
+                }
+
+                ContextTabRuleForwarder.methodContainsOnlyWithoutDerivedClass = typeContextRuleHelpers.GetMethod("ContainsOnlyWithoutDerivedClass");
+
+                if (ContextTabRuleForwarder.methodContainsOnlyWithoutDerivedClass == null)
+                {
+                    return false;
+                }
+            }
+
+            object[] parameters = { selection, ContextTabRuleForwarder.getTypesFromStrings(types) };
+            return (bool)ContextTabRuleForwarder.methodContainsOnlyWithoutDerivedClass.Invoke(null, parameters);
+        }
+
+        /// <summary>
         /// Passes the tab id through unchanged. A null id reaches the helper as is.
         /// </summary>
         public static bool IsTabVisible(string strTabId)
@@ -232,7 +257,7 @@ namespace Autodesk.Civil.ContextTabRules
                     return false;
                 }
 
-                ContextTabRuleForwarder.methodIsCorridorReferenceObject = typeContextRuleHelpers.GetMethod("IsCorridorReferenceObject");
+                ContextTabRuleForwarder.methodIsCorridorReferenceObject = typeContextRuleHelpers.GetMethod("IsSectionEditorCorridorReferenceObject");
 
                 if (ContextTabRuleForwarder.methodIsCorridorReferenceObject == null)
                 {

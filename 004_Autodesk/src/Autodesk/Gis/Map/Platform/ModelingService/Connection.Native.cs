@@ -67,6 +67,11 @@ namespace Autodesk.Gis.Map.Platform.ModelingService
 			throw NativeServiceMissing();
 		}
 
+		public OSGeo.FDO.Commands.ICommand CreateCommand(OSGeo.FDO.Commands.CommandType commandType)
+		{
+			throw NativeServiceMissing();
+		}
+
 		private static NotSupportedException NativeServiceMissing()
 		{
 			return new NotSupportedException("The native modeling service is not available.");

@@ -1,0 +1,153 @@
+Option Strict Off
+Option Explicit On
+''' <summary>
+''' The pond's stage-discharge table, its plot, its section drawing and its printed report: the
+''' pieces of PondForm that the Outlets, Plot and Tools tabs and the print menu call.
+''' </summary>
+Partial Friend Class PondForm
+
+    ''' <summary>
+    ''' Fills DIS(z, RNO) for every stage point z: the flow through each active culvert or orifice
+    ''' (the lesser of inlet control, an orifice or weir at the inlet, and outlet control, a full
+    ''' barrel by Manning), each active weir, exfiltration over the wetted area and the known flow.
+    ''' </summary>
+    Private Sub Discharge()
+        Dim z, k As Short
+        For z = 0 To PondPts
+            Dim elev As Single = ELE(z, RNO).EngValue
+            Dim total As Single = 0
+            For k = 1 To 4
+                QCULV(z, k, RNO).EngValue = 0
+                REGIME(z, k, RNO) = EnumREGIME.NONE
+                If ActiveCulv(k, RNO) And CSR(k, RNO).EngValue > 0 And elev > CSI(k, RNO).EngValue And (z > 0 Or elev > 0) Then
+                    Dim rise As Single = CSR(k, RNO).EngValue / 12
+                    Dim span As Single = If(CSS(k, RNO).EngValue > 0, CSS(k, RNO).EngValue / 12, rise)
+                    Dim barrels As Short = Math.Max(1S, CSN(k, RNO))
+                    Dim coef As Single = If(CSC(k, RNO) > 0, CSC(k, RNO), 0.6!)
+                    Dim area As Single = If(CSS(k, RNO).EngValue > 0, rise * span, CSng(Math.PI * rise * rise / 4))
+                    Dim head As Single = elev - CSI(k, RNO).EngValue
+                    Dim qic As Single
+                    If head < rise Then
+                        qic = 3.0! * span * head ^ 1.5
+                    Else
+                        qic = coef * area * Math.Sqrt(2 * 32.2 * (head - rise / 2))
+                    End If
+                    Dim qoc As Single = Single.MaxValue
+                    If NV(k, RNO) > 0 And SINV(k, RNO) > 0 And RL(k, RNO).EngValue > 0 Then
+                        Dim hydRadius As Single = area / (2 * (rise + span))
+                        qoc = CSng(1.49 / NV(k, RNO) * area * hydRadius ^ (2 / 3) * (SINV(k, RNO) / 100) ^ 0.5)
+                    End If
+                    If qoc < qic Then
+                        QCULV(z, k, RNO).EngValue = qoc * barrels
+                        REGIME(z, k, RNO) = EnumREGIME.pondcalc_oc
+                    Else
+                        QCULV(z, k, RNO).EngValue = qic * barrels
+                        REGIME(z, k, RNO) = If(head >= rise, EnumREGIME.pondcalc_ics, EnumREGIME.pondcalc_ic)
+                    End If
+                    total = total + QCULV(z, k, RNO).EngValue
+                End If
+                QWEIR(z, k, RNO).EngValue = 0
+                WeirRegime(z, k, RNO) = EnumWeirRegime.NONE
+                If ActiveWeir(k, RNO) And WTYPE(k, RNO) > EnumWTYPE.PondForm_Choose___ And elev > WSEL(k, RNO).EngValue And WSEL(k, RNO).EngValue > 0 Then
+                    Dim h As Single = elev - WSEL(k, RNO).EngValue
+                    Dim c As Single = If(WSC(k, RNO) > 0, WSC(k, RNO), 3.33!)
+                    Dim q As Single
+                    Select Case WTYPE(k, RNO)
+                        Case EnumWTYPE.HydroApp_5_deg_V_notch To EnumWTYPE.HydroApp_120_deg_V_notch
+                            Dim angle As Single = 5 * (WTYPE(k, RNO) - EnumWTYPE.HydroApp_5_deg_V_notch + 1)
+                            q = CSng(2.5 * Math.Tan(angle * Math.PI / 360) * h ^ 2.5)
+                        Case EnumWTYPE.HydroApp_Riser
+                            q = CSng(c * Math.PI * WSL(k, RNO).EngValue * h ^ 1.5)
+                        Case Else
+                            q = c * WSL(k, RNO).EngValue * h ^ 1.5
+                    End Select
+                    QWEIR(z, k, RNO).EngValue = q
+                    total = total + q
+                End If
+            Next k
+            QEXFIL(z, RNO).EngValue = 0
+            If EXFILRATE(RNO).EngValue > 0 And z > 0 Then
+                Dim dh As Single = ELE(z, RNO).EngValue - ELE(z - 1, RNO).EngValue
+                If dh > 0 Then
+                    Dim wetArea As Single = (ACST(z, RNO).EngValue - ACST(z - 1, RNO).EngValue) / dh
+                    QEXFIL(z, RNO).EngValue = EXFILRATE(RNO).EngValue / 43200 * wetArea
+                    total = total + QEXFIL(z, RNO).EngValue
+                End If
+            End If
+            total = total + KnownQ(z, RNO).EngValue
+            DIS(z, RNO).EngValue = total
+        Next z
+    End Sub
+
+    ''' <summary>Plots the stage against storage or discharge (PlotType) of the pond RNO on the Plot tab.</summary>
+    Private Sub Plot()
+        Dim z As Short
+        Dim xMax As Single = 0
+        Dim yMin As Single = Single.MaxValue
+        Dim yMax As Single = Single.MinValue
+        Dim byStorage As Boolean = (MAINMOD1.PlotType = My.Resources.HydroApp_Storage)
+        For z = 0 To PondPts
+            Dim x As Single = If(byStorage, ACST(z, RNO).EngValue, DIS(z, RNO).EngValue)
+            If x > xMax Then xMax = x
+            If ELE(z, RNO).EngValue <> 0 Or z = 0 Then
+                yMin = Math.Min(yMin, ELE(z, RNO).EngValue)
+                yMax = Math.Max(yMax, ELE(z, RNO).EngValue)
+            End If
+        Next z
+        Pic.CreateHydroGraphics()
+        Pic.Cls()
+        If xMax <= 0 Or yMax <= yMin Then Exit Sub
+        Pic.Scale(-0.1! * xMax, yMax + 0.1! * (yMax - yMin), 1.1! * xMax, yMin - 0.1! * (yMax - yMin))
+        Pic.Line(0, yMin, xMax, yMin, ColorTranslator.ToOle(Color.Gray))
+        Pic.Line(0, yMin, 0, yMax, ColorTranslator.ToOle(Color.Gray))
+        For z = 1 To PondPts
+            If ELE(z, RNO).EngValue = 0 Then Exit For
+            Dim x0 As Single = If(byStorage, ACST(z - 1, RNO).EngValue, DIS(z - 1, RNO).EngValue)
+            Dim x1 As Single = If(byStorage, ACST(z, RNO).EngValue, DIS(z, RNO).EngValue)
+            Pic.Line(x0, ELE(z - 1, RNO).EngValue, x1, ELE(z, RNO).EngValue, ColorTranslator.ToOle(Color.Blue))
+        Next z
+        Pic.CurrentX = 0
+        Pic.CurrentY = yMax
+        Pic.Print(MAINMOD1.PlotType & " - " & RV(RNO))
+    End Sub
+
+    ''' <summary>Draws the pond RNO in section on the Tools tab: its sides from the bottom to the top stage and the weir crests.</summary>
+    Private Sub DrawPondSection()
+        Dim z, k As Short
+        Dim top As Short = 0
+        For z = 1 To PondPts
+            If ELE(z, RNO).EngValue > 0 And ACST(z, RNO).EngValue > 0 Then top = z
+        Next z
+        TPic.CreateHydroGraphics()
+        TPic.Cls()
+        If top = 0 Then Exit Sub
+        Dim bottom As Single = ELE(0, RNO).EngValue
+        Dim height As Single = ELE(top, RNO).EngValue - bottom
+        If height <= 0 Then Exit Sub
+        ' The half width at each stage is the side of a square of the wetted area there.
+        Dim halfWidth(top) As Single
+        Dim widest As Single = 1
+        For z = 1 To top
+            Dim dh As Single = ELE(z, RNO).EngValue - ELE(z - 1, RNO).EngValue
+            If dh > 0 Then halfWidth(z) = CSng(Math.Sqrt(Math.Max(0, (ACST(z, RNO).EngValue - ACST(z - 1, RNO).EngValue) / dh)) / 2)
+            If z = 1 Then halfWidth(0) = halfWidth(1)
+            widest = Math.Max(widest, halfWidth(z))
+        Next z
+        TPic.Scale(-1.2! * widest, ELE(top, RNO).EngValue + 0.2! * height, 1.2! * widest, bottom - 0.2! * height)
+        For z = 1 To top
+            TPic.Line(-halfWidth(z - 1), ELE(z - 1, RNO).EngValue, -halfWidth(z), ELE(z, RNO).EngValue, 0)
+            TPic.Line(halfWidth(z - 1), ELE(z - 1, RNO).EngValue, halfWidth(z), ELE(z, RNO).EngValue, 0)
+        Next z
+        TPic.Line(-halfWidth(0), bottom, halfWidth(0), bottom, 0)
+        For k = 1 To 4
+            If ActiveWeir(k, RNO) And WSEL(k, RNO).EngValue > 0 Then
+                TPic.Line(widest * 0.9!, WSEL(k, RNO).EngValue, widest * 1.1!, WSEL(k, RNO).EngValue, ColorTranslator.ToOle(Color.Red))
+            End If
+            If ActiveCulv(k, RNO) And CSR(k, RNO).EngValue > 0 Then
+                TPic.Line(widest * 0.9!, CSI(k, RNO).EngValue, widest * 1.1!, CSI(k, RNO).EngValue + CSR(k, RNO).EngValue / 12, ColorTranslator.ToOle(Color.Blue))
+            End If
+        Next k
+    End Sub
+
+
+End Class

@@ -1,0 +1,189 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports Autodesk.AECC.Interop.Land
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.ApplicationServices
+Imports Autodesk.Civil.DatabaseServices
+Imports Report
+Imports Xunit
+Imports CadPolyline = Autodesk.AutoCAD.DatabaseServices.Polyline
+
+''' <summary>Drawings with known alignments and profiles for the report tests.</summary>
+Friend Module Part024_Drawing
+    Private n As Integer
+
+    ''' <summary>A new alignment in the active drawing: a first tangent from a polyline.</summary>
+    Public Function NewAlignment(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As Alignment
+        Dim db As Database = Core.Application.DocumentManager.MdiActiveDocument.Database
+        Dim plId As ObjectId
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = CType(tr.GetObject(db.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord)
+            Dim pl As New CadPolyline()
+            pl.AddVertexAt(0, New Point2d(x0, y0), 0, 0, 0)
+            pl.AddVertexAt(1, New Point2d(x1, y1), 0, 0, 0)
+            plId = ms.AppendEntity(pl)
+            tr.AddNewlyCreatedDBObject(pl, True)
+            tr.Commit()
+        End Using
+        n += 1
+        Dim id As ObjectId = Alignment.Create(CivilApplication.ActiveDocument, New PolylineOptions With {.PlineId = plId}, "Test " & n, "", "0", "Standard", "Standard")
+        Return CType(id.GetObject(OpenMode.ForWrite), Alignment)
+    End Function
+
+    ''' <summary>A finished-ground profile of the alignment: PVIs (station, elevation, curve length).</summary>
+    Public Function NewProfile(ByVal a As Alignment, ByVal ParamArray pvis As Double()()) As AeccProfile
+        n += 1
+        Dim id As ObjectId = Profile.CreateByLayout("Profile " & n, CivilApplication.ActiveDocument, a.Name, "0", "Standard", "Standard")
+        Dim p As Profile = CType(id.GetObject(OpenMode.ForWrite), Profile)
+        For Each v As Double() In pvis
+            p.PVIs.AddPVI(v(0), v(1)).VerticalCurveLength = v(2)
+        Next
+        Return CType(p.AcadObject, AeccProfile)
+    End Function
+End Module
+
+<Collection("Part024")>
+Public Class Part024_Report
+
+    ''' <summary>Tangent east 100, a 90° left curve of radius 100, tangent north 100.</summary>
+    <Fact>
+    Public Sub HorizontalAlignmentReportListsTangentsAndCurve()
+        Dim a As Alignment = NewAlignment(0, 0, 100, 0)
+        a.AddArc(100, Math.PI * 50, False)
+        a.AddTangent(100)
+        Dim path As String = System.IO.Path.GetTempFileName()
+        Using sw As New StreamWriter(path)
+            AcAlignment_ExtractData.ExtractData_Txt(CType(a.AcadObject, AeccAlignment), a.StartingStation, a.EndingStation, sw)
+        End Using
+        Dim text As String = File.ReadAllText(path)
+        Assert.Contains("Curve (2)", text)
+        Assert.Matches("BC\s+N 0\.0000\s+E 100\.0000\s+1\+00\.00", text)
+        Assert.Matches("CTR\s+N 100\.0000\s+E 100\.0000", text)
+        Assert.Matches("PI\s+N 0\.0000\s+E 200\.0000", text)
+        Assert.Matches("Radius\s+100\.000", text)
+        Assert.Matches("Delta\s+90°00'00""\(LT\)", text)
+        Assert.Matches("EC\s+N 100\.0000\s+E 200\.0000\s+2\+57\.08", text)
+    End Sub
+
+    ''' <summary>Crest at station 200: +2% in, -2% out, a 100 long curve.</summary>
+    <Fact>
+    Public Sub PviCurveReportGivesCurveData()
+        Dim a As Alignment = NewAlignment(0, 0, 400, 0)
+        Dim p As AeccProfile = NewProfile(a, {0, 100, 0}, {200, 104, 100}, {400, 100, 0})
+        ProfPVICurve_ExtractData.ExtractData(p, 0, 400)
+        Dim rows = ProfPVICurve_ExtractData.ProfileDataArr
+        Assert.Null(rows(0)(3))
+        Dim c = rows(1)(3)
+        Assert.Equal(AeccProfileVerticalCurveType.aeccCrest, c(0))
+        Assert.Equal({"1+50.00", "103.000", "2+50.00", "103.000", "2+00.00", "103.500"}, {c(1), c(2), c(3), c(4), c(5), c(6)})
+        Assert.Null(c(7))
+        Assert.Equal({"2.00%", "4.00%", "100.000", "25.000"}, {c(9), c(10), c(11), c(12)})
+        Assert.Equal("-2.00%", rows(1)(2))
+        Assert.Null(rows(3))
+    End Sub
+
+    ''' <summary>The criteria report of a crest (+2% in, -1% out, 100 long) at 50 mph.</summary>
+    <Fact>
+    Public Sub ProfileCriteriaReportGivesSightDistances()
+        Dim a As Alignment = NewAlignment(0, 0, 400, 0)
+        Dim p As AeccProfile = NewProfile(a, {0, 100, 0}, {200, 104, 100}, {400, 102, 0})
+        p.UseDesignCriteriaFile = True : p.DesignSpeedBased = True
+        CType(a.GetProfileIds()(0).GetObject(OpenMode.ForWrite), Profile).PVIs(1).DesignSpeed = 50
+        AcProfile_ExtractData.ExtractData(p, 0, 400)
+        Dim crest = CType(AcProfile_ExtractData.pviList(200.0), AcProfile_ExtractData.PVIData)
+        Assert.Equal({"PVI - 2 (Crest)", "430", "1800", "271.53", "500"}, {crest.pvi, crest.reqSSD, crest.reqPSD, crest.calcSSD, crest.requredLength})
+        Dim high = CType(AcProfile_ExtractData.pviList.GetByIndex(2), AcProfile_ExtractData.PVIData)
+        Assert.Equal({"High Point", "2+16.67", "103.67"}, {high.pvi, high.station, high.elevation})
+    End Sub
+
+    ''' <summary>Two parallel alignments 10 apart, every 50.</summary>
+    <Fact>
+    Public Sub OffsetReportGivesOffsetsAtEachStation()
+        Dim a1 As Alignment = NewAlignment(0, 0, 100, 0)
+        Dim a2 As Alignment = NewAlignment(0, 10, 100, 10)
+        AlignOffset_ExtractData.ExtractData(a1.Name, a2.Name, 0, 0, "0+00.00", "1+00.00", 50, False, "+")
+        Dim offsets As New List(Of String)
+        For Each row As AlignOffset_ExtractData.AlignmentData In AlignOffset_ExtractData._data.Values
+            offsets.Add(row.Sta1_Raw & " " & row.Sta2_Raw & " " & row.Offset)
+        Next
+        Assert.Equal({"0+00.00 0+00.00 -10.000'", "0+50.00 0+50.00 -10.000'", "1+00.00 1+00.00 -10.000'"}, offsets)
+    End Sub
+
+    ''' <summary>A sample line across an east-running alignment on a plane rising 10% to the north.</summary>
+    <Fact>
+    Public Sub SlopeStakeReportGivesSectionPointsAndCatchPoints()
+        Dim a As Alignment = NewAlignment(0, 0, 100, 0)
+        Dim db As Database = a.Database
+        Dim sid As ObjectId = TinSurface.Create(db, "Plane " & Guid.NewGuid().ToString("N"))
+        Dim s As TinSurface = CType(sid.GetObject(OpenMode.ForWrite), TinSurface)
+        s.AddTriangle(New Point3d(-10, -50, 95), New Point3d(110, -50, 95), New Point3d(110, 50, 105))
+        s.AddTriangle(New Point3d(-10, -50, 95), New Point3d(110, 50, 105), New Point3d(-10, 50, 105))
+        Dim gid As ObjectId = SampleLineGroup.Create("Group", a.ObjectId)
+        SampleLine.Create("SL 50", gid, New Point2dCollection From {New Point2d(50, 20), New Point2d(50, -20)})
+        CorridorSlopeStake_ExtractData.ExtractData(gid, sid, 0, 100)
+        Dim sec As Slope_SectionData = CorridorSlopeStake_ExtractData.Sections(50.0)
+        Dim left As Slope_PointData = sec.LeftPoints.Values.Last()
+        Assert.Equal({"-20.000", "102.000"}, {left.m_sOffset, left.m_sElevationString})
+        Assert.Equal("-10.00%", sec.RightPoints.Values.First().m_sSlope)
+        Assert.Equal({"Cut", "20.000", "Fill", "20.000"}, {sec.LeftEndInfo.EndType, sec.LeftEndInfo.DeltaOffset, sec.RightEndInfo.EndType, sec.RightEndInfo.DeltaOffset})
+    End Sub
+
+    <Fact>
+    Public Sub ReportWriterTableConvertsToTextWordAndPdf()
+        Dim html As String = ReportConverter.GetRandomTempHtmlPath()
+        Dim rw As New ReportWriter(html)
+        rw.HtmlBegin() : rw.BodyBegin()
+        rw.RenderLine("Report & data", True)
+        rw.TableBegin("1", "100%")
+        rw.TrBegin() : rw.RenderTd("Station", True, "left") : rw.RenderTd("1+00.00", False, "right", 10, 6, 10) : rw.TrEnd()
+        rw.TableEnd()
+        rw.BodyEnd() : rw.HtmlEnd()
+        Assert.Contains("style=""padding-left:10px;padding-top:6px;padding-right:10px;""", File.ReadAllText(html))
+
+        Dim txt As String = html & ".txt", doc As String = html & ".doc", pdf As String = html & ".pdf"
+        ReportConverter.GenerateReportFileFromHTML(html, txt, ReportConverter.FileType.Text)
+        Assert.Equal("Report & data" & vbCrLf & "Station" & vbTab & "1+00.00" & vbCrLf, File.ReadAllText(txt))
+        ReportConverter.GenerateReportFileFromHTML(html, doc, ReportConverter.FileType.Doc)
+        Using z As ZipArchive = ZipFile.OpenRead(doc)
+            Dim body As String = New StreamReader(z.GetEntry("word/document.xml").Open()).ReadToEnd()
+            Assert.Contains("<w:tbl>", body)
+            Assert.Contains(">1+00.00<", body)
+        End Using
+        ReportConverter.GenerateReportFileFromHTML(html, pdf, ReportConverter.FileType.Pdf)
+        Dim pdfText As String = File.ReadAllText(pdf)
+        Assert.StartsWith("%PDF-1.4", pdfText)
+        Assert.Contains("(Station  1+00.00) '", pdfText)
+    End Sub
+
+    <Fact>
+    Public Sub FormatsFollowSettings()
+        Assert.Equal("N 45°00'00"" E", ReportFormat.FormatDirection(Math.PI / 4, Autodesk.Land.AeccAngleUnitType.aeccDegrees, 4, 0, 1, 0, 0, 0, 0, 0, False))
+        Assert.Equal("S 30°00'00"" W", ReportFormat.FormatDirection(-2 * Math.PI / 3, Autodesk.Land.AeccAngleUnitType.aeccDegrees, 4, 0, 1, 0, 0, 0, 0, 0, False))
+        Assert.Equal("12.35", ReportFormat.FormatDistance(12.345, 0, 2, AeccRoundingType.aeccRoundingNormal, 0, False))
+        Assert.Equal("12.34", ReportFormat.FormatDistance(12.349, 0, 2, AeccRoundingType.aeccRoundingTruncate, 0, False))
+        Assert.Equal("(1.50)", ReportFormat.FormatDistance(-1.5, 0, 2, 0, AeccSignType.aeccSignBracketed, False))
+        Assert.Equal("12+34.50", ReportUtilities.FormatStation(1234.5))
+    End Sub
+
+    <Fact>
+    Public Sub MetesAndBoundsDescribesEachCourse()
+        Dim pl As New CadPolyline()
+        pl.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0)
+        pl.AddVertexAt(1, New Point2d(0, 100), 0, 0, 0)
+        pl.AddVertexAt(2, New Point2d(100, 100), 0, 0, 0)
+        pl.AddVertexAt(3, New Point2d(100, 0), 0, 0, 0)
+        pl.Closed = True
+        Dim text As String = MetesAndBounds.Describe(pl)
+        Assert.Contains("Course 1: N 0°00'00"" E  100.000", text)
+        Assert.Contains("Course 2: N 90°00'00"" E  100.000", text)
+        Assert.Contains("Course 4: N 90°00'00"" W  100.000", text)
+        Assert.Contains("Area: 10000.00 sq.ft", text)
+    End Sub
+End Class
+
+''' <summary>The report tests share the active drawing and open forms: they run alone.</summary>
+<CollectionDefinition("Part024", DisableParallelization:=True)>
+Public Class Part024_Collection
+End Class

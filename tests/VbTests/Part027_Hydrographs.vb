@@ -1,0 +1,152 @@
+Imports System.Reflection
+Imports Xunit
+Imports Hydrographs
+Imports Hydrographs.MAINMOD1
+Imports Curves = Express.Module1
+
+''' <summary>Runs of the Hydrographs model through the main screen's RUN button handler and the routing routines.</summary>
+<Collection("Hydrographs")>
+Public Class Part027_Hydrographs
+
+    Const Ten As Short = 5   ' return period index of the 10-yr storm
+
+    Private Shared Sub Model()
+        mainmen1.InitializeAtStartUp()
+        Dim k As Short
+        For k = 1 To IDF
+            ACTIVEP(k) = (k = Ten)
+        Next
+        IDFType = Enums.EnumIDFType.HydroApp_FHA
+        Curves.B10.EngValue = 64 : Curves.D10.EngValue = 10.4 : Curves.E10.EngValue = 0.79
+        SCSP(Ten).EngValue = 4.5
+    End Sub
+
+    Private Shared Sub Runoff(ByVal n As Short, ByVal kind As Enums.EnumOGR)
+        OGR(n) = kind : AR(n) = 10 : CN(n) = 80 : TC(n) = 15 : DUR(n) = 2 : STDUR(n) = 24
+        DIST(n) = Enums.EnumDIST.HydroApp_Type_II : SHF(n) = 484 : TcMethod(n) = Enums.EnumTcMethod.HydroApp_User
+        XCORD(n) = 100 * n : YCORD(n) = 100
+    End Sub
+
+    Private Shared Sub Run(ByVal screen As mainmen1)
+        GetType(mainmen1).GetMethod("AUTOBUT_ClickEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(screen, New Object() {screen, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Volume(ByVal n As Short) As Single
+        Dim t As Short, v As Single
+        For t = 0 To PN - 1
+            v += H(t, n, Ten) * DUR(n) * 60
+        Next
+        Return v
+    End Function
+
+    <Fact> Public Sub Scs_and_Sbuh_runoff_from_the_run_button()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Runoff(2, Enums.EnumOGR.HydroApp_SBUH_Runoff)
+        Run(screen)
+        ' 4.5 in on CN 80: 2.46 in of runoff over 10 ac is 89,300 cuft.
+        Assert.InRange(Vol(1, Ten).EngValue, 80000, 98000)
+        Assert.InRange(Vol(2, Ten).EngValue, 80000, 98000)
+        Assert.True(QPK(1, Ten).EngValue > 10 And TPK(1, Ten) > 700 And TPK(1, Ten) < 800)
+        Assert.True(QPK(2, Ten).EngValue > 5)
+    End Sub
+
+    <Fact> Public Sub Rational_and_modified_rational()
+        Model()
+        HN = 1 : AR(1) = 10 : CN(1) = 0.5 : TC(1) = 10 : ALF(1) = 1 : RLF(1) = 1
+        RAT()
+        Dim i As Single = 64 / (10 + 10.4) ^ 0.79
+        Assert.Equal(0.5 * i * 10, QPK(1, Ten).EngValue, 3)
+        Assert.Equal(10S, TPK(1, Ten))
+        Assert.Equal(QPK(1, Ten).EngValue * 10 * 60, Vol(1, Ten).EngValue, 0)
+        HN = 2 : AR(2) = 10 : CN(2) = 0.5 : TC(2) = 10 : MRSDF(2, Ten) = 3
+        ModRat()
+        ' Storm of 30 min: a trapezoid of 30 min at the peak C i(30) A.
+        Assert.Equal(0.5 * 64 / (30 + 10.4) ^ 0.79 * 10, QPK(2, Ten).EngValue, 3)
+        Assert.Equal(QPK(2, Ten).EngValue * 30 * 60, Vol(2, Ten).EngValue, 0)
+        MRQt(2, Ten) = 5
+        PreModRat()
+        Assert.True(MRStor(2, Ten) > 0 And MRSDF(2, Ten) > 1)
+    End Sub
+
+    <Fact> Public Sub Combine_divert_and_reach_keep_the_volume()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Runoff(2, Enums.EnumOGR.HydroApp_SCS_Runoff) : AR(2) = 20
+        OGR(3) = Enums.EnumOGR.HydroApp_Combine : COMBOSEL(3, 1) = True : COMBOSEL(3, 2) = True : DUR(3) = 2
+        OGR(4) = Enums.EnumOGR.HydroApp_Reach : B(4) = 3 : DUR(4) = 2 : REACHX(4) = 1.5 : REACHM(4) = 1.3 : CL(4).EngValue = 3000
+        OGR(5) = Enums.EnumOGR.HydroApp_Diversion1 : a(5) = 4 : B(5) = 6 : DivertMethod(5) = 2 : DivertRatio(5) = 0.25 : DUR(5) = 2
+        OGR(6) = Enums.EnumOGR.HydroApp_Diversion2 : a(6) = 4 : B(6) = 5 : DUR(6) = 2
+        Run(screen)
+        Assert.Equal(Vol(1, Ten).EngValue + Vol(2, Ten).EngValue, Vol(3, Ten).EngValue, 0)
+        Assert.True(QPK(4, Ten).EngValue < QPK(3, Ten).EngValue And TPK(4, Ten) >= TPK(3, Ten))
+        Assert.InRange(Volume(4), 0.99 * Volume(3), 1.01 * Volume(3))
+        Assert.Equal(0.25 * Volume(4), Volume(5), 0)
+        Assert.Equal(0.75 * Volume(4), Volume(6), 0)
+    End Sub
+
+    <Fact> Public Sub Reservoir_routes_through_the_stage_storage_discharge_table()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Dim z As Short
+        RV(1) = "Pond" : TFactor = 10
+        For z = 0 To PondPts
+            ELE(z, 1).EngValue = 100 + z * 0.05
+            STAG(z, 1).EngValue = z * 0.05
+            ACST(z, 1).EngValue = z * 1000
+            DIS(z, 1).EngValue = z * 0.2
+        Next
+        OGR(2) = Enums.EnumOGR.HydroApp_Reservoir : B(2) = 1 : RN(2) = 1
+        Run(screen)
+        Assert.True(QPK(2, Ten).EngValue < QPK(1, Ten).EngValue And QPK(2, Ten).EngValue > 0)
+        Assert.True(TPK(2, Ten) > TPK(1, Ten))
+        ' The peak storage and its elevation follow from the table: S = 1000 per 0.05 ft.
+        Assert.Equal(100 + MSTOR(2, Ten).EngValue / 1000 * 0.05, MEL(2, Ten).EngValue, 2)
+    End Sub
+
+    <Fact> Public Sub Pond_outlets_give_the_stage_discharge_table()
+        Model()
+        Dim z As Short
+        RNO = 1
+        For z = 0 To PondPts
+            ELE(z, 1).EngValue = 100 + z * 0.1
+            ACST(z, 1).EngValue = z * 500
+        Next
+        ' A 10 ft rectangular weir at 100.5 ft and a 12 in orifice at 100 ft.
+        WTYPE(1, 1) = Enums.EnumWTYPE.HydroApp_Rectangular : ActiveWeir(1, 1) = True
+        WSEL(1, 1).EngValue = 100.5 : WSL(1, 1).EngValue = 10 : WSC(1, 1) = 3.33
+        ActiveCulv(1, 1) = True : CSR(1, 1).EngValue = 12 : CSI(1, 1).EngValue = 100 : CSC(1, 1) = 0.6
+        Dim f As New PondForm()
+        GetType(PondForm).GetMethod("Discharge", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Assert.Equal(0.0!, DIS(5, 1).EngValue - QCULV(5, 1, 1).EngValue, 3)
+        Assert.Equal(3.33 * 10, QWEIR(15, 1, 1).EngValue, 2)
+        Assert.Equal(0.6 * Math.PI / 4 * Math.Sqrt(2 * 32.2 * 1.0), QCULV(15, 1, 1).EngValue, 2)
+        Assert.Equal(QWEIR(15, 1, 1).EngValue + QCULV(15, 1, 1).EngValue, DIS(15, 1).EngValue, 3)
+        f.Dispose()
+    End Sub
+
+    <Fact> Public Sub Gpw_save_and_open_give_the_same_model()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Runoff(2, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        OGR(3) = Enums.EnumOGR.HydroApp_Combine : COMBOSEL(3, 1) = True : COMBOSEL(3, 2) = True : DUR(3) = 2
+        Run(screen)
+        Dim q As Single = QPK(3, Ten).EngValue
+        FILN = IO.Path.Combine(IO.Path.GetTempPath(), "part027_roundtrip.gpw")
+        screen.MNUSAVE_Click(screen, EventArgs.Empty)
+        Model()
+        Assert.Equal(Enums.EnumOGR.NONE, OGR(3))
+        FILN = IO.Path.Combine(IO.Path.GetTempPath(), "part027_roundtrip.gpw")
+        screen.OpenFile()
+        Assert.Equal(Enums.EnumOGR.HydroApp_Combine, OGR(3))
+        Assert.Equal(q, QPK(3, Ten).EngValue, 3)
+        Assert.True(ACTIVEP(Ten) And COMBOSEL(3, 2) And CN(1) = 80)
+        Run(screen)
+        Assert.Equal(q, QPK(3, Ten).EngValue, 3)
+    End Sub
+
+End Class

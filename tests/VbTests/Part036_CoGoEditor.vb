@@ -1,0 +1,260 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.Geometry
+Imports Xunit
+Imports AeccCoGoEditor
+
+''' <summary>
+''' The coordinate geometry editor's jobs, driven through its main dialog as a user would: control
+''' points, legs typed into the grid, the adjustment list and the toolbar buttons.
+''' </summary>
+<Collection("Part036")>
+Public Class Part036_CoGoEditor
+    Implements IDisposable
+
+    Private WithEvents answerer As New Timer() With {.Interval = 50}
+    Private answer As DialogResult = DialogResult.No
+    Private dlg As DialogBase
+
+    ''' <summary>Message boxes get the answer set (No by default); the solution dialog picks solution 1.</summary>
+    Private Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                f.DialogResult = answer : f.Close()
+            ElseIf TypeOf f Is SolutionForm Then
+                CType(f, SolutionForm).Solution1Button.PerformClick()
+            End If
+        Next
+    End Sub
+
+    Private Function Editor(pob As Point3d, poc As Point3d, ParamArray legs As String()()) As DialogBase
+        answerer.Start()
+        dlg = New DialogBase()
+        dlg.Show()
+        dlg.g_Traverse.SetPOB(pob)
+        dlg.g_Traverse.SetPOC(poc)
+        For Each leg As String() In legs
+            Dim r As Integer = dlg.gridTraverseData.Rows.Add()
+            dlg.gridTraverseData.Item(1, r).Value = leg(0)
+            dlg.gridTraverseData.Item(2, r).Value = leg(1)
+        Next
+        Return dlg
+    End Function
+
+    Private Function Check(method As String) As String
+        dlg.AdjustementDropDownList.SelectedItem = method
+        dlg.CheckButton.PerformClick()
+        Return Application.OpenForms.OfType(Of TraverseReports)().First().WebBrowser1.Text
+    End Function
+
+    Private Function EndA(side As Integer) As Point3d
+        Return CType(dlg.g_Traverse.cLegs(side), TraverseLeg).ePtA
+    End Function
+
+    Private Shared Sub Near(x As Double, y As Double, p As Point3d, Optional tol As Double = 0.0005)
+        Assert.InRange(p.X, x - tol, x + tol)
+        Assert.InRange(p.Y, y - tol, y + tol)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        answerer.Stop()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If TypeOf f Is DialogBase OrElse TypeOf f Is TraverseReports Then f.Close()
+        Next
+    End Sub
+
+    ' A closed rectangle that misses its start by 0.03 east and 0.05 north over 600.08.
+    Private Shared ReadOnly Rectangle As String()() = {({"N 0 E", "100.00"}), ({"N 90 E", "200.00"}), ({"S 0 E", "100.05"}), ({"S 90 W", "200.03"})}
+
+    <Fact> Public Sub ClosureReportShowsTheMisclosure()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
+        Dim report As String = Check("No Adjustment")
+        Assert.Contains("Total Traverse Length", report)
+        Assert.Matches("Error in Closure\s+0\.058", report)
+        Assert.Matches("Closure is one part in\s+10291\.", report)
+        Assert.Matches("Error in North\(Y\)\s+0\.0500", report)
+        Near(999.97, 999.95, EndA(4))
+    End Sub
+
+    <Fact> Public Sub CompassRuleSpreadsTheClosureByLength()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
+        Dim report As String = Check("Compass Rule")
+        Near(1000 + 100 * 0.03 / 600.08, 1100 + 100 * 0.05 / 600.08, EndA(1))
+        Near(1000, 1000, EndA(4))
+        Assert.Contains("Compass Rule", report)
+        Assert.Matches("Error in Closure\s+0\.000", report)
+    End Sub
+
+    <Fact> Public Sub TransitRuleSpreadsEachAxisByItsDepartureOrLatitude()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
+        Check("Transit Rule")
+        Near(1000, 1100 + 100 * 0.05 / 200.05, EndA(1))
+        Near(1200 + 0.03 * 200 / 400.03, 1100 + 100 * 0.05 / 200.05, EndA(2))
+        Near(1000, 1000, EndA(4))
+    End Sub
+
+    <Fact> Public Sub CrandallRuleKeepsDirectionsAndCloses()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0),
+               {"N 30 E", "150.00"}, {"S 70 E", "120.00"}, {"S 45 W", "140.00"}, {"N 60 W", "98.50"})
+        Check("Crandall Rule")
+        For Each leg As TraverseLeg In dlg.g_Traverse.cLegs
+            Dim adjusted As Vector3d = leg.sPtA.GetVectorTo(leg.ePtA)
+            Assert.InRange(adjusted.CrossProduct(leg.Vector).Length / leg.Vector.Length, 0, 0.000001)
+        Next
+        Near(1000, 1000, EndA(4))
+    End Sub
+
+    <Fact> Public Sub LeastSquaresFitsTheVerticesAlongX()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1590, 1000, 0),
+               {"N 80 E", "100"}, {"S 85 E", "100"}, {"N 75 E", "100"}, {"S 80 E", "100"}, {"N 85 E", "100"}, {"S 75 E", "100"})
+        Dim report As String = Check("Least Squares")
+        Near(1098.480775, 1013.767805, EndA(1))
+        Near(1589.385655, 1000.624656, EndA(6))
+        Assert.Contains("Least Squares", report)
+    End Sub
+
+    <Fact> Public Sub ScaleAndRotateBringsTheEndOntoTheClosingPoint()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1300, 1000.3, 0), {"N 90 E", "100"}, {"N 90 E", "200"})
+        Check("Rotate and Scale to Known Line")
+        Near(1100, 1000.1, EndA(1))
+        Near(1300, 1000.3, EndA(2))
+    End Sub
+
+    <Fact> Public Sub UnknownDistancesAreResolved()
+        Editor(New Point3d(0, 0, 0), New Point3d(100, 100, 0), {"N 90 E", "U"}, {"N 0 E", "U"})
+        Assert.False(dlg.AdjustementDropDownList.Enabled)
+        dlg.CheckButton.PerformClick()
+        Assert.Equal(100, CType(dlg.g_Traverse.cLegs(1), TraverseLeg).dLength, 6)
+        Assert.Equal(100, CType(dlg.g_Traverse.cLegs(2), TraverseLeg).dLength, 6)
+    End Sub
+
+    <Fact> Public Sub UnknownDirectionsOfferTwoSolutions()
+        Editor(New Point3d(0, 0, 0), New Point3d(8, 0, 0), {"U", "5"}, {"U", "5"})
+        dlg.CheckButton.PerformClick()
+        Assert.Equal(Math.Atan2(3, 4), CType(dlg.g_Traverse.cLegs(1), TraverseLeg).dDirection, 6)
+    End Sub
+
+    <Fact> Public Sub TraverseIsDrawnAsPolylineWithCogoPoints()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
+        dlg.AdjustementDropDownList.SelectedItem = "Compass Rule"
+        Dim db = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
+        Dim before = db.AllObjects.OfType(Of Autodesk.AutoCAD.DatabaseServices.Polyline)().ToList()
+        dlg.AddTraverseAsPolylineButton.PerformClick()
+        Dim pl = db.AllObjects.OfType(Of Autodesk.AutoCAD.DatabaseServices.Polyline)().Except(before).Single()
+        Assert.Equal(5, pl.NumberOfVertices)
+        Assert.Equal(1000 + 100 * 0.03 / 600.08, pl.GetPoint2dAt(1).X, 6)
+        Dim points As Integer = db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.CogoPoint)().Count()
+        dlg.AddCOGOPointsButton.PerformClick()
+        Assert.Equal(points + 5, db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.CogoPoint)().Count())
+    End Sub
+
+    <Fact> Public Sub TraverseIsReadFromAPickedPolylineAndKeepsItUpdated()
+        Dim db = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
+        Dim pl As New Autodesk.AutoCAD.DatabaseServices.Polyline()
+        pl.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0)
+        pl.AddVertexAt(1, New Point2d(100, 0), 0, 0, 0)
+        pl.AddVertexAt(2, New Point2d(100, 50), 0, 0, 0)
+        Using tr = db.TransactionManager.StartTransaction()
+            CType(tr.GetObject(db.CurrentSpaceId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.BlockTableRecord).AppendEntity(pl)
+            tr.Commit()
+        End Using
+        Editor(Point3d.Origin, Point3d.Origin)
+        Autodesk.AutoCAD.ApplicationServices.HostInput.Use(New StringReader(pl.Handle.ToString() & vbLf))
+        dlg.CreateFromPolyline.PerformClick()
+        Assert.Equal(2, dlg.g_Traverse.cLegs.Count)
+        Assert.Equal("N 90°00'00"" E", dlg.gridTraverseData.Item(1, 0).Value)
+        Near(100, 50, dlg.g_Traverse.pPOC.pt)
+        dlg.gridTraverseData.Item(2, 0).Value = "120.000"
+        dlg.UpdatePolyline.Checked = True
+        Assert.Equal(120, pl.GetPoint2dAt(1).X, 6)
+        Assert.Equal(120, pl.GetPoint2dAt(2).X, 6)
+    End Sub
+
+    <Fact> Public Sub GridRowsAreDuplicatedReversedAndDeleted()
+        Editor(New Point3d(0, 0, 0), New Point3d(0, 0, 0), {"N 45 E", "10"}, {"S 45 E", "10"})
+        dlg.gridTraverseData.CurrentCell = dlg.gridTraverseData.Item(1, 1)
+        dlg.DuplicateMenuItem.PerformClick()
+        Assert.Equal(3, dlg.g_Traverse.cLegs.Count)
+        dlg.GridReverseButton.PerformClick()
+        Assert.Equal("N 45 W", dlg.gridTraverseData.Item(1, 1).Value)
+        answer = DialogResult.Yes
+        dlg.DeleteMenuItem.PerformClick()
+        Assert.Equal(2, dlg.g_Traverse.cLegs.Count)
+        Near(14.1421, 0, CType(dlg.g_Traverse.cLegs(2), TraverseLeg).ePt, 0.001)
+    End Sub
+
+    Private Function Reopen(path As String) As DialogBase
+        Dim d2 As New DialogBase()
+        d2.Show()
+        GetType(DialogBase).GetField("g_txtTrvFilename", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(d2, path)
+        GetType(DialogBase).GetMethod(If(path.EndsWith(".trv"), "ReadOldFile", "ReadNewFile"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d2, Nothing)
+        Return d2
+    End Function
+
+    <Fact> Public Sub TrvxSavesAndReopensTheSameTraverse()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "part036.trvx")
+        dlg.g_Traverse.Save(path)
+        Dim d2 As DialogBase = Reopen(path)
+        Assert.Equal(4, d2.g_Traverse.cLegs.Count)
+        Near(999.97, 999.95, CType(d2.g_Traverse.cLegs(4), TraverseLeg).ePt)
+        Near(1000, 1000, d2.g_Traverse.pPOC.pt)
+    End Sub
+
+    <Fact> Public Sub TrvSavesInTheOldFormatAndReopensItsValues()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "part036.trv")
+        dlg.g_Traverse.Save(path)
+        Assert.StartsWith("""Record Data file""", File.ReadAllText(path))
+        Dim d2 As DialogBase = Reopen(path)
+        Assert.Equal({"N 0 E", "N 90 E", "S 0 E", "S 90 W"}, d2.gridTraverseData.Rows.Cast(Of DataGridViewRow)().Take(4).Select(Function(r) r.Cells(1).Value.ToString()))
+        Assert.Equal("200.03", d2.gridTraverseData.Item(2, 3).Value)
+    End Sub
+End Class
+
+''' <summary>Runs the part's tests alone: their dialogs answer the message boxes that are open.</summary>
+<CollectionDefinition("Part036", DisableParallelization:=True)>
+Public Class Part036_Collection
+End Class
+
+''' <summary>The rules the jobs rest on: angle and bearing text, and the curve calculator.</summary>
+<Collection("Part036")>
+Public Class Part036_Rules
+    Private Shared Function Angle(text As String) As Double
+        Dim a As Double = Double.NaN
+        Assert.True(Utilities.GetAngleFromString(text, a), text)
+        Return a * 180 / Math.PI
+    End Function
+
+    <Fact> Public Sub BearingsAndAnglesAreRead()
+        Assert.Equal(44.5, Angle("N 45.3000 E"), 9)      ' degrees.minutesseconds
+        Assert.Equal(240, Angle("s 30 w"), 9)
+        Assert.Equal(120, Angle("N 30 W"), 9)
+        Assert.Equal(315.25, Angle("S 45 15 00 E"), 9)  ' spaced DMS
+        Assert.Equal(90, Angle("N"), 9)
+        Assert.Equal(90.5, Angle("90°30'"), 9)
+        Assert.Equal(-15, Angle("R 15"), 9)              ' right deflection
+        Dim a As Double
+        Assert.False(Utilities.GetAngleFromString("U", a))
+        Assert.False(Utilities.GetAngleFromString("", a))
+    End Sub
+
+    <Fact> Public Sub AnglesAreWrittenAsBearings()
+        Assert.Equal("N 44°30'00"" E", Utilities.AngleToBearing((90 - 44.5) * Math.PI / 180, 4))
+        Assert.Equal("S 05°03'07"" W", Utilities.AngleToBearing((270 - (5 + 3 / 60.0 + 7 / 3600.0)) * Math.PI / 180, 4))
+    End Sub
+
+    <Fact> Public Sub CurveCalculatorSolvesFromRadiusAndDelta()
+        Using calc As New CurveCalculator()
+            calc.ImportData("100", False)
+            calc.ImportData("90", True)
+            Assert.Equal(157.08, CDbl(calc.ArcLengthText.Text), 2)
+            Assert.Equal(100, CDbl(calc.TangentText.Text), 2)
+            Assert.Equal(141.42, CDbl(calc.ChordText.Text), 2)
+            Assert.Equal(41.42, CDbl(calc.ExtText.Text), 2)
+            Assert.Equal(29.29, CDbl(calc.MidText.Text), 2)
+        End Using
+    End Sub
+End Class
