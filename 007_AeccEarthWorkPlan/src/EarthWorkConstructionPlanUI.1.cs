@@ -110,6 +110,16 @@ namespace AeccEarthWorkPlan
             horizontal_interval = HorizontalIntervalTextBox.Text;
             vertical_interval = VerticalIntervalTextBox.Text;
             method = MethodComboBox.Text;
+            // The cuboid method is the four-prism formula (flag 0); the triangular one keeps a
+            // three-prism flag (1 to 3), 3 when none was set.
+            if (MethodComboBox.SelectedIndex == 0)
+            {
+                Utilities.EarthWorkSetting.NearArithmeticFlag = 0;
+            }
+            else if (MethodComboBox.SelectedIndex == 1 && Utilities.EarthWorkSetting.NearArithmeticFlag == 0)
+            {
+                Utilities.EarthWorkSetting.NearArithmeticFlag = 3;
+            }
             statistical_table = StatisticalTableCheckBox.Checked;
             distance_lable = DistanceLabelCheckBox.Checked;
             grid_line = GridLineCheckBox.Checked;
@@ -147,11 +157,31 @@ namespace AeccEarthWorkPlan
 
         private void PickGridPointButton_Click(object sender, EventArgs e)
         {
-            PromptPointResult oResult = EWPApplication.ActiveAcadEditor.GetPoint(new PromptPointOptions("\n" + Properties.Resources.PromptPickGridPoint));
-            if (oResult.Status == PromptStatus.OK)
+            Autodesk.AutoCAD.Geometry.Point3d oPoint;
+            if (Lib.PromptInput.GetPoint(Properties.Resources.PromptPickGridPoint, out oPoint) == PromptStatus.OK)
             {
-                GridPointXTextBox.Text = oResult.Value.X.ToString();
-                GridPointYTextBox.Text = oResult.Value.Y.ToString();
+                GridPointXTextBox.Text = oPoint.X.ToString();
+                GridPointYTextBox.Text = oPoint.Y.ToString();
+            }
+        }
+
+        /// <summary>Picks a surface in the drawing and shows it in the list beside the button.</summary>
+        private void PickSurfaceButton_Click(object sender, EventArgs e)
+        {
+            Autodesk.AutoCAD.DatabaseServices.ObjectId oSurfaceId;
+            if (Lib.PromptEntity.GetSurface(out oSurfaceId) != PromptStatus.OK)
+            {
+                return;
+            }
+            string sName;
+            using (EWPSurfaceReader oReader = new EWPSurfaceReader(oSurfaceId))
+            {
+                sName = oReader.DbObject.Name;
+            }
+            ComboBox oComboBox = sender == PickExistingSurfaceButton ? ExistingSurfaceComboBox : FinishedSurfaceComboBox;
+            if (oComboBox.Items.Contains(sName))
+            {
+                oComboBox.SelectedItem = sName;
             }
         }
 

@@ -10,6 +10,8 @@ namespace AeccEarthWorkPlan
             this.ExistingSurfaceComboBox = new System.Windows.Forms.ComboBox();
             this.FinishedSurfaceLabel = new System.Windows.Forms.Label();
             this.FinishedSurfaceComboBox = new System.Windows.Forms.ComboBox();
+            this.PickExistingSurfaceButton = new System.Windows.Forms.Button();
+            this.PickFinishedSurfaceButton = new System.Windows.Forms.Button();
             this.GridPointGroupBox = new System.Windows.Forms.GroupBox();
             this.GridPointXLabel = new System.Windows.Forms.Label();
             this.GridPointXTextBox = new System.Windows.Forms.TextBox();
@@ -51,7 +53,7 @@ namespace AeccEarthWorkPlan
             this.ExistingSurfaceLabel.Text = Properties.Resources.NameTheExistingSurface;
             this.ExistingSurfaceComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.ExistingSurfaceComboBox.Location = new System.Drawing.Point(170, 12);
-            this.ExistingSurfaceComboBox.Size = new System.Drawing.Size(220, 21);
+            this.ExistingSurfaceComboBox.Size = new System.Drawing.Size(186, 21);
             this.ExistingSurfaceComboBox.Name = "ExistingSurfaceComboBox";
             this.FinishedSurfaceLabel.Location = new System.Drawing.Point(12, 42);
             this.FinishedSurfaceLabel.Size = new System.Drawing.Size(150, 20);
@@ -59,8 +61,18 @@ namespace AeccEarthWorkPlan
             this.FinishedSurfaceLabel.Text = Properties.Resources.NameTheFinishedSurface;
             this.FinishedSurfaceComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.FinishedSurfaceComboBox.Location = new System.Drawing.Point(170, 39);
-            this.FinishedSurfaceComboBox.Size = new System.Drawing.Size(220, 21);
+            this.FinishedSurfaceComboBox.Size = new System.Drawing.Size(186, 21);
             this.FinishedSurfaceComboBox.Name = "FinishedSurfaceComboBox";
+            this.PickExistingSurfaceButton.Image = Properties.Resources.AeccBasePickPopup;
+            this.PickExistingSurfaceButton.Location = new System.Drawing.Point(364, 10);
+            this.PickExistingSurfaceButton.Size = new System.Drawing.Size(26, 24);
+            this.PickExistingSurfaceButton.Name = "PickExistingSurfaceButton";
+            this.PickExistingSurfaceButton.Click += new System.EventHandler(this.PickSurfaceButton_Click);
+            this.PickFinishedSurfaceButton.Image = Properties.Resources.AeccBasePickPopup;
+            this.PickFinishedSurfaceButton.Location = new System.Drawing.Point(364, 37);
+            this.PickFinishedSurfaceButton.Size = new System.Drawing.Size(26, 24);
+            this.PickFinishedSurfaceButton.Name = "PickFinishedSurfaceButton";
+            this.PickFinishedSurfaceButton.Click += new System.EventHandler(this.PickSurfaceButton_Click);
             // 
             // GridPointGroupBox
             // 
@@ -222,6 +234,8 @@ namespace AeccEarthWorkPlan
             this.Controls.Add(this.ExistingSurfaceComboBox);
             this.Controls.Add(this.FinishedSurfaceLabel);
             this.Controls.Add(this.FinishedSurfaceComboBox);
+            this.Controls.Add(this.PickExistingSurfaceButton);
+            this.Controls.Add(this.PickFinishedSurfaceButton);
             this.Controls.Add(this.GridPointGroupBox);
             this.Controls.Add(this.SettingsGroupBox);
             this.Controls.Add(this.CreatingPlanGroupBox);
@@ -250,6 +264,8 @@ namespace AeccEarthWorkPlan
         private System.Windows.Forms.ComboBox ExistingSurfaceComboBox;
         private System.Windows.Forms.Label FinishedSurfaceLabel;
         private System.Windows.Forms.ComboBox FinishedSurfaceComboBox;
+        private System.Windows.Forms.Button PickExistingSurfaceButton;
+        private System.Windows.Forms.Button PickFinishedSurfaceButton;
         private System.Windows.Forms.GroupBox GridPointGroupBox;
         private System.Windows.Forms.Label GridPointXLabel;
         private System.Windows.Forms.TextBox GridPointXTextBox;

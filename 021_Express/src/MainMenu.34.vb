@@ -165,7 +165,7 @@ Partial Public Class MainMenu
 			.Text = VB6.Format(QINCR(sc).Value, UnitFormat)
 			.Row = 18
 			' An empty tailwater is saved as the text shown here.
-			If StartHG(sc) = "" Then StartHG(sc) = "dc or D/2"
+			If StartHG(sc) = "" Then StartHG(sc) = My.Resources.ExpressApp__dc_D__2
 			.Text = StartHG(sc)
 			.Focus()
 			' GetTips reads Grid.Row, so the row goes back to 1 before the tip is looked up.

@@ -429,6 +429,8 @@ PrintError:
             SetSystemDefaultPrinter = String.Empty
             Exit Function
         End If
+        ' Without WMI (under Mono) the printer is chosen for this program only.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then PrinterSelect.SetDefaultPrinter(DeviceName) : Return String.Empty
         Dim searcher As System.Management.ManagementObjectSearcher = New _
             System.Management.ManagementObjectSearcher("SELECT * FROM Win32_Printer")
         Dim querycollection As System.Management.ManagementObjectCollection = searcher.Get()
