@@ -221,7 +221,7 @@ Partial Public Class MainMenu
             Printer.CurrentX = x * SCX
             ' For a user-defined channel in the channel task the labels shift back one SCX, so the
             ' grid line at SCX reads 0; Factor converts drawing lengths to display units.
-            If Task = My.Resources.MainMenu_Channels And ChType(Sc) = ExpressEnums.EnumChType.ExpressApp_User_defined Then
+            If Task = TskCHAN And ChType(Sc) = ExpressEnums.EnumChType.ExpressApp_User_defined Then
                 GridText = Str((x * SCX - SCX) * LengthFt2M.Factor)
             Else
                 GridText = Str((x * SCX) * LengthFt2M.Factor)

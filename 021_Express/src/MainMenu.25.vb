@@ -338,11 +338,11 @@ Partial Public Class MainMenu
             GridText = String.Format(My.Resources.MainMenu_Reach__0_, (UnitFeet))
         End If
 
-        If Task = My.Resources.MainMenu_Weirs Then
+        If Task = TskWEIR Then
             GridText = String.Format(My.Resources.MainMenu_Length__0_, UnitFeet)
         End If
 
-        If EGLBUT.Checked And Task = My.Resources.MainMenu_Channels And ChType(Sc) = EnumChType.ExpressApp_Circular Then GridText = String.Empty
+        If EGLBUT.Checked And Task = TskCHAN And ChType(Sc) = EnumChType.ExpressApp_Circular Then GridText = String.Empty
 
         Pic1.CurrentY = CSng(StartY + 0.075 * Pic1.ScaleHeight)
         ' The axis title is centred on XMAXV, not on the plot centre.
@@ -416,7 +416,7 @@ Partial Public Class MainMenu
 
                 FromLeft = 0.05 * Pic1.ScaleWidth
 
-                If Task = My.Resources.MainMenu_Weirs Then
+                If Task = TskWEIR Then
                     GridText = My.Resources.MainMenu___Weir
                     Pic1.ForeColor = (WeirColor)
                     Pic1.DrawWidth = 2

@@ -198,7 +198,7 @@ Partial Public Class MainMenu
     Sub MNUPrintReport_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) _
         Handles MNUPrintReport.Click, ReportToolStripMenuItem.Click
 
-        If ImZoomed And Task <> My.Resources.Resources.MainMenu_Inlets Then
+        If ImZoomed And Task <> TskINLT Then
             Msg = My.Resources.Resources.MainMenu_Cannot_print_while_zoomed__Reset_graph_and_try_again_
             MsgBox(Msg, MsgBoxStyle.Information + MsgBoxStyle.ApplicationModal, My.Resources.Resources.MainMenu_Cannot_Print)
             Exit Sub

@@ -43,6 +43,15 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
                 double d;
                 if (double.TryParse(s, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture, out d))
                     expression = d;
+                else
+                    return s; // text that is no number comes back as it is
+            }
+            if (expression is DateTime && !string.IsNullOrEmpty(style))
+            {
+                // VB6 date patterns: m is the month (n the minute), so they become .NET's M and m.
+                var sb = new System.Text.StringBuilder();
+                foreach (char ch in style) sb.Append(ch == 'm' ? 'M' : ch == 'n' ? 'm' : ch);
+                style = sb.ToString();
             }
             return Strings.Format(expression, style ?? "");
         }
