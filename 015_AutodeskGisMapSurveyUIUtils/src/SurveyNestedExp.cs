@@ -2,13 +2,12 @@ using System.ComponentModel;
 
 namespace Autodesk.Gis.Map.Survey.UI.Utils
 {
-    /// <summary>Property-grid wrapper of the application that wrote a survey project.</summary>
-    [TypeConverter(typeof(PropertySorterConverter))]
-    public class SurveyApplicationExp : SurveyBaseExp
+    /// <summary>Base of the wrappers of an object nested in a survey project: holds the wrapped object.</summary>
+    public abstract class SurveyNestedExp : SurveyBaseExp
     {
         private object objToExp;
 
-        public SurveyApplicationExp(object val)
+        protected SurveyNestedExp(object val)
         {
             objToExp = val;
         }
@@ -16,6 +15,14 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
         public override object SurveyObject
         {
             get { return objToExp; }
+        }
+    }
+
+    /// <summary>Base of the nested wrappers that have a Name, shown as their text.</summary>
+    public abstract class SurveyNamedExp : SurveyNestedExp
+    {
+        protected SurveyNamedExp(object val) : base(val)
+        {
         }
 
         public override string ToString()
@@ -30,6 +37,15 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
         {
             get { return base["Name"]; }
             set { base["Name"] = value; }
+        }
+    }
+
+    /// <summary>Property-grid wrapper of the application that wrote a survey project.</summary>
+    [TypeConverter(typeof(PropertySorterConverter))]
+    public class SurveyApplicationExp : SurveyNamedExp
+    {
+        public SurveyApplicationExp(object val) : base(val)
+        {
         }
 
         [TypeConverter(typeof(StringDataConverter))]
@@ -53,32 +69,10 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
 
     /// <summary>Property-grid wrapper of the coordinate system of a survey project.</summary>
     [TypeConverter(typeof(PropertySorterConverter))]
-    public class SurveyCoordinateSystemExp : SurveyBaseExp
+    public class SurveyCoordinateSystemExp : SurveyNamedExp
     {
-        private object objToExp;
-
-        public SurveyCoordinateSystemExp(object val)
+        public SurveyCoordinateSystemExp(object val) : base(val)
         {
-            objToExp = val;
-        }
-
-        public override object SurveyObject
-        {
-            get { return objToExp; }
-        }
-
-        public override string ToString()
-        {
-            return this["Name"].ToString();
-        }
-
-        [TypeConverter(typeof(StringDataConverter))]
-        [ReadOnly(false)]
-        [PropertyOrder(0)]
-        public SurveyProperty Name
-        {
-            get { return base["Name"]; }
-            set { base["Name"] = value; }
         }
 
         [TypeConverter(typeof(StringDataConverter))]
@@ -93,18 +87,10 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
 
     /// <summary>Property-grid wrapper of the units of a survey project.</summary>
     [TypeConverter(typeof(PropertySorterConverter))]
-    public class SurveyUnitsExp : SurveyBaseExp
+    public class SurveyUnitsExp : SurveyNestedExp
     {
-        private object objToExp;
-
-        public SurveyUnitsExp(object val)
+        public SurveyUnitsExp(object val) : base(val)
         {
-            objToExp = val;
-        }
-
-        public override object SurveyObject
-        {
-            get { return objToExp; }
         }
 
         public override string ToString()

@@ -1,6 +1,4 @@
 using System;
-using Autodesk.Map.Metadata.Common.Collections;
-using Autodesk.Map.Metadata.Common;
 
 namespace Autodesk.Map.Catalog.Resource.MapSession
 {

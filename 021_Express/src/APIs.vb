@@ -58,4 +58,14 @@ Friend Module APIs
     Public Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
 
     Public Declare Function GdiFloodFill Lib "gdi32" Alias "FloodFill" (ByVal hDC As Integer, ByVal x As Integer, ByVal y As Integer, ByVal crColor As Integer) As Integer
+    ''' <summary>
+    ''' Hands a web address to the system's browser (Explorer.exe is not there under Mono). Where
+    ''' no browser is set up, nothing opens.
+    ''' </summary>
+    Public Sub OpenWebAddress(ByVal Address As String)
+        Try
+            Process.Start(Address)
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
+    End Sub
 End Module

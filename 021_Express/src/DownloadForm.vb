@@ -7,14 +7,12 @@ Partial Friend Class DownloadForm
 	Private VersionText As String
 	
 	''' <summary>
-	''' Creates the folder through a late-bound Scripting.FileSystemObject when it is missing.
-	''' CreateFolder makes only the last level, so the parent must already exist.
+	''' Creates the folder when it is missing (the scripting FileSystemObject is not there under
+	''' Mono, so System.IO does it).
 	''' </summary>
 	Public Sub FoldExists(ByRef Folder As String)
-		Dim FileSys As Object
-		FileSys = CreateObject("Scripting.FileSystemObject")
-		If FileSys.FolderExists(Folder) = False Then
-			FileSys.CreateFolder(Folder)
+		If System.IO.Directory.Exists(Folder) = False Then
+			System.IO.Directory.CreateDirectory(Folder)
 		End If
 	End Sub
 	
@@ -119,6 +117,24 @@ ErrorHandler:
 		ProgressBar1.Value = CSng(intPercent)
 	End Sub
 	
+	''' <summary>
+	''' Copies strURL to strDestination block by block and moves the bar as it goes. A click on
+	''' Cancel sets the caption back to "Download" and stops the copy; a failure raises to the
+	''' caller's error handler.
+	''' </summary>
 	Private Sub DownloadFile(ByRef strURL As String, ByRef strDestination As String)
+		Dim Buffer(8191) As Byte
+		Dim Count, Total, Length As Long
+		Using Response As System.Net.WebResponse = System.Net.WebRequest.Create(strURL).GetResponse(), Source As System.IO.Stream = Response.GetResponseStream(), Target As New System.IO.FileStream(strDestination, System.IO.FileMode.Create)
+			Length = Response.ContentLength
+			Do
+				Count = Source.Read(Buffer, 0, Buffer.Length)
+				If Count <= 0 Then Exit Do
+				Target.Write(Buffer, 0, CInt(Count))
+				Total = Total + Count
+				If Length > 0 Then DownloadProgress(CStr(Math.Min(ProgressBar1.Maximum, Total * ProgressBar1.Maximum \ Length)))
+				System.Windows.Forms.Application.DoEvents()
+			Loop While cmdDownload.Text = "Cancel"
+		End Using
 	End Sub
 End Class

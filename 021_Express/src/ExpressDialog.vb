@@ -37,6 +37,21 @@ Public Class ExpressDialog
         Return True
     End Function
 
+    ''' <summary>
+    ''' The Print button of a dialog: computes, asks for the printer and prints through printOut. A failed
+    ''' computation or a cancelled printer choice prints nothing.
+    ''' </summary>
+    Protected Sub PrintIt(ByVal compute As Func(Of Boolean), ByVal printOut As Action)
+        If Not compute() Then Exit Sub
+        PrinterSelect.SetDefaultPrinter(PrinterSelect.ShowPrinter(Me, 0))
+        If PrinterSelect.PrintCancel Then
+            PrinterSelect.PrintCancel = False
+            Exit Sub
+        End If
+        printOut()
+        MainMenu.Printer.EndDoc()
+    End Sub
+
     Protected Function AddButton(ByVal text As String, ByVal onClick As EventHandler) As Button
         Dim b As New Button With {.Text = text, .AutoSize = True}
         AddHandler b.Click, onClick

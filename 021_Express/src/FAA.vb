@@ -14,7 +14,7 @@ Friend Class FAA
         Slope = AddRow(My.Resources.MainMenu_Slope_______, VB6Format(SHALLOWSLOPE(Sc, 1)))(0)
         RunoffC = AddRow(My.Resources.MainMenu_Runoff_Coeff__C____, VB6Format(CN(Sc)))(0)
         ComputedTc = AddLabel(My.Resources.MainMenu_Tc__min____)
-        AddButton("Print", Sub(s, e) PrintIt())
+        AddButton("Print", Sub(s, e) PrintIt(AddressOf Compute, AddressOf PRINTTR55.FAAPrint))
     End Sub
 
     Private Shared Function VB6Format(ByVal v As Single) As String
@@ -51,16 +51,5 @@ Friend Class FAA
     Protected Overrides Function Accept() As Boolean
         Return Compute()
     End Function
-
-    Private Sub PrintIt()
-        If Not Compute() Then Exit Sub
-        PrinterSelect.SetDefaultPrinter(PrinterSelect.ShowPrinter(Me, 0))
-        If PrinterSelect.PrintCancel Then
-            PrinterSelect.PrintCancel = False
-            Exit Sub
-        End If
-        PRINTTR55.FAAPrint()
-        MainMenu.Printer.EndDoc()
-    End Sub
 
 End Class

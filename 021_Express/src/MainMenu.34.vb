@@ -263,7 +263,7 @@ Partial Public Class MainMenu
         HelpAbout.ShowDialog()
     End Sub
     Sub MNUhydroWEB_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUhydroWEB.Click
-        Call Shell("Explorer.exe http://www.stormwater-software.example/", AppWinStyle.NormalFocus)
+        OpenWebAddress("http://www.stormwater-software.example/")
     End Sub
     Sub MNUIDFEastern_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUIDFEastern.Click
         ImPrinting = True

@@ -491,13 +491,12 @@ PrintError:
         ' Flag 1 asks wininet to bring a dial-up connection online if needed. The page opens
         ' whatever this returns.
         Retval = InternetAutodial(1, 0) <> 0
-        ' Explorer hands the address to the default browser.
-        Shell("Explorer.exe http://www.vendor.example", AppWinStyle.NormalFocus)
+        OpenWebAddress("http://www.vendor.example")
     End Sub
     Sub MNUWebTechSupport_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUWebTechSupport.Click
         Dim Retval As Boolean
         Retval = InternetAutodial(1, 0) <> 0
-        Shell("Explorer.exe http://www.vendor.example/technicalsupport.html", AppWinStyle.NormalFocus)
+        OpenWebAddress("http://www.vendor.example/technicalsupport.html")
     End Sub
     Sub MNUWebUpdateCheck_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUWebUpdateCheck.Click
         DownloadForm.ShowDialog()

@@ -126,7 +126,10 @@ Partial Public Class MainMenu
     Private Declare Function SetDCPenColor Lib "gdi32" (ByVal hDC As Integer, ByVal crColor As Integer) As Integer
 
     'These items are used to check for internet connectivity and for ShellExecuting files
-    Private Declare Function InternetAutodial Lib "wininet.dll" (ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
+    ' Dialling up is the system's job (wininet is not there under Mono); the connection is taken as there.
+    Private Function InternetAutodial(ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
+        Return 1
+    End Function
     ''' <summary>
     ''' dwReserved is reserved and is passed as 0.
     ''' </summary>

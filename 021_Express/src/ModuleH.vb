@@ -4,9 +4,11 @@
 Module ModuleH
 
     ''' <summary>
-    ''' The format of a table value by its size: "#,##0" from 100 up, "0.0" above 10, "0.00" above 1, else "0.000".
+    ''' The format of a table value by its size (Hydrographs' Printmod2.FormatTable hands on to it).
     ''' </summary>
     Function FormatTable(ByVal Stor As Single) As String
+        ' For example, 1234 prints "1,234", 50 uses "0.0", 5 uses "0.00", and 1 or any negative
+        ' value uses "0.000".
         If Stor >= 100.0! Then
             FormatTable = "#,##0"
         ElseIf Stor <= 1.0! Then

@@ -41,7 +41,7 @@ Friend Class TR55
         ChN = Row(My.Resources.MainMenu_n_value___, Function(i) CHANNELNV(Sc, i))
         ChL = Row(String.Format(My.Resources.TR55_ShallowChannelFlowLength_Text, UnitFeet), Function(i) CHANNELFL(Sc, i).Value)
         Result = AddLabel(My.Resources.TR55_Time_of_conc___Tc___)
-        AddButton("Print", Sub(s, e) PrintIt())
+        AddButton("Print", Sub(s, e) PrintIt(AddressOf Compute, AddressOf PRINTTR55.TR55PRINT))
     End Sub
 
     Private Function Compute() As Boolean
@@ -98,16 +98,5 @@ Friend Class TR55
         TcMethod(Sc) = ExpressEnums.EnumTcMethod.ExpressApp_TR55
         Return True
     End Function
-
-    Private Sub PrintIt()
-        If Not Compute() Then Exit Sub
-        PrinterSelect.SetDefaultPrinter(PrinterSelect.ShowPrinter(Me, 0))
-        If PrinterSelect.PrintCancel Then
-            PrinterSelect.PrintCancel = False
-            Exit Sub
-        End If
-        PRINTTR55.TR55PRINT()
-        MainMenu.Printer.EndDoc()
-    End Sub
 
 End Class

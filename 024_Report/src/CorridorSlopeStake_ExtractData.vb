@@ -17,20 +17,19 @@ Friend Class CorridorSlopeStake_ExtractData
     Public Shared Function FormatDistSettings(ByVal dValue As Double, ByRef dRounded As Double) As String
         Dim s = Ambient().DistanceSettings
         dRounded = ReportFormat.RoundDouble(dValue, s.Precision.Value, s.Rounding.Value)
-        Return ReportFormat.FormatDistance(dValue, s.Unit.Value, s.Precision.Value, s.Rounding.Value, s.Sign.Value, False)
+        Return ReportFormat.FormatDistance(dValue, s)
     End Function
 
     ''' <summary>An elevation by the drawing's elevation settings; dRounded takes the value as shown.</summary>
     Public Shared Function FormatElevSettings(ByVal dValue As Double, ByRef dRounded As Double) As String
         Dim s = Ambient().ElevationSettings
         dRounded = ReportFormat.RoundDouble(dValue, s.Precision.Value, s.Rounding.Value)
-        Return ReportFormat.FormatElevation(dValue, s.Unit.Value, s.Precision.Value, s.Rounding.Value, s.Sign.Value, False)
+        Return ReportFormat.FormatElevation(dValue, s)
     End Function
 
     Public Shared Function FormatSlope(ByVal dRise As Double, ByVal dRun As Double) As String
         If dRun = 0 Then Return ""
-        Dim s = Ambient().GradeSlopeSettings
-        Return ReportFormat.FormatGrade(dRise / dRun, s.Format.Value, s.Precision.Value, s.Rounding.Value, s.Sign.Value)
+        Return ReportFormat.FormatGrade(dRise / dRun, Ambient().GradeSlopeSettings)
     End Function
 
     ''' <summary>Fills Sections from the sample lines of the group on the surface, within the station range.</summary>

@@ -33,8 +33,7 @@ Friend Class MetesAndBounds
     End Function
 
     Private Shared Function Dist(ByVal d As Double) As String
-        Dim s = Ambient().DistanceSettings
-        Return ReportFormat.FormatDistance(d, s.Unit.Value, s.Precision.Value, s.Rounding.Value, s.Sign.Value, False)
+        Return ReportFormat.FormatDistance(d, Ambient().DistanceSettings)
     End Function
 
     Private Shared Function Bearing(ByVal direction As Double) As String

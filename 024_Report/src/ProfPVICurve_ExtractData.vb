@@ -17,18 +17,15 @@ Friend Class ProfPVICurve_ExtractData
     End Function
 
     Friend Shared Function FormatElev(ByVal value As Double) As String
-        Dim s = Settings().ElevationSettings
-        Return ReportFormat.FormatElevation(value, s.Unit.Value, s.Precision.Value, s.Rounding.Value, s.Sign.Value, False)
+        Return ReportFormat.FormatElevation(value, Settings().ElevationSettings)
     End Function
 
     Friend Shared Function FormatDist(ByVal value As Double) As String
-        Dim s = Settings().DistanceSettings
-        Return ReportFormat.FormatDistance(value, s.Unit.Value, s.Precision.Value, s.Rounding.Value, s.Sign.Value, False)
+        Return ReportFormat.FormatDistance(value, Settings().DistanceSettings)
     End Function
 
     Friend Shared Function FormatGrade(ByVal value As Double) As String
-        Dim s = Settings().GradeSlopeSettings
-        Return ReportFormat.FormatGrade(value, s.Format.Value, s.Precision.Value, s.Rounding.Value, s.Sign.Value)
+        Return ReportFormat.FormatGrade(value, Settings().GradeSlopeSettings)
     End Function
 
     Public Shared Function ExtractData(ByVal oProfile As AeccProfile, ByVal stationStart As Double, ByVal stationEnd As Double) As Boolean

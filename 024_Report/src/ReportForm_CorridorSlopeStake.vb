@@ -8,7 +8,7 @@ Imports Autodesk.Civil.DatabaseServices
 ''' of each side.
 ''' </summary>
 Friend Class ReportForm_CorridorSlopeStake
-    Inherits Form
+    Inherits ReportForm_Base
 
     Friend WithEvents Combo_SampleLineGroup As New ComboBox With {.Name = "Combo_SampleLineGroup", .DropDownStyle = ComboBoxStyle.DropDownList, .Width = 300}
     Friend WithEvents Combo_Surface As New ComboBox With {.Name = "Combo_Surface", .DropDownStyle = ComboBoxStyle.DropDownList, .Width = 300}
@@ -16,8 +16,6 @@ Friend Class ReportForm_CorridorSlopeStake
     Friend WithEvents TextBox_EndStation As New TextBox With {.Name = "TextBox_EndStation", .Width = 120}
     Friend WithEvents TextBox_SaveReport As New TextBox With {.Name = "TextBox_SaveReport", .Width = 300}
     Friend WithEvents Button_Save As New Button With {.Name = "Button_Save", .Text = "...", .Width = 30}
-    Friend WithEvents Button_CreateReport As New Button With {.Name = "Button_CreateReport", .Text = "Create Report", .Width = 110}
-    Friend WithEvents Button_Done As New Button With {.Name = "Button_Done", .Text = "Done", .Width = 90, .DialogResult = DialogResult.Cancel}
     Friend ProgressBar_Creating As New ProgressBar With {.Name = "ProgressBar_Creating", .Width = 420}
     Friend GroupBox_Progress As New GroupBox With {.Name = "GroupBox_Progress", .Text = "Progress", .Width = 440, .Height = 50}
 
@@ -44,32 +42,16 @@ Friend Class ReportForm_CorridorSlopeStake
     End Sub
 
     Public Sub New()
-        Text = "Slope Stake Report"
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MinimizeBox = False : MaximizeBox = False : ShowInTaskbar = False
-        StartPosition = FormStartPosition.CenterScreen
-        CancelButton = Button_Done
-        Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .Padding = New Padding(10), .WrapContents = False, .AutoSize = True}
-        flow.Controls.Add(New System.Windows.Forms.Label With {.Text = "Sample line group:", .AutoSize = True})
+        Dim flow As FlowLayoutPanel = NewFlow(True)
+        flow.Controls.Add(Caption("Sample line group:"))
         flow.Controls.Add(Combo_SampleLineGroup)
-        flow.Controls.Add(New System.Windows.Forms.Label With {.Text = "Surface:", .AutoSize = True})
+        flow.Controls.Add(Caption("Surface:"))
         flow.Controls.Add(Combo_Surface)
-        flow.Controls.Add(Row(New System.Windows.Forms.Label With {.Text = "Start station:", .AutoSize = True}, TextBox_StartStation, New System.Windows.Forms.Label With {.Text = "End station:", .AutoSize = True}, TextBox_EndStation))
-        flow.Controls.Add(New System.Windows.Forms.Label With {.Text = "Save report to:", .AutoSize = True})
+        flow.Controls.Add(Row(Caption("Start station:"), TextBox_StartStation, Caption("End station:"), TextBox_EndStation))
+        flow.Controls.Add(Caption("Save report to:"))
         flow.Controls.Add(Row(TextBox_SaveReport, Button_Save))
-        GroupBox_Progress.Controls.Add(ProgressBar_Creating)
-        ProgressBar_Creating.Location = New Point(10, 20)
-        flow.Controls.Add(GroupBox_Progress)
-        flow.Controls.Add(Row(Button_CreateReport, Button_Done))
-        Controls.Add(flow)
-        ClientSize = New Size(470, 330)
+        LayOut("Slope Stake Report", flow, GroupBox_Progress, ProgressBar_Creating, New Size(470, 330))
     End Sub
-
-    Private Shared Function Row(ByVal ParamArray items() As Control) As FlowLayoutPanel
-        Dim p As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False, .Margin = New Padding(0)}
-        p.Controls.AddRange(items)
-        Return p
-    End Function
 
     Private Sub Form_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Dim civDoc As CivilDocument = CivilApplication.ActiveDocument
@@ -109,10 +91,6 @@ Friend Class ReportForm_CorridorSlopeStake
         m_ctlEndStation.RawStation = a.EndingStation
     End Sub
 
-    Private Sub Button_Done_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_Done.Click
-        Close()
-    End Sub
-
     Private Sub Button_CreateReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_CreateReport.Click
         Try
             CorridorSlopeStake_ExtractData.ExtractData(m_groups(Combo_SampleLineGroup.SelectedIndex), m_surfaces(Combo_Surface.SelectedIndex),
@@ -130,14 +108,8 @@ Friend Class ReportForm_CorridorSlopeStake
     End Sub
 
     Private Sub WriteHtmlReport(ByVal fileName As String)
-        Dim rw As New ReportWriter(fileName)
+        Dim rw As ReportWriter = BeginHtmlReport(fileName)
         Dim a As Alignment = SelectedAlignment()
-        rw.HtmlBegin()
-        rw.RenderHeader(Text)
-        rw.BodyBegin()
-        rw.RenderH(Text, 1, "center")
-        rw.RenderUserSetting()
-        rw.RenderDateInfo()
         rw.RenderLine(My.Resources.ProjectResources.AlignSta_Html_Align_Name & " " & a.Name, False)
         rw.RenderLine("Sample line group: " & Combo_SampleLineGroup.Text & ", surface: " & Combo_Surface.Text, False)
         m_ctlProgressBar.PerformStep()

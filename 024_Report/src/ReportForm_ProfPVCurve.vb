@@ -5,15 +5,13 @@ Imports Autodesk.AECC.Interop.Land
 ''' range with its PVC, PVI and PVT stations and elevations, grades, length and K.
 ''' </summary>
 Friend Class ReportForm_ProfPVCurve
-    Inherits Form
+    Inherits ReportForm_Base
 
     Friend m_lvProfiles As New ListView With {.Name = "m_lvProfiles", .Width = 480, .Height = 160}
     Friend TextBox_StartStation As New TextBox With {.Name = "TextBox_StartStation", .Width = 120}
     Friend TextBox_EndStation As New TextBox With {.Name = "TextBox_EndStation", .Width = 120}
     Friend TextBox_SaveReport As New TextBox With {.Name = "TextBox_SaveReport", .Width = 440}
     Friend Button_Save As New Button With {.Name = "Button_Save", .Text = "...", .Width = 30}
-    Friend WithEvents Button_CreateReport As New Button With {.Name = "Button_CreateReport", .Text = "Create Report", .Width = 110}
-    Friend WithEvents Button_Done As New Button With {.Name = "Button_Done", .Text = "Done", .Width = 90, .DialogResult = DialogResult.Cancel}
     Friend ProgressBar_Creating As New ProgressBar With {.Name = "ProgressBar_Creating", .Width = 460}
     Friend GroupBox_Progress As New GroupBox With {.Name = "GroupBox_Progress", .Text = "Progress", .Width = 480, .Height = 50}
 
@@ -32,30 +30,14 @@ Friend Class ReportForm_ProfPVCurve
     End Sub
 
     Public Sub New()
-        Text = "Vertical Curve Report"
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MinimizeBox = False : MaximizeBox = False : ShowInTaskbar = False
-        StartPosition = FormStartPosition.CenterScreen
-        CancelButton = Button_Done
-        Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .Padding = New Padding(10), .WrapContents = False}
-        flow.Controls.Add(New System.Windows.Forms.Label With {.Text = "Profiles:", .AutoSize = True})
+        Dim flow As FlowLayoutPanel = NewFlow(False)
+        flow.Controls.Add(Caption("Profiles:"))
         flow.Controls.Add(m_lvProfiles)
-        flow.Controls.Add(Row(New System.Windows.Forms.Label With {.Text = "Start station:", .AutoSize = True}, TextBox_StartStation, New System.Windows.Forms.Label With {.Text = "End station:", .AutoSize = True}, TextBox_EndStation))
-        flow.Controls.Add(New System.Windows.Forms.Label With {.Text = "Save report to:", .AutoSize = True})
+        flow.Controls.Add(Row(Caption("Start station:"), TextBox_StartStation, Caption("End station:"), TextBox_EndStation))
+        flow.Controls.Add(Caption("Save report to:"))
         flow.Controls.Add(Row(TextBox_SaveReport, Button_Save))
-        GroupBox_Progress.Controls.Add(ProgressBar_Creating)
-        ProgressBar_Creating.Location = New Point(10, 20)
-        flow.Controls.Add(GroupBox_Progress)
-        flow.Controls.Add(Row(Button_CreateReport, Button_Done))
-        Controls.Add(flow)
-        ClientSize = New Size(510, 420)
+        LayOut("Vertical Curve Report", flow, GroupBox_Progress, ProgressBar_Creating, New Size(510, 420))
     End Sub
-
-    Private Shared Function Row(ByVal ParamArray items() As Control) As FlowLayoutPanel
-        Dim p As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False, .Margin = New Padding(0)}
-        p.Controls.AddRange(items)
-        Return p
-    End Function
 
     Private Sub Form_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         m_ctlSaveReport = New CtrlSaveReportFile(Button_Save, TextBox_SaveReport, ReportConverter.FileType.Html, True, True, True, True, True)
@@ -67,10 +49,6 @@ Friend Class ReportForm_ProfPVCurve
         m_ctlEndStation.Initialize(TextBox_EndStation)
         m_ctlProfileListView = New CtrlProfileListView
         m_ctlProfileListView.Initialize(m_lvProfiles, m_ctlStartStation, m_ctlEndStation)
-    End Sub
-
-    Private Sub Button_Done_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_Done.Click
-        Close()
     End Sub
 
     Private Sub Button_CreateReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_CreateReport.Click
@@ -91,13 +69,7 @@ Friend Class ReportForm_ProfPVCurve
     End Sub
 
     Private Sub WriteHtmlReport(ByVal fileName As String)
-        Dim rw As New ReportWriter(fileName)
-        rw.HtmlBegin()
-        rw.RenderHeader(Text)
-        rw.BodyBegin()
-        rw.RenderH(Text, 1, "center")
-        rw.RenderUserSetting()
-        rw.RenderDateInfo()
+        Dim rw As ReportWriter = BeginHtmlReport(fileName)
         For Each item As ListViewItem In m_ctlProfileListView.WinListView.CheckedItems
             Try
                 AppendReport(CType(item.Tag, AeccProfile), m_ctlProfileListView.StartRawStation(item), m_ctlProfileListView.EndRawStation(item), rw)

@@ -678,44 +678,11 @@ L0:
         End If
     End Sub
     Sub SetUnit2English()
-        MetricPlot = 0
-        SIQFactor = 1
-        SIElevFactor = 1
-        SIPrecipFactor = 1
-        SIAcreFactor = 1
-        UnitFormat = "0.00"
-        UnitFeet = My.Resources.HydroApp_ft
-        UnitIn = My.Resources.HydroApp_in
-        UnitArea = My.Resources.HydroApp_sqft
-        UnitAcre = My.Resources.HydroApp_ac
-        UnitQ = My.Resources.HydroApp_cfs
-        UnitVel = My.Resources.HydroApp_ft_s
-        If AcreFeet Then
-            UnitVol = My.Resources.HydroApp_acft
-            SFPAC = 43560
-        Else
-            UnitVol = My.Resources.HydroApp_cuft
-            SFPAC = 1
-        End If
+        MAINMOD1.SetUnit2English()
         PlotHyd(True)
     End Sub
     Sub SetUnit2Metric()
-        MetricPlot = 1
-        ' Standard factors: cubic metres per cubic foot, metres per foot, millimetres per inch,
-        ' hectares per acre.
-        SIQFactor = 0.028317!
-        SIElevFactor = 0.3048!
-        SIPrecipFactor = 25.4!
-        SIAcreFactor = 0.40468565!
-        SFPAC = 1
-        UnitFormat = "0.000"
-        UnitFeet = My.Resources.HydroApp_m
-        UnitIn = My.Resources.HydroApp_mm
-        UnitArea = My.Resources.HydroApp_sqm
-        UnitAcre = My.Resources.HydroApp_hectare
-        UnitQ = My.Resources.HydroApp_cms
-        UnitVol = My.Resources.HydroApp_cum
-        UnitVel = My.Resources.HydroApp_m_s
+        MAINMOD1.SetUnit2Metric()
         PlotHyd(True)
     End Sub
 

@@ -140,17 +140,8 @@ Partial Module Printmod2
         End If
     End Function
 
+    ' Express's ModuleH holds the formats, for both programs.
     Function FormatTable(ByRef Stor As Single) As String
-        ' For example, 1234 prints "1,234", 50 uses "0.0", 5 uses "0.00", and 1 or any negative
-        ' value uses "0.000".
-        If Stor >= 100.0! Then
-            FormatTable = "#,##0"
-        ElseIf Stor <= 1.0! Then
-            FormatTable = "0.000"
-        ElseIf Stor <= 10.0! Then
-            FormatTable = "0.00"
-        Else
-            FormatTable = "0.0"
-        End If
+        Return ModuleH.FormatTable(Stor)
     End Function
 End Module

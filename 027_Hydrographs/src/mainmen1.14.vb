@@ -11,17 +11,17 @@ Partial Public Class mainmen1
     Public Sub MNUWebHomePage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUWebHomePage.Click
         Dim bConnect As Boolean
         bConnect = InternetAutodial(1, 0)
-        Shell("Explorer.exe http://www.stormwater-vendor.example", AppWinStyle.NormalFocus)
+        Global.Express.APIs.OpenWebAddress("http://www.stormwater-vendor.example")
     End Sub
 
     Public Sub MNUwebsite_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUwebsite.Click
-        Shell("Explorer.exe http://www.cad-vendor.example/civil3d-stormwater", AppWinStyle.NormalFocus)
+        Global.Express.APIs.OpenWebAddress("http://www.cad-vendor.example/civil3d-stormwater")
     End Sub
 
     Public Sub MNUWebTechSupport_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUWebTechSupport.Click
         Dim bConnect As Boolean
         bConnect = InternetAutodial(1, 0)
-        Shell("Explorer.exe http://www.stormwater-vendor.example/technicalsupport.html", AppWinStyle.NormalFocus)
+        Global.Express.APIs.OpenWebAddress("http://www.stormwater-vendor.example/technicalsupport.html")
     End Sub
 
     Public Sub MNUWebUpdateCheck_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUWebUpdateCheck.Click

@@ -2,6 +2,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Runtime.Serialization;
 using System.Workflow.ComponentModel;
 using System.Workflow.ComponentModel.Design;
 using Autodesk.Gis.Map.Workflow.ComponentModel;
@@ -25,10 +26,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
 
         public ConnectToFdoDataStore()
         {
-            CanModifyActivities = true;
-            Name = "ConnectToFdoDataStore";
-            CanModifyActivities = false;
-            DisplayName = LocalizedStrings.GetString("ConnectToFdoDataStore");
+            InitializeActivity("ConnectToFdoDataStore", "ConnectToFdoDataStore");
             ProviderName = "OSGeo.SDF";
             ConnectionParameters = new Hashtable();
         }
@@ -195,53 +193,61 @@ namespace Autodesk.Gis.Map.Workflow.Activities
     }
 
     #region Toolbox items
+    /// <summary>A toolbox entry whose shown text is the localized string of the given key.</summary>
     [Serializable]
-    public class ConnectToFdoDataStoreToolboxItem : ActivityToolboxItem
+    public abstract class LocalizedToolboxItem : ActivityToolboxItem
     {
-        public ConnectToFdoDataStoreToolboxItem(Type type) : base(type) { DisplayName = LocalizedStrings.GetString("ConnectToFdoDataStore"); }
-        public ConnectToFdoDataStoreToolboxItem(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) { }
+        protected LocalizedToolboxItem(Type type, string displayNameKey) : base(type) { DisplayName = LocalizedStrings.GetString(displayNameKey); }
+        protected LocalizedToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
 
     [Serializable]
-    public class AddGroupToolboxItem : ActivityToolboxItem
+    public class ConnectToFdoDataStoreToolboxItem : LocalizedToolboxItem
     {
-        public AddGroupToolboxItem(Type type) : base(type) { DisplayName = LocalizedStrings.GetString("AddGroup"); }
-        public AddGroupToolboxItem(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) { }
+        public ConnectToFdoDataStoreToolboxItem(Type type) : base(type, "ConnectToFdoDataStore") { }
+        public ConnectToFdoDataStoreToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
 
     [Serializable]
-    public class AddMapToolboxItem : ActivityToolboxItem
+    public class AddGroupToolboxItem : LocalizedToolboxItem
     {
-        public AddMapToolboxItem(Type type) : base(type) { DisplayName = LocalizedStrings.GetString("AddMap"); }
-        public AddMapToolboxItem(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) { }
+        public AddGroupToolboxItem(Type type) : base(type, "AddGroup") { }
+        public AddGroupToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
 
     [Serializable]
-    public class PromptToolboxItem : ActivityToolboxItem
+    public class AddMapToolboxItem : LocalizedToolboxItem
     {
-        public PromptToolboxItem(Type type) : base(type) { DisplayName = LocalizedStrings.GetString("PromptUser"); }
-        public PromptToolboxItem(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) { }
+        public AddMapToolboxItem(Type type) : base(type, "AddMap") { }
+        public AddMapToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
 
     [Serializable]
-    public class RemoveConnectionToolboxItem : ActivityToolboxItem
+    public class PromptToolboxItem : LocalizedToolboxItem
     {
-        public RemoveConnectionToolboxItem(Type type) : base(type) { DisplayName = LocalizedStrings.GetString("RemoveConnection"); }
-        public RemoveConnectionToolboxItem(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) { }
+        public PromptToolboxItem(Type type) : base(type, "PromptUser") { }
+        public PromptToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
 
     [Serializable]
-    public class RemoveMapToolboxItem : ActivityToolboxItem
+    public class RemoveConnectionToolboxItem : LocalizedToolboxItem
     {
-        public RemoveMapToolboxItem(Type type) : base(type) { DisplayName = LocalizedStrings.GetString("RemoveMap"); }
-        public RemoveMapToolboxItem(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) { }
+        public RemoveConnectionToolboxItem(Type type) : base(type, "RemoveConnection") { }
+        public RemoveConnectionToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
 
     [Serializable]
-    public class RunAutoCADCommandToolboxItem : ActivityToolboxItem
+    public class RemoveMapToolboxItem : LocalizedToolboxItem
     {
-        public RunAutoCADCommandToolboxItem(Type type) : base(type) { DisplayName = LocalizedStrings.GetString("ExecuteACADCommand"); }
-        public RunAutoCADCommandToolboxItem(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) { }
+        public RemoveMapToolboxItem(Type type) : base(type, "RemoveMap") { }
+        public RemoveMapToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
+    }
+
+    [Serializable]
+    public class RunAutoCADCommandToolboxItem : LocalizedToolboxItem
+    {
+        public RunAutoCADCommandToolboxItem(Type type) : base(type, "ExecuteACADCommand") { }
+        public RunAutoCADCommandToolboxItem(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
     #endregion
 }

@@ -19,10 +19,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
 
         public RemoveGroup()
         {
-            CanModifyActivities = true;
-            Name = "RemoveGroup";
-            CanModifyActivities = false;
-            DisplayName = LocalizedStrings.GetString("RemoveGroup");
+            InitializeActivity("RemoveGroup", "RemoveGroup");
         }
 
         [MapCategory("Required Input Parameters")]
@@ -40,9 +37,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
 
         protected override void InitializeValidation()
         {
-            ActivityValidationItems items = new ActivityValidationItems();
-            items.Items.Add(new ActivityValidationItem("Group", typeof(string), LocalizedStrings.GetString("GroupNameNotSet")));
-            validationInfo.RequiredProperties.Add(items);
+            AddRequiredString("Group", "GroupNameNotSet");
             base.InitializeValidation();
         }
 
@@ -69,10 +64,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
 
         public SwitchMap()
         {
-            CanModifyActivities = true;
-            Name = "SwitchMap";
-            CanModifyActivities = false;
-            DisplayName = LocalizedStrings.GetString("SwitchMap");
+            InitializeActivity("SwitchMap", "SwitchMap");
         }
 
         [MapCategory("Required Input Parameters")]
@@ -90,9 +82,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
 
         protected override void InitializeValidation()
         {
-            ActivityValidationItems items = new ActivityValidationItems();
-            items.Items.Add(new ActivityValidationItem("NewMapName", typeof(string), LocalizedStrings.GetString("MapNameNotSet")));
-            validationInfo.RequiredProperties.Add(items);
+            AddRequiredString("NewMapName", "MapNameNotSet");
             base.InitializeValidation();
         }
 
@@ -121,10 +111,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
 
         public ZoomToExtents()
         {
-            CanModifyActivities = true;
-            Name = "ZoomToExtents";
-            CanModifyActivities = false;
-            DisplayName = LocalizedStrings.GetString("ZoomToExtent");
+            InitializeActivity("ZoomToExtents", "ZoomToExtent");
         }
 
         [MapCategory("Optional Input Parameters")]

@@ -31,7 +31,9 @@ namespace Autodesk.AutoCAD.Interop
                 foreach (var t in types)
                 {
                     if (t.IsAbstract || t.IsInterface) continue;
-                    var attr = (ProgIdAttribute)Attribute.GetCustomAttribute(t, typeof(ProgIdAttribute));
+                    ProgIdAttribute attr;
+                    try { attr = (ProgIdAttribute)Attribute.GetCustomAttribute(t, typeof(ProgIdAttribute)); }
+                    catch (TypeLoadException) { continue; }
                     string id = attr?.Value;
                     if (id != null && (string.Equals(id, progId, StringComparison.OrdinalIgnoreCase) || string.Equals(Regex(id), bare, StringComparison.OrdinalIgnoreCase)))
                         return Activator.CreateInstance(t);

@@ -12,8 +12,15 @@ using Xunit;
 
 namespace CsTests
 {
-    public class Part008_ExportToDwgDgnTests
+    public class Part008_ExportToDwgDgnTests : System.IDisposable
     {
+        private readonly List<Document> opened = new List<Document>();
+
+        public void Dispose()
+        {
+            foreach (Document doc in opened) doc.CloseAndDiscard();
+        }
+
         private static string TempDir()
         {
             string dir = Path.Combine(Path.GetTempPath(), "part008_" + Path.GetRandomFileName());
@@ -22,11 +29,11 @@ namespace CsTests
         }
 
         // A saved drawing, opened as the current document (the dialog's "current drawing").
-        private static string OpenDrawing(string dir, string name)
+        private string OpenDrawing(string dir, string name)
         {
             string file = Path.Combine(dir, name + ".dwg");
             new Database(true, false).SaveAs(file, DwgVersion.Current);
-            Application.DocumentManager.MdiActiveDocument = Application.DocumentManager.Open(file, false);
+            opened.Add(Application.DocumentManager.Open(file, false));
             return file;
         }
 

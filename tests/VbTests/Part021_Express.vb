@@ -135,6 +135,55 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub SCS_6_hour_storm_gives_the_runoff_volume_of_its_depth()
+        RunInExpress(Sub(m)
+                         SCS6(5).EngValue = 3
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton13.Checked = True
+                         Type(m, "", "100", "80", R.MainMenu_User, "30", R.ExpressApp_SCS_6_Hr, "6", "", "10")
+                         m.RunBut.PerformClick()
+                         Assert.True(HydCurrentCalc(Sc))
+                         ' P = 3 in, CN 80: S = 2.5, Q = (3 - 0.5)^2 / (3 + 2) = 1.25 in.
+                         Dim runoffCuft As Double = 1.25 / 12 * 100 * 43560
+                         Assert.InRange(VOL(Sc).EngValue, 0.95 * runoffCuft, 1.05 * runoffCuft)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Unit_hydrograph_peaks_at_the_lag_time_and_holds_one_inch_of_runoff()
+        RunInExpress(Sub(m)
+                         SCSP(5).EngValue = 5
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton13.Checked = True
+                         Type(m, "", "100", "80", R.MainMenu_User, "30", R.ExpressApp_Type_II, "24", "", "10")
+                         m.RunBut.PerformClick()
+                         ' Tc 30 min in 1-minute steps: peak at (30 + 1) / 1.7, 18 min.
+                         Assert.Equal(18.0F, TPU)
+                         Assert.InRange(QPU * TBU / 2 * 60, 0.99 * 100 * 43560 / 12, 1.01 * 100 * 43560 / 12)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Storage_estimate_holds_the_inflow_above_the_target_outflow()
+        RunInExpress(Sub(m)
+                         IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
+                         B10.EngValue = 60 : D10.EngValue = 10 : E10.EngValue = 0.8F
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton12.Checked = True
+                         Type(m, "", "10", "0.5", R.MainMenu_User, "15", "", "", "", "10", "")
+                         m.RunBut.PerformClick()
+                         Dim peak As Single = QPK(Sc).EngValue
+                         Type(m, "", "", "", "", "", "", "", "", "", CStr(peak / 2))
+                         m.RunBut.PerformClick()
+                         ' A triangle of inflow and a target of half its peak: outflow rises to the target
+                         ' as inflow falls to it, which leaves half the inflow volume in storage.
+                         Assert.True(HydCurrentCalc(Sc))
+                         Assert.InRange(MSTOR(Sc).EngValue, 0.45 * VOL(Sc).EngValue, 0.55 * VOL(Sc).EngValue)
+                         Assert.True(ReqDia(3) > 0)
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Weir_known_depth_gives_flow()
         RunInExpress(Sub(m)
                          m.TaskBut4.PerformClick()
@@ -183,6 +232,23 @@ Public Class Part021_Files
                          m.RunBut.PerformClick()
                          Assert.Equal(first, m.GridCR.TextMatrix(4, 9))
                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Update_download_copies_the_file_at_the_address()
+        Dim source As String = IO.Path.Combine(IO.Path.GetTempPath(), "part021_update.zip")
+        Dim target As String = source & ".saved"
+        Dim data(20000) As Byte
+        For i As Integer = 0 To data.Length - 1
+            data(i) = CByte(i Mod 251)
+        Next i
+        IO.File.WriteAllBytes(source, data)
+        Using f As New DownloadForm()
+            f.cmdDownload.Text = "Cancel"
+            GetType(DownloadForm).GetMethod("DownloadFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, New Object() {New Uri(source).AbsoluteUri, target})
+            Assert.Equal(data, IO.File.ReadAllBytes(target))
+            Assert.Equal(f.ProgressBar1.Maximum, f.ProgressBar1.Value)
+        End Using
     End Sub
 
     <Fact>

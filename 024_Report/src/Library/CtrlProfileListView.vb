@@ -5,12 +5,11 @@ Imports Autodesk.AECC.Interop.Land
 ''' row; the station boxes edit the range of the selected row. Tag holds the AeccProfile.
 ''' </summary>
 Public Class CtrlProfileListView
-    Private WithEvents m_lv As ListView
-    Private WithEvents m_ctlStart As CtrlStationTextBox
-    Private WithEvents m_ctlEnd As CtrlStationTextBox
+    Inherits CtrlStationListView
 
-    Private Const COL_START As Integer = 4
-    Private Const COL_END As Integer = 5
+    Public Sub New()
+        MyBase.New(4)
+    End Sub
 
     Public Shared Function GetProfiles() As List(Of AeccProfile)
         Dim list As New List(Of AeccProfile)
@@ -32,69 +31,19 @@ Public Class CtrlProfileListView
         Return n
     End Function
 
-    Public ReadOnly Property WinListView() As ListView
-        Get
-            Return m_lv
-        End Get
-    End Property
-
-    Public Sub Initialize(ByVal lv As ListView, ByVal ctlStart As CtrlStationTextBox, ByVal ctlEnd As CtrlStationTextBox)
-        m_lv = lv
-        m_ctlStart = ctlStart
-        m_ctlEnd = ctlEnd
-        m_lv.View = View.Details
-        m_lv.CheckBoxes = True
-        m_lv.FullRowSelect = True
-        m_lv.HideSelection = False
-        m_lv.MultiSelect = False
-        m_lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Include, 50)
-        m_lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Name, 110)
-        m_lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Description, 110)
-        m_lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Alignment, 90)
-        m_lv.Columns.Add(My.Resources.ProjectResources.Common_Column_StartStation, 80)
-        m_lv.Columns.Add(My.Resources.ProjectResources.Common_Column_EndStation, 80)
+    Protected Overrides Sub FillList(ByVal lv As ListView)
+        lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Include, 50)
+        lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Name, 110)
+        lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Description, 110)
+        lv.Columns.Add(My.Resources.ProjectResources.Common_Column_Alignment, 90)
+        lv.Columns.Add(My.Resources.ProjectResources.Common_Column_StartStation, 80)
+        lv.Columns.Add(My.Resources.ProjectResources.Common_Column_EndStation, 80)
         For Each p As AeccProfile In GetProfiles()
-            Dim item As New ListViewItem("")
-            item.Tag = p
-            item.Checked = True
-            item.SubItems.Add(p.Name)
-            item.SubItems.Add(p.Description)
-            item.SubItems.Add(p.Alignment.Name)
-            AddStation(item, p.StartingStation)
-            AddStation(item, p.EndingStation)
-            m_lv.Items.Add(item)
+            AddRow(p, {p.Name, p.Description, p.Alignment.Name}, p.StartingStation, p.EndingStation)
         Next
     End Sub
 
-    Private Shared Sub AddStation(ByVal item As ListViewItem, ByVal sta As Double)
-        Dim si As ListViewItem.ListViewSubItem = item.SubItems.Add(ReportUtilities.FormatStation(sta))
-        si.Tag = sta
-    End Sub
-
-    Public Function StartRawStation(ByVal item As ListViewItem) As Double
-        Return CDbl(item.SubItems(COL_START).Tag)
+    Protected Overrides Function RowAlignment(ByVal item As ListViewItem) As IAeccAlignment
+        Return CType(item.Tag, AeccProfile).Alignment
     End Function
-
-    Public Function EndRawStation(ByVal item As ListViewItem) As Double
-        Return CDbl(item.SubItems(COL_END).Tag)
-    End Function
-
-    Private Sub m_lv_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles m_lv.SelectedIndexChanged
-        If m_lv.SelectedItems.Count = 0 Then Return
-        Dim item As ListViewItem = m_lv.SelectedItems(0)
-        Dim p As AeccProfile = CType(item.Tag, AeccProfile)
-        m_ctlStart.Alignment = p.Alignment
-        m_ctlEnd.Alignment = p.Alignment
-        m_ctlStart.RawStation = StartRawStation(item)
-        m_ctlEnd.RawStation = EndRawStation(item)
-    End Sub
-
-    Private Sub Station_Changed(ByVal sender As Object, ByVal e As EventArgs) Handles m_ctlStart.StationChanged, m_ctlEnd.StationChanged
-        If m_lv Is Nothing OrElse m_lv.SelectedItems.Count = 0 Then Return
-        Dim item As ListViewItem = m_lv.SelectedItems(0)
-        item.SubItems(COL_START).Tag = m_ctlStart.RawStation
-        item.SubItems(COL_START).Text = ReportUtilities.FormatStation(m_ctlStart.RawStation)
-        item.SubItems(COL_END).Tag = m_ctlEnd.RawStation
-        item.SubItems(COL_END).Text = ReportUtilities.FormatStation(m_ctlEnd.RawStation)
-    End Sub
 End Class

@@ -51,6 +51,16 @@ Public Class ReportFormat
         Return FormatDistance(value, unit, precision, rounding, sign, bAddUnits)
     End Function
 
+    ''' <summary>A distance by the host's distance settings object (Unit, Precision, Rounding, Sign), without units.</summary>
+    Public Shared Function FormatDistance(ByVal value As Double, ByVal settings As Object) As String
+        Return FormatDistance(value, settings.Unit.Value, settings.Precision.Value, settings.Rounding.Value, settings.Sign.Value, False)
+    End Function
+
+    ''' <summary>An elevation by the host's elevation settings object, without units.</summary>
+    Public Shared Function FormatElevation(ByVal value As Double, ByVal settings As Object) As String
+        Return FormatElevation(value, settings.Unit.Value, settings.Precision.Value, settings.Rounding.Value, settings.Sign.Value, False)
+    End Function
+
     Public Shared Function FormatCoordinate(ByVal value As Double, ByVal unit As Integer, ByVal precision As Integer, ByVal rounding As Integer, ByVal sign As Integer, ByVal bAddUnits As Boolean) As String
         Return FormatNumber(value, precision, rounding, sign) & If(bAddUnits, LinearSuffix(unit), "")
     End Function
@@ -79,6 +89,11 @@ Public Class ReportFormat
             Case Else
                 Return FormatNumber(value * 100.0, precision, rounding, sign) & "%"
         End Select
+    End Function
+
+    ''' <summary>A grade by the host's grade settings object (Format, Precision, Rounding, Sign).</summary>
+    Public Shared Function FormatGrade(ByVal value As Double, ByVal settings As Object) As String
+        Return FormatGrade(value, settings.Format.Value, settings.Precision.Value, settings.Rounding.Value, settings.Sign.Value)
     End Function
 
     ''' <summary>An angle given in radians, in the unit and format of the settings.</summary>

@@ -316,41 +316,49 @@ Public Module MAINMOD1
     ''' <summary>Sets the unit texts and factors for the unit system in use.</summary>
     Public Sub UpdateUnit()
         If UnitConvertersManager.IsSI Then
-            MetricPlot = 1
-            SIQFactor = CSng(28.317 / 1000)
-            SIElevFactor = CSng(0.3048)
-            SIPrecipFactor = 25.4
-            SIAcreFactor = CSng(0.40468565)
-            SFPAC = 1
-            UnitFormat = "0.000"
-            UnitFeet = My.Resources.HydroApp_m
-            UnitIn = My.Resources.HydroApp_mm
-            UnitArea = My.Resources.HydroApp_sqm
-            UnitAcre = My.Resources.HydroApp_hectare
-            UnitQ = My.Resources.HydroApp_cms
-            UnitVol = My.Resources.HydroApp_cum
-            UnitVel = My.Resources.HydroApp_m_s
+            SetUnit2Metric()
         Else
-            MetricPlot = 0
-            SIQFactor = 1
-            SIElevFactor = 1
-            SIPrecipFactor = 1
-            SIAcreFactor = 1
-            UnitFormat = "0.00"
-            UnitFeet = My.Resources.HydroApp_ft
-            UnitIn = My.Resources.HydroApp_in
-            UnitArea = My.Resources.HydroApp_sqft
-            UnitAcre = My.Resources.HydroApp_ac
-            UnitQ = My.Resources.HydroApp_cfs
-            UnitVel = My.Resources.HydroApp_ft_s
-            If AcreFeet Then
-                UnitVol = My.Resources.HydroApp_acft
-                SFPAC = 43560
-            Else
-                UnitVol = My.Resources.HydroApp_cuft
-                SFPAC = 1
-            End If
+            SetUnit2English()
         End If
+    End Sub
+    Sub SetUnit2English()
+        MetricPlot = 0
+        SIQFactor = 1
+        SIElevFactor = 1
+        SIPrecipFactor = 1
+        SIAcreFactor = 1
+        UnitFormat = "0.00"
+        UnitFeet = My.Resources.HydroApp_ft
+        UnitIn = My.Resources.HydroApp_in
+        UnitArea = My.Resources.HydroApp_sqft
+        UnitAcre = My.Resources.HydroApp_ac
+        UnitQ = My.Resources.HydroApp_cfs
+        UnitVel = My.Resources.HydroApp_ft_s
+        If AcreFeet Then
+            UnitVol = My.Resources.HydroApp_acft
+            SFPAC = 43560
+        Else
+            UnitVol = My.Resources.HydroApp_cuft
+            SFPAC = 1
+        End If
+    End Sub
+    Sub SetUnit2Metric()
+        MetricPlot = 1
+        ' Standard factors: cubic metres per cubic foot, metres per foot, millimetres per inch,
+        ' hectares per acre.
+        SIQFactor = 0.028317!
+        SIElevFactor = 0.3048!
+        SIPrecipFactor = 25.4!
+        SIAcreFactor = 0.40468565!
+        SFPAC = 1
+        UnitFormat = "0.000"
+        UnitFeet = My.Resources.HydroApp_m
+        UnitIn = My.Resources.HydroApp_mm
+        UnitArea = My.Resources.HydroApp_sqm
+        UnitAcre = My.Resources.HydroApp_hectare
+        UnitQ = My.Resources.HydroApp_cms
+        UnitVol = My.Resources.HydroApp_cum
+        UnitVel = My.Resources.HydroApp_m_s
     End Sub
 
     ''' <summary>Selects the whole text of a box when it gets the focus.</summary>
@@ -509,36 +517,31 @@ Public Module MAINMOD1
         IDFFILN = Express.Module1.IDFFILN
     End Sub
 
+    ''' <summary>The one open IDF editor of its kind, given Hydrographs' IDF settings; closing it takes them back.</summary>
+    Private Function IDFEditor(Of T As {Form, New})(ByRef editor As T) As T
+        If editor Is Nothing OrElse editor.IsDisposed Then
+            editor = New T()
+            AddHandler editor.FormClosed, AddressOf IDFFromExpress
+        End If
+        IDFToExpress()
+        Return editor
+    End Function
+
     Friend ReadOnly Property IDFCOEFF() As Express.IDFCOEFF
         Get
-            If idfCoeffForm Is Nothing OrElse idfCoeffForm.IsDisposed Then
-                idfCoeffForm = New Express.IDFCOEFF()
-                AddHandler idfCoeffForm.FormClosed, AddressOf IDFFromExpress
-            End If
-            IDFToExpress()
-            Return idfCoeffForm
+            Return IDFEditor(idfCoeffForm)
         End Get
     End Property
 
     Friend ReadOnly Property IDFH35() As Express.IDFH35
         Get
-            If idfH35Form Is Nothing OrElse idfH35Form.IsDisposed Then
-                idfH35Form = New Express.IDFH35()
-                AddHandler idfH35Form.FormClosed, AddressOf IDFFromExpress
-            End If
-            IDFToExpress()
-            Return idfH35Form
+            Return IDFEditor(idfH35Form)
         End Get
     End Property
 
     Friend ReadOnly Property IDFWEST() As Express.IDFWEST
         Get
-            If idfWestForm Is Nothing OrElse idfWestForm.IsDisposed Then
-                idfWestForm = New Express.IDFWEST()
-                AddHandler idfWestForm.FormClosed, AddressOf IDFFromExpress
-            End If
-            IDFToExpress()
-            Return idfWestForm
+            Return IDFEditor(idfWestForm)
         End Get
     End Property
 

@@ -57,6 +57,23 @@ namespace Autodesk.Gis.Map.Workflow.ComponentModel
         {
         }
 
+        /// <summary>Gives the activity its name and the localized display name of the given key.</summary>
+        protected void InitializeActivity(string name, string displayNameKey)
+        {
+            CanModifyActivities = true;
+            Name = name;
+            CanModifyActivities = false;
+            DisplayName = LocalizedStrings.GetString(displayNameKey);
+        }
+
+        /// <summary>Adds a required string property, reported with the localized message of the given key.</summary>
+        protected void AddRequiredString(string propertyName, string messageKey)
+        {
+            ActivityValidationItems items = new ActivityValidationItems();
+            items.Items.Add(new ActivityValidationItem(propertyName, typeof(string), LocalizedStrings.GetString(messageKey)));
+            validationInfo.RequiredProperties.Add(items);
+        }
+
         /// <summary>The required properties as they stand now.</summary>
         public ActivityValidationInfo GetValidationInfo()
         {
