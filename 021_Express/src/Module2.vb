@@ -43,6 +43,16 @@ Module Module2
         NValue = If(Wp > 0, CSng((sumPN / Wp) ^ (2.0 / 3.0)), ChNVC(Sc))
     End Sub
 
+    ''' <summary>The depth in (0, full) at which flowAt gives Q, found by halving the range 60 times (flowAt rises with depth).</summary>
+    Friend Function DepthForFlow(ByVal flowAt As Func(Of Single, Single), ByVal Q As Single, ByVal full As Single) As Single
+        Dim lo As Single = 0, hi As Single = full
+        For k As Integer = 1 To 60
+            Dim mid As Single = (lo + hi) / 2
+            If flowAt(mid) < Q Then lo = mid Else hi = mid
+        Next k
+        Return (lo + hi) / 2
+    End Function
+
     ''' <summary>Manning's flow (cfs) at depth Y; the slope ChSLINV is in percent.</summary>
     Friend Function ChannelFlow(ByVal Y As Single) As Single
         Dim a, p, t, n As Single
@@ -82,12 +92,7 @@ Module Module2
                 ErrorCalcStop = True
                 Exit Sub
             End If
-            Dim lo As Single = 0, hi As Single = full
-            For k As Integer = 1 To 60
-                Dim mid As Single = (lo + hi) / 2
-                If ChannelFlow(mid) < Q Then lo = mid Else hi = mid
-            Next k
-            Y = (lo + hi) / 2
+            Y = DepthForFlow(AddressOf ChannelFlow, Q, full)
         End If
         Dim a, p, t, n As Single
         ChannelSection(Y, a, p, t, n)

@@ -89,12 +89,7 @@ Module Module5
                 ErrorCalcStop = True
                 Exit Sub
             End If
-            Dim lo As Single = 0, hi As Single = total
-            For k As Integer = 1 To 60
-                Dim mid As Single = (lo + hi) / 2
-                If WeirFlow(mid, area) < Q Then lo = mid Else hi = mid
-            Next k
-            Y = (lo + hi) / 2
+            Y = DepthForFlow(Function(d) WeirFlow(d, area), Q, total)
             WeirFlow(Y, area)
         End If
         WeirQ(0).EngValue = Q

@@ -119,7 +119,7 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
-    Public Sub SCS_runoff_hydrograph_has_a_peak_and_the_runoff_volume()
+    Public Sub SCS_runoff_hydrograph_and_its_unit_hydrograph_hold_the_runoff_volumes()
         RunInExpress(Sub(m)
                          SCSP(5).EngValue = 5
                          m.TaskBut3.PerformClick()
@@ -131,6 +131,10 @@ Public Class Part021_Calculations
                          ' SCS runoff depth for P = 5 in, CN 80: S = 2.5, Q = (P - 0.2S)^2 / (P + 0.8S) = 3.02 in.
                          Dim runoffCuft As Double = 3.02 / 12 * 100 * 43560
                          Assert.InRange(VOL(Sc).EngValue, 0.95 * runoffCuft, 1.05 * runoffCuft)
+                         ' The unit hydrograph, Tc 30 min in 1-minute steps: peak at (30 + 1) / 1.7, 18 min,
+                         ' and its triangle holds one inch of runoff over the area.
+                         Assert.Equal(18.0F, TPU)
+                         Assert.InRange(QPU * TBU / 2 * 60, 0.99 * 100 * 43560 / 12, 1.01 * 100 * 43560 / 12)
                      End Sub)
     End Sub
 
@@ -150,30 +154,14 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
-    Public Sub Unit_hydrograph_peaks_at_the_lag_time_and_holds_one_inch_of_runoff()
-        RunInExpress(Sub(m)
-                         SCSP(5).EngValue = 5
-                         m.TaskBut3.PerformClick()
-                         m.RadioButton13.Checked = True
-                         Type(m, "", "100", "80", R.MainMenu_User, "30", R.ExpressApp_Type_II, "24", "", "10")
-                         m.RunBut.PerformClick()
-                         ' Tc 30 min in 1-minute steps: peak at (30 + 1) / 1.7, 18 min.
-                         Assert.Equal(18.0F, TPU)
-                         Assert.InRange(QPU * TBU / 2 * 60, 0.99 * 100 * 43560 / 12, 1.01 * 100 * 43560 / 12)
-                     End Sub)
-    End Sub
-
-    <Fact>
     Public Sub Storage_estimate_holds_the_inflow_above_the_target_outflow()
         RunInExpress(Sub(m)
                          IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
                          B10.EngValue = 60 : D10.EngValue = 10 : E10.EngValue = 0.8F
                          m.TaskBut3.PerformClick()
                          m.RadioButton12.Checked = True
-                         Type(m, "", "10", "0.5", R.MainMenu_User, "15", "", "", "", "10", "")
-                         m.RunBut.PerformClick()
-                         Dim peak As Single = QPK(Sc).EngValue
-                         Type(m, "", "", "", "", "", "", "", "", "", CStr(peak / 2))
+                         ' The target is half the rational peak C i A.
+                         Type(m, "", "10", "0.5", R.MainMenu_User, "15", "", "", "", "10", CStr(0.5 * 0.5 * 60 / 25 ^ 0.8 * 10))
                          m.RunBut.PerformClick()
                          ' A triangle of inflow and a target of half its peak: outflow rises to the target
                          ' as inflow falls to it, which leaves half the inflow volume in storage.
