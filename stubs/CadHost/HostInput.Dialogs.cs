@@ -88,7 +88,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
                                 // The host's file dialog: the file name box is the combo box beside "File name:".
                                 var box = form.Controls.OfType<ComboBox>().Where(c => c.GetType() == typeof(ComboBox)).ElementAtOrDefault(1)
                                           ?? throw new InvalidOperationException("no file dialog is open");
-                                box.Text = rest;
+                                box.Text = System.IO.Path.GetFullPath(rest);
                                 var ok = form.Controls.OfType<Button>().First(b => b.Text == "Open" || b.Text == "Save");
                                 ok.PerformClick();
                                 break;
