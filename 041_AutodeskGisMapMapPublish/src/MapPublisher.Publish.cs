@@ -74,6 +74,7 @@ namespace Autodesk.Gis.Map.MapPublish
 					InitialViewData view = new InitialViewData { CenterX = viewArgs.CenterX, CenterY = viewArgs.CenterY, CurrentScale = viewArgs.Scale };
 
 					string drawingSource = folder + Path.GetFileNameWithoutExtension(dwg.FileName) + ".DrawingSource";
+					HashSet<string> sources = new HashSet<string>();
 					XElement map = new XElement("MapDefinition", new XElement("Name", mapName));
 					for (int i = 0; i < dwg.Layers.Count; i++)
 					{
@@ -83,7 +84,9 @@ namespace Autodesk.Gis.Map.MapPublish
 						bool featureLayer = layer.FeatureSourceContent != null;
 						mgpLog.StartLayer(layer.Name, featureLayer);
 						string source = featureLayer ? folder + layer.FeatureSourceName + ".FeatureSource" : drawingSource;
-						if (featureLayer)
+						// Each source is added once, with the first layer that uses it.
+						bool firstUse = sources.Add(source);
+						if (firstUse && featureLayer)
 						{
 							if (Add(configuration, resources, source, layer.FeatureSourceContent, log, mgpLog))
 							{
@@ -93,9 +96,10 @@ namespace Autodesk.Gis.Map.MapPublish
 									data.Add(new KeyValuePair<string, string>(source + "#MG_USER_CREDENTIALS", passwordArgs.Password));
 							}
 						}
-						else if (!resources.Any(r => r.Key == drawingSource))
+						else if (firstUse && Add(configuration, resources, drawingSource, new XElement("DrawingSource", new XElement("SourceName", Path.GetFileName(dwg.FileName))).ToString(), log, mgpLog))
 						{
-							Add(configuration, resources, drawingSource, new XElement("DrawingSource", new XElement("SourceName", Path.GetFileName(dwg.FileName))).ToString(), log, mgpLog);
+							// The drawing itself goes with its source, as the data named by SourceName.
+							data.Add(new KeyValuePair<string, string>(drawingSource + "#" + Path.GetFileName(dwg.FileName), Convert.ToBase64String(File.ReadAllBytes(dwg.FileName))));
 						}
 						string layerId = folder + layer.Name + ".LayerDefinition";
 						string layerXml = new XElement("LayerDefinition", new XElement(featureLayer ? "VectorLayerDefinition" : "DrawingLayerDefinition", new XElement("ResourceId", source))).ToString();

@@ -1,6 +1,6 @@
 // Stand-in for the map host's publish dialogs (Autodesk.Gis.Publish.UI): plain Windows Forms forms for
-// the publish configuration (the active drawing's layers, destination, preview), the destination
-// folder and site logon, the progress of a publish and its result log.
+// the publish configuration (the active drawing's layers and its map's feature layers, destination,
+// preview), the destination folder and site logon, the progress of a publish and its result log.
 using System;
 using System.Collections;
 using System.Drawing;
@@ -38,6 +38,7 @@ namespace Autodesk.Gis.Publish.UI
         private readonly CheckedListBox layers;
         private readonly TextBox folder;
         private readonly CheckBox preview;
+        private readonly System.Collections.Generic.Dictionary<string, OSGeo.MapGuide.MgLayerBase> featureLayers = new System.Collections.Generic.Dictionary<string, OSGeo.MapGuide.MgLayerBase>();
         private PublishConfiguration configuration;
 
         public PublishConfigurationForm()
@@ -80,6 +81,11 @@ namespace Autodesk.Gis.Publish.UI
             var db = Application.DocumentManager.MdiActiveDocument.Database;
             foreach (ObjectId id in (LayerTable)db.LayerTableId.GetObject(OpenMode.ForRead))
                 layers.Items.Add(((LayerTableRecord)id.GetObject(OpenMode.ForRead)).Name, true);
+            foreach (var layer in Autodesk.Gis.Map.Platform.AcMapMap.GetCurrentMap().GetLayers().Where(l => l.FeatureSourceId.Length > 0))
+            {
+                featureLayers[layer.Name] = layer;
+                layers.Items.Add(layer.Name, true);
+            }
         }
 
         private void SelectDestination()
@@ -106,10 +112,17 @@ namespace Autodesk.Gis.Publish.UI
                 var dwg = new DWGConfiguration { FileName = name };
                 Autodesk.Gis.Map.Platform.AcMapMap.GetCurrentMap();
                 foreach (var map in Autodesk.Gis.Map.Platform.AcMapMap.Maps) dwg.MapNames.Add(map.Name);
-                foreach (string layer in layers.CheckedItems) dwg.Layers.Add(new LayerConfiguration { Name = layer });
+                foreach (string layer in layers.CheckedItems) dwg.Layers.Add(featureLayers.TryGetValue(layer, out var f) ? FeatureLayer(f) : new LayerConfiguration { Name = layer });
                 config.DWGConfigurationCollection.Add(dwg);
             }
             PublishButtonClicked?.Invoke(this, EventArgs.Empty);
+        }
+
+        /// <summary>A feature layer of the map: its features are read through its feature source.</summary>
+        private static LayerConfiguration FeatureLayer(OSGeo.MapGuide.MgLayerBase layer)
+        {
+            var source = new OSGeo.MapGuide.MgResourceIdentifier(layer.FeatureSourceId);
+            return new LayerConfiguration { Name = layer.Name, FeatureSourceName = source.GetName(), FeatureSourceContent = Autodesk.Gis.Map.Platform.Utils.Util.ResourceService.GetResourceContent(source).ToString() };
         }
     }
 

@@ -1,5 +1,6 @@
 // Stand-in for the map server's site connection (Autodesk.MapGuide.Studio.Site): a plain in-process
-// server. A connection logs on to a site named by its address; the resources put to a site are kept
+// server. A connection logs on to a site named by its address with an account that Sites.Create set
+// up, and a wrong user or password is refused as the site does; the resources put to a site are kept
 // in memory for the process, and a put of several resources reports its progress after each one.
 using System;
 using System.Collections.Generic;
@@ -15,6 +16,35 @@ namespace Autodesk.MapGuide.Studio.Site
     {
         public ProgressEventArgs(int estimatedPercentComplete) { EstimatedPercentComplete = estimatedPercentComplete; }
         public int EstimatedPercentComplete { get; }
+    }
+
+    /// <summary>Stand-in: the sites that answer, with the accounts allowed onto each.</summary>
+    public static class Sites
+    {
+        // site address -> user -> password
+        private static readonly Dictionary<string, Dictionary<string, string>> accounts = new Dictionary<string, Dictionary<string, string>>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>Sets up the site (if new) and gives the user an account on it.</summary>
+        public static void Create(string siteUrl, string userName, string password)
+        {
+            lock (accounts)
+            {
+                Dictionary<string, string> users;
+                if (!accounts.TryGetValue(siteUrl.TrimEnd('/'), out users)) accounts[siteUrl.TrimEnd('/')] = users = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+                users[userName] = password ?? "";
+            }
+        }
+
+        internal static void Login(string siteUrl, string userName, string password)
+        {
+            lock (accounts)
+            {
+                Dictionary<string, string> users;
+                string expected;
+                if (!accounts.TryGetValue(siteUrl, out users)) throw new System.Net.WebException("The site " + siteUrl + " does not answer.", System.Net.WebExceptionStatus.NameResolutionFailure);
+                if (!users.TryGetValue(userName, out expected) || expected != (password ?? "")) throw new UnauthorizedAccessException("Authentication failed for user '" + userName + "'.");
+            }
+        }
     }
 
     /// <summary>A resource of the site, named by its full id (Library://Folder/Name.Type).</summary>
@@ -49,6 +79,7 @@ namespace Autodesk.MapGuide.Studio.Site
             if (string.IsNullOrEmpty(userName)) throw new UnauthorizedAccessException("No user name.");
             SiteUrl = siteUrl.TrimEnd('/');
             UserName = userName;
+            Sites.Login(SiteUrl, userName, password);
             lock (sites)
             {
                 if (!sites.ContainsKey(SiteUrl)) { sites[SiteUrl] = new Dictionary<string, string>(); siteData[SiteUrl] = new Dictionary<string, string>(); }

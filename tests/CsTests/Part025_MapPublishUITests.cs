@@ -1,9 +1,16 @@
+using System;
 using System.Collections.Generic;
+using System.IO;
+using System.Linq;
 using System.Windows.Forms;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.Gis.Map.Platform;
+using Autodesk.Gis.Map.Platform.Utils;
 using Autodesk.Gis.Map.MapPublish;
 using Autodesk.Gis.Map.MapPublish.UI;
 using Autodesk.Gis.Publish;
 using Autodesk.MapGuide.Studio.Site;
+using OSGeo.MapGuide;
 using Xunit;
 
 namespace CsTests
@@ -21,28 +28,60 @@ namespace CsTests
         }
 
         [Fact]
-        public void Publish_DropsBmsFeatureSources_AndLogsIt()
+        public void MapPublish_RefusesWrongSitePassword_ThenPublishesTheMapsFeatureLayers()
         {
-            MapPublishUI.RegisterPublisherEvents();
-            var site = new Connection("http://part025.test/site", "admin", "pw");
-            var config = new PublishConfiguration { Connection = site, DestinationFolder = "Library://Bms/" };
-            var dwg = new DWGConfiguration { FileName = "/tmp/parcels.dwg" };
-            dwg.MapNames.Add("Parcels");
-            dwg.Layers.Add(new LayerConfiguration { Name = "Pipes", FeatureSourceName = "Pipes", FeatureSourceContent = "<FeatureSource><Provider>Autodesk.BMS</Provider></FeatureSource>" });
-            dwg.Layers.Add(new LayerConfiguration { Name = "Roads", FeatureSourceName = "Roads", FeatureSourceContent = "<FeatureSource><Provider>OSGeo.SDF</Provider></FeatureSource>" });
-            config.DWGConfigurationCollection.Add(dwg);
-            PublishLog log = null;
-            System.EventHandler<PublishCompleteEventArgs> complete = (s, e) => log = e.Log;
-            MapPublisher.Instance.PublishComplete += complete;
-            try { MapPublisher.Instance.AsyncPublish(config); }
-            finally { MapPublisher.Instance.PublishComplete -= complete; }
+            Sites.Create("http://part025.test/site", "admin", "pw");
+            var doc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Add("");
+            doc.Name = Path.Combine(Path.GetTempPath(), "part025.dwg");
+            doc.Database.SaveAs(doc.Name, DwgVersion.Current);
+            var previous = AcMapMap.GetCurrentMap();
+            var map = new AcMapMap("Part025");
+            AcMapMap.SetCurrentMap(map);
+            foreach (var source in new[] { "Pipes|Autodesk.BMS", "Roads|OSGeo.SDF" })
+            {
+                var parts = source.Split('|');
+                var id = "Library://Data/" + parts[0] + ".FeatureSource";
+                Util.ResourceService.SetResource(new MgResourceIdentifier(id), new MgByteReader("<FeatureSource><Provider>" + parts[1] + "</Provider></FeatureSource>", "text/xml"), null);
+                map.AddLayer(new AcMapLayer(new MgResourceIdentifier("Library://Data/" + parts[0] + ".LayerDefinition"), Util.ResourceService) { Name = parts[0], FeatureSourceId = id });
+            }
+            string refused = null, log = null;
+            var steps = new Queue<Action<Form>>(new Action<Form>[]
+            {
+                f => f.BeginInvoke((Action)(() => Find<Button>(f, "Publish").PerformClick())),
+                f =>
+                {
+                    f.Controls["site"].Text = "http://part025.test/site"; f.Controls["user"].Text = "admin";
+                    f.Controls["password"].Text = "wrong"; f.Controls["folder"].Text = "Library://P025/";
+                    Find<Button>(f, "OK").PerformClick();
+                    refused = f.Visible ? f.Controls["message"].Text : null;
+                    f.Controls["password"].Text = "pw";
+                    f.BeginInvoke((Action)(() => Find<Button>(f, "OK").PerformClick()));
+                },
+                f => { log = f.Controls["log"].Text; f.Close(); },
+                f => f.Close(),
+            });
+            var types = new Queue<Type>(new[] { typeof(Autodesk.Gis.Publish.UI.PublishConfigurationForm), typeof(Autodesk.Gis.Publish.UI.SelectDestinationFolderForm), typeof(Autodesk.Gis.Publish.UI.ResultInfoDialog), typeof(Autodesk.Gis.Publish.UI.PublishConfigurationForm) });
+            var timer = new Timer { Interval = 50 };
+            timer.Tick += (s, e) =>
+            {
+                var top = System.Windows.Forms.Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal);
+                if (top != null && types.Count > 0 && top.GetType() == types.Peek()) { types.Dequeue(); steps.Dequeue()(top); }
+            };
+            Autodesk.AutoCAD.ApplicationServices.HostInput.Use(new StringReader("fs-secret\n"));
+            timer.Start();
+            try { new MapPublishUI().MapPublish(); }
+            finally { timer.Dispose(); Autodesk.AutoCAD.ApplicationServices.HostInput.Use(null); AcMapMap.SetCurrentMap(previous); }
 
-            Assert.False(site.NewResourceInfo("Library://Bms/Pipes.FeatureSource").Exists);
-            Assert.True(site.NewResourceInfo("Library://Bms/Roads.FeatureSource").Exists);
-            Assert.True(site.NewResourceInfo("Library://Bms/Pipes.LayerDefinition").Exists);
-            Assert.Contains("Feature source Library://Bms/Pipes.FeatureSource is not published", log.Text);
-            Assert.Equal(new[] { "Library://Bms/Parcels.WebLayout" }, log.WebLayoutList);
+            Assert.Equal("Authentication failed for user 'admin'.", refused);
+            var site = new Connection("http://part025.test/site", "admin", "pw");
+            Assert.False(site.NewResourceInfo("Library://P025/Pipes.FeatureSource").Exists);
+            Assert.Contains("Feature source Library://P025/Pipes.FeatureSource is not published", log);
+            Assert.True(site.NewResourceInfo("Library://P025/Roads.LayerDefinition").Exists);
+            Assert.Equal("fs-secret", site.GetResourceData("Library://P025/Roads.FeatureSource", "MG_USER_CREDENTIALS"));
+            Assert.True(site.NewResourceInfo("Library://P025/part025.DrawingSource").Exists);
         }
+
+        private static T Find<T>(Form form, string text) where T : Control => form.Controls.OfType<T>().First(c => c.Text == text);
 
         [Fact]
         public void ResultDialog_SummarizesTheLog()

@@ -1,6 +1,9 @@
 using System;
+using System.IO;
 using System.Xml;
 using Autodesk.Gis.Map.MapPublish;
+using Autodesk.Gis.Publish;
+using Autodesk.MapGuide.Studio.Site;
 using Xunit;
 
 namespace CsTests
@@ -65,6 +68,30 @@ namespace CsTests
             Assert.Equal("The resource path is not valid.", CancelText(new MgInvalidResourceNameException()));
             Assert.Equal("Failed to publish.", CancelText(new InvalidOperationException()));
             Assert.Equal("Permission denied.", new MapPublishException("ErrorMessage.PermissionDenied").LocalMessage());
+        }
+
+        [Fact]
+        public void Publish_SendsTheDrawingWithItsSource_AndRepublishWarnsOncePerExistingResource()
+        {
+            Sites.Create("http://part041.test/site", "admin", "pw");
+            var site = new Connection("http://part041.test/site", "admin", "pw");
+            string file = Path.Combine(Path.GetTempPath(), "part041.dwg");
+            File.WriteAllBytes(file, new byte[] { 1, 2, 3, 200 });
+            var dwg = new DWGConfiguration { FileName = file };
+            foreach (var name in new[] { "Roads", "Rivers", "Lakes" })
+                dwg.Layers.Add(new LayerConfiguration { Name = name });
+            foreach (var name in new[] { "Pipes", "Valves" })
+                dwg.Layers.Add(new LayerConfiguration { Name = name, FeatureSourceName = "Network", FeatureSourceContent = "<FeatureSource><Provider>OSGeo.SDF</Provider></FeatureSource>" });
+            var config = new PublishConfiguration { Connection = site, DestinationFolder = "Library://P041/" };
+            config.DWGConfigurationCollection.Add(dwg);
+
+            MapPublisher.Instance.AsyncPublish(config);
+            Assert.Equal(0, MapPublisher.Instance.Log.Warnings);
+            Assert.Equal(new byte[] { 1, 2, 3, 200 }, Convert.FromBase64String(site.GetResourceData("Library://P041/part041.DrawingSource", "part041.dwg")));
+
+            MapPublisher.Instance.AsyncPublish(config);
+            // the drawing source, the feature source, five layers, the map and its web layout
+            Assert.Equal(9, MapPublisher.Instance.Log.Warnings);
         }
 
         private static string CancelText(Exception e)

@@ -1001,7 +1001,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Commands
             }
 
             var list = commandLine.Split(',');
-            // Exactly three comma-separated tokens are needed: layout name, block name and element
+            // Exactly three comma-separated tokens are needed: source drawing, block name and element
             // type name. Any other count aborts without a waypoint.
             if (list.Length != 3)
             {
