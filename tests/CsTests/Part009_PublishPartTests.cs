@@ -1,6 +1,9 @@
 using System;
+using System.Drawing;
+using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
+using Autodesk.AutoCAD.ApplicationServices;
 using ICSharpCode.SharpZipLib.Zip;
 using WelreRio;
 using Xunit;
@@ -24,6 +27,32 @@ namespace CsTests
             using (var zip = new ZipFile(target))
             {
                 Assert.Equal(new[] { guid + ".png", guid + ".xml" }, zip.Cast<ZipEntry>().Select(e => e.Name).OrderBy(n => n));
+            }
+        }
+
+        [Fact]
+        public void CreateContentFile_PacksThePartXmlAndItsThumbnail()
+        {
+            string folder = PublishPartUtils.CreateTempFolder(Guid.Empty);
+            string capture = Path.Combine(Path.GetTempPath(), "part009_" + Path.GetRandomFileName() + ".png");
+            using (var bitmap = new Bitmap(400, 100)) bitmap.Save(capture, ImageFormat.Png);
+            string target = Path.Combine(Path.GetTempPath(), "part009_" + Path.GetRandomFileName() + ".content");
+            var part = new PartInformation { Description = "Tee" };
+            HostInput.Use(new StringReader(target + "\n"));
+            try
+            {
+                new PublishPart(folder).CreateContentFile(part, new PartConnection[0], capture);
+            }
+            finally
+            {
+                HostInput.Use(null);
+            }
+
+            using (var zip = new ZipFile(target))
+            {
+                Assert.Contains("Value=\"Tee\"", new StreamReader(zip.GetInputStream(zip.GetEntry(part.PartGuid + ".xml"))).ReadToEnd());
+                using (var thumbnail = Image.FromStream(zip.GetInputStream(zip.GetEntry(part.PartGuid + ".png"))))
+                    Assert.Equal(new Size(200, 50), thumbnail.Size);
             }
         }
     }

@@ -1,3 +1,5 @@
+extern alias Activities;
+
 using System;
 using System.Data;
 using Autodesk.Gis.Map.Workflow.Activities;
@@ -27,6 +29,12 @@ namespace CsTests
             Assert.Equal(7, table.Rows[0]["Id"]);
             Assert.Equal("Smith", table.Rows[0]["Owner"]);
             Assert.Equal(DBNull.Value, table.Rows[1]["Owner"]);
+        }
+
+        [Fact]
+        public void ShowAttributes_FeatureClassNotSetMessageIsThere()
+        {
+            Assert.Equal("The feature class is not set.", Activities::Autodesk.Gis.Map.Workflow.Resource.LocalizedStrings.GetString("FeatureClassPropertyNotSet"));
         }
     }
 }

@@ -45,10 +45,10 @@ namespace WelreRio
                 return;
 
             //PNG file path
-            string sPngFilePath = m_sContentFolder + "\\" + partInfo.PartGuid.ToString() + ".png";
+            string sPngFilePath = Path.Combine(m_sContentFolder, partInfo.PartGuid.ToString() + ".png");
 
             //XML file path
-            string sXmlFilePath = m_sContentFolder + "\\" + partInfo.PartGuid.ToString() + ".xml";
+            string sXmlFilePath = Path.Combine(m_sContentFolder, partInfo.PartGuid.ToString() + ".xml");
 
             // Both files are named after PartGuid, so the XML and PNG of one part share a base
             // name inside the content folder.

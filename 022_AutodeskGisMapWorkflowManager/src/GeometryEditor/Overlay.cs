@@ -2,16 +2,16 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
-using System.Globalization;
 using System.IO;
 using System.Linq;
-using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using System.Workflow.ComponentModel;
 using Autodesk.Gis.Map.Platform;
 using Autodesk.Gis.Map.Platform.Utils;
 using Autodesk.Gis.Map.Workflow.ComponentModel;
 using Autodesk.Gis.Map.Workflow.Resource;
+using NetTopologySuite.Geometries;
+using NetTopologySuite.IO;
 using OSGeo.MapGuide;
 using AcadApp = Autodesk.AutoCAD.ApplicationServices.Core.Application;
 
@@ -27,11 +27,10 @@ namespace Autodesk.Gis.Map.Workflow.Activities.GeometryEditor
 
     /// <summary>
     /// Overlays the features of an input layer with those of an overlay layer of the current map and
-    /// writes the result to an SDF file: one feature per overlapping input/overlay pair with the
-    /// attributes of both (Intersect); Identity also keeps the input features that overlap nothing,
-    /// Union also the overlay features that overlap nothing, Erase keeps only the input features that
-    /// overlap nothing. Features overlap when their extents do; each result keeps the geometry of its
-    /// input feature (or of its overlay feature when it has none).
+    /// writes the result to an SDF file: the intersection of each input/overlay pair that meets, with
+    /// the attributes of both (Intersect); Identity also keeps the parts of the input features outside
+    /// the overlay layer, Union also the parts of the overlay features outside the input layer, Erase
+    /// keeps only the parts of the input features outside the overlay layer.
     /// </summary>
     [Description("Overlays two layers")]
     [ToolboxItem(typeof(ActivityToolboxItemForOverlay))]
@@ -155,20 +154,8 @@ namespace Autodesk.Gis.Map.Workflow.Activities.GeometryEditor
             Util.FeatureService.ApplySchema(outputId, schema);
 
             MgBatchPropertyCollection rows = new MgBatchPropertyCollection();
-            foreach (Feature i in inputs)
-            {
-                List<Feature> hits = overlays.Where(o => i.Overlaps(o)).ToList();
-                if (OverlayType == OverlayType.Erase)
-                {
-                    if (hits.Count == 0) rows.Add(Row(i, null));
-                    continue;
-                }
-                foreach (Feature o in hits) rows.Add(Row(i, o));
-                if (hits.Count == 0 && OverlayType != OverlayType.Intersect) rows.Add(Row(i, null));
-            }
-            if (OverlayType == OverlayType.Union)
-                foreach (Feature o in overlays.Where(o => !inputs.Any(i => i.Overlaps(o))))
-                    rows.Add(Row(null, o));
+            foreach (Feature f in Feature.Overlay(inputs, overlays, OverlayType))
+                rows.Add(Row(f));
             if (rows.Count > 0)
             {
                 MgFeatureCommandCollection commands = new MgFeatureCommandCollection();
@@ -184,15 +171,12 @@ namespace Autodesk.Gis.Map.Workflow.Activities.GeometryEditor
             return layer.GetClassDefinition().GetProperties().OfType<MgDataPropertyDefinition>().Select(p => layer.Name + "_" + p.Name);
         }
 
-        private static MgPropertyCollection Row(Feature input, Feature overlay)
+        private static MgPropertyCollection Row(Feature feature)
         {
             MgPropertyCollection row = new MgPropertyCollection();
-            foreach (Feature f in new[] { input, overlay })
-                if (f != null)
-                    foreach (KeyValuePair<string, string> a in f.Attributes)
-                        row.Add(new MgStringProperty(a.Key, a.Value));
-            Feature shape = input ?? overlay;
-            row.Add(new MgGeometryProperty("Geometry", new MgByteReader(shape.Geometry, "text/plain")));
+            foreach (KeyValuePair<string, string> a in feature.Attributes)
+                row.Add(new MgStringProperty(a.Key, a.Value));
+            row.Add(new MgGeometryProperty("Geometry", new MgByteReader(feature.Geometry, "text/plain")));
             return row;
         }
 
@@ -217,38 +201,64 @@ namespace Autodesk.Gis.Map.Workflow.Activities.GeometryEditor
             reader.Close();
             return features;
         }
+    }
 
-        internal class Feature
+    /// <summary>A feature of an overlay: its attributes (named layer_property) and its geometry as well-known text.</summary>
+    internal class Feature
+    {
+        public readonly Dictionary<string, string> Attributes = new Dictionary<string, string>();
+        private string geometry = "";
+        private Geometry shape = GeometryCollection.Empty;
+
+        public Feature() { }
+
+        private Feature(Geometry shape, params Feature[] sources)
         {
-            public readonly Dictionary<string, string> Attributes = new Dictionary<string, string>();
-            private string geometry = "";
-            private double[] extent;
+            foreach (Feature f in sources)
+                foreach (KeyValuePair<string, string> a in f.Attributes) Attributes[a.Key] = a.Value;
+            Geometry = shape.AsText();
+        }
 
-            public string Geometry
-            {
-                get { return geometry; }
-                set { geometry = value ?? ""; extent = Extent(geometry); }
-            }
+        public string Geometry
+        {
+            get { return geometry; }
+            set { geometry = value ?? ""; shape = geometry == "" ? GeometryCollection.Empty : new WKTReader().Read(geometry); }
+        }
 
-            public bool Overlaps(Feature other)
-            {
-                return extent != null && other.extent != null &&
-                    extent[0] <= other.extent[2] && other.extent[0] <= extent[2] &&
-                    extent[1] <= other.extent[3] && other.extent[1] <= extent[3];
-            }
+        /// <summary>
+        /// The features an overlay of the given type gives: the intersection of each input/overlay pair
+        /// that meets, with the attributes of both (not for Erase); Identity and Erase add each input's part
+        /// outside every overlay feature, Union also each overlay feature's part outside every input.
+        /// </summary>
+        internal static List<Feature> Overlay(List<Feature> inputs, List<Feature> overlays, OverlayType type)
+        {
+            List<Feature> result = new List<Feature>();
+            if (type != OverlayType.Erase)
+                foreach (Feature i in inputs)
+                    foreach (Feature o in overlays)
+                    {
+                        Geometry shared = i.shape.Intersection(o.shape);
+                        if (Meets(shared, (Dimension)Math.Min((int)i.shape.Dimension, (int)o.shape.Dimension))) result.Add(new Feature(shared, i, o));
+                    }
+            if (type != OverlayType.Intersect) result.AddRange(Outside(inputs, overlays));
+            if (type == OverlayType.Union) result.AddRange(Outside(overlays, inputs));
+            return result;
+        }
 
-            /// <summary>The extent (min x, min y, max x, max y) of a well-known-text geometry; null when it has no points.</summary>
-            internal static double[] Extent(string wkt)
+        /// <summary>Each feature's part outside all the others, where it is left.</summary>
+        private static IEnumerable<Feature> Outside(List<Feature> features, List<Feature> others)
+        {
+            foreach (Feature f in features)
             {
-                double[] e = null;
-                foreach (Match m in Regex.Matches(wkt, @"(-?[\d.]+(?:[eE][-+]?\d+)?)\s+(-?[\d.]+(?:[eE][-+]?\d+)?)"))
-                {
-                    double x = double.Parse(m.Groups[1].Value, CultureInfo.InvariantCulture), y = double.Parse(m.Groups[2].Value, CultureInfo.InvariantCulture);
-                    if (e == null) e = new[] { x, y, x, y };
-                    else { e[0] = Math.Min(e[0], x); e[1] = Math.Min(e[1], y); e[2] = Math.Max(e[2], x); e[3] = Math.Max(e[3], y); }
-                }
-                return e;
+                Geometry rest = others.Aggregate(f.shape, (g, o) => g.Difference(o.shape));
+                if (Meets(rest, f.shape.Dimension)) yield return new Feature(rest, f);
             }
+        }
+
+        /// <summary>True where a result is not empty and has the dimension of its sources (polygons that only touch give a line: they don't meet).</summary>
+        private static bool Meets(Geometry result, Dimension dimension)
+        {
+            return !result.IsEmpty && result.Dimension == dimension;
         }
     }
 
