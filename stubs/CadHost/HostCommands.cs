@@ -10,7 +10,7 @@ using CoreApp = Autodesk.AutoCAD.ApplicationServices.Core.Application;
 
 namespace CadHost
 {
-    internal static class HostCommands
+    internal static partial class HostCommands
     {
         /// <summary>Runs the host command of that name; false when there is none.</summary>
         internal static bool TryRun(string name)
@@ -20,6 +20,8 @@ namespace CadHost
                 case "TILEMODE": TileMode(); return true;
                 case "MVIEW": MakeViewport(); return true;
                 case "-INSERT": Insert(); return true;
+                case "SELECT": Select(); return true;
+                case "RIBBONRULE": RibbonRule(); return true;
             }
             return false;
         }

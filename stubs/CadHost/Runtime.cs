@@ -119,8 +119,10 @@ namespace Autodesk.AutoCAD.Runtime
                 }
             }
         }
-        public static RXClass GetClass(Type type) => new RXClass { Type = type };
-        public bool IsDerivedFrom(RXClass other) => other != null && other.Type.IsAssignableFrom(Type);
+        private static readonly System.Collections.Concurrent.ConcurrentDictionary<Type, RXClass> classes = new System.Collections.Concurrent.ConcurrentDictionary<Type, RXClass>();
+        /// <summary>The one run-time class of a type (of no type: a class that derives from none).</summary>
+        public static RXClass GetClass(Type type) => type == null ? new RXClass() : classes.GetOrAdd(type, t => new RXClass { Type = t });
+        public bool IsDerivedFrom(RXClass other) => other?.Type != null && Type != null && other.Type.IsAssignableFrom(Type);
         public override bool Equals(object obj) => obj is RXClass c && c.Type == Type;
         public override int GetHashCode() => Type.GetHashCode();
         public static bool operator ==(RXClass a, RXClass b) => ReferenceEquals(a, null) ? ReferenceEquals(b, null) : a.Equals(b);

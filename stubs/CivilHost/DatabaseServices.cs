@@ -1,6 +1,7 @@
 // Stand-in for the civil host's objects (Autodesk.Civil.DatabaseServices): the civil base classes,
 // sites, alignments and their entities. They hold what the parts put in; an alignment made from a
-// polyline keeps the polyline's straight segments as tangents and measures stations along them.
+// polyline keeps the polyline's straight segments as tangents (with arcs between them where the
+// host's curve radius is set) and measures stations along them.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -155,15 +156,15 @@ namespace Autodesk.Civil.DatabaseServices
             var points = new List<Point2d>();
             if (source is Polyline pl) { for (int i = 0; i < pl.NumberOfVertices; i++) points.Add(pl.GetPoint2dAt(i)); if (pl.Closed && points.Count > 0) points.Add(points[0]); }
             else { points.Add(source.StartPoint.Convert2d()); points.Add(source.EndPoint.Convert2d()); }
-            return Create(document, alignmentName, siteId, layerName, styleName, labelSetName, points, plineOptions.EraseExistingEntities ? source : null);
+            return Create(document, alignmentName, siteId, layerName, styleName, labelSetName, points, plineOptions.EraseExistingEntities ? source : null, plineOptions.AddCurvesBetweenTangents ? document.CurveRadiusBetweenTangents : 0);
         }
 
-        internal static ObjectId Create(CivilDocument document, string alignmentName, ObjectId siteId, string layerName, string styleName, string labelSetName, IList<Point2d> points, AcDBObject eraseSource)
+        internal static ObjectId Create(CivilDocument document, string alignmentName, ObjectId siteId, string layerName, string styleName, string labelSetName, IList<Point2d> points, AcDBObject eraseSource, double curveRadius = 0)
         {
             if (document.GetAlignmentIds().Cast<ObjectId>().Any(i => { var a = (Alignment)i.GetObject(OpenMode.ForRead); return a.Name == alignmentName && a.SiteId == siteId; }))
                 throw new ArgumentException("An alignment named " + alignmentName + " exists already.");
             var al = new Alignment { Name = alignmentName, SiteId = siteId, Layer = string.IsNullOrEmpty(layerName) ? "0" : layerName, StyleName = styleName ?? "Standard", LabelSetName = labelSetName };
-            al.SetTangents(points);
+            if (curveRadius > 0) al.SetTangentsWithCurves(points, curveRadius); else al.SetTangents(points);
             var id = AddToDrawing(document.Database, al, true);
             eraseSource?.Erase();
             return id;
@@ -179,6 +180,7 @@ namespace Autodesk.Civil.DatabaseServices
                 var p = e.StartPoint; e.StartPoint = e.EndPoint; e.EndPoint = p;
                 int b = e.EntityBefore; e.EntityBefore = e.EntityAfter; e.EntityAfter = b;
                 (e as AlignmentLine)?.ResetPiece();
+                (e as AlignmentArc)?.ReversePiece();
             }
             int f = Entities.FirstEntity; Entities.FirstEntity = Entities.LastEntity; Entities.LastEntity = f;
             Restation();

@@ -153,6 +153,9 @@ namespace Autodesk.Civil.Runtime
             var asm = ruleAssembly.EndsWith(".dll", StringComparison.OrdinalIgnoreCase) ? Assembly.LoadFrom(ruleAssembly) : Assembly.Load(ruleAssembly);
             var type = asm.GetType(ruleTypeName, false, true) ?? throw new ArgumentException("No rule class " + ruleTypeName);
             var rule = Activator.CreateInstance(type, true);
+            // The messages of the part's earlier runs go: a run reports what it finds now.
+            var partId = state.CurrentStructureId.IsNull ? state.CurrentPipeId : state.CurrentStructureId;
+            if (!partId.IsNull) ((Autodesk.Civil.DatabaseServices.Part)partId.GetObject(OpenMode.ForWrite)).RuleMessages.Clear();
             PipeNetworkState.Current = state;
             try { type.GetMethod(apply ? "ApplyRule" : "ValidateRule", BindingFlags.Public | BindingFlags.Instance).Invoke(rule, null); }
             catch (TargetInvocationException e) { throw e.InnerException; }

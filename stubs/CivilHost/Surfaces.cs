@@ -47,10 +47,11 @@ namespace Autodesk.Civil.DatabaseServices
         public double EndingStation => PVIs.Count == 0 ? 0 : PVIs[PVIs.Count - 1].Station;
         public string LabelSetName { get; set; }
 
-        /// <summary>Elevation at a station, straight between the PVIs.</summary>
+        /// <summary>Elevation at a station, straight between the PVIs but on their vertical curves.</summary>
         public double ElevationAt(double station)
         {
             if (PVIs.Count == 0 || station < StartingStation - 1e-9 || station > EndingStation + 1e-9) throw new PointNotOnEntityException();
+            if (CurveElevationAt(station, out var onCurve)) return onCurve;
             for (int i = 0; i + 1 < PVIs.Count; i++)
                 if (station <= PVIs[i + 1].Station)
                 {

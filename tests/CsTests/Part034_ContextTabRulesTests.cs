@@ -55,6 +55,19 @@ public class Part034_ContextTabRulesTests
         // Without derived classes: the class itself must be named.
         Assert.False(ContextTabRuleForwarder.ContainsOnlyWithoutDerivedClass(Select(pipe), part));
         Assert.True(ContextTabRuleForwarder.ContainsOnlyWithoutDerivedClass(Select(pipe), typeof(Pipe).AssemblyQualifiedName));
+        // A name that doesn't resolve matches nothing.
+        Assert.False(ContextTabRuleForwarder.ContainsOnlyWithDerivedClass(Select(pipe), typeof(Part).FullName));
+    }
+
+    [Fact]
+    public void MoreThanOneTypeRuleComparesTheSelectedClasses()
+    {
+        var pipe = Add(new Pipe());
+        var other = Add(new Pipe());
+        var structure = Add(new Autodesk.Civil.DatabaseServices.Structure());
+        Assert.False(ContextTabRuleForwarder.HasMoreThanOneTypes(Select(pipe)));
+        Assert.False(ContextTabRuleForwarder.HasMoreThanOneTypes(Select(pipe, other)));
+        Assert.True(ContextTabRuleForwarder.HasMoreThanOneTypes(Select(pipe, structure)));
     }
 
     [Fact]
