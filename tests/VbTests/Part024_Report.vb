@@ -111,23 +111,70 @@ Public Class Part024_Report
         Assert.Equal({"0+00.00 0+00.00 -10.000'", "0+50.00 0+50.00 -10.000'", "1+00.00 1+00.00 -10.000'"}, offsets)
     End Sub
 
-    ''' <summary>A sample line across an east-running alignment on a plane rising 10% to the north.</summary>
+    ''' <summary>
+    ''' A corridor made by the host's CORRIDOR command over a V-channel surface (bottom 15 right of the
+    ''' baseline at 97, sides rising 25%): profile 100 to 102 over 200, 5 wide lanes at -2%, daylight
+    ''' 2:1 in cut and fill. At station 50 the crown is at 100.5 and the lane edges at 100.4; on the left
+    ''' the ground (102 at the edge) is above, the cut 100.4 + d/2 = 102 + d/4 meets it 6.4 out; on the
+    ''' right it is below (99.5), the fill 100.4 - d/2 = 99.5 - d/4 meets it 3.6 out.
+    ''' </summary>
     <Fact>
-    Public Sub SlopeStakeReportGivesSectionPointsAndCatchPoints()
-        Dim a As Alignment = NewAlignment(0, 0, 100, 0)
-        Dim db As Database = a.Database
-        Dim sid As ObjectId = TinSurface.Create(db, "Plane " & Guid.NewGuid().ToString("N"))
-        Dim s As TinSurface = CType(sid.GetObject(OpenMode.ForWrite), TinSurface)
-        s.AddTriangle(New Point3d(-10, -50, 95), New Point3d(110, -50, 95), New Point3d(110, 50, 105))
-        s.AddTriangle(New Point3d(-10, -50, 95), New Point3d(110, 50, 105), New Point3d(-10, 50, 105))
-        Dim gid As ObjectId = SampleLineGroup.Create("Group", a.ObjectId)
-        SampleLine.Create("SL 50", gid, New Point2dCollection From {New Point2d(50, 20), New Point2d(50, -20)})
-        CorridorSlopeStake_ExtractData.ExtractData(gid, sid, 0, 100)
+    Public Sub SlopeStakeReportGivesCorridorPointsAndCatchPoints()
+        Dim a As Alignment = NewAlignment(0, 0, 200, 0)
+        Dim p As AeccProfile = NewProfile(a, {0, 100, 0}, {200, 102, 0})
+        Dim surface As String = "V " & Guid.NewGuid().ToString("N"), corridor As String = "Road " & Guid.NewGuid().ToString("N")
+        Dim s As TinSurface = CType(TinSurface.Create(a.Database, surface).GetObject(OpenMode.ForWrite), TinSurface)
+        For Each y As Double() In {New Double() {-15, 40, 110.75}, New Double() {-15, -50, 105.75}}
+            s.AddTriangle(New Point3d(-10, y(0), 97), New Point3d(210, y(0), 97), New Point3d(210, y(1), y(2)))
+            s.AddTriangle(New Point3d(-10, y(0), 97), New Point3d(210, y(1), y(2)), New Point3d(-10, y(1), y(2)))
+        Next
+        SampleLine.Create("SL 50", SampleLineGroup.Create("Group", a.ObjectId), New Point2dCollection From {New Point2d(50, 30), New Point2d(50, -30)})
+        HostInput.Use(New StringReader(String.Join(vbLf, {corridor, a.Handle.ToString(), p.Name, surface, "Crown", "Lane", "Both", "5", "-2", "ETW", "Top",
+                                                          "Daylight", "Both", "2", "2", "Daylight", "Daylight", ""}) & vbLf))
+        Autodesk.Civil.Runtime.HostCommands.CorridorCommand()
+        Dim b As CBaseline = CorridorSlopeStake_ExtractData.GetCorridors().Single(Function(c) c.mObject.Name = corridor).mBaselines.Values.Single()
+        CorridorSlopeStake_ExtractData.ExtractData(b, b.mSampleLineGroups("Group"), ReportApplication.AeccXDatabase.Surfaces.Item(surface), 0, 200)
         Dim sec As Slope_SectionData = CorridorSlopeStake_ExtractData.Sections(50.0)
-        Dim left As Slope_PointData = sec.LeftPoints.Values.Last()
-        Assert.Equal({"-20.000", "102.000"}, {left.m_sOffset, left.m_sElevationString})
-        Assert.Equal("-10.00%", sec.RightPoints.Values.First().m_sSlope)
-        Assert.Equal({"Cut", "20.000", "Fill", "20.000"}, {sec.LeftEndInfo.EndType, sec.LeftEndInfo.DeltaOffset, sec.RightEndInfo.EndType, sec.RightEndInfo.DeltaOffset})
+        Assert.Equal({"Crown", "100.500", "C 0.250"}, {sec.CenterLineInfo.m_sCodes, sec.CenterLineInfo.m_sElevationString, sec.CenterLineInfo.m_sPointCodeCutFill})
+        Dim left As Slope_PointData = sec.LeftPoints.Values.Last(), right As Slope_PointData = sec.RightPoints.Values.Last()
+        Assert.Equal({"Daylight", "-11.400", "103.600", "3.200"}, {left.m_sCodes, left.m_sOffset, left.m_sElevationString, left.m_sPointCodeDeltaY})
+        Assert.Equal({"Cut", "6.400", "2.00:1"}, {sec.LeftEndInfo.EndType, sec.LeftEndInfo.DeltaOffset, sec.LeftEndInfo.EndSlope})
+        Assert.Equal({"Daylight", "8.600", "98.600", "1.800"}, {right.m_sCodes, right.m_sOffset, right.m_sElevationString, right.m_sPointCodeDeltaY})
+        Assert.Equal({"Fill", "3.600", "2.00:1"}, {sec.RightEndInfo.EndType, sec.RightEndInfo.DeltaOffset, sec.RightEndInfo.EndSlope})
+        Assert.Equal({"-2.00%", "F 0.900"}, {sec.RightPoints.Values.First().m_sSlope, sec.RightPoints.Values.First().m_sPointCodeCutFill})
+        Assert.Equal({"Crown", "ETW"}, b.mLinkCodesGroups("Top").mPointCodes)
+    End Sub
+
+    Private Shared Function SectionPoint(ByVal codes As String, ByVal offset As Double, ByVal elevation As Double) As Slope_PointData
+        Dim pd As New Slope_PointData()
+        pd.Fill(codes, offset, elevation)
+        Return pd
+    End Function
+
+    ''' <summary>
+    ''' The rules of one section over ground at 100 left of the baseline and 101 right of it: a
+    ''' baseline point a hair below 0 is the centre; slopes run out from the point before; a link
+    ''' given from its outer end is turned; cut or fill follows the ground at the hinge against the
+    ''' design; a side that does not end on the ground has no catch point.
+    ''' </summary>
+    <Fact>
+    Public Sub SlopeStakeSectionSidesAndCatchPoints()
+        Dim ground As Func(Of Double, Double) = Function(off As Double) If(off < 0, 100.0, 101.0)
+        Dim points As New List(Of Slope_PointData) From {SectionPoint("CL", -0.0000001, 100.5), SectionPoint("EL", -4, 100.42), SectionPoint("DL", -4.84, 100),
+                                                          SectionPoint("ER", 4, 100.42), SectionPoint("DR", 5.16, 101)}
+        Dim links As New List(Of LinkInfo) From {New LinkInfo("Top", New Point2d(-0.0000001, 100.5), New Point2d(-4, 100.42)), New LinkInfo("Daylight", New Point2d(-4.84, 100), New Point2d(-4, 100.42)),
+                                                 New LinkInfo("Top", New Point2d(-0.0000001, 100.5), New Point2d(4, 100.42)), New LinkInfo("Daylight", New Point2d(4, 100.42), New Point2d(5.16, 101))}
+        Dim sec As Slope_SectionData = CorridorSlopeStake_ExtractData.BuildSection(points, links, ground)
+        Assert.Equal({"CL", "F 0.500"}, {sec.CenterLineInfo.m_sCodes, sec.CenterLineInfo.m_sPointCodeCutFill})
+        Assert.Equal({"EL", "DL"}, sec.LeftPoints.Values.Select(Function(pd) pd.m_sCodes))
+        Assert.Equal({"-2.00%", "-50.00%"}, sec.LeftPoints.Values.Select(Function(pd) pd.m_sSlope))
+        Assert.Equal({"Fill", "0.840", "2.00:1", "0.420"}, {sec.LeftEndInfo.EndType, sec.LeftEndInfo.DeltaOffset, sec.LeftEndInfo.EndSlope, points(2).m_sPointCodeDeltaY})
+        Assert.Equal({"Cut", "1.160", "2.00:1", "0.580"}, {sec.RightEndInfo.EndType, sec.RightEndInfo.DeltaOffset, sec.RightEndInfo.EndSlope, points(4).m_sPointCodeDeltaY})
+
+        sec = CorridorSlopeStake_ExtractData.BuildSection({points(0), points(3)}.ToList(), {links(2)}.ToList(), ground)
+        Assert.Equal({"ER"}, sec.RightPoints.Values.Select(Function(pd) pd.m_sCodes))
+        Assert.Null(sec.RightEndInfo.EndType)
+        Assert.Null(sec.LeftEndInfo.EndType)
     End Sub
 
     <Fact>
