@@ -428,17 +428,17 @@ Friend Class EVENTMGR
             PRECIPTITLE = CMDialog1Save.FileName
             ' PRECIPFILN and PRECIPTITLE are updated before the file is written, so they hold the
             ' new name even if writing then fails.
-            FileOpen(1, PRECIPFILN, OpenMode.Output)
+            Dim lStream = My.Computer.FileSystem.OpenTextFileWriter(PRECIPFILN, False, System.Text.Encoding.ASCII)
 
             ' This header matches none of the named headers in OPENBUT_ClickEvent, so these files
             ' are read by its final Else branch. Each line must keep the same nine fields in the
             ' same order as that branch.
-            HHWriteLine(1, "Hydraflow Hydrographs 2007 Precipitation Data")
+            HHWriteLine(lStream, "Hydraflow Hydrographs 2007 Precipitation Data")
             For temp = 1 To IDF
-                HHWriteLine(1, SCSP(temp).EngValue, SCS6(temp).EngValue, HUFFP(1, temp).EngValue, HUFFP(2, temp).EngValue, HUFFP(3, temp).EngValue, HUFFP(4, temp).EngValue, HUFFIndy(temp).EngValue, CUSTOMP(temp).EngValue, ACTIVEP(temp))
+                HHWriteLine(lStream, SCSP(temp).EngValue, SCS6(temp).EngValue, HUFFP(1, temp).EngValue, HUFFP(2, temp).EngValue, HUFFP(3, temp).EngValue, HUFFP(4, temp).EngValue, HUFFIndy(temp).EngValue, CUSTOMP(temp).EngValue, ACTIVEP(temp))
             Next temp
 
-            FileClose()
+            lStream.Close()
         End If
 100:    On Error GoTo 0
 

@@ -22,20 +22,19 @@ Partial Friend Class HYDPLOT
             If H(Rw, HN, FIndex) < 0.001 And (Rw * DUR(HN)) > TPK(HN, FIndex) Then Exit For
             Nf = Nf + 1
         Next Rw
-        FileOpen(1, EXPFILN, OpenMode.Output)
+        Dim lStream = My.Computer.FileSystem.OpenTextFileWriter(EXPFILN, False, System.Text.Encoding.ASCII)
         If UnitHr Then
-            HHWriteLine(1, String.Format(My.Resources.HydroApp__Time_0, My.Resources.HydroApp_hr), String.Format(My.Resources.HydroApp__Q_0, FlowCfs2Cms.Unit))
+            HHWriteLine(lStream, String.Format(My.Resources.HydroApp__Time_0, My.Resources.HydroApp_hr), String.Format(My.Resources.HydroApp__Q_0, FlowCfs2Cms.Unit))
         Else
-            HHWriteLine(1, String.Format(My.Resources.HydroApp__Time_0, My.Resources.HydroApp__min), String.Format(My.Resources.HydroApp__Q_0, FlowCfs2Cms.Unit))
+            HHWriteLine(lStream, String.Format(My.Resources.HydroApp__Time_0, My.Resources.HydroApp__min), String.Format(My.Resources.HydroApp__Q_0, FlowCfs2Cms.Unit))
         End If
         '
         For Rw = 0 To Nf
             ' The time is the row index times the interval, divided by TimeUnit. With DUR 5 and
             ' TimeUnit 1, row 3 is written as 15.
-            HHWriteLine(1, Rw * DUR(HN) / TimeUnit, H(Rw, HN, FIndex) * FlowCfs2Cms.Factor)
+            HHWriteLine(lStream, Rw * DUR(HN) / TimeUnit, H(Rw, HN, FIndex) * FlowCfs2Cms.Factor)
         Next Rw
-        ' FileClose with no argument closes every file opened with FileOpen, not only file 1.
-        FileClose()
+        lStream.Close()
 
         Application.DoEvents()
         Msg = My.Resources.HydroApp_Export_Complete_

@@ -376,45 +376,45 @@ L0:
 
             ' The settings file is written before the save prompt, so these settings are kept even
             ' if the user then cancels the close.
-            FileOpen(1, LocalRootFolderHydrographs & "\Hydrographs.ini", OpenMode.Output)
+            Dim lStream = My.Computer.FileSystem.OpenTextFileWriter(LocalRootFolderHydrographs & "\Hydrographs.ini", False, System.Text.Encoding.ASCII)
             ' Values must be written in exactly the order and count that mainmen1_Load reads them
             ' back; adding, removing or reordering a field here needs the same change there.
-            HHWriteLine(1, GridOn, AcreFeet, ShowHydNumbers, ShowHydDescr, ShowArrow, GridRowAlt)
-            HHWriteLine(1, ToolBarRight)
-            HHWriteLine(1, IDFTITLE)
+            HHWriteLine(lStream, GridOn, AcreFeet, ShowHydNumbers, ShowHydDescr, ShowArrow, GridRowAlt)
+            HHWriteLine(lStream, ToolBarRight)
+            HHWriteLine(lStream, IDFTITLE)
 
-            HHWriteLine(1, UnitConvertersManager.IsSI)
-            HHWriteLine(1, EnumFuncs.EnumToString(GetType(Enums.EnumIDFType), IDFType, False))
+            HHWriteLine(lStream, UnitConvertersManager.IsSI)
+            HHWriteLine(lStream, EnumFuncs.EnumToString(GetType(Enums.EnumIDFType), IDFType, False))
 
             'B coeficient
-            HHWriteLine(1, B1.Value, B2.Value, B3.Value, B5.Value, B10.Value, B25.Value, B50.Value, B100.Value)
+            HHWriteLine(lStream, B1.Value, B2.Value, B3.Value, B5.Value, B10.Value, B25.Value, B50.Value, B100.Value)
             '*** D coeficient
-            HHWriteLine(1, SpecificSubsForPoly.GetIntensityValueByPoly(D1), SpecificSubsForPoly.GetIntensityValueByPoly(D2), SpecificSubsForPoly.GetIntensityValueByPoly(D3), SpecificSubsForPoly.GetIntensityValueByPoly(D5), SpecificSubsForPoly.GetIntensityValueByPoly(D10), SpecificSubsForPoly.GetIntensityValueByPoly(D25), SpecificSubsForPoly.GetIntensityValueByPoly(D50), SpecificSubsForPoly.GetIntensityValueByPoly(D100))
+            HHWriteLine(lStream, SpecificSubsForPoly.GetIntensityValueByPoly(D1), SpecificSubsForPoly.GetIntensityValueByPoly(D2), SpecificSubsForPoly.GetIntensityValueByPoly(D3), SpecificSubsForPoly.GetIntensityValueByPoly(D5), SpecificSubsForPoly.GetIntensityValueByPoly(D10), SpecificSubsForPoly.GetIntensityValueByPoly(D25), SpecificSubsForPoly.GetIntensityValueByPoly(D50), SpecificSubsForPoly.GetIntensityValueByPoly(D100))
             '*** E coeficient
-            HHWriteLine(1, SpecificSubsForPoly.GetIntensityValueByPoly(E1), SpecificSubsForPoly.GetIntensityValueByPoly(E2), SpecificSubsForPoly.GetIntensityValueByPoly(E3), SpecificSubsForPoly.GetIntensityValueByPoly(E5), SpecificSubsForPoly.GetIntensityValueByPoly(E10), SpecificSubsForPoly.GetIntensityValueByPoly(E25), SpecificSubsForPoly.GetIntensityValueByPoly(E50), SpecificSubsForPoly.GetIntensityValueByPoly(E100))
+            HHWriteLine(lStream, SpecificSubsForPoly.GetIntensityValueByPoly(E1), SpecificSubsForPoly.GetIntensityValueByPoly(E2), SpecificSubsForPoly.GetIntensityValueByPoly(E3), SpecificSubsForPoly.GetIntensityValueByPoly(E5), SpecificSubsForPoly.GetIntensityValueByPoly(E10), SpecificSubsForPoly.GetIntensityValueByPoly(E25), SpecificSubsForPoly.GetIntensityValueByPoly(E50), SpecificSubsForPoly.GetIntensityValueByPoly(E100))
             '*** F coeficient
-            HHWriteLine(1, SpecificSubsForPoly.GetIntensityValueByPoly(F1), SpecificSubsForPoly.GetIntensityValueByPoly(F2), SpecificSubsForPoly.GetIntensityValueByPoly(F3), SpecificSubsForPoly.GetIntensityValueByPoly(F5), SpecificSubsForPoly.GetIntensityValueByPoly(F10), SpecificSubsForPoly.GetIntensityValueByPoly(F25), SpecificSubsForPoly.GetIntensityValueByPoly(F50), SpecificSubsForPoly.GetIntensityValueByPoly(F100))
+            HHWriteLine(lStream, SpecificSubsForPoly.GetIntensityValueByPoly(F1), SpecificSubsForPoly.GetIntensityValueByPoly(F2), SpecificSubsForPoly.GetIntensityValueByPoly(F3), SpecificSubsForPoly.GetIntensityValueByPoly(F5), SpecificSubsForPoly.GetIntensityValueByPoly(F10), SpecificSubsForPoly.GetIntensityValueByPoly(F25), SpecificSubsForPoly.GetIntensityValueByPoly(F50), SpecificSubsForPoly.GetIntensityValueByPoly(F100))
 
             '*** Point Intensity
             For j = 1 To IDF
-                HHWriteLine(1, MIN5(j).Value, MIN15(j).Value, MIN30(j).Value, MIN60(j).Value)
+                HHWriteLine(lStream, MIN5(j).Value, MIN15(j).Value, MIN30(j).Value, MIN60(j).Value)
             Next j
 
             '**** IDF table
-            HHWriteLine(1, CDSTITLE)
+            HHWriteLine(lStream, CDSTITLE)
 
             '**** CUSTUM DICKTER
             For j = 0 To PN
-                HHWriteLine(1, PCUST(j))
+                HHWriteLine(lStream, PCUST(j))
             Next j
 
             '******* SCS RAIN FALL SETTING
-            HHWriteLine(1, PRECIPTITLE)
+            HHWriteLine(lStream, PRECIPTITLE)
             For j = 1 To IDF
-                HHWriteLine(1, SCSP(j).Value, SCS6(j).Value, HUFFP(1, j).Value, HUFFP(2, j).Value, HUFFP(3, j).Value, HUFFP(4, j).Value, HUFFIndy(j).Value, CUSTOMP(j).Value, ACTIVEP(j))
+                HHWriteLine(lStream, SCSP(j).Value, SCS6(j).Value, HUFFP(1, j).Value, HUFFP(2, j).Value, HUFFP(3, j).Value, HUFFP(4, j).Value, HUFFIndy(j).Value, CUSTOMP(j).Value, ACTIVEP(j))
             Next j
 
-            FileClose()
+            lStream.Close()
 
             If INeedSaved Then
                 Msg = String.Format(My.Resources.mainmen1_Save_changes_to__0___, Title)

@@ -604,14 +604,14 @@ Partial Friend Class STORM
 		OK_Click(Ok, New System.EventArgs())
 		
 		'OPEN CUSTOM DESIGN STORM__CDS FILE
-        FileOpen(1, CDSFILN, OpenMode.Output)
+        Dim lStream = My.Computer.FileSystem.OpenTextFileWriter(CDSFILN, False, System.Text.Encoding.ASCII)
 
         ' Writes one value per line: the step, then ratios 1 to PN.
         For I = 0 To PN
             'WRITE CUSTOM DESIGN STORM__CDS FILE (cds on disk)
-            HHWriteLine(1, PCUST(I))
+            HHWriteLine(lStream, PCUST(I))
         Next I
-        FileClose()
+        lStream.Close()
 100:
         On Error GoTo 0
         Text = My.Resources.storm_Custom_Design_Storm____ & Microsoft.VisualBasic.Left(CDSTITLE, Len(CDSTITLE) - 4)

@@ -68,7 +68,7 @@ Friend Class TR55
 	End Sub
 	Private Sub ComputeBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles COMPUTEBUT.Click
 		Dim TTL, TTCH, TTS As Single
-		Dim ShallowV, ChannelFlo, Pi As Object
+		Dim ShallowFlo, ChannelFlo, Pi As Object
 		Dim I, Maxl As Short
 		' Set before validation, so the data is flagged as changed even if validation exits early.
 		INeedSaved = True
@@ -145,12 +145,12 @@ Friend Class TR55
                 ' for unpaved. Any stored text other than the paved resource string gets the
                 ' unpaved coefficient. At 4% unpaved, V = 3.23 ft/s, so 1000 ft takes 1000 /
                 ' (60·3.23) = 5.2 min.
-                ShallowV = 20.3282 * (SHALLOWSLOPE(HN, I) / 100) ^ 0.5
+                ShallowFlo = 20.3282 * (SHALLOWSLOPE(HN, I) / 100) ^ 0.5
             Else
-                ShallowV = 16.1345 * (SHALLOWSLOPE(HN, I) / 100) ^ 0.5
+                ShallowFlo = 16.1345 * (SHALLOWSLOPE(HN, I) / 100) ^ 0.5
             End If
-            If ShallowV > 0 Then
-                SHALLOWTt = SHALLOWFL(HN, I).EngValue / (60 * ShallowV)
+            If ShallowFlo > 0 Then
+                SHALLOWTt = SHALLOWFL(HN, I).EngValue / (60 * ShallowFlo)
             Else
                 SHALLOWTt = 0
             End If

@@ -266,9 +266,9 @@ Partial Public Class mainmen1
                         Grid.Text = Strings.Left(Grid.Text, Len(Grid.Text) - 2)
                     Else
                     End If
-                Case 8, 10
+                Case 10
                     Grid.Text = HHVB6.Format(a(I), "0")
-                Case 9, 11
+                Case 8, 9, 11
                     Grid.Text = HHVB6.Format(B(I), "0")
                     ' A connected pond also lists a(I) after B(I), e.g. "4, 3", when a(I) points
                     ' to a hydrograph with a type.

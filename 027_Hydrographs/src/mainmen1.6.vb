@@ -196,17 +196,16 @@ Partial Public Class mainmen1
         ProgressBar.Maximum = Count
         ProgressBar.Value = ProgressBar.Minimum
 
-        FileOpen(1, EXPFILN, OpenMode.Output)
-        HHWriteLine(1, "Time (min)", "Q (cfs)")
+        Dim lStream = My.Computer.FileSystem.OpenTextFileWriter(EXPFILN, False, System.Text.Encoding.ASCII)
+        HHWriteLine(lStream, "Time (min)", "Q (cfs)")
         ' This writes ordinates 0 through Count and leaves out the trailing near-zero ordinate.
         ' For example, with DUR(HN) = 5, TPK = 60 and flow dropping below 0.001 at J = 30, Count
         ' is 29 and rows cover 0 to 145 min.
         For J = 0 To Count
             ProgressBar.Value = J
-            HHWriteLine(1, J * DUR(HN), H(J, HN, FIndex))
+            HHWriteLine(lStream, J * DUR(HN), H(J, HN, FIndex))
         Next
-        ' With no arguments this closes every file opened with FileOpen, not only file 1.
-        FileClose()
+        lStream.Close()
 
         Cursor = Cursors.Default
         ProgressBar.Value = ProgressBar.Minimum
