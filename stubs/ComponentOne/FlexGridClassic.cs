@@ -171,7 +171,13 @@ namespace C1.Win.C1FlexGrid.Classic
         {
             if (row < 0 || col < 0 || row >= view.RowCount || col >= view.ColumnCount) return;
             settingCurrent = true;
-            try { if (view.Rows[row].Visible && view.Columns[col].Visible) view.CurrentCell = view.Rows[row].Cells[col]; }
+            // While the user is not in the grid the cell is only selected: Mono's grid scrolls a new current cell's row to its top, fixed rows out of view.
+            try
+            {
+                if (!view.Rows[row].Visible || !view.Columns[col].Visible) return;
+                if (ContainsFocus) view.CurrentCell = view.Rows[row].Cells[col];
+                else { view.ClearSelection(); view.Rows[row].Cells[col].Selected = true; }
+            }
             catch (Exception) { }
             finally { settingCurrent = false; }
         }
