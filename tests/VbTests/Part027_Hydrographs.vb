@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports System.Reflection
 Imports Xunit
 Imports Hydrographs
@@ -85,6 +86,36 @@ Public Class Part027_Hydrographs
         Assert.InRange(Volume(4), 0.99 * Volume(3), 1.01 * Volume(3))
         Assert.Equal(0.25 * Volume(4), Volume(5), 0)
         Assert.Equal(0.75 * Volume(4), Volume(6), 0)
+        ' The reach row's inflow column names its inflow hydrograph.
+        screen.Initialize_TGrid()
+        screen.FillGridData_TGrid()
+        Assert.Equal("3", screen.Grid.TextMatrix(5, 7))
+        Assert.Equal("4", screen.Grid.TextMatrix(6, 7))
+    End Sub
+
+    <Fact> Public Sub Tr55_worksheet_sums_sheet_shallow_and_channel_flow()
+        Model()
+        HN = 1
+        Dim f As New TR55()
+        f._SHEETN_0.Text = "0.15" : f._SHEETL_0.Text = "100" : f._SHEETP2_0.Text = "3.2" : f._SHEETS_0.Text = "2"
+        f._SHALLOWL_0.Text = "500" : f._SHALLOWS_0.Text = "3" : f._SHALLOWV_0.Text = "Unpaved"
+        f._CHANNELA_0.Text = "10" : f._CHANNELW_0.Text = "12" : f._CHANNELS_0.Text = "1" : f._CHANNELN_0.Text = "0.04" : f._CHANNELL_0.Text = "1000"
+        GetType(TR55).GetMethod("ComputeBut_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {f, EventArgs.Empty})
+        ' By hand: sheet 9.80 min, shallow 500 / (60 x 16.1345 x 0.03^0.5) = 2.98 min, channel 5.06 min.
+        Assert.Equal(9.8, CDbl(f._SheetFlow_0.Text), 2)
+        Assert.Equal(2.98, CDbl(f._ShallowConc_0.Text), 2)
+        Assert.Equal(5.06, CDbl(f._ChannelFlow_0.Text), 2)
+        Assert.Equal(17.84, TC(1), 1)
+        f.Dispose()
+    End Sub
+
+    <Fact> Public Sub File_dialogs_take_the_filters()
+        For Each filter As String In New String() {Hydrographs.My.Resources.Resources.mainmen1__gpw_Files____gpw, Hydrographs.My.Resources.Resources.HydroApp__csv_Files____csv, Hydrographs.My.Resources.Resources.EVENTMGR__pcp_Files____pcp, Hydrographs.My.Resources.Resources.storm__cds_Files____cds, Hydrographs.My.Resources.Resources.HydroApp__CDS_Files____CDS, Hydrographs.My.Resources.Resources.PondForm__txt_Files____txt, Hydrographs.My.Resources.Resources.addman__csv_Files____csv__txt_Files____txt, Hydrographs.My.Resources.Resources.HydroApp_Bitmap____bmp____bmp}
+            Using d As New SaveFileDialog()
+                d.Filter = filter
+                Assert.Matches("^([^|]+ \(\*\.\w+\)\|\*\.\w+\|?)+$", filter)
+            End Using
+        Next
     End Sub
 
     <Fact> Public Sub Reservoir_routes_through_the_stage_storage_discharge_table()
