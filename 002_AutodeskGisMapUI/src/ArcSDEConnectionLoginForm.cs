@@ -148,7 +148,6 @@ namespace Autodesk.Gis.Map.UI
             // buttonOK
             // 
             resources.ApplyResources(this.buttonOK, "buttonOK");
-            this.buttonOK.DialogResult = System.Windows.Forms.DialogResult.OK;
             this.buttonOK.Name = "buttonOK";
             this.buttonOK.UseVisualStyleBackColor = true;
             this.buttonOK.Click += new System.EventHandler(this.buttonOK_Click);
@@ -466,8 +465,7 @@ namespace Autodesk.Gis.Map.UI
             }
 			else
             {
-				// The OK button's own DialogResult has already been applied before Click runs.
-				// Resetting it to None keeps the dialog open.
+				// The OK button has no DialogResult of its own, so None keeps the dialog open.
 				DialogResult = DialogResult.None;
             }
 		}

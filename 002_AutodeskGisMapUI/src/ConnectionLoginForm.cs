@@ -375,8 +375,8 @@ namespace Autodesk.Gis.Map.UI
             {
                 ValidateCredentialsEventArgs args = new ValidateCredentialsEventArgs();
                 raise_ValidateCredentials(this, args);
-                // A handler that sets Cancel keeps the dialog open by resetting DialogResult to
-                // None. This overrides the OK result the button's own DialogResult would give.
+                // A handler that sets Cancel keeps the dialog open: the OK button has no
+                // DialogResult of its own, the result is set here.
                 bOK &= (!args.Cancel);
             }
             catch (NullReferenceException) { }

@@ -54,14 +54,14 @@ namespace Autodesk.Map.Catalog
             return true;
         }
 
-        /// <summary>Selects a feature source, its schema and table, or a layer, as far as each is found.</summary>
+        /// <summary>Selects a feature source (a feature connection of a drawing's feature resources), its schema and table, or a layer, as far as each is found.</summary>
         public void SelectData(string featureSourceName, string schemaName, string tableName, string layerName)
         {
             RefreshTree();
             TreeNode found = null;
             if (!string.IsNullOrEmpty(featureSourceName))
             {
-                found = FindChild(_tree.Nodes, featureSourceName, ResourceType.FeatureSource);
+                found = FindNode(_tree.Nodes, featureSourceName, ResourceType.FeatureConnectionBlock);
                 TreeNode schema = found == null || string.IsNullOrEmpty(schemaName) ? null : FindChild(found.Nodes, schemaName, null);
                 if (schema != null)
                 {
@@ -97,6 +97,13 @@ namespace Autodesk.Map.Catalog
             return string.Join("/", names);
         }
 
+        /// <summary>The key of a resource's metadata: its URI, as its storage reads it; the path for a resource without one.</summary>
+        public static string KeyOf(IComposite resource)
+        {
+            ResourceURI uri = ((Resource.Resource)resource).Identifer;
+            return uri == null ? PathOf(resource) : uri.ToString();
+        }
+
         private void RefreshTree()
         {
             string selected = SelectedResource == null ? null : PathOf(SelectedResource);
@@ -113,6 +120,7 @@ namespace Autodesk.Map.Catalog
         {
             TreeNode node = nodes.Add(resource.DisplayName);
             node.Tag = resource;
+            ((Resource.Resource)resource).Initialize();
             foreach (IComposite child in resource.Items)
                 AddNode(node.Nodes, child);
         }
@@ -141,7 +149,7 @@ namespace Autodesk.Map.Catalog
         private void ShowMetadata(TreeNode node)
         {
             _fields.Items.Clear();
-            Metadata.Metadata metadata = node == null ? null : MetadataService.Instance.GetMetadata(PathOf((IComposite)node.Tag));
+            Metadata.Metadata metadata = node == null ? null : MetadataService.Instance.GetMetadata(KeyOf((IComposite)node.Tag));
             if (metadata == null)
                 return;
             foreach (KeyValuePair<string, string> field in metadata.Fields)
@@ -186,7 +194,7 @@ namespace Autodesk.Map.Catalog
             {
                 foreach (IComposite r in new[] { resource }.Concat(Descendants(resource)))
                 {
-                    Metadata.Metadata metadata = MetadataService.Instance.GetMetadata(PathOf(r));
+                    Metadata.Metadata metadata = MetadataService.Instance.GetMetadata(KeyOf(r));
                     if (metadata == null)
                         continue;
                     var xml = new XElement("Metadata", new XAttribute("resource", metadata.ResourcePath),

@@ -1,6 +1,6 @@
 // The other halves of the resource nodes: each Refresh reloads the node's metadata and rebuilds its
-// children from what the map host holds (feature sources, their schemas and classes, the maps and
-// their layers); the native handles are released by clearing them.
+// children from what the map host holds (feature sources, their schemas and classes, the drawing's
+// object classes, the maps and their layers); the native handles are released by clearing them.
 using System;
 using System.Collections.Generic;
 using Autodesk.Map.Catalog.Resource.Utility;
@@ -85,17 +85,19 @@ namespace Autodesk.Map.Catalog.Resource.MapSession
     public partial class ClassificationSetResource
     {
         /// <summary>
-        /// Reloads the metadata of the set and of the object classes it holds. The classes come in
-        /// through the storage's class-created and class-deleted callbacks.
+        /// Rebuilds one object class node for each object class of the drawing, with the metadata of
+        /// each. Later classes come in through the storage's class-created and class-deleted callbacks.
         /// </summary>
         public virtual void Refresh()
         {
+            _items.Clear();
             _metadata = MapSessionResourceStorage.LoadMetadata(_storage, this);
-            foreach (var item in _items)
+            foreach (string name in CatalogFramework.ObjectClasses(MapSessionUtility.GetDb()))
             {
-                ClassificationResource cls = item as ClassificationResource;
-                if (cls != null)
-                    cls.MetadataField = MapSessionResourceStorage.LoadMetadata(_storage, cls);
+                ResourceURI u = new ResourceURI(_identifer.Protocol, _identifer.Host, _identifer.Path + "/" + name, _identifer.LocalPath);
+                ClassificationResource cls = new ClassificationResource(_storage, u);
+                cls.MetadataField = MapSessionResourceStorage.LoadMetadata(_storage, cls);
+                _items.Add(cls);
             }
         }
     }

@@ -6,7 +6,7 @@
 //   SET <grid> <row> <column> <value>  types a value into a grid cell and commits it (row from 0, column by index or name)
 //   SET <list view> <row> on|off       ticks or unticks a list view row (row by index or the text of one of its cells)
 //   FILE <path>               types a file name into an open or save file dialog and accepts it
-//   DUMP                      prints the window's controls, tool strip and menu items, list view and grid rows
+//   DUMP                      prints the window's controls, tool strip and menu items, list view and grid rows, tree nodes
 //   CLOSE                     closes the window
 // While a modal window waits (a command's, or one that an action or a modeless window opened), the lines
 // act on the window on top; otherwise the runner reads them as commands and these act on the picked window.
@@ -257,6 +257,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
                         Console.WriteLine("; " + indent + "  " + row.Index + (row.IsNewRow ? " (new)" : "") + " | " + string.Join(" | ", columns.Select(col => row.Cells[col.Index].FormattedValue)));
                 }
                 if (k is ToolStrip ts) DumpItems(ts.Items, indent + "  ");
+                if (k is TreeView tv) DumpNodes(tv, tv.Nodes, indent + "  ");
                 if (k.ContextMenuStrip != null) { Console.WriteLine("; " + indent + "  menu " + k.ContextMenuStrip.Name + ":"); DumpItems(k.ContextMenuStrip.Items, indent + "    "); }
                 if (k is ListBox list && list.Items.Count > 0)
                     Console.WriteLine("; " + indent + "  items: " + string.Join(", ", list.Items.Cast<object>().Select(o => list.GetItemText(o))) + (list.SelectedIndex >= 0 ? " (" + list.Text + ")" : ""));
@@ -264,6 +265,15 @@ namespace Autodesk.AutoCAD.ApplicationServices
                     Console.WriteLine("; " + indent + "  items: " + string.Join(", ", combo.Items.Cast<object>().Select(o => combo.GetItemText(o))));
                 // A tool strip's controls are those its items host.
                 if (!(k is ToolStrip)) Dump(k, indent + "  ");
+            }
+        }
+
+        private static void DumpNodes(TreeView tv, TreeNodeCollection nodes, string indent)
+        {
+            foreach (TreeNode n in nodes)
+            {
+                Console.WriteLine("; " + indent + "- " + n.Text + (n == tv.SelectedNode ? " (selected)" : ""));
+                DumpNodes(tv, n.Nodes, indent + "  ");
             }
         }
 

@@ -117,7 +117,9 @@ namespace Autodesk.Map.Metadata
         public bool IsInitialized { get; private set; }
         public List<string> Providers { get; } = new List<string>();
         public string ActiveProvider { get; set; }
-        public GenericCollection<IComposite> Catalog { get; } = new GenericCollection<IComposite>();
+        private readonly GenericCollection<IComposite> catalog = new GenericCollection<IComposite>();
+        /// <summary>The catalog's roots: those of the storages the framework connects for the active drawing, and what is put in.</summary>
+        public GenericCollection<IComposite> Catalog { get { Autodesk.Map.Catalog.Resource.CatalogFramework.ConnectActiveDrawing(catalog); return catalog; } }
         private readonly Dictionary<string, Metadata> records = new Dictionary<string, Metadata>(StringComparer.OrdinalIgnoreCase);
 
         /// <summary>Readies the service; with <paramref name="reinitialize"/> it starts over from no records.</summary>

@@ -307,6 +307,21 @@ namespace Autodesk.Gis.Map.Platform.Internal
         public static bool IsLegend(ObjectId id) => Get<AcMapLegend>(id) != null;
         public static AcMapLegend GetInstance(ObjectId id) => Get<AcMapLegend>(id);
         public static AcMapLegend CreateInstance(ObjectId id) => Create(id, i => new AcMapLegend(i));
+        /// <summary>Links the legend; a legend with no items yet lists the layers the viewport's map shows (its current map when none is associated).</summary>
+        public override bool SetLinkedViewport(ObjectId viewportId)
+        {
+            var mapViewport = viewportId.IsNull ? null : AcMapMapViewport.GetInstance(viewportId);
+            var map = mapViewport?.AssociatedMap ?? (viewportId.IsNull ? null : AcMapMapManagementService.GetInstance(viewportId.Database).CurrentMap);
+            if (LegendItems.Count == 0 && map != null)
+            {
+                var dmMap = (Autodesk.Gis.Map.DisplayManagement.Map)Autodesk.Gis.Map.Platform.Interop.AcMapDisplayManagementService.GetDMMapFromMap(map).GetObject(OpenMode.ForRead);
+                foreach (var id in dmMap)
+                    if (id.GetObject(OpenMode.ForRead) is Autodesk.Gis.Map.DisplayManagement.Element e && e.Visible(dmMap.CurrentScaleThreshold) && !(mapViewport?.HiddenLayers.Contains(e.Name) ?? false))
+                        LegendItems.Add(CreateLegendItem(id, e.Name, true, LegendItems.Count + 1));
+                if (LegendItems.Count > 0) UpdateTableContents(true);
+            }
+            return base.SetLinkedViewport(viewportId);
+        }
         /// <summary>Makes the legend's table in the viewport's layout, with the given table style.</summary>
         public static ObjectId CreateEntity(ObjectId viewportId, ObjectId tableStyleId)
         {

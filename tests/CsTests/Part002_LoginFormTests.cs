@@ -48,21 +48,29 @@ namespace CsTests
         }
 
         [Fact]
-        public void LoginForm_ShownUnderXvfb_RefusesWrongPasswordThroughValidator_ThenAcceptsRightOne()
+        public void LoginForm_ShownUnderXvfb_RefusedLoginKeepsTheDialogOpen_ThenAcceptsRightOne()
         {
             using (Validator validator = new Validator())
             using (ConnectionLoginForm form = new ConnectionLoginForm("parcels", "alice", "", false, true))
+            using (Timer next = new Timer { Interval = 200 })
             {
                 form.ValidateCredentials += validator.FdoValidateCredentialsEventHandler;
+                Button ok = Find<Button>(form, "buttonOK");
                 bool stayedOpen = false;
+                // Each click comes from the dialog's message loop, as a user's does: a refused login
+                // must leave the dialog running for the next try.
                 form.Shown += delegate
                 {
                     form.Password = "wrong";
-                    Find<Button>(form, "buttonOK").PerformClick();
-                    stayedOpen = form.DialogResult == DialogResult.None;
+                    form.BeginInvoke(new MethodInvoker(ok.PerformClick));
+                    next.Start();
+                };
+                next.Tick += delegate
+                {
+                    next.Stop();
+                    stayedOpen = form.Visible && form.DialogResult == DialogResult.None;
                     form.Password = "secret";
-                    Find<Button>(form, "buttonOK").PerformClick();
-                    form.BeginInvoke(new MethodInvoker(form.Close));
+                    ok.PerformClick();
                 };
                 DialogResult result = form.ShowDialog();
 
