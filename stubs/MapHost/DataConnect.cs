@@ -78,7 +78,7 @@ namespace Autodesk.Gis.Map.Platform
                 values["Username"] = connection.ConnectionInfo.ConnectionProperties.GetProperty("Username");
                 values["Password"] = "%MG_PASSWORD%";
             }
-            string file = Ask("Schema file <" + values["File"] + ">: ");
+            string file = Ask("Schema file" + (values["File"] is string f ? " <" + f + ">" : "") + ": ");
             if (string.IsNullOrEmpty(file)) file = values["File"] as string;
             XElement data;
             try { data = XDocument.Load(file).Root; }

@@ -3,11 +3,15 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Autodesk.AutoCAD.ApplicationServices;
+using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.Map.Catalog;
 using Autodesk.Map.Catalog.Resource;
+using Autodesk.Map.Catalog.Resource.MapSession;
 using Autodesk.Map.Metadata;
+using OSGeo.MapGuide;
 using Xunit;
 using CatalogResource = Autodesk.Map.Catalog.Resource.Resource;
+using PlatformUtil = Autodesk.Gis.Map.Platform.Utils.Util;
 
 namespace CsTests
 {
@@ -21,28 +25,43 @@ namespace CsTests
             return fs;
         }
 
-        [Fact]
-        public void PlusCommandSelectsTheTypedDataInTheViewer()
+        /// <summary>A drawing with a feature source Parcels016 (schema Default, class Lots), made the working drawing.</summary>
+        private static Database Drawing()
         {
-            MetadataService.Instance.Catalog.Clear();
-            MetadataService.Instance.Catalog.Add(Parcels());
-            var meta = new Metadata("Parcels/Default/Lots");
-            meta.Fields["Owner"] = "County";
-            MetadataService.Instance.SetMetadata(meta);
+            var fs = new MgResourceIdentifier("Library://Parcels016.FeatureSource");
+            PlatformUtil.ResourceService.SetResource(fs, new MgByteReader("<FeatureSource/>", "text/xml"), null);
+            var schema = new MgFeatureSchema("Default", "");
+            schema.GetClasses().Add(new MgClassDefinition { Name = "Lots" });
+            PlatformUtil.FeatureService.ApplySchema(fs, schema);
+            string path = Path.Combine(Path.GetTempPath(), "site016.dwg");
+            File.WriteAllText(path, "drawing");
+            var db = new Database(true, false);
+            db.ReadDwgFile(path, FileShare.Read, true, null);
+            return HostApplicationServices.WorkingDatabase = db;
+        }
+
+        [Fact]
+        public void PlusCommandSelectsTheFeatureClassUnderTheDrawingsFeatureResources()
+        {
+            Drawing();
             var app = new MetadataCatalogExtApp();
             app.Initialize();
             try
             {
-                HostInput.Use(new StringReader("Parcels\nDefault\nLots\n\n"));
-                MetadataCatalogExtApp.MapMetadataViewerPlusCmd();
                 var viewer = (MetadataViewer)MetadataCatalogExtApp.PaletteSet[0].Control;
-                Assert.Equal("Parcels/Default/Lots", MetadataViewer.PathOf(viewer.SelectedResource));
+                HostInput.Use(new StringReader("Nowhere\nDefault\nLots\n\n"));
+                MetadataCatalogExtApp.MapMetadataViewerPlusCmd();
+                Assert.Null(viewer.SelectedResource);
+                HostInput.Use(new StringReader("Parcels016\nDefault\nLots\n\n"));
+                MetadataCatalogExtApp.MapMetadataViewerPlusCmd();
+                Assert.Equal("site016.dwg/Feature resources/Parcels016/Default/Lots", MetadataViewer.PathOf(viewer.SelectedResource));
                 Assert.True(MetadataCatalogExtApp.PaletteSet.Visible);
             }
             finally
             {
                 app.Terminate();
                 HostInput.Use(null);
+                HostApplicationServices.WorkingDatabase = null;
             }
         }
 
@@ -72,20 +91,34 @@ namespace CsTests
         }
 
         [Fact]
-        public void ExportedMetadataImportsBackAppendedOrReplaced()
+        public void ImportedMetadataIsKeyedByTheUriTheStorageReadsAndExportsBackAppendedOrReplaced()
         {
             string folder = Path.Combine(Path.GetTempPath(), "part016-roundtrip");
             Directory.CreateDirectory(folder);
-            var fs = Parcels();
-            var meta = new Metadata("Parcels");
-            meta.Fields["Source"] = "Survey";
-            MetadataService.Instance.SetMetadata(meta);
-            var files = MetadataViewer.ExportMetadata(new[] { fs }, folder);
-            MetadataService.Instance.SetMetadata(new Metadata("Parcels") { Fields = { ["Scale"] = "1:500" } });
-            Assert.Equal(new[] { "Parcels" }, MetadataViewer.ImportMetadata(files.Where(f => f.EndsWith("Parcels.xml")), false));
-            Assert.Equal(2, MetadataService.Instance.GetMetadata("Parcels").Fields.Count);
-            MetadataViewer.ImportMetadata(files.Where(f => f.EndsWith("Parcels.xml")), true);
-            Assert.Equal(new[] { "Source" }, MetadataService.Instance.GetMetadata("Parcels").Fields.Keys);
+            Drawing();
+            try
+            {
+                var lots = MetadataService.Instance.Catalog.Cast<CatalogResource>().Single(r => r.DisplayName == "site016.dwg");
+                foreach (var name in new[] { "Feature resources", "Parcels016", "Default", "Lots" })
+                {
+                    lots.Initialize();
+                    lots = lots.Items.Cast<CatalogResource>().Single(r => r.DisplayName == name);
+                }
+                string file = Path.Combine(folder, "lots.xml");
+                File.WriteAllText(file, "<Metadata resource=\"" + lots.Identifer + "\"><Field name=\"Source\">Survey</Field></Metadata>");
+                Assert.Equal(new[] { lots.Identifer.ToString() }, MetadataViewer.ImportMetadata(new[] { file }, true));
+                ((IResourceExtension)lots).Refresh();
+                Assert.Equal("Survey", ((FeatureClassResource)lots).MetadataField.Fields["Source"]);
+
+                MetadataService.Instance.GetMetadata(lots.Identifer.ToString()).Fields["Scale"] = "1:500";
+                var files = MetadataViewer.ExportMetadata(new[] { lots }, folder);
+                MetadataService.Instance.SetMetadata(new Metadata(lots.Identifer.ToString()) { Fields = { ["Owner"] = "County" } });
+                MetadataViewer.ImportMetadata(files, false);
+                Assert.Equal(new[] { "Owner", "Source", "Scale" }, MetadataService.Instance.GetMetadata(lots.Identifer.ToString()).Fields.Keys);
+                MetadataViewer.ImportMetadata(files, true);
+                Assert.Equal(new[] { "Source", "Scale" }, MetadataService.Instance.GetMetadata(lots.Identifer.ToString()).Fields.Keys);
+            }
+            finally { HostApplicationServices.WorkingDatabase = null; }
         }
 
         [Fact]

@@ -66,7 +66,13 @@ namespace CsTests
             var added = new List<string>();
             storage.ResourceAdded += (s, e) => added.Add(e.Source.Identifer.Path);
             var classes = Child(storage.RootResource, ConstantValue.OBJECTCLASSES);
-            classes.Initialize();
+            // A class the drawing holds before the set is opened is read when it opens.
+            var db = HostApplicationServices.WorkingDatabase;
+            CatalogFramework.ObjectClasses(db).Add("Hydrants");
+            try { classes.Initialize(); }
+            finally { CatalogFramework.ObjectClasses(db).Remove("Hydrants"); }
+            Assert.Equal(new[] { "Hydrants" }, classes.Items.Cast<CatalogResource>().Select(r => r.DisplayName));
+            classes.Items.Clear();
 
             fixed (char* file = "", name = "Roads")
                 storage.FeatureClassDefinitionCreated(file, name);
