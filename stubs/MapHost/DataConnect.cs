@@ -50,6 +50,7 @@ namespace Autodesk.Gis.Map.Platform
                 case "MAPDATASTORE": CreateDataStore(); break;
                 case "MAPCONNECT": Connect(); break;
                 case "MAPOBJECTCLASS": ObjectClass(); break;
+                case "MAPSITEACCOUNT": CreateSiteAccount(); break;
             }
         }
 
