@@ -81,6 +81,7 @@ Partial Public Class DialogBase
 
         Do While FileIn.EndOfStream = False
             Dim bIsRadiusDefined As Boolean = False
+            Dim sRadiusSign As String = ""
             Dim recordBreakData As String()
             ' Quoted CSV: each "," between fields becomes "|" and the remaining quotes are
             ' dropped. Commas inside a quoted field survive, but a "|" in a field would split it.
@@ -93,10 +94,13 @@ Partial Public Class DialogBase
                 Case My.Resources.AECCTRT_STR_C
                     vPrefix = "Center Curve"
                 Case My.Resources.AECCTRT_STR_R
-                    vPrefix = "Right Curve"
+                    ' A right or left curve is given by its chord and radius: the grid's chord curve,
+                    ' whose negative radius turns right.
+                    vPrefix = My.Resources.AECCTRT_STR_CHORD_CURVE
                     bIsRadiusDefined = True
+                    sRadiusSign = "-"
                 Case My.Resources.AECCTRT_STR_L
-                    vPrefix = "Left Curve"
+                    vPrefix = My.Resources.AECCTRT_STR_CHORD_CURVE
                     bIsRadiusDefined = True
                 Case My.Resources.AECCTRT_STR_H
                     vPrefix = "Line"  ' ignore in favor of new, an error will return
@@ -133,7 +137,7 @@ Partial Public Class DialogBase
                         gridTraverseData.Item(2, myRow).Value = values
                         ' Only R and L records carry a radius. For every other type the fourth
                         ' field goes to column 5.
-                        If bIsRadiusDefined Then gridTraverseData.Item(3, myRow).Value = vSuffix Else gridTraverseData.Item(5, myRow).Value = vSuffix
+                        If bIsRadiusDefined Then gridTraverseData.Item(3, myRow).Value = sRadiusSign & vSuffix Else gridTraverseData.Item(5, myRow).Value = vSuffix
                     Catch
                         MsgBox(My.Resources.AECCTRT_STR_INVALID_INPUT, MsgBoxStyle.Critical, My.Resources.AECCTRT_STR_LOAD_TRAVERSE_FROM_FILE)
                     End Try

@@ -69,8 +69,11 @@ Partial Public Class DialogBase
         End If
     End Sub
 
-    Private Sub dataGridPoints_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles dataGridPoints.CellValidated
+    Private Sub dataGridPoints_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles dataGridPoints.CellValidated, dataGridPoints.CellEndEdit
         Try
+            ' A typed value is read at CellEndEdit, once it is committed: Mono raises CellValidated
+            ' before the commit.
+            If dataGridPoints.IsCurrentCellInEditMode Then Return
             If e.RowIndex < 0 Then Return
             If e.RowIndex = dataGridPoints.NewRowIndex Then Return
             Dim row As DataGridViewRow = dataGridPoints.Rows(e.RowIndex)
@@ -337,6 +340,11 @@ Partial Public Class DialogBase
         Catch ex As System.Exception
             PrintError("error gridTraverseData_RowsAdded")
         End Try
+    End Sub
+
+    Private Sub gridTraverseData_UserAddedRow(sender As Object, e As DataGridViewRowEventArgs) Handles gridTraverseData.UserAddedRow
+        ' Mono raises no RowsAdded for the new row the user types into: it gets the defaults here.
+        gridTraverseData_RowsAdded(sender, New DataGridViewRowsAddedEventArgs(e.Row.Index, 1))
     End Sub
 
     Private Sub gridTraverseData_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles gridTraverseData.CellValueChanged

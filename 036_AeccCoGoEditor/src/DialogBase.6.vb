@@ -440,9 +440,16 @@ Partial Public Class DialogBase
             Next
         End If
     End Sub
-    Private Sub gridTraverseData_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles gridTraverseData.CellValidated
+    Private Sub gridTraverseData_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles gridTraverseData.CellValidated, gridTraverseData.CellEndEdit
+        ' A typed value is read at CellEndEdit, once it is committed: Mono raises CellValidated before
+        ' the commit, and adds the new row typed into only after CellEndEdit, so that cell is read then.
+        If gridTraverseData.IsCurrentCellInEditMode AndAlso gridTraverseData.CurrentCellAddress = New Point(e.ColumnIndex, e.RowIndex) Then Return
+        If e.RowIndex = gridTraverseData.NewRowIndex Then
+            BeginInvoke(New Action(Sub() If e.RowIndex < gridTraverseData.NewRowIndex Then gridTraverseData_CellValidated(sender, e)))
+            Return
+        End If
         Try
-            Dim row As DataGridViewRow = gridTraverseData.CurrentRow
+            Dim row As DataGridViewRow = gridTraverseData.Rows(e.RowIndex)
             If e.ColumnIndex = 1 Then ' or direction column
                 'The unit is already checked when the cell is editting
                 Dim sValue As String = row.Cells(1).Value

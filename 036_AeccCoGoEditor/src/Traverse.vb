@@ -1890,10 +1890,10 @@ Public Class Traverse
                     sw.WriteLine("""" + """")
                 End If
 
-                sw.WriteLine("""" + "scale" + """")
+                sw.WriteLine("""" + g_Dialog.ScaleRotateDataGridView.Item(1, 0).Value.ToString + """")
                 sw.WriteLine("""" + """")
                 sw.WriteLine("""" + """")
-                sw.WriteLine("rotation")
+                sw.WriteLine(g_Dialog.ScaleRotateDataGridView.Item(6, 0).Value.ToString)
                 Dim tlLeg As TraverseLeg
                 For Each tlLeg In cLegs
                     sw.WriteLine(tlLeg.FileOut(True))

@@ -750,8 +750,12 @@ Public Class TraverseLeg
         Dim s As String
         If isOldStyle = True Then
             s = ""
-            ' The old format always writes the line code, whatever the side type.
-            s = s + """" + My.Resources.AECCTRT_STR_L + ""","
+            ' The old format's codes, as the reader takes them: H a line, S a side shot, and L or R a
+            ' curve turning left or right, given by its chord and its radius (a chord curve).
+            Dim sOldCode As String = My.Resources.AECCTRT_STR_H
+            If eSideType = SideType.eSideShot Then sOldCode = My.Resources.AECCTRT_STR_S
+            If TypeOf Me Is TraverseLegCurve Then sOldCode = If(Radius() < 0, My.Resources.AECCTRT_STR_R, My.Resources.AECCTRT_STR_L)
+            s = s + """" + sOldCode + ""","
             s = s + """" + sRawAngle + ""","
             s = s + """" + sRawDistance + ""","
             ' Its fourth field is the description for lines and side shots and the radius for
@@ -759,7 +763,7 @@ Public Class TraverseLeg
             If eSideType = SideType.eLine OrElse eSideType = SideType.eSideShot Then
                 s = s + """" + sDesc + """"
             Else
-                s = s + """" + sRawRadius + """"
+                s = s + """" + sRawRadius.Trim().TrimStart("-"c) + """"
             End If
         Else
             Dim bHoldSideValue As Integer = -1

@@ -199,7 +199,7 @@ namespace Autodesk.AutoCAD.ApplicationServices.Core
         public static System.Windows.Forms.DialogResult ShowModalDialog(System.Windows.Forms.Form form) => ShowModalDialog(null, form, true);
         public static System.Windows.Forms.DialogResult ShowModalDialog(System.Windows.Forms.IWin32Window owner, System.Windows.Forms.Form form, bool persistSizeAndPosition)
             => owner == null ? form.ShowDialog() : form.ShowDialog(owner);
-        public static void ShowModelessDialog(System.Windows.Forms.IWin32Window owner, System.Windows.Forms.Form form, bool persistSizeAndPosition) => form.Show();
+        public static void ShowModelessDialog(System.Windows.Forms.IWin32Window owner, System.Windows.Forms.Form form, bool persistSizeAndPosition) => ModelessDialogKeys.Show(form);
         public static bool? ShowModalWindow(System.Windows.Window window) => window.ShowDialog();
         public static bool? ShowModalWindow(IntPtr owner, System.Windows.Window window) => window.ShowDialog();
         public static void ShowModelessWindow(System.Windows.Window window) => window.Show();

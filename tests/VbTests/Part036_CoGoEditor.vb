@@ -203,14 +203,57 @@ Public Class Part036_CoGoEditor
         Near(1000, 1000, d2.g_Traverse.pPOC.pt)
     End Sub
 
-    <Fact> Public Sub TrvSavesInTheOldFormatAndReopensItsValues()
-        Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
+    <Fact> Public Sub TrvKeepsTheLegsCurvesScaleAndRotation()
+        Editor(Point3d.Origin, Point3d.Origin, {"N 0 E", "100"}, {"N 90 E", "80"})
+        For Each curve As String() In {({"S 10 E", "60", "-50"}), ({"S 80 W", "70", "45"})}
+            Dim r As Integer = dlg.gridTraverseData.Rows.Add()
+            dlg.gridTraverseData.Item(0, r).Value = "Chord Curve"
+            For c As Integer = 1 To 3
+                dlg.gridTraverseData.Item(c, r).Value = curve(c - 1)
+            Next
+        Next
+        dlg.ScaleRotateDataGridView.Item(1, 0).Value = "1.0005"
+        dlg.ScaleRotateDataGridView.Item(6, 0).Value = "1.3"
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "part036.trv")
         dlg.g_Traverse.Save(path)
-        Assert.StartsWith("""Record Data file""", File.ReadAllText(path))
         Dim d2 As DialogBase = Reopen(path)
-        Assert.Equal({"N 0 E", "N 90 E", "S 0 E", "S 90 W"}, d2.gridTraverseData.Rows.Cast(Of DataGridViewRow)().Take(4).Select(Function(r) r.Cells(1).Value.ToString()))
-        Assert.Equal("200.03", d2.gridTraverseData.Item(2, 3).Value)
+        Assert.Equal(4, d2.g_Traverse.cLegs.Count)
+        For i As Integer = 1 To 4
+            Dim a As TraverseLeg = dlg.g_Traverse.cLegs(i), b As TraverseLeg = d2.g_Traverse.cLegs(i)
+            Assert.Equal(a.GetType(), b.GetType())
+            Assert.Equal(a.Radius(), b.Radius(), 9)
+            Near(a.ePt.X, a.ePt.Y, b.ePt, 0.000001)
+        Next
+        Assert.Equal("1.0005", d2.ScaleRotateDataGridView.Item(1, 0).Value)
+        Assert.Equal("1.3", d2.ScaleRotateDataGridView.Item(6, 0).Value)
+    End Sub
+
+    ''' <summary>Types into a cell as a user does: the cell is edited, the text typed and the edit ended.</summary>
+    Private Shared Sub Type(grid As DataGridView, row As Integer, column As Integer, text As String)
+        grid.CurrentCell = grid.Item(column, row)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    <Fact> Public Sub TypedCellsAreReadWhenCommitted()
+        Editor(Point3d.Origin, Point3d.Origin)
+        For Each row As Integer In {0, 1}
+            Type(dlg.dataGridPoints, row, 3, "1000")
+            Type(dlg.dataGridPoints, row, 4, "1000")
+        Next
+        For Each leg As String() In Rectangle
+            Dim r As Integer = dlg.gridTraverseData.NewRowIndex
+            Type(dlg.gridTraverseData, r, 1, leg(0))
+            Type(dlg.gridTraverseData, r, 2, leg(1))
+        Next
+        Near(1000, 1000, dlg.g_Traverse.pPOB.pt)
+        Assert.Equal(4, dlg.g_Traverse.cLegs.Count)
+        Near(999.97, 999.95, CType(dlg.g_Traverse.cLegs(4), TraverseLeg).ePt)
+        ' An angle on the first side: the program's message is answered, and the cell emptied.
+        Type(dlg.gridTraverseData, 0, 1, "90")
+        Assert.Equal("", dlg.gridTraverseData.Item(1, 0).Value)
     End Sub
 End Class
 
