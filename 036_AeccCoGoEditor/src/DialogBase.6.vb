@@ -440,19 +440,21 @@ Partial Public Class DialogBase
             Next
         End If
     End Sub
+    Private g_sTypedValue As String = ""
+    Private Sub gridTraverseData_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles gridTraverseData.CellValidating
+        g_sTypedValue = e.FormattedValue
+    End Sub
     Private Sub gridTraverseData_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles gridTraverseData.CellValidated, gridTraverseData.CellEndEdit
         ' A typed value is read at CellEndEdit, once it is committed: Mono raises CellValidated before
-        ' the commit, and adds the new row typed into only after CellEndEdit, so that cell is read then.
-        If gridTraverseData.IsCurrentCellInEditMode AndAlso gridTraverseData.CurrentCellAddress = New Point(e.ColumnIndex, e.RowIndex) Then Return
-        If e.RowIndex = gridTraverseData.NewRowIndex Then
-            BeginInvoke(New Action(Sub() If e.RowIndex < gridTraverseData.NewRowIndex Then gridTraverseData_CellValidated(sender, e)))
-            Return
-        End If
+        ' the commit, and reads a cell of the new row as empty until it adds the row after
+        ' CellEndEdit, so there the value typed is taken.
+        If gridTraverseData.IsCurrentCellInEditMode Then Return
         Try
-            Dim row As DataGridViewRow = gridTraverseData.Rows(e.RowIndex)
+            Dim row As DataGridViewRow = gridTraverseData.CurrentRow
+            Dim sTyped As String = If(e.RowIndex = gridTraverseData.NewRowIndex, g_sTypedValue, row.Cells(e.ColumnIndex).Value)
             If e.ColumnIndex = 1 Then ' or direction column
                 'The unit is already checked when the cell is editting
-                Dim sValue As String = row.Cells(1).Value
+                Dim sValue As String = sTyped
                 ' The first leg has no previous leg to turn from, so a numeric, DMS or deflection
                 ' angle is rejected there and only a bearing or direction is kept.
                 If e.RowIndex = 0 AndAlso (IsNumeric(sValue) OrElse IsDMSAngle(sValue) OrElse IsDeflectionAngle(sValue)) Then
@@ -466,7 +468,7 @@ Partial Public Class DialogBase
                 row.Cells(1).Value = sOutput
             End If
             If e.ColumnIndex = 2 Then 'distance
-                Dim sValue As String = row.Cells(2).Value
+                Dim sValue As String = sTyped
                 sValue = sValue.Trim()
                 ' A plain number is reformatted with no unit suffix.
                 If sValue.Length > 0 AndAlso IsNumeric(sValue) = True Then
@@ -503,13 +505,13 @@ Partial Public Class DialogBase
                     End If
                 End If
             ElseIf e.ColumnIndex = 3 Then
-                Dim sValue As String = row.Cells(3).Value
+                Dim sValue As String = sTyped
                 sValue = sValue.Trim()
                 If sValue.Length > 0 AndAlso IsNumeric(sValue) = True Then
                     row.Cells(3).Value = Format(CDbl(sValue), g_formatDist)
                 End If
             ElseIf e.ColumnIndex = 4 Then
-                Dim sValue As String = row.Cells(4).Value
+                Dim sValue As String = sTyped
                 ' If the precision step fails, the cell keeps its text.
                 If Not ProcessAnglePrecision(sValue) Then Return
                 Dim newAngle As String = sValue

@@ -234,7 +234,6 @@ Public Class Part036_CoGoEditor
         grid.BeginEdit(True)
         grid.EditingControl.Text = text
         grid.EndEdit()
-        Application.DoEvents()
     End Sub
 
     <Fact> Public Sub TypedCellsAreReadWhenCommitted()
@@ -243,17 +242,16 @@ Public Class Part036_CoGoEditor
             Type(dlg.dataGridPoints, row, 3, "1000")
             Type(dlg.dataGridPoints, row, 4, "1000")
         Next
-        For Each leg As String() In Rectangle
-            Dim r As Integer = dlg.gridTraverseData.NewRowIndex
-            Type(dlg.gridTraverseData, r, 1, leg(0))
-            Type(dlg.gridTraverseData, r, 2, leg(1))
+        ' An angle on the first side: the program's message is answered, and the cell emptied.
+        Type(dlg.gridTraverseData, 0, 1, "90")
+        Assert.Equal("", dlg.gridTraverseData.Item(1, 0).Value)
+        For r As Integer = 0 To 3
+            Type(dlg.gridTraverseData, r, 1, Rectangle(r)(0))
+            Type(dlg.gridTraverseData, r, 2, Rectangle(r)(1))
         Next
         Near(1000, 1000, dlg.g_Traverse.pPOB.pt)
         Assert.Equal(4, dlg.g_Traverse.cLegs.Count)
         Near(999.97, 999.95, CType(dlg.g_Traverse.cLegs(4), TraverseLeg).ePt)
-        ' An angle on the first side: the program's message is answered, and the cell emptied.
-        Type(dlg.gridTraverseData, 0, 1, "90")
-        Assert.Equal("", dlg.gridTraverseData.Item(1, 0).Value)
     End Sub
 End Class
 
