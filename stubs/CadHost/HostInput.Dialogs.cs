@@ -2,7 +2,7 @@
 //   WINDOW <caption or name>  picks the window the next lines act on while no modal window waits (caption, form
 //                             name or class name; else the last window whose caption holds the words)
 //   CLICK <name or caption>   clicks a button, tool strip button or menu item, checks a radio button or toggles a check box
-//   SET <name> <value>        types into a text box, picks a combo box (also in a tool strip) or list item, sets a check box
+//   SET <name> <value>        types into a text box (then validated, as leaving it does), picks a combo box (also in a tool strip) or list item, sets a check box
 //   SET <grid> <row> <column> <value>  types a value into a grid cell and commits it (row from 0, column by index or name)
 //   SET <list view> <row> on|off       ticks or unticks a list view row (row by index or the text of one of its cells)
 //   FILE <path>               types a file name into an open or save file dialog and accepts it
@@ -214,8 +214,19 @@ namespace Autodesk.AutoCAD.ApplicationServices
                 case ListBox lb: lb.SelectedIndex = lb.Items.Cast<object>().ToList().FindIndex(o => lb.GetItemText(o) == value); break;
                 case CheckBox k: k.Checked = On(value); break;
                 case RadioButton r: r.Checked = value != "0" && !value.Equals("false", StringComparison.OrdinalIgnoreCase); break;
-                default: ((Control)c).Text = value; break;
+                default: ((Control)c).Text = value; Leave((Control)c); break;
             }
+        }
+
+        // Typing into a box ends when the user moves on: the box is validated (Validating, then Validated unless refused).
+        private static void Leave(Control c)
+        {
+            if (!c.CausesValidation) return;
+            var e = new System.ComponentModel.CancelEventArgs();
+            const System.Reflection.BindingFlags flags = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+            typeof(Control).GetMethod("OnValidating", flags).Invoke(c, new object[] { e });
+            if (e.Cancel) Console.WriteLine("; dialog: " + c.Name + " refuses " + c.Text);
+            else typeof(Control).GetMethod("OnValidated", flags).Invoke(c, new object[] { EventArgs.Empty });
         }
 
         // A cell typed into as a user does: it becomes current, its editor takes the text, and the edit ends.
