@@ -132,8 +132,9 @@ namespace Autodesk.Civil.Runtime
                 if (r.Status != PromptStatus.OK || r.StringResult.Trim().Length == 0) break;
                 var kv = r.StringResult.Split('=');
                 var value = kv[1].Trim();
-                if (value.Contains(".")) state.ParamsDouble.Add(kv[0].Trim(), double.Parse(value, System.Globalization.CultureInfo.InvariantCulture));
-                else state.ParamsLong.Add(kv[0].Trim(), int.Parse(value));
+                // A whole number may be a length (a double parameter) or a choice (a long one): it goes to both.
+                state.ParamsDouble.Add(kv[0].Trim(), double.Parse(value, System.Globalization.CultureInfo.InvariantCulture));
+                if (!value.Contains(".")) state.ParamsLong.Add(kv[0].Trim(), int.Parse(value));
             }
             PipeNetworkRules.Run(asm.StringResult, cls.StringResult, mode.StringResult.StartsWith("A", System.StringComparison.OrdinalIgnoreCase), state);
             var s = (Structure)st.ObjectId.GetObject(OpenMode.ForRead);
