@@ -59,6 +59,12 @@ Partial Public Class DialogBase
 
         lineIn = Utilities.ReadLine(FileIn) ' parse this to get ending point
         dataGridPoints.Item(1, 1).Value = lineIn ' set name for ending pt
+        ' A named ending point closes the traverse there; without one it closes on the beginning point.
+        If lineIn <> "" AndAlso Utilities.GetCogoPoint(lineIn, pt) Then
+            g_Traverse.SetPOC(pt, lineIn)
+            dataGridPoints.Item(3, 1).Value = g_Traverse.pPOC.X().ToString(g_formatCoordXY)
+            dataGridPoints.Item(4, 1).Value = g_Traverse.pPOC.Y().ToString(g_formatCoordXY)
+        End If
 
         lineIn = Utilities.ReadLine(FileIn) ' get the scale factor from this line
         If Trim(lineIn) = "" Then
@@ -72,8 +78,8 @@ Partial Public Class DialogBase
         lineIn = Utilities.ReadLine(FileIn) ' ignore this line
         lineIn = Utilities.ReadLine(FileIn) ' ignore this line
         lineIn = Utilities.ReadLine(FileIn) ' get ommit angle from this line
-        ' A blank line, or any text containing "0.0", gives a zero rotation.
-        If Trim(lineIn) = "" OrElse InStr(lineIn, "0.0") <> 0 Then
+        ' A blank line or a zero gives a zero rotation (a rotation such as 10.05 is kept).
+        If Trim(lineIn) = "" OrElse (IsNumeric(lineIn) AndAlso CDbl(lineIn) = 0) Then
             ScaleRotateDataGridView.Item(6, 0).Value = "0.000000"
         Else
             ScaleRotateDataGridView.Item(6, 0).Value = lineIn

@@ -1885,7 +1885,7 @@ Public Class Traverse
                     End If
                 End If
                 If pPOB.bValid AndAlso pPOC.sName <> "" Then
-                    sw.WriteLine("""" + pPOB.sName + """")
+                    sw.WriteLine("""" + pPOC.sName + """")
                 Else
                     sw.WriteLine("""" + """")
                 End If

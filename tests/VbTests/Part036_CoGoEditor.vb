@@ -204,7 +204,13 @@ Public Class Part036_CoGoEditor
     End Sub
 
     <Fact> Public Sub TrvKeepsTheLegsCurvesScaleAndRotation()
-        Editor(Point3d.Origin, Point3d.Origin, {"N 0 E", "100"}, {"N 90 E", "80"})
+        Editor(New Point3d(500, 500, 0), New Point3d(640, 610, 0), {"N 0 E", "100"}, {"N 90 E", "80"})
+        ' The control points are kept by their COGO point names.
+        InteropUtilities.InitCivil3D()
+        InteropUtilities.AeccDoc.Points.Add(New Double() {500, 500, 0}).Name = "TRV-B"
+        InteropUtilities.AeccDoc.Points.Add(New Double() {640, 610, 0}).Name = "TRV-C"
+        dlg.g_Traverse.SetPOB(New Point3d(500, 500, 0), "TRV-B")
+        dlg.g_Traverse.SetPOC(New Point3d(640, 610, 0), "TRV-C")
         For Each curve As String() In {({"S 10 E", "60", "-50"}), ({"S 80 W", "70", "45"})}
             Dim r As Integer = dlg.gridTraverseData.Rows.Add()
             dlg.gridTraverseData.Item(0, r).Value = "Chord Curve"
@@ -213,7 +219,7 @@ Public Class Part036_CoGoEditor
             Next
         Next
         dlg.ScaleRotateDataGridView.Item(1, 0).Value = "1.0005"
-        dlg.ScaleRotateDataGridView.Item(6, 0).Value = "1.3"
+        dlg.ScaleRotateDataGridView.Item(6, 0).Value = "10.05"
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "part036.trv")
         dlg.g_Traverse.Save(path)
         Dim d2 As DialogBase = Reopen(path)
@@ -225,7 +231,8 @@ Public Class Part036_CoGoEditor
             Near(a.ePt.X, a.ePt.Y, b.ePt, 0.000001)
         Next
         Assert.Equal("1.0005", d2.ScaleRotateDataGridView.Item(1, 0).Value)
-        Assert.Equal("1.3", d2.ScaleRotateDataGridView.Item(6, 0).Value)
+        Assert.Equal("10.05", d2.ScaleRotateDataGridView.Item(6, 0).Value)
+        Near(640, 610, d2.g_Traverse.pPOC.pt)
     End Sub
 
     ''' <summary>Types into a cell as a user does: the cell is edited, the text typed and the edit ended.</summary>
