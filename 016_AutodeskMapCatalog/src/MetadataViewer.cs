@@ -54,7 +54,7 @@ namespace Autodesk.Map.Catalog
             return true;
         }
 
-        /// <summary>Selects a feature source (a feature connection of a drawing's feature resources), its schema and table, or a layer, as far as each is found.</summary>
+        /// <summary>Selects a feature source (a feature connection of a drawing's feature resources), its schema and table, or a layer; a name given and not found selects nothing.</summary>
         public void SelectData(string featureSourceName, string schemaName, string tableName, string layerName)
         {
             RefreshTree();
@@ -62,13 +62,11 @@ namespace Autodesk.Map.Catalog
             if (!string.IsNullOrEmpty(featureSourceName))
             {
                 found = FindNode(_tree.Nodes, featureSourceName, ResourceType.FeatureConnectionBlock);
-                TreeNode schema = found == null || string.IsNullOrEmpty(schemaName) ? null : FindChild(found.Nodes, schemaName, null);
-                if (schema != null)
+                if (found != null && !string.IsNullOrEmpty(schemaName))
                 {
-                    found = schema;
-                    TreeNode table = string.IsNullOrEmpty(tableName) ? null : FindChild(schema.Nodes, tableName, null);
-                    if (table != null)
-                        found = table;
+                    found = FindChild(found.Nodes, schemaName, null);
+                    if (found != null && !string.IsNullOrEmpty(tableName))
+                        found = FindChild(found.Nodes, tableName, null);
                 }
             }
             if (!string.IsNullOrEmpty(layerName))

@@ -55,6 +55,9 @@ namespace CsTests
                 HostInput.Use(new StringReader("Parcels016\nDefault\nLots\n\n"));
                 MetadataCatalogExtApp.MapMetadataViewerPlusCmd();
                 Assert.Equal("site016.dwg/Feature resources/Parcels016/Default/Lots", MetadataViewer.PathOf(viewer.SelectedResource));
+                viewer.SelectData("Parcels016", "Nowhere", "", "");
+                viewer.SelectData("Parcels016", "Default", "Nowhere", "");
+                Assert.Equal("site016.dwg/Feature resources/Parcels016/Default/Lots", MetadataViewer.PathOf(viewer.SelectedResource));
                 Assert.True(MetadataCatalogExtApp.PaletteSet.Visible);
             }
             finally
