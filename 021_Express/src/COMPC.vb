@@ -343,10 +343,11 @@ Friend Class COMPC
     End Sub
 
     ''' <summary>
-    ''' Runs on every activation, including return from a message box. The fields are then reloaded
-    ''' from CompA and CompCN, and typed values not yet stored are replaced.
+    ''' Runs when the dialog is shown (Mono may raise no activation) and on every activation, including
+    ''' return from a message box. The fields are then reloaded from CompA and CompCN, and typed values
+    ''' not yet stored are replaced.
     ''' </summary>
-    Private Sub COMPC_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
+    Private Sub COMPC_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         Select Case HydType(Sc)
             Case ExpressEnums.EnumHydType.ExpressApp_Mod_Rational, ExpressEnums.EnumHydType.ExpressApp_Rational
                 Label2.Text = My.Resources.Compc_Coefficient__C___equals

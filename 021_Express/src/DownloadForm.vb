@@ -7,12 +7,14 @@ Partial Friend Class DownloadForm
 	Private VersionText As String
 	
 	''' <summary>
-	''' Creates the folder when it is missing (the scripting FileSystemObject is not there under
-	''' Mono, so System.IO does it).
+	''' Creates the folder through a late-bound Scripting.FileSystemObject when it is missing.
+	''' CreateFolder makes only the last level, so the parent must already exist.
 	''' </summary>
 	Public Sub FoldExists(ByRef Folder As String)
-		If System.IO.Directory.Exists(Folder) = False Then
-			System.IO.Directory.CreateDirectory(Folder)
+		Dim FileSys As Object
+		FileSys = CreateObject("Scripting.FileSystemObject")
+		If FileSys.FolderExists(Folder) = False Then
+			FileSys.CreateFolder(Folder)
 		End If
 	End Sub
 	

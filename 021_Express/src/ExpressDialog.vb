@@ -6,7 +6,7 @@ Public Class ExpressDialog
     Inherits System.Windows.Forms.Form
 
     Protected ReadOnly Table As New TableLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True, .Padding = New Padding(8)}
-    Protected ReadOnly Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True, .Padding = New Padding(6)}
+    Protected ReadOnly Buttons As New FlowLayoutPanel With {.Anchor = AnchorStyles.Right, .FlowDirection = FlowDirection.RightToLeft, .WrapContents = False, .AutoSize = True, .Padding = New Padding(6)}
     Public ReadOnly OKButton As New Button With {.Text = "OK", .Name = "OKBut"}
     Public ReadOnly CancelBut As New Button With {.Text = "Cancel", .Name = "CancelBut", .DialogResult = DialogResult.Cancel}
 
@@ -18,8 +18,11 @@ Public Class ExpressDialog
         StartPosition = FormStartPosition.CenterParent
         AutoSize = True
         AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Controls.Add(Table)
-        Controls.Add(Buttons)
+        ' The inputs above the buttons in one column, so the dialog is as wide as the wider of the two.
+        Dim outer As New TableLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True, .ColumnCount = 1}
+        outer.Controls.Add(Table, 0, 0)
+        outer.Controls.Add(Buttons, 0, 1)
+        Controls.Add(outer)
         Buttons.Controls.Add(CancelBut)
         Buttons.Controls.Add(OKButton)
         AcceptButton = OKButton

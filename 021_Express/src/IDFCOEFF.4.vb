@@ -271,6 +271,9 @@ Partial Friend Class IDFCOEFF
         Me.SetBounds(CInt((Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2), CInt((Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2), 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
         ' Pic's graphics are created before IDFCOEFF_Activated draws the first plot.
         Pic.CreateHydroGraphics()
+        ' A new IDF set (H35 or NOAA) comes with its intensities only: its coefficients are fitted before the
+        ' first plot.
+        If H35 = 1 Or NOAA = 1 Then Edited = False : UPDATETABLE_Click(UPDATETABLE, eventArgs)
         IDFCOEFF_Activated()
     End Sub
 

@@ -2,7 +2,7 @@
 ''' A new IDF curve for the eastern states from the HYDRO-35 precipitation maps: the 5-, 15- and 60-minute depths of
 ''' the 2- and 100-year storms give the intensities of every duration and return period (30 min = 0.49 P15 +
 ''' 0.51 P60; P(T) = a P2 + b P100 for 5 to 50 years; 1 and 3 years on the log line of P2 and P100). They fill the
-''' IDF intensity table, which the IDF editor then fits.
+''' IDF intensity table, which the IDF editor fits when it opens.
 ''' </summary>
 Friend Class IDFH35
     Inherits ExpressDialog
@@ -11,7 +11,7 @@ Friend Class IDFH35
 
     Public Sub New()
         Text = My.Resources.idfcoeff_New_IDF
-        AddLabel(My.Resources.Idfwest_Idfh35_LabelUnitNote_Text)
+        AddLabel(String.Format(My.Resources.Idfwest_Idfh35_LabelUnitNote_Text, UnitIn))
         AddLabel("5 / 15 / 60 min", 1)
         P2 = AddRow(My.Resources.idfcoeff_2_Yr & " " & UnitIn, "", "", "")
         P100 = AddRow(My.Resources.idfcoeff_100_Yr & " " & UnitIn, "", "", "")
@@ -57,6 +57,7 @@ Friend Class IDFH35
         a(2) = 0.49 * a(1) + 0.51 * a(3)
         b(2) = 0.49 * b(1) + 0.51 * b(3)
         FillIntensities(a, b)
+        H35 = 1
         Hide()
         IDFCOEFF.ShowDialog()
         Return True

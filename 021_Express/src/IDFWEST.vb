@@ -1,7 +1,7 @@
 ''' <summary>
 ''' A new IDF curve for the western states from the NOAA Atlas 2 maps: the 1-hour depths of the 2- and 100-year
 ''' storms give the 5-, 15- and 30-minute depths (0.29, 0.57 and 0.79 of the hour) and, as IDFH35 does, the other
-''' return periods. They fill the IDF intensity table, which the IDF editor then fits.
+''' return periods. They fill the IDF intensity table, which the IDF editor fits when it opens.
 ''' </summary>
 Friend Class IDFWEST
     Inherits ExpressDialog
@@ -10,7 +10,7 @@ Friend Class IDFWEST
 
     Public Sub New()
         Text = My.Resources.idfcoeff_New_IDF
-        AddLabel(My.Resources.Idfwest_Idfh35_LabelUnitNote_Text)
+        AddLabel(String.Format(My.Resources.Idfwest_Idfh35_LabelUnitNote_Text, UnitIn))
         P2 = AddRow(My.Resources.idfcoeff_2_Yr & " 60 min " & UnitIn, "")(0)
         P100 = AddRow(My.Resources.idfcoeff_100_Yr & " 60 min " & UnitIn, "")(0)
     End Sub
@@ -29,6 +29,7 @@ Friend Class IDFWEST
             b(k) = ratio(k) * h100
         Next k
         IDFH35.FillIntensities(a, b)
+        NOAA = 1
         Hide()
         IDFCOEFF.ShowDialog()
         Return True

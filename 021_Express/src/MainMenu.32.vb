@@ -441,6 +441,9 @@ Partial Public Class MainMenu
                         Call LagKirpich.ShowDialog()
                 End Select
         End Select
+        ' The host form is not activated again when the dialog closes under Mono, so the screen is laid out
+        ' here as Host_Activated does, and the dialog's result shows in the grid.
+        MainMenu_Activated(Me, New System.EventArgs())
 
     End Sub
 

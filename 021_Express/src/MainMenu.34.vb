@@ -268,6 +268,7 @@ Partial Public Class MainMenu
     Sub MNUIDFEastern_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUIDFEastern.Click
         ImPrinting = True
         IDFH35.ShowDialog()
+        ImPrinting = False
     End Sub
     Sub MNUIDFView_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUIDFView.Click
         IDFCOEFF.ShowDialog()
@@ -275,6 +276,7 @@ Partial Public Class MainMenu
     Sub MNUIDFWestern_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUIDFWestern.Click
         ImPrinting = True
         IDFWEST.ShowDialog()
+        ImPrinting = False
     End Sub
 
     Sub MNUMANUAL_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

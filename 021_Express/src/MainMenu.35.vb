@@ -17,7 +17,7 @@ Partial Public Class MainMenu
             If SaveQuestion = 2 Then
                 Exit Sub
             ElseIf SaveQuestion = 6 Then 'Yes was pressed
-                SaveFile()
+                MNUSave_Click(MNUSave, New System.EventArgs())
             End If
         End If
         ' This is reached after Yes or No. The flag is cleared before the separate clear-data
@@ -152,6 +152,8 @@ Partial Public Class MainMenu
 
             ClearAllVariables()
             WeirCurrentCalc(Sc) = False
+            ' No results stand after the clear, as after the Clear button.
+            RunButClicked = False
             ' Called directly so the form refreshes from the cleared values.
             MainMenu_Activated(Me, New System.EventArgs())
         End If
@@ -166,7 +168,7 @@ Partial Public Class MainMenu
             My.Resources.Resources.MainMenu_Save_changes)
             If SaveQuestion = 2 Then Exit Sub
             If SaveQuestion = 6 Then 'Yes was pressed
-                SaveFile()
+                MNUSave_Click(MNUSave, New System.EventArgs())
             End If
         End If
         INeedSaved = False
@@ -250,6 +252,7 @@ Partial Public Class MainMenu
         If PrinterSelect.PrintCancel Then
             ' Reset so that a later print is not treated as cancelled.
             PrinterSelect.PrintCancel = False
+            ImPrinting = False
             Exit Sub
         End If
         Me.Refresh()

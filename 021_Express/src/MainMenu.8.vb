@@ -27,8 +27,6 @@ Partial Public Class MainMenu
         '   Produces the hydrograph grid for the "Runoff Hydrograph" tab
         '   NOTE: 1. Need to call Units() whenever changes from EN2SI or SI2EN are made in order for the grid headings to change
 
-        GridRowHt = 60
-
         Dim I As Short
 
         Cursor = Cursors.WaitCursor       ' Show user an hour glass while routine is running
@@ -245,9 +243,11 @@ Partial Public Class MainMenu
             '   HYDROGRAPH LISTING
 
             If Not (HydNPoints = 0 Or HydCurrentCalc(Sc) = False) Then
+                ' The bar spans the listing, as RUN sets it: a save or another task may have left it
+                ' shorter, and a Value past Maximum throws.
+                ProgressBar.Minimum = 0
+                ProgressBar.Maximum = HydNPoints
                 For I = 0 To HydNPoints
-                    ' Value must lie within the ProgressBar's Minimum and Maximum, or setting it
-                    ' throws. Maximum must therefore be at least HydNPoints.
                     ProgressBar.Value = I
                     GridCR.Row = I + 3
                     GridCR.RowHeight(I + 3) = GridRowHt * HMDFfactor

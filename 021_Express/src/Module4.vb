@@ -421,7 +421,7 @@ Module Module4
                     End If
                     PT(K) = (Xu + P * (AB / 60) + PP * (AB / 60) ^ 2) * SCSP(ReturnPeriodIndex(FI(Sc))).EngValue
                 Loop Until K = PN - 1
-            ' SCS6Hr fills PT(1) up to the storm step count by itself.
+            ' SCS6Hr fills PT(1) to the end of the arrays by itself, holding the total after the storm.
             Case ExpressEnums.EnumDIST.ExpressApp_SCS_6_Hr
                 Call SCS6Hr()
             Case ExpressEnums.EnumDIST.ExpressApp_Synthetic
@@ -738,7 +738,7 @@ Module Module4
 
     ''' <summary>
     ''' Cumulative percent of storm depth, tabulated at every 2 percent of storm duration and
-    ''' interpolated linearly within each band.
+    ''' interpolated linearly within each band; the total holds after the storm.
     ''' </summary>
     Public Sub SCS6Hr()
         Dim J As Short
@@ -958,6 +958,10 @@ Module Module4
             ' At TIME = 35, U = 25.5 + (34.5 - 25.5) / 2 * 1 = 30.
             U = S + (R - S) / HYFN * (TIME - T)
             PT(J) = U * SCS6(ReturnPeriodIndex(FI(Sc))).EngValue * 0.01
+        Next J
+        ' After the storm the cumulative depth holds its total, so the runoff pass reads no zeros there.
+        For J = P5 + 1 To PN - 1
+            PT(J) = PT(P5)
         Next J
     End Sub
 

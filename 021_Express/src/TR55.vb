@@ -45,9 +45,11 @@ Friend Class TR55
     End Sub
 
     Private Function Compute() As Boolean
+        ' The 300 ft limit of sheet flow, in whole metres in SI.
+        Dim maxL As Single = Fix(300 * LengthFt2M.Factor)
         For i As Integer = 0 To 2
-            If HHVal(SheetL(i).Text) > 300 Then
-                MsgBox(My.Resources.TR55_Flow_lengths_greater_than_0_1_are_not_applicable_to_sheet_flow_, MsgBoxStyle.Exclamation, My.Resources.ExpressApp_Data_Error)
+            If HHVal(SheetL(i).Text) > maxL Then
+                MsgBox(String.Format(My.Resources.TR55_Flow_lengths_greater_than_0_1_are_not_applicable_to_sheet_flow_, maxL, LengthFt2M.Unit), MsgBoxStyle.Exclamation, My.Resources.ExpressApp_Data_Error)
                 Return False
             End If
         Next i

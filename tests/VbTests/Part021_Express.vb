@@ -6,17 +6,19 @@ Imports R = Express.My.Resources.Resources
 
 ''' <summary>
 ''' Starts Express through its own Sub Main and runs a job inside its message loop, on its main screen. A message
-''' box or dialog that a job opens unasked fails the test (it is closed, so the run goes on).
+''' box or dialog that a job opens unasked fails the test (it is closed, so the run goes on); answer acts on the
+''' dialogs the job expects, as the user would, and returns True for each one it took.
 ''' </summary>
 Friend Module Part021_Run
 
-    Public Sub RunInExpress(ByVal body As Action(Of Express.MainMenu), Optional ByVal allowedCaption As String = Nothing)
+    Public Sub RunInExpress(ByVal body As Action(Of Express.MainMenu), Optional ByVal allowedCaption As String = Nothing, Optional ByVal answer As Func(Of Form, Boolean) = Nothing)
         Dim failure As Exception = Nothing
         Dim dialogs As New List(Of String)
         Dim watchdog As New Timer With {.Interval = 300}
         AddHandler watchdog.Tick, Sub(s, e)
                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                                           If TypeOf f Is ExpressForm OrElse TypeOf f Is SplashScreen Then Continue For
+                                          If answer IsNot Nothing AndAlso answer(f) Then Continue For
                                           If f.Text <> allowedCaption Then dialogs.Add(f.GetType().Name & " " & f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                                           f.Close()
                                       Next
@@ -51,6 +53,37 @@ Friend Module Part021_Run
     Public Function Cell(ByVal screen As Express.MainMenu, ByVal row As Integer, ByVal col As Integer) As Single
         Return HHVal(screen.GridCR.TextMatrix(row, col))
     End Function
+
+    ''' <summary>The text boxes of a window in the order the user reads them: by rows, left to right.</summary>
+    Public Function Boxes(ByVal f As Control) As List(Of TextBox)
+        Dim all As New List(Of TextBox)
+        Dim walk As Action(Of Control) = Sub(c)
+                                             For Each child As Control In c.Controls
+                                                 If TypeOf child Is TextBox Then all.Add(CType(child, TextBox))
+                                                 walk(child)
+                                             Next
+                                         End Sub
+        walk(f)
+        Return all.OrderBy(Function(b) b.PointToScreen(Drawing.Point.Empty).Y).ThenBy(Function(b) b.PointToScreen(Drawing.Point.Empty).X).ToList()
+    End Function
+
+    ''' <summary>Clicks the button of a window (a message box too) whose caption is text.</summary>
+    Public Sub Press(ByVal f As Control, ByVal text As String)
+        For Each c As Control In f.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then
+                CType(c, Button).PerformClick()
+                Exit Sub
+            End If
+            If c.Controls.Count > 0 Then Press(c, text)
+        Next
+    End Sub
+
+    ''' <summary>Opens the cell's editor as a double click does and clicks its "..." button.</summary>
+    Public Sub CellButton(ByVal m As Express.MainMenu, ByVal row As Integer)
+        m.Grid.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
+        m.Grid.StartEdit(row, 2, Nothing)
+        Press(m.Grid, "...")
+    End Sub
 
     Public Sub Culvert(ByVal m As Express.MainMenu)
         Type(m, "100", "60", "1", "", "24", R.ExpressApp_Circular, "", "1", "0.012", "", "", "110", "30", "50", "10", "30", "10")
@@ -141,16 +174,109 @@ Public Class Part021_Calculations
     <Fact>
     Public Sub SCS_6_hour_storm_gives_the_runoff_volume_of_its_depth()
         RunInExpress(Sub(m)
-                         SCS6(5).EngValue = 3
+                         SCS6(5).EngValue = 3.5
                          m.TaskBut3.PerformClick()
                          m.RadioButton13.Checked = True
-                         Type(m, "", "100", "80", R.MainMenu_User, "30", R.ExpressApp_SCS_6_Hr, "6", "", "10")
+                         Type(m, "", "20", "83", R.MainMenu_User, "30", R.ExpressApp_SCS_6_Hr, "6", "", "10")
                          m.RunBut.PerformClick()
                          Assert.True(HydCurrentCalc(Sc))
-                         ' P = 3 in, CN 80: S = 2.5, Q = (3 - 0.5)^2 / (3 + 2) = 1.25 in.
-                         Dim runoffCuft As Double = 1.25 / 12 * 100 * 43560
-                         Assert.InRange(VOL(Sc).EngValue, 0.95 * runoffCuft, 1.05 * runoffCuft)
+                         ' P = 3.5 in, CN 83: S = 2.048, Q = (3.5 - 0.4096)^2 / (3.5 + 1.6386) = 1.8587 in, all of it
+                         ' running off after the storm too: 134,932 cuft.
+                         Dim runoffCuft As Double = 1.8587 / 12 * 20 * 43560
+                         Assert.InRange(VOL(Sc).EngValue, 0.999 * runoffCuft, 1.001 * runoffCuft)
                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SCS_pick_keeps_the_grid_rows_tall_enough_to_type_in()
+        RunInExpress(Sub(m)
+                         Dim culvertRow As Integer = m.Grid.RowHeight(1)
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton13.Checked = True
+                         Assert.Equal(culvertRow, m.Grid.RowHeight(2))
+                         Assert.Equal(culvertRow, m.GridCR.RowHeight(0))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Composite_CN_typed_row_by_row_goes_into_the_grid()
+        RunInExpress(Sub(m)
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton13.Checked = True
+                         ' A zero area asks for the composite.
+                         Type(m, "", "0")
+                         CellButton(m, 3)
+                         ' (80 x 12 + 90 x 8 + 84 x 5) / 25 = 84 over 25 ac.
+                         Assert.Equal("25.00", m.Grid.TextMatrix(2, 2))
+                         Assert.Equal("84", m.Grid.TextMatrix(3, 2))
+                     End Sub, answer:=Function(f)
+                                          If TypeOf f IsNot COMPC Then Return False
+                                          ' Each row reads CN, then area; a box left sums the composite again.
+                                          Dim b As List(Of TextBox) = Boxes(f)
+                                          Dim typed() As String = {"80", "12", "90", "8", "84", "5"}
+                                          For i As Integer = 0 To typed.Length - 1
+                                              b(i).Focus()
+                                              b(i).Text = typed(i)
+                                          Next i
+                                          CType(f, COMPC).OKCOMP.Focus()
+                                          CType(f, COMPC).OKCOMP.PerformClick()
+                                          Return True
+                                      End Function)
+    End Sub
+
+    <Fact>
+    Public Sub FAA_Tc_shows_in_the_grid_when_its_dialog_closes_also_after_a_new_IDF_is_cancelled()
+        RunInExpress(Sub(m)
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton12.Checked = True
+                         Type(m, "", "10", "0.5", R.MainMenu_FAA)
+                         m.MNUIDFEastern.PerformClick()
+                         CellButton(m, 5)
+                         ' 1.8 (1.1 - 0.5) 500^0.5 / 1.5^0.333 = 21.1 min.
+                         Assert.Equal("21", m.Grid.TextMatrix(5, 2))
+                     End Sub, answer:=Function(f)
+                                          If TypeOf f Is IDFH35 Then
+                                              f.Close()
+                                          ElseIf TypeOf f Is FAA Then
+                                              Dim b As List(Of TextBox) = Boxes(f)
+                                              b(0).Text = "500"
+                                              b(1).Text = "1.5"
+                                              CType(f, FAA).OKButton.PerformClick()
+                                          Else
+                                              Return False
+                                          End If
+                                          Return True
+                                      End Function)
+    End Sub
+
+    <Fact>
+    Public Sub New_eastern_IDF_comes_out_fitted()
+        RunInExpress(Sub(m)
+                         B10.EngValue = 0
+                         m.MNUIDFEastern.PerformClick()
+                         ' The 10-yr depths are 0.496 P2 + 0.449 P100 of each duration.
+                         Dim i5 As Double = (0.496 * 0.47 + 0.449 * 0.85) * 12
+                         Dim i60 As Double = 0.496 * 1.8 + 0.449 * 3.4
+                         Assert.InRange(B10.EngValue / (5 + D10.EngValue) ^ E10.EngValue, 0.995 * i5, 1.005 * i5)
+                         Assert.InRange(B10.EngValue / (60 + D10.EngValue) ^ E10.EngValue, 0.995 * i60, 1.005 * i60)
+                     End Sub, answer:=Function(f)
+                                          If TypeOf f Is IDFCOEFF Then
+                                              f.Close()
+                                          ElseIf TypeOf f Is IDFH35 Then
+                                              ' Hidden while the IDF editor it opened is up.
+                                              If Not f.Visible Then Return True
+                                              Dim b As List(Of TextBox) = Boxes(f)
+                                              Dim typed() As String = {"0.47", "0.97", "1.80", "0.85", "1.75", "3.40"}
+                                              For i As Integer = 0 To typed.Length - 1
+                                                  b(i).Text = typed(i)
+                                              Next i
+                                              ' OK opens the IDF editor modal: clicked from the message loop, not from here.
+                                              f.BeginInvoke(New Action(AddressOf CType(f, IDFH35).OKButton.PerformClick))
+                                          Else
+                                              Return False
+                                          End If
+                                          Return True
+                                      End Function)
     End Sub
 
     <Fact>
@@ -220,6 +346,74 @@ Public Class Part021_Files
                          m.RunBut.PerformClick()
                          Assert.Equal(first, m.GridCR.TextMatrix(4, 9))
                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub New_on_an_unsaved_project_asks_for_a_file_name_and_Save_keeps_the_hydrograph_listed()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part021_saved.hxp")
+        IO.File.Delete(file)
+        Dim asked As Boolean = False
+        RunInExpress(Sub(m)
+                         IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
+                         B10.EngValue = 60 : D10.EngValue = 10 : E10.EngValue = 0.8F
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton12.Checked = True
+                         ' Tc 60 min: a listing of more than the 100 steps a save leaves on the progress bar.
+                         Type(m, "", "10", "0.5", R.MainMenu_User, "60", "", "", "", "10")
+                         m.RunBut.PerformClick()
+                         FILN = String.Empty
+                         INeedSaved = True
+                         m.MNUNew.PerformClick()
+                         Assert.True(asked)
+                         FILN = file
+                         m.MNUSave.PerformClick()
+                         Assert.True(IO.File.Exists(file))
+                         Assert.Equal(CStr(HydNPoints * DUR(Sc)), m.GridCR.TextMatrix(HydNPoints + 3, 0))
+                     End Sub, R.ExpressApp_Hydraflow_Express, Function(f)
+                                                                   If f.Text = R.MainMenu_Save_changes Then
+                                                                       Press(f, "Yes")
+                                                                   ElseIf f.Text = R.MainMenu_Save_Project_As___ Then
+                                                                       asked = True
+                                                                       f.Close()
+                                                                   ElseIf f.Text = R.ExpressApp_Clear_Data Then
+                                                                       Press(f, "No")
+                                                                   Else
+                                                                       Return False
+                                                                   End If
+                                                                   Return True
+                                                               End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Precipitation_editor_shows_all_its_buttons_and_the_file_filters_are_filters()
+        Dim outside As New List(Of String)
+        Using d As New SCSPrecip()
+            AddHandler d.Shown, Sub(s, e)
+                                    For Each b As Button In d.Controls.Cast(Of Control)().SelectMany(Function(c) c.Controls.Cast(Of Control)()).SelectMany(Function(c) c.Controls.OfType(Of Button)())
+                                        If Not d.ClientRectangle.Contains(d.RectangleToClient(b.RectangleToScreen(b.ClientRectangle))) Then outside.Add(b.Text)
+                                    Next
+                                    d.Close()
+                                End Sub
+            d.ShowDialog()
+        End Using
+        Assert.Empty(outside)
+        For Each filter As String In {R.MainMenu__hxp_Files____hxp, R.MainMenu__txt_Files____txt, R.MainMenu_Bitmap____bmp____bmp, R.idfcoeff__IDF_Files____IDF, R.SCSPrecip__pcp_Files____pcp}
+            Using d As New OpenFileDialog()
+                d.Filter = filter
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Update_folder_is_made_through_the_scripting_file_system_object()
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "part021_updates")
+        If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder)
+        Using f As New DownloadForm()
+            f.FoldExists(folder)
+            ' A folder already there is left as it is.
+            f.FoldExists(folder)
+        End Using
+        Assert.True(IO.Directory.Exists(folder))
     End Sub
 
     <Fact>
