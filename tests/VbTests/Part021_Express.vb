@@ -56,26 +56,22 @@ Friend Module Part021_Run
 
     ''' <summary>The text boxes of a window in the order the user reads them: by rows, left to right.</summary>
     Public Function Boxes(ByVal f As Control) As List(Of TextBox)
-        Dim all As New List(Of TextBox)
-        Dim walk As Action(Of Control) = Sub(c)
-                                             For Each child As Control In c.Controls
-                                                 If TypeOf child Is TextBox Then all.Add(CType(child, TextBox))
-                                                 walk(child)
-                                             Next
-                                         End Sub
-        walk(f)
-        Return all.OrderBy(Function(b) b.PointToScreen(Drawing.Point.Empty).Y).ThenBy(Function(b) b.PointToScreen(Drawing.Point.Empty).X).ToList()
+        Return Inside(Of TextBox)(f).OrderBy(Function(b) b.PointToScreen(Drawing.Point.Empty).Y).ThenBy(Function(b) b.PointToScreen(Drawing.Point.Empty).X).ToList()
+    End Function
+
+    ''' <summary>The controls of type T at any depth in c.</summary>
+    Public Function Inside(Of T As Control)(ByVal c As Control) As List(Of T)
+        Dim all As New List(Of T)
+        For Each child As Control In c.Controls
+            If TypeOf child Is T Then all.Add(CType(child, T))
+            all.AddRange(Inside(Of T)(child))
+        Next
+        Return all
     End Function
 
     ''' <summary>Clicks the button of a window (a message box too) whose caption is text.</summary>
     Public Sub Press(ByVal f As Control, ByVal text As String)
-        For Each c As Control In f.Controls
-            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then
-                CType(c, Button).PerformClick()
-                Exit Sub
-            End If
-            If c.Controls.Count > 0 Then Press(c, text)
-        Next
+        Inside(Of Button)(f).First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Sub
 
     ''' <summary>Opens the cell's editor as a double click does and clicks its "..." button.</summary>
@@ -389,7 +385,7 @@ Public Class Part021_Files
         Dim outside As New List(Of String)
         Using d As New SCSPrecip()
             AddHandler d.Shown, Sub(s, e)
-                                    For Each b As Button In d.Controls.Cast(Of Control)().SelectMany(Function(c) c.Controls.Cast(Of Control)()).SelectMany(Function(c) c.Controls.OfType(Of Button)())
+                                    For Each b As Button In Inside(Of Button)(d)
                                         If Not d.ClientRectangle.Contains(d.RectangleToClient(b.RectangleToScreen(b.ClientRectangle))) Then outside.Add(b.Text)
                                     Next
                                     d.Close()
