@@ -82,7 +82,7 @@ Friend Class ADDRAT
         Grid.Text = My.Resources.Addrat_SDF
         For Count = 1 To (Grid.Cols - 1)
             Grid.Col = Count
-            Grid.CellBackColor = System.Drawing.ColorTranslator.FromOle(&H80000018)
+            Grid.CellBackColor = System.Drawing.SystemColors.Info
         Next Count
         Cnt = 0
         For J = 1 To IDF

@@ -108,6 +108,38 @@ namespace C1.Win.C1FlexGrid.Classic
                 e.Handled = true;
             };
             view.Scroll += (s, e) => FinishEdit(true);
+            view.CellPainting += PaintShortRow;
+        }
+
+        // Mono's own cell painting lays out whole lines only, so rows lower than about 18 pixels (the programs set 16) got
+        // no text; and a row set to merge shows a run of equal texts once across the run. Such cells are painted here,
+        // the text on one line, clipped to the cell.
+        void PaintShortRow(object sender, DataGridViewCellPaintingEventArgs e)
+        {
+            int r = e.RowIndex, c = e.ColumnIndex;
+            if (r < 0 || c < 0) return;
+            string text = Convert.ToString(e.FormattedValue);
+            bool merge = MergeCells != MergeSettings.flexMergeNever && MergeRow[r] && (MergeCells != MergeSettings.flexMergeFixedOnly || r < fixedRows) && text.Trim() != "";
+            if (e.CellBounds.Height >= 18 && !merge) return;
+            int c0 = c, c1 = c;
+            while (merge && c0 > 0 && GetCellText(r, c0 - 1) == text) c0--;
+            while (merge && c1 < view.ColumnCount - 1 && GetCellText(r, c1 + 1) == text) c1++;
+            var span = e.CellBounds;
+            for (int k = c0; k < c; k++) { span.X -= view.Columns[k].Width; span.Width += view.Columns[k].Width; }
+            for (int k = c + 1; k <= c1; k++) span.Width += view.Columns[k].Width;
+            e.Paint(e.CellBounds, DataGridViewPaintParts.All & ~DataGridViewPaintParts.ContentForeground & (c < c1 ? ~DataGridViewPaintParts.Border : DataGridViewPaintParts.All));
+            if (c < c1) using (var pen = new Pen(view.GridColor)) e.Graphics.DrawLine(pen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right, e.CellBounds.Bottom - 1);
+            var st = e.CellStyle;
+            var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPadding | TextFormatFlags.SingleLine;
+            string a = st.Alignment.ToString();
+            if (a.EndsWith("Center")) flags |= TextFormatFlags.HorizontalCenter; else if (a.EndsWith("Right")) flags |= TextFormatFlags.Right;
+            var rect = new Rectangle(span.X + 2, span.Y, span.Width - 4, span.Height - 1);
+            bool selected = (e.State & DataGridViewElementStates.Selected) != 0;
+            var clip = e.Graphics.Clip;
+            e.Graphics.SetClip(e.CellBounds, System.Drawing.Drawing2D.CombineMode.Intersect);
+            TextRenderer.DrawText(e.Graphics, text, st.Font, rect, selected ? st.SelectionForeColor : st.ForeColor, flags);
+            e.Graphics.Clip = clip;
+            e.Handled = true;
         }
 
         public void BeginInit() { }
