@@ -273,8 +273,8 @@ Friend Class ADDMAN
   Private Sub Frequency_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Frequency_0.CheckedChanged, _Frequency_1.CheckedChanged, _Frequency_2.CheckedChanged, _Frequency_3.CheckedChanged, _Frequency_4.CheckedChanged, _Frequency_5.CheckedChanged, _Frequency_6.CheckedChanged, _Frequency_7.CheckedChanged
 
     ' This fires for the button being unchecked too, so only the newly checked one reloads the
-    ' grid.
-    If eventSender.Checked Then
+    ' grid; and for the designer's checked button, before the list is filled, which is skipped.
+    If eventSender.Checked And Frequency.Contains(eventSender) Then
       FIndex = CShort(Frequency.IndexOf(eventSender) + 1)
       TABLEGRID()
     End If
