@@ -232,14 +232,15 @@ Partial Friend Class STORM
             XRANGE = JJ * IDEL
             vRange = XRANGE - BYMIN
 
-            yMaxValue = yMaxValue + (yMinValue - (0.18 * (yMinValue + (2 * (DELU1 * YDIVSION)) - yMinValue)))
+            ' The graph's base is yMaxValue (0): the margins below it (tick labels) and above it (titles)
+            ' are measured from the base, not from the left edge.
 
             yMinValue = XMIN - 0.16 * vRange
-            xMinValue = yMinValue + (1.4 * (DELU1 * YDIVSION))
+            xMinValue = yMaxValue + (1.4 * (DELU1 * YDIVSION))
 
             xMaxValue = XRANGE + 0.18 * vRange
 
-            Pic.Scale(yMinValue, xMinValue, xMaxValue, yMaxValue)
+            Pic.Scale(yMinValue, xMinValue, xMaxValue, yMaxValue - 0.36 * (DELU1 * YDIVSION))
             '------------------------------------------
             Pic.ForeColor = QBColor(0)         'black
 
@@ -250,13 +251,15 @@ Partial Friend Class STORM
             Pic.ForeColor = QBColor(0) 'black
 
             Pic.DrawWidth = 1
+            ' The tick format is kept apart from TMPSTR, which each label overwrites.
+            Dim XFMT As String = TMPSTR
             For IXI = 0 To JJ
                 If ((IXI * IDEL) >= (XMIN)) Then
                     ''VERT LINES
                     Pic.Line((IXI * IDEL), yMaxValue, (IXI * IDEL), yMaxValue + DELU1 * YDIVSION, RGB(0, 0, 0), False, False)
 
                     Pic.CurrentX = (IXI * IDEL)
-                    TMPSTR = HHVB6.Format((IXI * IDEL * PCUST(0) / JUNIT), TMPSTR)
+                    TMPSTR = HHVB6.Format((IXI * IDEL * PCUST(0) / JUNIT), XFMT)
                     Pic.CurrentY = yMaxValue - 0.5 * Math.Abs(Pic.TextHeight(TMPSTR))
                     Pic.CurrentX = Pic.CurrentX - 0.5 * Pic.TextWidth(TMPSTR)
                     Pic.Print(TMPSTR)
