@@ -14,7 +14,7 @@ Module PrintDrivers
         If Preview Then
             PvIndex += 1
             If PrintPreview.PreviewPic.Count - 1 < PvIndex Then
-                PrintPreview.PreviewPic.Add(New HydroPictureBox())
+                PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                 DirectCast(PrintPreview.PreviewPic.Item(PvIndex), HydroPictureBox).CreateHydroGraphics()
             End If
             OPr = PrintPreview.PreviewPic.Item(PvIndex)
@@ -34,9 +34,14 @@ Module PrintDrivers
         End If
         GetLineWidths()
         If SumPage Then
-            If pagesStarted And Not Preview Then OPr.NewPage()
-            Printmod2.SummaryPrint()
-            pagesStarted = True
+            ' The summary table is of return period FI: one for each active period.
+            For FI = 1 To IDF
+                If ACTIVEP(FI) Then
+                    If pagesStarted And Not Preview Then OPr.NewPage()
+                    Printmod2.SummaryPrint()
+                    pagesStarted = True
+                End If
+            Next FI
         End If
         If ReCap Then
             If pagesStarted And Not Preview Then OPr.NewPage()

@@ -5,6 +5,20 @@ Friend Class PrintPreview
 	Dim PvIndexBak As Short
     Public PreviewPic As New List(Of PictureBox)
 
+    ''' <summary>
+    ''' A further preview page, placed and sized like page 1 in the same panel (VB6 loaded a new
+    ''' element of the control array there); a box outside the form would never show.
+    ''' </summary>
+    Public Function NewPage() As HydroPictureBox
+        Dim pic As New HydroPictureBox()
+        pic.Bounds = PreviewPic(1).Bounds
+        pic.BackColor = PreviewPic(1).BackColor
+        pic.BorderStyle = PreviewPic(1).BorderStyle
+        pic.Visible = False
+        Panel1.Controls.Add(pic)
+        Return pic
+    End Function
+
 ''' <summary>
 ''' Shows only the page at PvIndex and updates the page counter; PvIndex must lie in 0 to
 ''' PreviewPic.Count - 1.

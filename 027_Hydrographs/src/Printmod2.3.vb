@@ -20,7 +20,7 @@ Partial Module Printmod2
             ' only when the index passes the end of the list.
             PvIndex += 1
             If PvIndex > PrintPreview.PreviewPic.Count - 1 Then
-                PrintPreview.PreviewPic.Add(New HydroPictureBox)
+                PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                 DirectCast(PrintPreview.PreviewPic(PvIndex), HydroPictureBox).CreateHydroGraphics() 'Create the Hydro Graphics Object
             End If
 
@@ -67,7 +67,7 @@ Partial Module Printmod2
                 If Preview Then
                     PvIndex += 1
                     If PvIndex > PrintPreview.PreviewPic.Count - 1 Then
-                        PrintPreview.PreviewPic.Add(New HydroPictureBox)
+                        PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                         DirectCast(PrintPreview.PreviewPic(PvIndex), HydroPictureBox).CreateHydroGraphics() 'Create the Hydro Graphics Object
                     End If
 

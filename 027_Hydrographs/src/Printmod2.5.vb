@@ -27,7 +27,7 @@ Partial Module Printmod2
             ' is shorter than the index, so a later preview pass reuses earlier boxes.
             PvIndex += 1
             If PrintPreview.PreviewPic.Count - 1 < PvIndex Then
-                PrintPreview.PreviewPic.Add(New HydroPictureBox())
+                PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                 CType(PrintPreview.PreviewPic.Item(PvIndex), HydroPictureBox).CreateHydroGraphics()
             End If
             OPr = PrintPreview.PreviewPic.Item(PvIndex)

@@ -24,7 +24,7 @@ Partial Module Printmod2
         If Preview Then
             PvIndex += 1
             If PrintPreview.PreviewPic.Count - 1 < PvIndex Then
-                PrintPreview.PreviewPic.Add(New HydroPictureBox)
+                PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                 DirectCast(PrintPreview.PreviewPic.Item(PvIndex), HydroPictureBox).CreateHydroGraphics()
             End If
             OPr = PrintPreview.PreviewPic.Item(PvIndex)
@@ -312,7 +312,7 @@ Partial Module Printmod2
                 If Preview Then
                     PvIndex += 1
                     If PrintPreview.PreviewPic.Count - 1 < PvIndex Then
-                        PrintPreview.PreviewPic.Add(New HydroPictureBox)
+                        PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                         DirectCast(PrintPreview.PreviewPic.Item(PvIndex), HydroPictureBox).CreateHydroGraphics()
                     End If
                     OPr = PrintPreview.PreviewPic.Item(PvIndex)

@@ -13,7 +13,7 @@ Partial Module Printmod2
             ' created, with its graphics, only when the index runs past the list.
             PvIndex += 1
             If PrintPreview.PreviewPic.Count - 1 < PvIndex Then
-                PrintPreview.PreviewPic.Add(New HydroPictureBox)
+                PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                 CType(PrintPreview.PreviewPic(PvIndex), HydroPictureBox).CreateHydroGraphics()
             End If
             OPr = PrintPreview.PreviewPic(PvIndex)
@@ -256,7 +256,7 @@ Partial Module Printmod2
                 If Preview = True Then
                     PvIndex += 1
                     If PrintPreview.PreviewPic.Count - 1 < PvIndex Then
-                        PrintPreview.PreviewPic.Add(New HydroPictureBox)
+                        PrintPreview.PreviewPic.Add(PrintPreview.NewPage())
                         CType(PrintPreview.PreviewPic(PvIndex), HydroPictureBox).CreateHydroGraphics()
                     End If
                     OPr = PrintPreview.PreviewPic(PvIndex)
