@@ -552,8 +552,9 @@ L0:
     End Sub
 
     Private Sub EXPORTBUT_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles EXPORTBUT.Click
-        Call FillContextMenuStrip1()
-        ContextMenuStrip1.Show(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y)
+        ' MNUExport's own drop-down shows at the cursor: under Mono items moved into another strip
+        ' keep their first parent and are not drawn.
+        MNUExport.DropDown.Show(System.Windows.Forms.Cursor.Position)
 
 
     End Sub

@@ -164,7 +164,7 @@ Partial Friend Class PondForm
         GridOutBColor(1) = RGB(204, 255, 204)
         GridOutBColor(2) = RGB(146, 219, 255)
         GridOutBColor(3) = RGB(225, 225, 228)
-        GridOutBackColor = &H80000018
+        GridOutBackColor = ColorTranslator.ToWin32(SystemColors.Info)
         ' These target and required-storage arrays are sized by IDF.
         ReDim QTarget(IDF)
         ReDim ReqStor(IDF)

@@ -86,6 +86,8 @@ Partial Friend Class PondForm
         Dim yMin As Single = Single.MaxValue
         Dim yMax As Single = Single.MinValue
         Dim byStorage As Boolean = (MAINMOD1.PlotType = My.Resources.HydroApp_Storage)
+        Pic.Visible = True
+        GraphPanel.Visible = True
         For z = 0 To PondPts
             Dim x As Single = If(byStorage, ACST(z, RNO).EngValue, DIS(z, RNO).EngValue)
             If x > xMax Then xMax = x

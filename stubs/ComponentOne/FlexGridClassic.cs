@@ -315,7 +315,8 @@ namespace C1.Win.C1FlexGrid.Classic
             get
             {
                 return new GridIndexed<int>(i => i < view.RowCount ? view.Rows[i].Height : 0,
-                    (i, v) => { if (i < view.RowCount) view.Rows[i].Height = Math.Max(3, ToPixels(v)); });
+                    // Mono's grid draws no text in a row lower than the font's height and 5 pixels.
+                    (i, v) => { if (i < view.RowCount) view.Rows[i].Height = Math.Max(view.Font.Height + 5, ToPixels(v)); });
             }
         }
 
@@ -401,8 +402,9 @@ namespace C1.Win.C1FlexGrid.Classic
                 var cb = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Bounds = rect, Font = view.Font };
                 foreach (var item in list.Split('|')) cb.Items.Add(item);
                 cb.SelectedItem = GetCellText(r, c);
-                cb.SelectionChangeCommitted += (s, e) => FinishEdit(true);
+                cb.SelectionChangeCommitted += (s, e) => { FinishEdit(true); view.Focus(); };
                 cb.KeyDown += EditorKeyDown;
+                cb.PreviewKeyDown += EditorPreviewKeyDown;
                 cb.Leave += (s, e) => FinishEdit(true);
                 editor = cb;
             }
@@ -410,6 +412,7 @@ namespace C1.Win.C1FlexGrid.Classic
             {
                 var tb = new TextBox { Bounds = rect, Text = typed ?? GetCellText(r, c), Font = view.Font, BorderStyle = BorderStyle.None };
                 tb.KeyDown += EditorKeyDown;
+                tb.PreviewKeyDown += EditorPreviewKeyDown;
                 tb.Leave += (s, e) => FinishEdit(true);
                 editor = tb;
             }
@@ -417,6 +420,12 @@ namespace C1.Win.C1FlexGrid.Classic
             editor.Focus();
             if (editor is TextBox t) t.SelectionStart = t.Text.Length;
             if (editor is ComboBox cbx && typed == null) try { cbx.DroppedDown = true; } catch (Exception) { }
+        }
+
+        // Enter, Tab and Escape are the editor's own keys, not the grid's (which would move its current cell and leave the editor open).
+        static void EditorPreviewKeyDown(object sender, PreviewKeyDownEventArgs e)
+        {
+            if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab || e.KeyCode == Keys.Escape) e.IsInputKey = true;
         }
 
         void EditorKeyDown(object sender, KeyEventArgs e)
