@@ -180,4 +180,70 @@ Public Class Part027_Hydrographs
         Assert.Equal(q, QPK(3, Ten).EngValue, 3)
     End Sub
 
+    <Fact> Public Sub Pond_editor_takes_a_three_stage_pond_and_a_weir_and_routes_it()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff) : AR(1) = 2
+        Run(screen)
+        RNO = 1
+        Dim f As New PondForm()
+        f.Show()
+        Try
+            ' Contours at 100, 101 and 102 ft of 10,000, 20,000 and 30,000 sqft, typed as a user does.
+            f.GridIn.EditCell(2, 1, "100")
+            f.StorApplyBut.PerformClick()
+            Dim r As Integer
+            For r = 0 To 2
+                f.GridOut.EditCell(r + 2, 2, CStr(100 + r))
+                f.GridOut.EditCell(r + 2, 3, CStr(10000 * (r + 1)))
+            Next
+            f.DoneBut.PerformClick()
+            ' Conic volumes: (10,000 + 20,000 + 14,142) / 3 = 14,713 and 24,829 more to 102 ft.
+            Assert.Equal("14,713", f.GridOut.TextMatrix(3, 5))
+            Assert.Equal("39,542", f.GridOut.TextMatrix(4, 5))
+            Assert.Equal(Drawing.SystemColors.Info.ToArgb(), f.GridOut.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 2, 1).ToArgb())
+            ' A 2 ft rectangular weir at 100.5 ft: 3.33 x 2 x 1.5^1.5 = 12.24 cfs at 102 ft.
+            f.SSTab1.SelectedIndex = 1
+            f.GridWeir.EditCell(1, 1, "Rectangular")
+            f.GridWeir.EditCell(2, 1, "100.5")
+            f.GridWeir.EditCell(3, 1, "2")
+            f.GridWeir.EditCell(6, 1, "Yes")
+            f.ComputeBut.PerformClick()
+            Assert.Equal(12.24, DIS(20, 1).EngValue, 2)
+            f.SSTab1.SelectedIndex = 3
+            Assert.True(f.Pic.Visible)
+            f.SSTab1.SelectedIndex = 2
+            f.RouteBut.PerformClick()
+            ' The peak outflow sets the peak level through the weir: h = (Q / 6.66)^(2/3) above 100.5 ft.
+            Dim q As Single = QPK(0, Ten).EngValue
+            Assert.InRange(q, 0.1!, 12.24!)
+            Assert.InRange(MEL(0, Ten).EngValue, 100.49 + (q / 6.66) ^ (2 / 3), 100.51 + (q / 6.66) ^ (2 / 3))
+            Assert.Equal(HHVB6.Format(q, Printmod2.FormatCode(q)), f.RtGrid.TextMatrix(2, 1))
+        Finally
+            f.Close()
+        End Try
+        ' The model's reservoir hydrograph through the same pond peaks alike.
+        OGR(2) = Enums.EnumOGR.HydroApp_Reservoir : B(2) = 1 : RN(2) = 1
+        Run(screen)
+        Assert.Equal(QPK(0, Ten).EngValue, QPK(2, Ten).EngValue, 2)
+    End Sub
+
+    <Fact> Public Sub Hydrograph_plot_export_button_shows_the_plot_and_csv_exports()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Run(screen)
+        HN = 1 : FIndex = Ten
+        Dim f As New HYDPLOT()
+        f.Show()
+        Try
+            f.EXPORTBUT.PerformClick()
+            Assert.True(f.MNUExport.DropDown.Visible)
+            Assert.True(f.MNUExportPlot.Visible And f.MNUExportCSV.Visible)
+            f.MNUExport.DropDown.Close()
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
 End Class
