@@ -226,6 +226,12 @@ Public Class Part027_Hydrographs
         OGR(2) = Enums.EnumOGR.HydroApp_Reservoir : B(2) = 1 : RN(2) = 1
         Run(screen)
         Assert.Equal(QPK(0, Ten).EngValue, QPK(2, Ten).EngValue, 2)
+        ' Its water level, which the elevation plot draws, rises to the peak level.
+        Dim top As Single = 0
+        For t As Integer = 0 To PN
+            top = Math.Max(top, H(t, 0, Ten))
+        Next
+        Assert.Equal(MEL(2, Ten).EngValue, top, 1)
     End Sub
 
     <Fact> Public Sub Hydrograph_plot_export_button_shows_the_plot_and_csv_exports()

@@ -319,10 +319,14 @@ Public Module Routing
                         AutoRun = False
                         Exit Sub
                     End If
-                    Dim o As Single = DIS(z - 1, pond).EngValue
-                    If upper - lower > 0 Then o = o + (DIS(z, pond).EngValue - DIS(z - 1, pond).EngValue) * (ind - lower) / (upper - lower)
+                    Dim part As Single = 0
+                    If upper - lower > 0 Then part = (ind - lower) / (upper - lower)
+                    Dim o As Single = DIS(z - 1, pond).EngValue + (DIS(z, pond).EngValue - DIS(z - 1, pond).EngValue) * part
                     If o < 0 Then o = 0
                     H(t, HN, FI) = o
+                    ' Slot 0 keeps the pond's water level at each step, which the elevation plot reads.
+                    H(0, 0, FI) = ELE(0, pond).EngValue
+                    H(t, 0, FI) = ELE(z - 1, pond).EngValue + (ELE(z, pond).EngValue - ELE(z - 1, pond).EngValue) * part
                     carry = ind - 2 * o
                     If ind > peakInd Then peakInd = ind
                 Next t
