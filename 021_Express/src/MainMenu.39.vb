@@ -43,6 +43,8 @@ Partial Public Class MainMenu
         BUTTON(5) = ButtonUnits
         ' Row height of the input and result grids and height of the drawing area, in twips.
         GridRowHt = 300
+        ' The last index of the help pictures, which the plots hide before they draw.
+        PicIndex = Pic2.UBound()
         ' The drawing colours, as the inlet plot sets them, so the other plots have them from the start.
         Concrete = RGB(244, 244, 244) : GutterColor = RGB(100, 100, 100) : WaterFill = RGB(146, 219, 255) : WaterColor = RGB(49, 106, 197) : InletColor = RGB(50, 50, 50)
         Pic1Ht = CSng(VB6.PixelsToTwipsY(Screen.PrimaryScreen.WorkingArea.Height) * 0.55)

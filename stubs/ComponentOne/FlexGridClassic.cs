@@ -414,6 +414,8 @@ namespace C1.Win.C1FlexGrid.Classic
                 editor = tb;
             }
             view.Controls.Add(editor);
+            // Enter and Tab end the edit (EditorKeyDown) rather than move the grid's current cell as its dialog keys.
+            editor.PreviewKeyDown += (s, e) => e.IsInputKey |= e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab;
             editor.Focus();
             if (editor is TextBox t) t.SelectionStart = t.Text.Length;
             if (editor is ComboBox cbx && typed == null) try { cbx.DroppedDown = true; } catch (Exception) { }

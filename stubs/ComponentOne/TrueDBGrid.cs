@@ -75,7 +75,7 @@ namespace C1.Win.C1TrueDBGrid
     {
         readonly C1TrueDBGrid grid;
         internal Split(C1TrueDBGrid grid) { this.grid = grid; DisplayColumns = new DisplayColumnCollection(grid); }
-        public int ColumnCaptionHeight { get { return grid.ColumnHeadersHeight; } set { grid.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing; grid.ColumnHeadersHeight = Math.Max(4, value); } }
+        public int ColumnCaptionHeight { get { return grid.ColumnHeadersHeight - grid.CaptionHeight; } set { grid.SetHeadingHeight(value); } }
         public DisplayColumnCollection DisplayColumns { get; }
     }
 
@@ -99,7 +99,7 @@ namespace C1.Win.C1TrueDBGrid
     public partial class C1TrueDBGrid : DataGridView
     {
         readonly Dictionary<int, C1DisplayColumn> displayColumns = new Dictionary<int, C1DisplayColumn>();
-        readonly Label caption = new Label { Dock = DockStyle.Top, TextAlign = ContentAlignment.MiddleCenter, Height = 20, Visible = false };
+        readonly Label caption = new Label { TextAlign = ContentAlignment.MiddleCenter, Height = 20, Visible = false };
 
         public event EventHandler Change;
 
@@ -110,6 +110,7 @@ namespace C1.Win.C1TrueDBGrid
             RowHeadersVisible = false;
             SelectionMode = DataGridViewSelectionMode.CellSelect;
             Controls.Add(caption);
+            Resize += (s, e) => caption.Width = ClientSize.Width;
             EditingControlShowing += (s, e) =>
             {
                 e.Control.TextChanged -= EditorChanged;
@@ -130,7 +131,17 @@ namespace C1.Win.C1TrueDBGrid
             return d;
         }
 
-        public string Caption { get { return caption.Text; } set { caption.Text = value; caption.Visible = !string.IsNullOrEmpty(value); } }
+        public string Caption { get { return caption.Text; } set { int h = ColumnHeadersHeight - CaptionHeight; caption.Text = value; caption.Visible = !string.IsNullOrEmpty(value); SetHeadingHeight(h); } }
+
+        // The caption is a bar across the top of the grid, above the column headings: the heading row is made that much higher and its text kept below the bar.
+        internal int CaptionHeight { get { return caption.Visible ? caption.Height : 0; } }
+        internal void SetHeadingHeight(int h)
+        {
+            ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
+            ColumnHeadersHeight = Math.Max(4, h) + CaptionHeight;
+            ColumnHeadersDefaultCellStyle.Padding = new Padding(0, CaptionHeight, 0, 0);
+            caption.Width = ClientSize.Width;
+        }
         public SplitCollection Splits { get; }
 
         public void SetDataBinding(object dataSource, string dataMember) { DataSource = null; DataMember = dataMember ?? ""; DataSource = dataSource; }

@@ -144,6 +144,8 @@ Public Class Part021_Calculations
                          Assert.True(HydCurrentCalc(Sc))
                          Dim i As Double = 60 / (15 + 10) ^ 0.8
                          Assert.InRange(QPK(Sc).EngValue, 0.98 * 0.5 * i * 10, 1.02 * 1.008 * 0.5 * i * 10)
+                         ' The plot is not covered by the help picture of the task.
+                         For k As Short = 0 To m.Pic2.UBound() : Assert.False(m.Pic2(k).Visible) : Next
                      End Sub)
     End Sub
 
