@@ -216,6 +216,8 @@ Friend Class DIVERT
         If Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             Cancel_Click(sender, e)
             mainmen1.GetCurrentInstance.ActivateMainmen1(sender, e)
+            ' The two outflows are new rows of the table, not the row it refreshes.
+            If mainmen1.GetCurrentInstance.Tab1.SelectedIndex = 1 Then mainmen1.GetCurrentInstance.FillGridData_TGrid()
         End If
     End Sub
 

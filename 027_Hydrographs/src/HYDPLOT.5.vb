@@ -525,7 +525,7 @@ L0:
             Exit Sub
         Else
             System.Windows.Forms.Application.DoEvents()
-            Pic.Image.Save(CMDialog1Save.FileName)
+            Pic.Image.Save(CMDialog1Save.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
         End If
 100:
         On Error GoTo 0

@@ -576,7 +576,7 @@ L0:
         Else
             ' Lets the dialog close and the plot repaint before the image is saved.
             System.Windows.Forms.Application.DoEvents()
-            Pic.Image.Save(CMDialog1Save.FileName)
+            Pic.Image.Save(CMDialog1Save.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
         End If
 100:    On Error GoTo 0
     End Sub

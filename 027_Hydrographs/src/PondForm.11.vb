@@ -34,7 +34,7 @@ Partial Friend Class PondForm
         If Err().Number = 32755 Then GoTo 100
         If CMDialog1Save.FileName = String.Empty Then GoTo 100
         Application.DoEvents()
-        Pic.Image.Save(CMDialog1Save.FileName)
+        Pic.Image.Save(CMDialog1Save.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
 100:    On Error GoTo 0
         Activate_Renamed = False
     End Sub

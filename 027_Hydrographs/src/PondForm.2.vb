@@ -26,7 +26,7 @@ Partial Class PondForm
         If CMDialog1Save.FileName = String.Empty Then Exit Sub
         System.Windows.Forms.Application.DoEvents()
         ' Because of On Error Resume Next, a failed save ends with no message.
-        TPic.Image.Save(CMDialog1Save.FileName)
+        TPic.Image.Save(CMDialog1Save.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
 100:
         On Error GoTo 0
     End Sub

@@ -9,7 +9,8 @@ Partial Friend Class PondForm
     ''' <summary>
     ''' Fills DIS(z, RNO) for every stage point z: the flow through each active culvert or orifice
     ''' (the lesser of inlet control, an orifice or weir at the inlet, and outlet control, a full
-    ''' barrel by Manning), each active weir, exfiltration over the wetted area and the known flow.
+    ''' barrel by Manning or, under more head, with entrance and friction losses), each active
+    ''' weir, exfiltration over the wetted area and the known flow.
     ''' </summary>
     Private Sub Discharge()
         Dim z, k As Short
@@ -24,7 +25,9 @@ Partial Friend Class PondForm
                     Dim span As Single = If(CSS(k, RNO).EngValue > 0, CSS(k, RNO).EngValue / 12, rise)
                     Dim barrels As Short = Math.Max(1S, CSN(k, RNO))
                     Dim coef As Single = If(CSC(k, RNO) > 0, CSC(k, RNO), 0.6!)
-                    Dim area As Single = If(CSS(k, RNO).EngValue > 0, rise * span, CSng(Math.PI * rise * rise / 4))
+                    ' Span equal to rise marks a circular barrel (as the culvert options read it).
+                    Dim circular As Boolean = span = rise
+                    Dim area As Single = If(circular, CSng(Math.PI * rise * rise / 4), rise * span)
                     Dim head As Single = elev - CSI(k, RNO).EngValue
                     Dim qic As Single
                     If head < rise Then
@@ -34,8 +37,12 @@ Partial Friend Class PondForm
                     End If
                     Dim qoc As Single = Single.MaxValue
                     If NV(k, RNO) > 0 And SINV(k, RNO) > 0 And RL(k, RNO).EngValue > 0 Then
-                        Dim hydRadius As Single = area / (2 * (rise + span))
+                        Dim hydRadius As Single = If(circular, rise / 4, area / (2 * (rise + span)))
                         qoc = CSng(1.49 / NV(k, RNO) * area * hydRadius ^ (2 / 3) * (SINV(k, RNO) / 100) ^ 0.5)
+                        ' Under pressure the barrel passes more: head + fall - rise = (1 + 0.5
+                        ' entrance + friction) V^2 / 2g.
+                        Dim h As Single = head + SINV(k, RNO) / 100 * RL(k, RNO).EngValue - rise
+                        If h > 0 Then qoc = Math.Max(qoc, CSng(area * Math.Sqrt(2 * 32.2 * h / (1.5 + 29 * NV(k, RNO) ^ 2 * RL(k, RNO).EngValue / hydRadius ^ (4 / 3)))))
                     End If
                     If qoc < qic Then
                         QCULV(z, k, RNO).EngValue = qoc * barrels
@@ -85,15 +92,16 @@ Partial Friend Class PondForm
         Dim xMax As Single = 0
         Dim yMin As Single = Single.MaxValue
         Dim yMax As Single = Single.MinValue
+        Dim zX, zTop As Short
         Dim byStorage As Boolean = (MAINMOD1.PlotType = My.Resources.HydroApp_Storage)
         Pic.Visible = True
         GraphPanel.Visible = True
         For z = 0 To PondPts
             Dim x As Single = If(byStorage, ACST(z, RNO).EngValue, DIS(z, RNO).EngValue)
-            If x > xMax Then xMax = x
+            If x > xMax Then xMax = x : zX = z
             If ELE(z, RNO).EngValue <> 0 Or z = 0 Then
                 yMin = Math.Min(yMin, ELE(z, RNO).EngValue)
-                yMax = Math.Max(yMax, ELE(z, RNO).EngValue)
+                If ELE(z, RNO).EngValue > yMax Then yMax = ELE(z, RNO).EngValue : zTop = z
             End If
         Next z
         Pic.CreateHydroGraphics()
@@ -111,6 +119,14 @@ Partial Friend Class PondForm
         Pic.CurrentX = 0
         Pic.CurrentY = yMax
         Pic.Print(MAINMOD1.PlotType & " - " & RV(RNO))
+        ' The axes' ends: the bottom and top elevations, and the largest storage or discharge.
+        Dim xEnd As String = If(byStorage, HHVB6.Format(ACST(zX, RNO).Value, "#,##0") & " " & VolCuft2Cum.Unit, HHVB6.Format(DIS(zX, RNO).Value, "0.00") & " " & FlowCfs2Cms.Unit)
+        Dim yText As String = HHVB6.Format(ELE(0, RNO).Value, "0.00") & " " & LengthFt2M.Unit
+        Pic.CurrentX = -Math.Abs(Pic.TextWidth(yText & " ")) : Pic.CurrentY = yMin + Math.Abs(Pic.TextHeight(yText)) : Pic.Print(yText)
+        yText = HHVB6.Format(ELE(zTop, RNO).Value, "0.00") & " " & LengthFt2M.Unit
+        Pic.CurrentX = -Math.Abs(Pic.TextWidth(yText & " ")) : Pic.CurrentY = yMax : Pic.Print(yText)
+        Pic.CurrentX = 0 : Pic.CurrentY = yMin : Pic.Print("0")
+        Pic.CurrentX = xMax - Math.Abs(Pic.TextWidth(xEnd)) : Pic.CurrentY = yMin : Pic.Print(xEnd)
     End Sub
 
     ''' <summary>Draws the pond RNO in section on the Tools tab: its sides from the bottom to the top stage and the weir crests.</summary>

@@ -27,6 +27,10 @@ Module PrintDrivers
     ''' <summary>Prints the sections chosen in PRINTMENU, in report order.</summary>
     Public Sub PRINTSUB()
         Dim hx, p As Short
+        ' PrintPageNo counts up before it prints: the first page shows the start page, and a
+        ' print after the preview numbers from it again.
+        Dim firstPage As Short = RPageNo
+        If RPageNo > 0 Then RPageNo -= 1S
         pagesStarted = False
         If Not Preview Then
             OPr = mainmen1.Printer
@@ -81,6 +85,7 @@ Module PrintDrivers
             Printmod2.IDFReport()
             pagesStarted = True
         End If
+        RPageNo = firstPage
         If Not Preview Then OPr.EndDoc()
     End Sub
 
@@ -99,20 +104,26 @@ Module PrintDrivers
     ''' <summary>Prints the table of pond RNO: stage, elevation, storage and discharge.</summary>
     Public Sub PRINTPOND()
         Dim z As Short
+        ' One column every 12 units from the left margin.
+        Dim row As Action(Of String()) = Sub(cells)
+                                             For c As Integer = 0 To 3
+                                                 OPr.CurrentX = 5 + 12 * c
+                                                 OPr.Write(cells(c))
+                                             Next c
+                                             OPr.Print()
+                                         End Sub
         PrintMod3.TitleBlock(My.Resources.HydroApp_Reservoir & " " & RNO & " - " & RV(RNO))
         OPr.FontSize = 8 * FontScale
-        OPr.CurrentX = 5
         OPr.CurrentY = 12
-        OPr.Print(My.Resources.HydroApp_Stage & vbTab & My.Resources.HydroApp_Elevation & vbTab & My.Resources.HydroApp_Storage & vbTab & My.Resources.HydroApp_Discharge)
+        row({My.Resources.HydroApp_Stage & " (" & LengthFt2M.Unit & ")", My.Resources.HydroApp_Elevation & " (" & LengthFt2M.Unit & ")", My.Resources.HydroApp_Storage & " (" & VolCuft2Cum.Unit & ")", My.Resources.HydroApp_Discharge & " (" & FlowCfs2Cms.Unit & ")"})
         For z = 0 To PondPts Step Math.Max(1S, TFactor)
             If z > 0 And ELE(z, RNO).EngValue = 0 Then Exit For
-            OPr.CurrentX = 5
-            OPr.Print(HHVB6.Format(STAG(z, RNO).Value, "0.00") & vbTab & HHVB6.Format(ELE(z, RNO).Value, "0.00") & vbTab & HHVB6.Format(ACST(z, RNO).Value, "#,##0") & vbTab & HHVB6.Format(DIS(z, RNO).Value, "0.00"))
+            row({HHVB6.Format(STAG(z, RNO).Value, "0.00"), HHVB6.Format(ELE(z, RNO).Value, "0.00"), HHVB6.Format(ACST(z, RNO).Value, "#,##0"), HHVB6.Format(DIS(z, RNO).Value, "0.00")})
         Next z
     End Sub
 
-    ''' <summary>Draws series y(0..n) against x(0..n) in the plot frame 10..75 x 20..95 of a page.</summary>
-    Friend Sub PlotSeries(ByVal x() As Single, ByVal y() As Single, ByVal n As Integer, ByVal color As Integer)
+    ''' <summary>Draws series y(0..n) against x(0..n) in the plot frame 10..75 x 20..95 of a page, with their ranges in xUnit and yUnit.</summary>
+    Friend Sub PlotSeries(ByVal x() As Single, ByVal y() As Single, ByVal n As Integer, ByVal color As Integer, ByVal xUnit As String, ByVal yUnit As String)
         Dim k As Integer
         Dim xMax As Single = 0.0001!, yMax As Single = 0.0001!
         For k = 0 To n
@@ -126,7 +137,7 @@ Module PrintDrivers
         Next k
         OPr.CurrentX = 10
         OPr.CurrentY = 97
-        OPr.Print("0 - " & HHVB6.Format(xMax, "0.##") & "   max " & HHVB6.Format(yMax, "0.##"))
+        OPr.Print("0 - " & HHVB6.Format(xMax, "0.##") & " " & xUnit & "   max " & HHVB6.Format(yMax, "0.##") & " " & yUnit)
     End Sub
 
 End Module
@@ -144,7 +155,7 @@ Partial Module PrintPlot
             q(k) = H(k, hx, freq) * SIQFactor
             If q(k) > 0 Then last = k
         Next k
-        PlotSeries(t, q, Math.Min(n, last + 1), LColor(0))
+        PlotSeries(t, q, Math.Min(n, last + 1), LColor(0), My.Resources.HydroApp__min, UnitQ)
     End Sub
 
     ''' <summary>Prints the rainfall of hydrograph hx for return period freq, incremental or cumulative (style 1).</summary>
@@ -156,7 +167,7 @@ Partial Module PrintPlot
             t(k) = k * DUR(hx)
             p(k) = If(style = 1, PT(k, freq), PR(k, freq)) * SIPrecipFactor
         Next k
-        PlotSeries(t, p, n, LColor(1))
+        PlotSeries(t, p, n, LColor(1), My.Resources.HydroApp__min, UnitIn)
     End Sub
 
 End Module
@@ -177,7 +188,7 @@ Partial Module PrintMod3
             e(k) = STAG(k, RNO).EngValue
         Next k
         TitleBlock(My.Resources.HydroApp_Storage & " - " & RV(RNO))
-        If n > 0 Then PlotSeries(s, e, n, LColor(1))
+        If n > 0 Then PlotSeries(s, e, n, LColor(1), My.Resources.HydroApp_cuft, My.Resources.HydroApp_ft)
     End Sub
 
 End Module

@@ -85,7 +85,7 @@ Partial Public Class mainmen1
         End If
         Grid.Col = 4
         Select Case OGR(k)
-            Case Enums.EnumOGR.HydroApp_Subbasin, Enums.EnumOGR.HydroApp_Reach, Enums.EnumOGR.HydroApp_Diversion2, Enums.EnumOGR.HydroApp_Diversion1, Enums.EnumOGR.HydroApp_ReachN, Enums.EnumOGR.HydroApp_Reservoir
+            Case Enums.EnumOGR.HydroApp_SCS_Runoff, Enums.EnumOGR.HydroApp_SBUH_Runoff, Enums.EnumOGR.HydroApp_Rational, Enums.EnumOGR.HydroApp_Mod__Rational, Enums.EnumOGR.HydroApp_Dekalb, Enums.EnumOGR.HydroApp_Manual
                 If TC(k) >= 0 And OGR(k) Then
                     Grid.Text = HHVB6.Format(TC(k), "0.00")
                 Else
@@ -162,7 +162,7 @@ Partial Public Class mainmen1
 
         Grid.Col = 7
         Select Case (OGR(k))
-            Case Enums.EnumOGR.HydroApp_Subbasin, Enums.EnumOGR.HydroApp_Reach, Enums.EnumOGR.HydroApp_Diversion2, Enums.EnumOGR.HydroApp_Diversion1, Enums.EnumOGR.HydroApp_ReachN, Enums.EnumOGR.HydroApp_Reservoir
+            Case Enums.EnumOGR.HydroApp_SCS_Runoff, Enums.EnumOGR.HydroApp_SBUH_Runoff, Enums.EnumOGR.HydroApp_Rational, Enums.EnumOGR.HydroApp_Mod__Rational, Enums.EnumOGR.HydroApp_Dekalb, Enums.EnumOGR.HydroApp_Manual
                 Grid.Text = String.Empty
             Case Enums.EnumOGR.HydroApp_Combine
                 Grid.Text = String.Empty
@@ -172,9 +172,9 @@ Partial Public Class mainmen1
                     If COMBOSEL(k, I1) Then Grid.Text = Grid.Text & HHVB6.Format(I1, "0") & ", "
                 Next I1
                 If Grid.Text <> String.Empty Then Grid.Text = Strings.Left(Grid.Text, Len(Grid.Text) - 2) Else
-            Case Enums.EnumOGR.HydroApp_Route3, Enums.EnumOGR.HydroApp_Route6
+            Case Enums.EnumOGR.HydroApp_Diversion1
                 Grid.Text = HHVB6.Format(a(k), "0")
-            Case Enums.EnumOGR.HydroApp_Route4, Enums.EnumOGR.HydroApp_Route7
+            Case Enums.EnumOGR.HydroApp_Reach, Enums.EnumOGR.HydroApp_Reservoir, Enums.EnumOGR.HydroApp_Diversion2
                 Grid.Text = HHVB6.Format(B(k), "0")
                 ' A connected pond with a(k) > 0 and a nonzero OGR(a(k)) adds a(k) after B(k), for
                 ' example "4, 2".

@@ -112,25 +112,37 @@ namespace C1.Win.C1FlexGrid.Classic
         }
 
         // Mono's own cell painting lays out whole lines only, so rows lower than about 18 pixels (the programs set 16) got
-        // no text; and a row set to merge shows a run of equal texts once across the run. Such cells are painted here,
-        // the text on one line, clipped to the cell.
+        // no text; and a row (a column) set to merge shows a run of equal texts once across the run. Such cells are
+        // painted here, the text on one line (a column's run: on its lines), clipped to the cell.
         void PaintShortRow(object sender, DataGridViewCellPaintingEventArgs e)
         {
             int r = e.RowIndex, c = e.ColumnIndex;
             if (r < 0 || c < 0) return;
             string text = Convert.ToString(e.FormattedValue);
-            bool merge = MergeCells != MergeSettings.flexMergeNever && MergeRow[r] && (MergeCells != MergeSettings.flexMergeFixedOnly || r < fixedRows) && text.Trim() != "";
-            if (e.CellBounds.Height >= 18 && !merge) return;
+            bool may = MergeCells != MergeSettings.flexMergeNever && text.Trim() != "";
+            Func<int, bool> inFixed = k => MergeCells != MergeSettings.flexMergeFixedOnly || k < fixedRows;
+            bool merge = may && MergeRow[r] && inFixed(r), down = may && MergeCol[c] && inFixed(r);
+            int r0 = r, r1 = r;
+            while (down && r0 > 0 && inFixed(r0 - 1) && GetCellText(r0 - 1, c) == text) r0--;
+            while (down && r1 < view.RowCount - 1 && inFixed(r1 + 1) && GetCellText(r1 + 1, c) == text) r1++;
+            if (e.CellBounds.Height >= 18 && !merge && r0 == r1) return;
             int c0 = c, c1 = c;
             while (merge && c0 > 0 && GetCellText(r, c0 - 1) == text) c0--;
             while (merge && c1 < view.ColumnCount - 1 && GetCellText(r, c1 + 1) == text) c1++;
             var span = e.CellBounds;
             for (int k = c0; k < c; k++) { span.X -= view.Columns[k].Width; span.Width += view.Columns[k].Width; }
             for (int k = c + 1; k <= c1; k++) span.Width += view.Columns[k].Width;
-            e.Paint(e.CellBounds, DataGridViewPaintParts.All & ~DataGridViewPaintParts.ContentForeground & (c < c1 ? ~DataGridViewPaintParts.Border : DataGridViewPaintParts.All));
-            if (c < c1) using (var pen = new Pen(view.GridColor)) e.Graphics.DrawLine(pen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right, e.CellBounds.Bottom - 1);
+            for (int k = r0; k < r; k++) { span.Y -= view.Rows[k].Height; span.Height += view.Rows[k].Height; }
+            for (int k = r + 1; k <= r1; k++) span.Height += view.Rows[k].Height;
+            bool inner = c < c1 || r < r1;
+            e.Paint(e.CellBounds, DataGridViewPaintParts.All & ~DataGridViewPaintParts.ContentForeground & (inner ? ~DataGridViewPaintParts.Border : DataGridViewPaintParts.All));
+            if (inner) using (var pen = new Pen(view.GridColor))
+            {
+                if (r == r1) e.Graphics.DrawLine(pen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right, e.CellBounds.Bottom - 1);
+                if (c == c1) e.Graphics.DrawLine(pen, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom);
+            }
             var st = e.CellStyle;
-            var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPadding | TextFormatFlags.SingleLine;
+            var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPadding | (r0 < r1 ? TextFormatFlags.WordBreak : TextFormatFlags.SingleLine);
             string a = st.Alignment.ToString();
             if (a.EndsWith("Center")) flags |= TextFormatFlags.HorizontalCenter; else if (a.EndsWith("Right")) flags |= TextFormatFlags.Right;
             var rect = new Rectangle(span.X + 2, span.Y, span.Width - 4, span.Height - 1);

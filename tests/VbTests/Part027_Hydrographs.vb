@@ -252,4 +252,74 @@ Public Class Part027_Hydrographs
         End Try
     End Sub
 
+    <Fact> Public Sub Table_rows_refresh_when_the_reach_reservoir_and_divert_dialogs_close()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        OGR(2) = Enums.EnumOGR.HydroApp_Reach : B(2) = 1 : DUR(2) = 2
+        OGR(3) = Enums.EnumOGR.HydroApp_Reservoir : B(3) = 2 : DUR(3) = 2
+        screen.Initialize_TGrid()
+        screen.Tab1.SelectedIndex = 1
+        ' The reach and the reservoir rows as a dialog's close refreshes them: no Tc, the inflow named.
+        For r As Integer = 3 To 4
+            screen.Grid.Row = r
+            screen.ActivateMainmen1(screen, EventArgs.Empty)
+            Assert.Equal("", screen.Grid.TextMatrix(r, 4))
+            Assert.Equal(CStr(r - 2), screen.Grid.TextMatrix(r, 7))
+        Next
+        screen.Grid.Row = 2
+        screen.ActivateMainmen1(screen, EventArgs.Empty)
+        Assert.Equal("15.00", screen.Grid.TextMatrix(2, 4))
+        ' A diversion of hydrograph 3 into 4 and 5: both new rows show once its dialog closes.
+        OGR(4) = Enums.EnumOGR.HydroApp_Diversion1 : a(4) = 3 : B(4) = 5 : C(4) = 4 : DUR(4) = 2
+        OGR(5) = Enums.EnumOGR.HydroApp_Diversion2 : a(5) = 3 : B(5) = 4 : C(5) = 5 : DUR(5) = 2
+        HN = 4 : DiversionEdit = 1 : screen.Grid.Row = 4
+        Dim f As New DIVERT()
+        f.Show()
+        f.Close()
+        Assert.Equal("Diversion1", screen.Grid.TextMatrix(5, 1))
+        Assert.Equal("Diversion2", screen.Grid.TextMatrix(6, 1))
+    End Sub
+
+    <Fact> Public Sub Culvert_outlet_control_rises_with_the_head()
+        Model()
+        Dim z As Short
+        RNO = 1
+        For z = 0 To PondPts
+            ELE(z, 1).EngValue = 200 + z * 0.25
+        Next
+        ' An 18 in round barrel (span = rise), 300 ft at 0.1 % and n 0.024, invert 200 ft.
+        ActiveCulv(1, 1) = True : CSR(1, 1).EngValue = 18 : CSS(1, 1).EngValue = 18 : CSN(1, 1) = 1 : CSI(1, 1).EngValue = 200
+        RL(1, 1).EngValue = 300 : SINV(1, 1) = 0.1 : NV(1, 1) = 0.024 : CSC(1, 1) = 0.6
+        Dim f As New PondForm()
+        GetType(PondForm).GetMethod("Discharge", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        ' By hand at 4 ft: the full barrel under 4 + 0.3 - 1.5 = 2.8 ft of head loses
+        ' (1.5 + 29 x 0.024^2 x 300 / 0.375^(4/3)) V^2 / 2g: 5.30 cfs, less than the inlet's 15.34.
+        Dim area As Double = Math.PI * 1.5 ^ 2 / 4
+        Dim k As Double = 1.5 + 29 * 0.024 ^ 2 * 300 / 0.375 ^ (4 / 3)
+        Assert.Equal(area * Math.Sqrt(2 * 32.2 * 2.8 / k), QCULV(16, 1, 1).EngValue, 2)
+        Assert.Equal(Enums.EnumREGIME.pondcalc_oc, REGIME(16, 1, 1))
+        Assert.True(QCULV(12, 1, 1).EngValue < QCULV(16, 1, 1).EngValue)
+        f.Dispose()
+    End Sub
+
+    <Fact> Public Sub Print_preview_has_a_summary_page_per_active_return_period_numbered_from_the_start_page()
+        Model()
+        Dim screen As New mainmen1()
+        ACTIVEP(2) = True
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Run(screen)
+        Preview = True : SumPage = True : ReCap = False : MAINMOD1.Hydrographs = False : PondReport = False : PrintIDF = False
+        RPageNo = 1
+        Dim f As PrintPreview = Hydrographs.My.MyProject.Forms.PrintPreview
+        f.Show()
+        Try
+            Assert.Equal(2, f.PreviewPic.Count - 1)
+            ' The print that follows the preview numbers its pages from the start page again.
+            Assert.Equal(1S, RPageNo)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
 End Class

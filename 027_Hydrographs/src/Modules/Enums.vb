@@ -20,13 +20,7 @@ Public Module Enums
         HydroApp_Empty
         HydroApp_Direct_Input
         HydroApp_No_Hydrograph
-        HydroApp_ReachN
         HydroApp_Root
-        HydroApp_Route3
-        HydroApp_Route4
-        HydroApp_Route6
-        HydroApp_Route7
-        HydroApp_Subbasin
     End Enum
 
     Public Enum EnumDIST
