@@ -121,10 +121,13 @@ namespace C1.Win.C1FlexGrid.Classic
             string text = Convert.ToString(e.FormattedValue);
             bool may = MergeCells != MergeSettings.flexMergeNever && text.Trim() != "";
             Func<int, bool> inFixed = k => MergeCells != MergeSettings.flexMergeFixedOnly || k < fixedRows;
+            // Below the headings a restricted column merges only where the cells to its left are alike too.
+            bool restrict = MergeCells == MergeSettings.flexMergeRestrictColumns || MergeCells == MergeSettings.flexMergeRestrictAll;
+            Func<int, bool> alike = k => inFixed(k) && GetCellText(k, c) == text && (k < fixedRows || !restrict || c == 0 || GetCellText(k, c - 1) == GetCellText(r, c - 1));
             bool merge = may && MergeRow[r] && inFixed(r), down = may && MergeCol[c] && inFixed(r);
             int r0 = r, r1 = r;
-            while (down && r0 > 0 && inFixed(r0 - 1) && GetCellText(r0 - 1, c) == text) r0--;
-            while (down && r1 < view.RowCount - 1 && inFixed(r1 + 1) && GetCellText(r1 + 1, c) == text) r1++;
+            while (down && r0 > 0 && alike(r0 - 1)) r0--;
+            while (down && r1 < view.RowCount - 1 && alike(r1 + 1)) r1++;
             if (e.CellBounds.Height >= 18 && !merge && r0 == r1) return;
             int c0 = c, c1 = c;
             while (merge && c0 > 0 && GetCellText(r, c0 - 1) == text) c0--;
