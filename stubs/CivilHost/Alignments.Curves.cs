@@ -32,7 +32,12 @@ namespace Autodesk.Civil.DatabaseServices
                 Vector2d vin = points[i] - points[i - 1], vout = points[i + 1] - points[i];
                 double delta = Math.Atan2(vin.X * vout.Y - vin.Y * vout.X, vin.X * vout.X + vin.Y * vout.Y);
                 double t = radius * Math.Tan(Math.Abs(delta) / 2);
-                if (Math.Abs(delta) < 1e-9 || t > vin.Length - used + 1e-9 || t > vout.Length + 1e-9) { used = 0; continue; }
+                if (Math.Abs(delta) < 1e-9) { used = 0; continue; }
+                if (t > vin.Length - used + 1e-9 || t > vout.Length + 1e-9)
+                {
+                    if (from.GetDistanceTo(points[i]) > 1e-9) AddLine(from, points[i]);
+                    from = points[i]; used = 0; continue;
+                }
                 Vector2d uin = vin.GetNormal(), uout = vout.GetNormal();
                 Point2d tc = points[i] - uin * t;
                 if (from.GetDistanceTo(tc) > 1e-9) AddLine(from, tc);
