@@ -121,6 +121,11 @@ namespace Autodesk.Map.Catalog
                 {
                     ShowMetadataPaletteSet();
                 }
+                else
+                {
+                    // A palette already shown is read again, so it lists the catalog as it is now.
+                    _viewer.RefreshTree();
+                }
             }
         }
 

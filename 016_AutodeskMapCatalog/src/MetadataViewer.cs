@@ -23,7 +23,9 @@ namespace Autodesk.Map.Catalog
 
         public MetadataViewer()
         {
-            var split = new SplitContainer { Dock = DockStyle.Fill, SplitterDistance = 260 };
+            var split = new SplitContainer { Dock = DockStyle.Fill };
+            // Set once the palette has its size: on the 150 px wide new container it would be cut down and then scaled.
+            Load += (s, e) => split.SplitterDistance = 260;
             split.Panel1.Controls.Add(_tree);
             split.Panel2.Controls.Add(_fields);
             _fields.Columns.Add(ResourceMgr.Instance.GetString("MetadataViewer.Field"), 180);
@@ -102,7 +104,8 @@ namespace Autodesk.Map.Catalog
             return uri == null ? PathOf(resource) : uri.ToString();
         }
 
-        private void RefreshTree()
+        /// <summary>Reads the catalog into the tree again, keeping the selected resource where it still stands.</summary>
+        public void RefreshTree()
         {
             string selected = SelectedResource == null ? null : PathOf(SelectedResource);
             _tree.BeginUpdate();

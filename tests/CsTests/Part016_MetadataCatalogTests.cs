@@ -69,6 +69,37 @@ namespace CsTests
         }
 
         [Fact]
+        public void EachViewerCommandListsTheCatalogAsItIsThen()
+        {
+            Drawing();
+            var app = new MetadataCatalogExtApp();
+            app.Initialize();
+            try
+            {
+                var split = (SplitContainer)MetadataCatalogExtApp.PaletteSet[0].Control.Controls[0];
+                var tree = (TreeView)split.Panel1.Controls[0];
+                System.Func<string[]> objectClasses = () => tree.Nodes[0].Nodes.Cast<TreeNode>().Single(n => n.Text == "Object classes").Nodes.Cast<TreeNode>().Select(n => n.Text).ToArray();
+                MetadataCatalogExtApp.MapMetadataViewerCmd();
+                Assert.Empty(objectClasses());
+                Assert.Equal(260, split.SplitterDistance);
+                HostInput.Use(new StringReader("Define\nHydrants\n"));
+                Autodesk.Gis.Map.Platform.DataConnect.Run("MAPOBJECTCLASS");
+                MetadataCatalogExtApp.MapMetadataViewerCmd();
+                Assert.Equal(new[] { "Hydrants" }, objectClasses());
+                HostInput.Use(new StringReader("Delete\nHydrants\n"));
+                Autodesk.Gis.Map.Platform.DataConnect.Run("MAPOBJECTCLASS");
+                MetadataCatalogExtApp.MapMetadataViewerCmd();
+                Assert.Empty(objectClasses());
+            }
+            finally
+            {
+                app.Terminate();
+                HostInput.Use(null);
+                HostApplicationServices.WorkingDatabase = null;
+            }
+        }
+
+        [Fact]
         public void ExportFilterCarriesTheDialogChoicesAndExportsTheirMetadata()
         {
             string folder = Path.Combine(Path.GetTempPath(), "part016-export");
