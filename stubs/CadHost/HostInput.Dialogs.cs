@@ -20,12 +20,13 @@ namespace Autodesk.AutoCAD.ApplicationServices
 {
     public static partial class HostInput
     {
-        // Lines stay with the prompt that reads or the action that runs while no newer modal window opens.
-        private static int holdModals = -1;
+        // Lines stay with the prompt that reads or the action that runs while no modal window opens that was not
+        // open when it began (also one that replaces a window that hid itself).
+        private static HashSet<Form> holdModals = new HashSet<Form>();
         private static Timer dialogTimer;
         private static Form picked;
 
-        private static int Modals() => System.Windows.Forms.Application.OpenForms.Cast<Form>().Count(f => f.Modal && f.Visible);
+        private static HashSet<Form> Modals() => new HashSet<Form>(System.Windows.Forms.Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible));
 
         /// <summary>Starts the runner's dialog driver (on the thread that runs the commands).</summary>
         public static void StartDialogDriver()
@@ -49,8 +50,8 @@ namespace Autodesk.AutoCAD.ApplicationServices
         {
             var open = System.Windows.Forms.Application.OpenForms.Cast<Form>().ToList();
             // Only while a modal window waits that was opened after the prompt or action now running.
-            int modals = open.Count(f => f.Modal && f.Visible);
-            if (modals == 0 || modals <= holdModals) return;
+            var modals = Modals();
+            if (modals.All(holdModals.Contains)) return;
             // The window on top is the last one shown.
             var form = open.LastOrDefault(f => f.Visible);
             if (form == null) return;
@@ -59,7 +60,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
             if (!TryTake(out var line)) return;
             // The action runs from the window's message queue, not inside the timer, so that the
             // windows it opens are driven in turn; lines wait until it has returned.
-            int held = holdModals;
+            var held = holdModals;
             holdModals = modals;
             form.BeginInvoke((Action)(() =>
             {
@@ -96,7 +97,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
                 // The picked window, or the last one shown when none is picked or it has closed.
                 var form = picked != null && !picked.IsDisposed && picked.Visible ? picked
                     : System.Windows.Forms.Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? throw new InvalidOperationException("no window is open");
-                int held = holdModals;
+                var held = holdModals;
                 holdModals = Modals();
                 try { Act(form, verb, rest); } finally { holdModals = held; }
             }
@@ -161,8 +162,10 @@ namespace Autodesk.AutoCAD.ApplicationServices
                 .Concat(controls.OfType<ToolStrip>().Concat(controls.Select(c => c.ContextMenuStrip).Where(m => m != null)).Distinct()
                     .SelectMany(t => Items(t.Items)).Select(i => new { It = (object)i, i.Name, i.Text }))
                 .ToList();
+            // Trailing dots are left out, but for a caption made only of dots ("...").
+            string Plain(string t) => t.TrimEnd('.').Length > 0 ? t.TrimEnd('.') : t;
             return (all.FirstOrDefault(c => string.Equals(c.Name, key, StringComparison.OrdinalIgnoreCase))
-                   ?? all.FirstOrDefault(c => string.Equals((c.Text ?? "").Replace("&", "").TrimEnd('.'), key.TrimEnd('.'), StringComparison.OrdinalIgnoreCase)))?.It
+                   ?? all.FirstOrDefault(c => string.Equals(Plain((c.Text ?? "").Replace("&", "")), Plain(key), StringComparison.OrdinalIgnoreCase)))?.It
                    ?? throw new InvalidOperationException("no control " + key + " in " + form.Text);
         }
 
@@ -214,6 +217,17 @@ namespace Autodesk.AutoCAD.ApplicationServices
                 case ListBox lb: lb.SelectedIndex = lb.Items.Cast<object>().ToList().FindIndex(o => lb.GetItemText(o) == value); break;
                 case CheckBox k: k.Checked = On(value); break;
                 case RadioButton r: r.Checked = value != "0" && !value.Equals("false", StringComparison.OrdinalIgnoreCase); break;
+                case UpDownBase ud:
+                    {
+                        // A number box takes text as the user's edit, parsed as leaving the box does (Mono's drops
+                        // every other text set after it showed a value of its own), then it is validated.
+                        const System.Reflection.BindingFlags flags = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+                        ud.Text = value;
+                        typeof(UpDownBase).GetProperty("UserEdit", flags).SetValue(ud, true);
+                        typeof(UpDownBase).GetMethod("ValidateEditText", flags).Invoke(ud, null);
+                        Leave(ud);
+                        break;
+                    }
                 default: ((Control)c).Text = value; Leave((Control)c); break;
             }
         }
