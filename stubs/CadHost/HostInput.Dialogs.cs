@@ -2,7 +2,7 @@
 //   WINDOW <caption or name>  picks the window the next lines act on while no modal window waits (caption, form
 //                             name or class name; else the last window whose caption holds the words)
 //   CLICK <name or caption>   clicks a button, tool strip button or menu item, checks a radio button or toggles a check box
-//   SET <name> <value>        types into a text box (then validated, as leaving it does), picks a combo box (also in a tool strip) or list item, sets a check box
+//   SET <name> <value>        types into a text box or number box (then validated, as leaving it does), picks a combo box (also in a tool strip) or list item, sets a check box
 //   SET <grid> <row> <column> <value>  types a value into a grid cell and commits it (row from 0, column by index or name)
 //   SET <list view> <row> on|off       ticks or unticks a list view row (row by index or the text of one of its cells)
 //   FILE <path>               types a file name into an open or save file dialog and accepts it

@@ -84,6 +84,27 @@ namespace CsTests
         private static T Find<T>(Form form, string text) where T : Control => form.Controls.OfType<T>().First(c => c.Text == text);
 
         [Fact]
+        public void PublishSession_DestinationChosenThroughTheDotsButton()
+        {
+            var info = new System.Diagnostics.ProcessStartInfo("mono", "CadHost.exe") { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true, WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory };
+            string home = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName;
+            info.EnvironmentVariables["HOME"] = home;
+            info.EnvironmentVariables["MONO_IOMAP"] = "all";
+            string output;
+            using (var p = System.Diagnostics.Process.Start(info))
+            {
+                var read = p.StandardOutput.ReadToEndAsync();
+                p.StandardInput.Write(string.Join("\n", "NETLOAD Autodesk.Gis.Map.MapPublish.UI.dll", "MAPSITEACCOUNT http://part025.test/dots admin pw",
+                    "SAVEAS " + Path.Combine(home, "dots.dwg"), "MAPPUBLISHTOMAPGUIDE", "CLICK ...", "SET site http://part025.test/dots", "SET user admin", "SET password pw",
+                    "SET folder Library://Dots/", "CLICK OK", "DUMP", "CLICK Close", "QUIT", ""));
+                p.StandardInput.Close();
+                if (!p.WaitForExit(90000)) { p.Kill(); throw new TimeoutException("the session did not end: " + read.Result); }
+                output = read.Result;
+            }
+            Assert.Contains("; folder: http://part025.test/dots Library://Dots/", output);
+        }
+
+        [Fact]
         public void ResultDialog_SummarizesTheLog()
         {
             var warned = new AcMapMgpLog();

@@ -80,4 +80,19 @@ Public Class Part023_BreakingCheckDialog
         Assert.Contains("Maximum length: 100.000", text)
         Assert.Contains("Curb" & vbTab & "0.000" & vbTab & "0.000" & vbTab & "10.000" & vbTab & "0.000" & vbTab & "500.000" & vbTab & "10.000" & vbTab & BreakingTools.ProblemLength, text)
     End Sub
+
+    ''' <summary>In a runner session a refused minimum (50 over the maximum 45) and then a good one (25): the check uses 25.</summary>
+    <Fact>
+    Public Sub CheckSessionUsesTheMinimumTypedAfterARefusedOne()
+        Dim report As String = System.IO.Path.GetTempFileName() & ".txt"
+        Dim output As String = RunSession("NETLOAD CivilHost.dll", "NETLOAD BreakingReports.dll", "TINSURFACE", "Ground", "0,0,20", "400,0,20", "0,400,40", "",
+            "BREAKLINE", "Ground", "Ridge", "0,200,41", "100,200,42", "", "BREAKLINE", "Ground", "Low", "0,300,20", "100,300,22", "",
+            "AeccReportBreaklineCheck", "CLICK Radio_Surface", "CLICK CheckBox1", "SET numericMaxElev 45", "SET numericMinElev 50",
+            "SET numericMinElev 25", "SET TextBox_SaveReport " & report, "CLICK Button_CreateReport", "CLICK Button_Done")
+        Assert.Contains("numericMinElev refuses 50.000", output)
+        Dim text As String = System.IO.File.ReadAllText(report)
+        Assert.Contains("Minimum elevation: 25.000", text)
+        Assert.DoesNotContain("Ridge", text)
+        Assert.Contains("Low" & vbTab & "300.000" & vbTab & "0.000" & vbTab & "20.000" & vbTab & "300.000" & vbTab & "100.000" & vbTab & "22.000" & vbTab & BreakingTools.ProblemElevation, text)
+    End Sub
 End Class

@@ -128,6 +128,26 @@ Public Class Part026_HydroFeatures
         Assert.Contains("950.00, 900.00, 115.00", firstSection)
     End Sub
 
+    ''' <summary>The export in a runner session: the dialog hides itself for the save dialog and for each bank pick.</summary>
+    <Fact> Public Sub ExportSessionWritesTheBanksPickedAfterACancelledSave()
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        File.WriteAllText(Path.Combine(dir, "creek.sdf"), Sdf)
+        Dim geo As String = Path.Combine(dir, "creek.geo")
+        ' A V-shaped ground 100 + |x - 1000| / 10; handles of a fresh session: alignment 117, bank polylines 125 (x = 980) and 126 (x = 1030).
+        Dim output As String = RunSession("NETLOAD CivilHost.dll", "NETLOAD AeccHydroFeatures.dll", "SAVEAS " & Path.Combine(dir, "creek.dwg"),
+            "AeccImportHECRAS", "CLICK Browse", "FILE " & Path.Combine(dir, "creek.sdf"), "CLICK ImportButton", "CLICK OK", "CLICK OKButton",
+            "TINSURFACE", "EG", "900,400,110", "1000,400,100", "1000,1000,100", "900,400,110", "1000,1000,100", "900,1000,110",
+            "1000,400,100", "1100,400,110", "1100,1000,110", "1000,400,100", "1100,1000,110", "1000,1000,100", "",
+            "SAMPLELINES", "117", "Sections", "950,800", "1050,800", "", "PLINE", "980,950", "980,450", "", "PLINE", "1030,950", "1030,450", "",
+            "AeccExportHECRAS", "CLICK Export", "CLICK Cancel", "CLICK CHKBanks", "CLICK TB_LeftBank", "125", "CLICK TB_RightBank", "126",
+            "CLICK Export", "FILE " & geo, "CLICK Button_OK")
+        Assert.Contains("Stream exported to " & geo, output)
+        Dim text As String = File.ReadAllText(geo)
+        ' Banks at 30 and 80 of the 100 across the sample line.
+        Assert.Contains("BANK POSITIONS: 0.3000, 0.8000", text)
+        Assert.Contains("1050.00, 800.00, 105.00", text)
+    End Sub
+
     <Fact> Public Sub DefineBasinFillsTheStageStorageTableFromPickedContours()
         Dim ms As BlockTableRecord = CType(Db().CurrentSpaceId.GetObject(OpenMode.ForWrite), BlockTableRecord)
         Dim picks As New List(Of String)
