@@ -234,6 +234,19 @@ Public Class Part027_Hydrographs
         Assert.Equal(MEL(2, Ten).EngValue, top, 1)
     End Sub
 
+    ''' <summary>The visible controls that reach past the form's client area, with their bounds.</summary>
+    Private Shared Function Outside(ByVal f As Form, ByVal parent As Control) As String
+        Dim s As String = ""
+        For Each c As Control In parent.Controls
+            If c.Visible Then
+                Dim r As Drawing.Rectangle = f.RectangleToClient(parent.RectangleToScreen(c.Bounds))
+                If Not f.ClientRectangle.Contains(r) Then s &= c.Name & " " & r.ToString() & " "
+                s &= Outside(f, c)
+            End If
+        Next
+        Return s
+    End Function
+
     <Fact> Public Sub Hydrograph_plot_export_button_shows_the_plot_and_csv_exports()
         Model()
         Dim screen As New mainmen1()
@@ -243,6 +256,9 @@ Public Class Part027_Hydrographs
         Dim f As New HYDPLOT()
         f.Show()
         Try
+            ' The name box, the grid and its scroll bar lie within the 800 px form that Load sets.
+            Dim cut As String = Outside(f, f)
+            Assert.True(cut = "", cut)
             f.EXPORTBUT.PerformClick()
             Assert.True(f.MNUExport.DropDown.Visible)
             Assert.True(f.MNUExportPlot.Visible And f.MNUExportCSV.Visible)
