@@ -447,7 +447,12 @@ namespace C1.Win.C1FlexGrid.Classic
             if (list.Length > 0)
             {
                 var cb = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Bounds = rect, Font = view.Font };
-                foreach (var item in list.Split('|')) cb.Items.Add(item);
+                foreach (var item in list.Split('|'))
+                {
+                    cb.Items.Add(item);
+                    // The list is as wide as its widest item (and its scroll bar), not only as the cell.
+                    cb.DropDownWidth = Math.Max(cb.DropDownWidth, TextRenderer.MeasureText(item, cb.Font).Width + SystemInformation.VerticalScrollBarWidth + 4);
+                }
                 cb.SelectedItem = GetCellText(r, c);
                 cb.SelectionChangeCommitted += (s, e) => { FinishEdit(true); view.Focus(); };
                 cb.KeyDown += EditorKeyDown;
