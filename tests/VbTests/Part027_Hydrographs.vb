@@ -204,6 +204,14 @@ Public Class Part027_Hydrographs
             Assert.Equal(Drawing.SystemColors.Info.ToArgb(), f.GridOut.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 2, 1).ToArgb())
             ' A 2 ft rectangular weir at 100.5 ft: 3.33 x 2 x 1.5^1.5 = 12.24 cfs at 102 ft.
             f.SSTab1.SelectedIndex = 1
+            ' The weir-type list opens on a click and a double click as wide as its longest name.
+            f.GridWeir.Row = 1 : f.GridWeir.Col = 1
+            f.GridWeir.StartEdit(1, 1, Nothing)
+            Dim list As ComboBox = f.GridWeir.Controls(0).Controls.OfType(Of ComboBox)().Single()
+            For Each item As String In list.Items
+                Assert.True(list.DropDownWidth > TextRenderer.MeasureText(item, list.Font).Width, item)
+            Next
+            f.GridWeir.FinishEdit(False)
             f.GridWeir.EditCell(1, 1, "Rectangular")
             f.GridWeir.EditCell(2, 1, "100.5")
             f.GridWeir.EditCell(3, 1, "2")
@@ -234,6 +242,19 @@ Public Class Part027_Hydrographs
         Assert.Equal(MEL(2, Ten).EngValue, top, 1)
     End Sub
 
+    ''' <summary>The visible controls that reach past the form's client area, with their bounds.</summary>
+    Private Shared Function Outside(ByVal f As Form, ByVal parent As Control) As String
+        Dim s As String = ""
+        For Each c As Control In parent.Controls
+            If c.Visible Then
+                Dim r As Drawing.Rectangle = f.RectangleToClient(parent.RectangleToScreen(c.Bounds))
+                If Not f.ClientRectangle.Contains(r) Then s &= c.Name & " " & r.ToString() & " "
+                s &= Outside(f, c)
+            End If
+        Next
+        Return s
+    End Function
+
     <Fact> Public Sub Hydrograph_plot_export_button_shows_the_plot_and_csv_exports()
         Model()
         Dim screen As New mainmen1()
@@ -243,6 +264,9 @@ Public Class Part027_Hydrographs
         Dim f As New HYDPLOT()
         f.Show()
         Try
+            ' The name box, the grid and its scroll bar lie within the 800 px form that Load sets.
+            Dim cut As String = Outside(f, f)
+            Assert.True(cut = "", cut)
             f.EXPORTBUT.PerformClick()
             Assert.True(f.MNUExport.DropDown.Visible)
             Assert.True(f.MNUExportPlot.Visible And f.MNUExportCSV.Visible)
