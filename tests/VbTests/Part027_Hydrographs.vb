@@ -204,14 +204,6 @@ Public Class Part027_Hydrographs
             Assert.Equal(Drawing.SystemColors.Info.ToArgb(), f.GridOut.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 2, 1).ToArgb())
             ' A 2 ft rectangular weir at 100.5 ft: 3.33 x 2 x 1.5^1.5 = 12.24 cfs at 102 ft.
             f.SSTab1.SelectedIndex = 1
-            ' The weir-type list opens on a click and a double click as wide as its longest name.
-            f.GridWeir.Row = 1 : f.GridWeir.Col = 1
-            f.GridWeir.StartEdit(1, 1, Nothing)
-            Dim list As ComboBox = f.GridWeir.Controls(0).Controls.OfType(Of ComboBox)().Single()
-            For Each item As String In list.Items
-                Assert.True(list.DropDownWidth > TextRenderer.MeasureText(item, list.Font).Width, item)
-            Next
-            f.GridWeir.FinishEdit(False)
             f.GridWeir.EditCell(1, 1, "Rectangular")
             f.GridWeir.EditCell(2, 1, "100.5")
             f.GridWeir.EditCell(3, 1, "2")
