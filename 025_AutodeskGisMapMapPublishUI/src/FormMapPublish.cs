@@ -1,17 +1,20 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using Autodesk.AutoCAD.ApplicationServices;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.Gis.Map.Platform;
 using Autodesk.Gis.Publish;
 using Autodesk.MapGuide.Studio.Site;
+using OSGeo.MapGuide;
 
 namespace Autodesk.Gis.Map.MapPublish.UI
 {
     /// <summary>
     /// The old publish form: one shared, modeless form that publishes all layers of the active
-    /// drawing to a site folder and shows the result with its layer log.
+    /// drawing and the feature layers of its current map to a site folder and shows the result
+    /// with its layer log.
     /// </summary>
     public partial class FormMapPublish : Form
     {
@@ -74,10 +77,18 @@ namespace Autodesk.Gis.Map.MapPublish.UI
                         drawing.Layers.Add(layer);
                     }
                 }
+                foreach (MgLayerBase mapLayer in AcMapMap.GetCurrentMap().GetLayers().Where(l => l.FeatureSourceId.Length > 0))
+                {
+                    MgResourceIdentifier source = new MgResourceIdentifier(mapLayer.FeatureSourceId);
+                    drawing.Layers.Add(new LayerConfiguration { Name = mapLayer.Name, FeatureSourceName = source.GetName(), FeatureSourceContent = Platform.Utils.Util.ResourceService.GetResourceContent(source).ToString(),
+                        FeatureClassName = mapLayer.GetFeatureClassName(), GeometryPropertyName = mapLayer.GetClassDefinition().GetDefaultGeometryPropertyName() });
+                }
                 configuration.DWGConfigurationCollection.Add(drawing);
 
                 Cursor = Cursors.WaitCursor;
+                MapPublisher.Instance.PasswordQuerying += Publisher_PasswordQuerying;
                 MapPublisher.Instance.AsyncPublish(configuration);
+                MapPublisher.Instance.PasswordQuerying -= Publisher_PasswordQuerying;
                 Cursor = Cursors.Default;
 
                 using (ResultInfoDialog dialog = new ResultInfoDialog(MapPublisher.Instance.Log))
@@ -90,6 +101,15 @@ namespace Autodesk.Gis.Map.MapPublish.UI
                 Cursor = Cursors.Default;
                 lbStatus.Text = exc.Message;
             }
+        }
+
+        /// <summary>
+        /// Asks for the password of each feature source put to the site, as the publish form does.
+        /// </summary>
+        private static void Publisher_PasswordQuerying(object sender, PasswordQueryingEventArgs e)
+        {
+            e.Password = MapPublishUtility.GetPassword(e.ResourceId);
+            e.Handled = e.Password.Length > 0;
         }
 
         private void btnClose_Click(object sender, EventArgs e)

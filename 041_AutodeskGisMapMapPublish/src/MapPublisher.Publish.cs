@@ -18,6 +18,8 @@ namespace Autodesk.Gis.Map.MapPublish
 	{
 		private static readonly MapPublisher instance = new MapPublisher();
 		private volatile bool cancelRequested;
+		/// <summary>The resources of the running publish that a listener cancelled; a layer goes with its source.</summary>
+		private readonly HashSet<string> dropped = new HashSet<string>();
 
 		public static MapPublisher Instance
 		{
@@ -53,6 +55,7 @@ namespace Autodesk.Gis.Map.MapPublish
 		public void AsyncPublish(PublishConfiguration configuration)
 		{
 			cancelRequested = false;
+			dropped.Clear();
 			PublishLog log = new PublishLog();
 			AcMapMgpLog mgpLog = new AcMapMgpLog();
 			Log = mgpLog;
@@ -102,8 +105,11 @@ namespace Autodesk.Gis.Map.MapPublish
 							data.Add(new KeyValuePair<string, string>(drawingSource + "#" + Path.GetFileName(dwg.FileName), Convert.ToBase64String(File.ReadAllBytes(dwg.FileName))));
 						}
 						string layerId = folder + layer.Name + ".LayerDefinition";
-						string layerXml = new XElement("LayerDefinition", new XElement(featureLayer ? "VectorLayerDefinition" : "DrawingLayerDefinition", new XElement("ResourceId", source))).ToString();
-						if (Add(configuration, resources, layerId, layerXml, log, mgpLog))
+						string layerXml = new XElement("LayerDefinition", featureLayer
+							? new XElement("VectorLayerDefinition", new XElement("ResourceId", source), new XElement("FeatureName", layer.FeatureClassName),
+								new XElement("FeatureNameType", "FeatureClass"), new XElement("Geometry", layer.GeometryPropertyName))
+							: new XElement("DrawingLayerDefinition", new XElement("ResourceId", source))).ToString();
+						if (!dropped.Contains(source) && Add(configuration, resources, layerId, layerXml, log, mgpLog))
 							map.Add(new XElement("MapLayer", new XElement("Name", layer.Name), new XElement("ResourceId", layerId)));
 						PublishProgressed?.Invoke(this, new PublishProgressEventArgs((i + 1) * 100 / dwg.Layers.Count));
 					}
@@ -147,6 +153,7 @@ namespace Autodesk.Gis.Map.MapPublish
 			ResourceAdding?.Invoke(this, args);
 			if (args.IsAddingCancelled)
 			{
+				dropped.Add(resourceId);
 				if (!string.IsNullOrEmpty(args.CancelReason))
 					mgpLog.AddWarning(args.CancelReason);
 				return false;

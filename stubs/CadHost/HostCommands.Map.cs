@@ -1,5 +1,5 @@
-// The host runner's map commands: MAPDATASTORE, MAPCONNECT (the map host's data connect), MAPOBJECTCLASS and
-// MAPSITEACCOUNT are the map host stand-in's (stubs/MapHost/DataConnect*.cs, which say what each asks for). The map host is
+// The host runner's map commands: MAPDATASTORE, MAPCONNECT (the map host's data connect), MAPOBJECTCLASS,
+// MAPSITEACCOUNT and MAPSITERESOURCES are the map host stand-in's (stubs/MapHost/DataConnect*.cs, which say what each asks for). The map host is
 // loaded with the map parts: the runner takes it from the folder of a part loaded before.
 using System;
 using System.Linq;

@@ -22,7 +22,7 @@ namespace CadHost
                 case "-INSERT": Insert(); return true;
                 case "SELECT": Select(); return true;
                 case "RIBBONRULE": RibbonRule(); return true;
-                case "MAPDATASTORE": case "MAPCONNECT": case "MAPOBJECTCLASS": case "MAPSITEACCOUNT": RunMapHost(name); return true;
+                case "MAPDATASTORE": case "MAPCONNECT": case "MAPOBJECTCLASS": case "MAPSITEACCOUNT": case "MAPSITERESOURCES": RunMapHost(name); return true;
             }
             return false;
         }

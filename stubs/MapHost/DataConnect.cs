@@ -51,6 +51,7 @@ namespace Autodesk.Gis.Map.Platform
                 case "MAPCONNECT": Connect(); break;
                 case "MAPOBJECTCLASS": ObjectClass(); break;
                 case "MAPSITEACCOUNT": CreateSiteAccount(); break;
+                case "MAPSITERESOURCES": ListSiteResources(); break;
             }
         }
 

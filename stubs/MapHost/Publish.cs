@@ -26,12 +26,14 @@ namespace Autodesk.Gis.Publish
         public List<LayerConfiguration> Layers { get; } = new List<LayerConfiguration>();
     }
 
-    /// <summary>A layer: drawn from the drawing, or features read through a feature source (its XML).</summary>
+    /// <summary>A layer: drawn from the drawing, or features of a class read through a feature source (its XML).</summary>
     public partial class LayerConfiguration
     {
         public string Name { get; set; }
         public string FeatureSourceName { get; set; }
         public string FeatureSourceContent { get; set; }
+        public string FeatureClassName { get; set; }
+        public string GeometryPropertyName { get; set; }
     }
 
     /// <summary>The text log of a publish and the web layouts it made.</summary>

@@ -118,11 +118,12 @@ namespace Autodesk.Gis.Publish.UI
             PublishButtonClicked?.Invoke(this, EventArgs.Empty);
         }
 
-        /// <summary>A feature layer of the map: its features are read through its feature source.</summary>
+        /// <summary>A feature layer of the map: the features of its class are read through its feature source.</summary>
         private static LayerConfiguration FeatureLayer(OSGeo.MapGuide.MgLayerBase layer)
         {
             var source = new OSGeo.MapGuide.MgResourceIdentifier(layer.FeatureSourceId);
-            return new LayerConfiguration { Name = layer.Name, FeatureSourceName = source.GetName(), FeatureSourceContent = Autodesk.Gis.Map.Platform.Utils.Util.ResourceService.GetResourceContent(source).ToString() };
+            return new LayerConfiguration { Name = layer.Name, FeatureSourceName = source.GetName(), FeatureSourceContent = Autodesk.Gis.Map.Platform.Utils.Util.ResourceService.GetResourceContent(source).ToString(),
+                FeatureClassName = layer.GetFeatureClassName(), GeometryPropertyName = layer.GetClassDefinition().GetDefaultGeometryPropertyName() };
         }
     }
 
