@@ -31,19 +31,8 @@ namespace CsTests
         public void MapPublish_RefusesWrongSitePassword_ThenPublishesTheMapsFeatureLayers()
         {
             Sites.Create("http://part025.test/site", "admin", "pw");
-            var doc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Add("");
-            doc.Name = Path.Combine(Path.GetTempPath(), "part025.dwg");
-            doc.Database.SaveAs(doc.Name, DwgVersion.Current);
             var previous = AcMapMap.GetCurrentMap();
-            var map = new AcMapMap("Part025");
-            AcMapMap.SetCurrentMap(map);
-            foreach (var source in new[] { "Pipes|Autodesk.BMS", "Roads|OSGeo.SDF" })
-            {
-                var parts = source.Split('|');
-                var id = "Library://Data/" + parts[0] + ".FeatureSource";
-                Util.ResourceService.SetResource(new MgResourceIdentifier(id), new MgByteReader("<FeatureSource><Provider>" + parts[1] + "</Provider></FeatureSource>", "text/xml"), null);
-                map.AddLayer(new AcMapLayer(new MgResourceIdentifier("Library://Data/" + parts[0] + ".LayerDefinition"), Util.ResourceService) { Name = parts[0], FeatureSourceId = id });
-            }
+            DrawingWithMap("Part025");
             string refused = null, log = null;
             var steps = new Queue<Action<Form>>(new Action<Form>[]
             {
@@ -76,9 +65,56 @@ namespace CsTests
             var site = new Connection("http://part025.test/site", "admin", "pw");
             Assert.False(site.NewResourceInfo("Library://P025/Pipes.FeatureSource").Exists);
             Assert.Contains("Feature source Library://P025/Pipes.FeatureSource is not published", log);
-            Assert.True(site.NewResourceInfo("Library://P025/Roads.LayerDefinition").Exists);
+            Assert.False(site.NewResourceInfo("Library://P025/Pipes.LayerDefinition").Exists);
+            Assert.DoesNotContain("Pipes", site.NewResourceInfo("Library://P025/Part025.MapDefinition").Content);
+            Assert.Contains("<FeatureName>Data:Roads</FeatureName>", site.NewResourceInfo("Library://P025/Roads.LayerDefinition").Content);
             Assert.Equal("fs-secret", site.GetResourceData("Library://P025/Roads.FeatureSource", "MG_USER_CREDENTIALS"));
-            Assert.True(site.NewResourceInfo("Library://P025/part025.DrawingSource").Exists);
+            Assert.True(site.NewResourceInfo("Library://P025/Part025.DrawingSource").Exists);
+        }
+
+        [Fact]
+        public void OldPublishForm_PublishesTheMapsFeatureLayers_AskingTheirPasswords()
+        {
+            Sites.Create("http://part025old.test/site", "admin", "pw");
+            var previous = AcMapMap.GetCurrentMap();
+            DrawingWithMap("Part025Old");
+            var timer = new Timer { Interval = 50 };
+            timer.Tick += (s, e) => System.Windows.Forms.Application.OpenForms.OfType<ResultInfoDialog>().FirstOrDefault()?.Close();
+            Environment.SetEnvironmentVariable("OLDPUBLISHUI", "yes");
+            Autodesk.AutoCAD.ApplicationServices.HostInput.Use(new StringReader("fs-secret\n"));
+            timer.Start();
+            try
+            {
+                new MapPublishUI().MapPublish();
+                var form = FormMapPublish.GetInstance();
+                form.Controls["textBoxSite"].Text = "http://part025old.test/site"; form.Controls["textBoxUserName"].Text = "admin";
+                form.Controls["textBoxPassword"].Text = "pw"; form.Controls["textBoxFolder"].Text = "Library://Old025/";
+                ((Button)form.Controls["btnPublish"]).PerformClick();
+                form.Close();
+            }
+            finally { timer.Dispose(); Environment.SetEnvironmentVariable("OLDPUBLISHUI", null); Autodesk.AutoCAD.ApplicationServices.HostInput.Use(null); AcMapMap.SetCurrentMap(previous); }
+
+            var site = new Connection("http://part025old.test/site", "admin", "pw");
+            Assert.Contains("<ResourceId>Library://Old025/Roads.LayerDefinition</ResourceId>", site.NewResourceInfo("Library://Old025/Part025Old.MapDefinition").Content);
+            Assert.Equal("fs-secret", site.GetResourceData("Library://Old025/Roads.FeatureSource", "MG_USER_CREDENTIALS"));
+            Assert.False(site.NewResourceInfo("Library://Old025/Pipes.LayerDefinition").Exists);
+        }
+
+        /// <summary>A saved drawing, active, whose current map has a layer of a BMS source (Pipes) and one of an SDF source (Roads).</summary>
+        private static void DrawingWithMap(string name)
+        {
+            var doc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Add("");
+            doc.Name = Path.Combine(Path.GetTempPath(), name + ".dwg");
+            doc.Database.SaveAs(doc.Name, DwgVersion.Current);
+            var map = new AcMapMap(name);
+            AcMapMap.SetCurrentMap(map);
+            foreach (var source in new[] { "Pipes|Autodesk.BMS", "Roads|OSGeo.SDF" })
+            {
+                var parts = source.Split('|');
+                var id = "Library://Data/" + parts[0] + ".FeatureSource";
+                Util.ResourceService.SetResource(new MgResourceIdentifier(id), new MgByteReader("<FeatureSource><Provider>" + parts[1] + "</Provider></FeatureSource>", "text/xml"), null);
+                map.AddLayer(new AcMapLayer(new MgResourceIdentifier("Library://Data/" + parts[0] + ".LayerDefinition"), Util.ResourceService) { Name = parts[0], FeatureSourceId = id, FeatureClassName = "Data:" + parts[0] });
+            }
         }
 
         private static T Find<T>(Form form, string text) where T : Control => form.Controls.OfType<T>().First(c => c.Text == text);

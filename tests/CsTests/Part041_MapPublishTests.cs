@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Xml;
+using System.Xml.Linq;
 using Autodesk.Gis.Map.MapPublish;
 using Autodesk.Gis.Publish;
 using Autodesk.MapGuide.Studio.Site;
@@ -71,7 +72,7 @@ namespace CsTests
         }
 
         [Fact]
-        public void Publish_SendsTheDrawingWithItsSource_AndRepublishWarnsOncePerExistingResource()
+        public void Publish_SendsTheDrawingWithItsSource_LayersNameTheirClass_AndRepublishWarnsOncePerExistingResource()
         {
             Sites.Create("http://part041.test/site", "admin", "pw");
             var site = new Connection("http://part041.test/site", "admin", "pw");
@@ -81,13 +82,16 @@ namespace CsTests
             foreach (var name in new[] { "Roads", "Rivers", "Lakes" })
                 dwg.Layers.Add(new LayerConfiguration { Name = name });
             foreach (var name in new[] { "Pipes", "Valves" })
-                dwg.Layers.Add(new LayerConfiguration { Name = name, FeatureSourceName = "Network", FeatureSourceContent = "<FeatureSource><Provider>OSGeo.SDF</Provider></FeatureSource>" });
+                dwg.Layers.Add(new LayerConfiguration { Name = name, FeatureSourceName = "Network", FeatureSourceContent = "<FeatureSource><Provider>OSGeo.SDF</Provider></FeatureSource>", FeatureClassName = "Net:" + name, GeometryPropertyName = name + "Geom" });
             var config = new PublishConfiguration { Connection = site, DestinationFolder = "Library://P041/" };
             config.DWGConfigurationCollection.Add(dwg);
 
             MapPublisher.Instance.AsyncPublish(config);
             Assert.Equal(0, MapPublisher.Instance.Log.Warnings);
             Assert.Equal(new byte[] { 1, 2, 3, 200 }, Convert.FromBase64String(site.GetResourceData("Library://P041/part041.DrawingSource", "part041.dwg")));
+            var valves = XElement.Parse(site.NewResourceInfo("Library://P041/Valves.LayerDefinition").Content).Element("VectorLayerDefinition");
+            Assert.Equal("Net:Valves", (string)valves.Element("FeatureName"));
+            Assert.Equal("ValvesGeom", (string)valves.Element("Geometry"));
 
             MapPublisher.Instance.AsyncPublish(config);
             // the drawing source, the feature source, five layers, the map and its web layout
