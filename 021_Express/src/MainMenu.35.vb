@@ -7,7 +7,7 @@ Partial Public Class MainMenu
 	Inherits System.Windows.Forms.UserControl
 	' Public Shared Property Printer As Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
     ' Private Declare Function InternetAutodial Lib "wininet.dll" (ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
-    Sub MNUNew_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUNew.Click
+    Sub MNUNew_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUNew.Click, Button1.Click
         Dim SaveQuestion As MsgBoxResult
         If INeedSaved = True Then
             Msg = String.Format(My.Resources.Resources.MainMenu_Save_changes_to__0___, Title)
@@ -160,7 +160,7 @@ Partial Public Class MainMenu
     End Sub
 
 
-    Sub MNUOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUOpen.Click
+    Sub MNUOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUOpen.Click, Button2.Click
         Dim SaveQuestion As MsgBoxResult
         If INeedSaved = True Then
             Msg = String.Format(My.Resources.Resources.MainMenu_Save_changes_to__0___, Title)
@@ -453,7 +453,7 @@ PrintError:
         Next psname
         SetSystemDefaultPrinter = stPresentDP
     End Function
-    Sub MNUSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUSave.Click
+    Sub MNUSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUSave.Click, Button3.Click
         ' In VB, = treats Nothing and "" as equal, so a new, never-saved project takes the Save As
         ' path.
         If FILN = vbNullString Then

@@ -109,6 +109,24 @@ namespace C1.Win.C1FlexGrid.Classic
             };
             view.Scroll += (s, e) => FinishEdit(true);
             view.CellPainting += PaintShortRow;
+            view.SizeChanged += (s, e) => ExtendLast();
+            view.ColumnWidthChanged += (s, e) => { if (extending) return; if (e.Column.Index == view.ColumnCount - 1) lastOwn = e.Column.Width; ExtendLast(); };
+            foreach (Control c in view.Controls) if (c is VScrollBar) c.VisibleChanged += (s, e) => ExtendLast();
+        }
+
+        // ExtendLastCol: the last column reaches the grid's right edge where the columns leave room (its own width is kept for ColWidth).
+        bool extendLastCol, extending; int lastOwn = -1;
+        void ExtendLast()
+        {
+            int n = view.ColumnCount;
+            if (!extendLastCol || n == 0 || extending) return;
+            var last = view.Columns[n - 1];
+            if (lastOwn < 0) lastOwn = last.Width;
+            int free = view.ClientSize.Width - 2;
+            foreach (Control c in view.Controls) if (c is VScrollBar && c.Visible) free -= c.Width;
+            for (int i = 0; i < n - 1; i++) if (view.Columns[i].Visible) free -= view.Columns[i].Width;
+            extending = true;
+            try { last.Width = Math.Max(lastOwn, free); } finally { extending = false; }
         }
 
         // Mono's own cell painting lays out whole lines only, so rows lower than about 18 pixels (the programs set 16) got
@@ -173,12 +191,15 @@ namespace C1.Win.C1FlexGrid.Classic
             set
             {
                 FinishEdit(true);
+                if (lastOwn >= 0 && view.ColumnCount > 0) { extending = true; view.Columns[view.ColumnCount - 1].Width = lastOwn; extending = false; }
+                lastOwn = -1;
                 int rows = view.RowCount;
                 view.ColumnCount = Math.Max(0, value);
                 foreach (DataGridViewColumn c in view.Columns) c.SortMode = DataGridViewColumnSortMode.NotSortable;
                 if (view.RowCount != rows && view.ColumnCount > 0) view.RowCount = rows;
                 foreach (var kv in colWidth) if (kv.Key < view.ColumnCount) view.Columns[kv.Key].Width = kv.Value;
                 ApplyFixedStyle();
+                ExtendLast();
             }
         }
 
@@ -352,7 +373,7 @@ namespace C1.Win.C1FlexGrid.Classic
         {
             get
             {
-                return new GridIndexed<int>(i => i < view.ColumnCount ? view.Columns[i].Width : 0,
+                return new GridIndexed<int>(i => i < view.ColumnCount ? (i == view.ColumnCount - 1 && lastOwn >= 0 ? lastOwn : view.Columns[i].Width) : 0,
                     (i, v) => { int px = Math.Max(2, ToPixels(v)); colWidth[i] = px; if (i < view.ColumnCount) view.Columns[i].Width = px; });
             }
         }
@@ -520,7 +541,7 @@ namespace C1.Win.C1FlexGrid.Classic
         public HighLightEnum HighLight { get; set; } = HighLightEnum.WithFocus;
         public FocusRectEnum FocusRect { get; set; } = FocusRectEnum.Light;
         public double AutoSearchDelay { get; set; }
-        public bool ExtendLastCol { get; set; }
+        public bool ExtendLastCol { get { return extendLastCol; } set { extendLastCol = value; ExtendLast(); } }
         public bool AllowBigSelection { get; set; } = true;
         public bool AllowSelection { get; set; } = true;
         public Color GridColorFixed { get; set; }
