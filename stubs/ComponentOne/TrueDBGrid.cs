@@ -110,6 +110,7 @@ namespace C1.Win.C1TrueDBGrid
             RowHeadersVisible = false;
             SelectionMode = DataGridViewSelectionMode.CellSelect;
             Controls.Add(caption);
+            CellPainting += PaintHeading;
             Resize += (s, e) => caption.Width = ClientSize.Width;
             EditingControlShowing += (s, e) =>
             {
@@ -121,6 +122,27 @@ namespace C1.Win.C1TrueDBGrid
                 foreach (DataGridViewColumn c in Columns) c.SortMode = DataGridViewColumnSortMode.NotSortable;
                 foreach (var d in displayColumns.Values) d.ApplyHeading();
             };
+        }
+
+        // Under a caption the headings are painted here, below the bar (Mono's heading cells leave out their top padding), as the columns' heading styles set them.
+        void PaintHeading(object sender, DataGridViewCellPaintingEventArgs e)
+        {
+            if (e.RowIndex != -1 || e.ColumnIndex < 0 || CaptionHeight == 0) return;
+            var align = e.CellStyle.Alignment; Color back = e.CellStyle.BackColor, fore = e.CellStyle.ForeColor;
+            if (displayColumns.TryGetValue(e.ColumnIndex, out var d))
+            {
+                if (d.HeadingStyle.HorizontalAlignment != AlignHorzEnum.General) align = d.HeadingStyle.Alignment;
+                if (!d.HeadingStyle.BackColor.IsEmpty) back = d.HeadingStyle.BackColor;
+                if (!d.HeadingStyle.ForeColor.IsEmpty) fore = d.HeadingStyle.ForeColor;
+            }
+            e.Paint(e.CellBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.Border);
+            var area = new Rectangle(e.CellBounds.X, e.CellBounds.Y + CaptionHeight, e.CellBounds.Width - 1, e.CellBounds.Height - CaptionHeight - 1);
+            if (!back.IsEmpty) using (var b = new SolidBrush(back)) e.Graphics.FillRectangle(b, area);
+            string a = align.ToString();
+            var flags = TextFormatFlags.WordBreak | (a.StartsWith("Top") ? TextFormatFlags.Top : a.StartsWith("Bottom") ? TextFormatFlags.Bottom : TextFormatFlags.VerticalCenter)
+                | (a.EndsWith("Center") ? TextFormatFlags.HorizontalCenter : a.EndsWith("Right") ? TextFormatFlags.Right : TextFormatFlags.Left);
+            TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), e.CellStyle.Font ?? Font, area, fore.IsEmpty ? ForeColor : fore, flags);
+            e.Handled = true;
         }
 
         void EditorChanged(object sender, EventArgs e) { if (IsCurrentCellInEditMode) Change?.Invoke(this, EventArgs.Empty); }

@@ -383,6 +383,38 @@ Public Class Part021_Files
     End Sub
 
     <Fact>
+    Public Sub Each_culvert_type_and_entrance_text_reads_back_as_its_own_member()
+        ' The grid and the project file hold these texts; a text shared by two members reads back as the first.
+        For Each t As Type In {GetType(ExpressEnums.EnumCulvertType), GetType(ExpressEnums.EnumCulvertEntrance)}
+            For Each v As [Enum] In [Enum].GetValues(t)
+                If Convert.ToInt32(v) <> 0 Then Assert.Equal(v, EnumFuncs.StringToEnum(t, EnumFuncs.EnumToString(t, v, False), False))
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Toolbar_New_Open_and_Save_do_what_the_File_menu_items_do()
+        Dim seen As New List(Of String)
+        RunInExpress(Sub(m)
+                         Type(m, "100")
+                         m.Button1.PerformClick()
+                         m.Button2.PerformClick()
+                         FILN = String.Empty
+                         m.Button3.PerformClick()
+                         Assert.Equal({R.MainMenu_Save_changes, R.MainMenu_Save_changes, R.MainMenu_Open_Project, R.MainMenu_Save_Project_As___}, seen)
+                     End Sub, R.ExpressApp_Hydraflow_Express, Function(f)
+                                                                   seen.Add(f.Text)
+                                                                   If f.Text <> R.MainMenu_Save_changes Then
+                                                                       f.Close()
+                                                                   Else
+                                                                       ' New keeps the changed project (Cancel); Open goes on without saving (No).
+                                                                       Press(f, If(seen.Count = 1, "Cancel", "No"))
+                                                                   End If
+                                                                   Return True
+                                                               End Function)
+    End Sub
+
+    <Fact>
     Public Sub Precipitation_editor_shows_all_its_buttons_and_the_file_filters_are_filters()
         Dim outside As New List(Of String)
         Using d As New SCSPrecip()
