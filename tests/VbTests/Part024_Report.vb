@@ -68,20 +68,14 @@ Public Class Part024_Report
     End Sub
 
     ''' <summary>
-    ''' The host's PLINE and ALIGNMENT (radius 200): the 45° bend at 300,0 takes an arc (tangent 82.843); the
-    ''' next 45° bend, 58.579 of tangent left, stays sharp: lines 58.579 to 400,100 and 200 to 400,300.
+    ''' A session's PLINE and ALIGNMENT (radius 200), then the report: the 45° bend at 300,0 takes an arc (tangent 82.843);
+    ''' the next 45° bend, 58.579 of tangent left, stays sharp: lines 58.579 to 400,100 and 200 to 400,300.
     ''' </summary>
     <Fact>
     Public Sub HorizontalAlignmentReportKeepsBendSharpWhereTheArcDoesNotFit()
-        Dim name As String = "Bends " & Guid.NewGuid().ToString("N")
-        HostInput.Use(New StringReader(String.Join(vbLf, {"0,0", "300,0", "400,100", "400,300", "", name, "LAST", "200"}) & vbLf))
-        HostInput.RunNow("PLINE")
-        Autodesk.Civil.Runtime.HostCommands.AlignmentCommand()
-        Dim a As Alignment = CivilApplication.ActiveDocument.GetAlignmentIds().Cast(Of ObjectId)().Select(Function(i) CType(i.GetObject(OpenMode.ForRead), Alignment)).Single(Function(x) x.Name = name)
-        Dim path As String = System.IO.Path.GetTempFileName()
-        Using sw As New StreamWriter(path)
-            AcAlignment_ExtractData.ExtractData_Txt(CType(a.AcadObject, AeccAlignment), a.StartingStation, a.EndingStation, sw)
-        End Using
+        Dim path As String = System.IO.Path.GetTempFileName() & ".txt"
+        RunSession("NETLOAD CivilHost.dll", "NETLOAD Report.dll", "PLINE", "0,0", "300,0", "400,100", "400,300", "", "ALIGNMENT", "Bends", "LAST", "200",
+            "AeccReportHorizAlign", "SET TextBox_SaveReport " & path, "CLICK Button_CreateReport", "CLICK Button_Done")
         Dim text As String = File.ReadAllText(path)
         Assert.Matches("EC\s+N 58\.5786\s+E 358\.5786\s+3\+74\.24", text)
         Assert.Matches("Line \(3\)\s+N 45°00'00"" E\s+58\.579'\s+N 100\.0000\s+E 400\.0000\s+4\+32\.82", text)
