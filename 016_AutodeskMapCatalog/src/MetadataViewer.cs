@@ -104,7 +104,7 @@ namespace Autodesk.Map.Catalog
             return uri == null ? PathOf(resource) : uri.ToString();
         }
 
-        /// <summary>Reads the catalog into the tree again, keeping the selected resource where it still stands.</summary>
+        /// <summary>Reads the catalog into the tree again, keeping the selected resource where it still stands (else no fields show).</summary>
         public void RefreshTree()
         {
             string selected = SelectedResource == null ? null : PathOf(SelectedResource);
@@ -115,6 +115,7 @@ namespace Autodesk.Map.Catalog
             _tree.EndUpdate();
             if (selected != null)
                 _tree.SelectedNode = AllNodes(_tree.Nodes).FirstOrDefault(n => PathOf((IComposite)n.Tag) == selected);
+            ShowMetadata(_tree.SelectedNode);
         }
 
         private static void AddNode(TreeNodeCollection nodes, IComposite resource)

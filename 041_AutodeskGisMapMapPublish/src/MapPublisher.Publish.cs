@@ -109,7 +109,9 @@ namespace Autodesk.Gis.Map.MapPublish
 							? new XElement("VectorLayerDefinition", new XElement("ResourceId", source), new XElement("FeatureName", layer.FeatureClassName),
 								new XElement("FeatureNameType", "FeatureClass"), new XElement("Geometry", layer.GeometryPropertyName))
 							: new XElement("DrawingLayerDefinition", new XElement("ResourceId", source))).ToString();
-						if (!dropped.Contains(source) && Add(configuration, resources, layerId, layerXml, log, mgpLog))
+						if (dropped.Contains(source))
+							mgpLog.AddError(string.Format(LocalizedStrings.GetString("ResultLog.SourceNotPublished"), source));
+						else if (Add(configuration, resources, layerId, layerXml, log, mgpLog))
 							map.Add(new XElement("MapLayer", new XElement("Name", layer.Name), new XElement("ResourceId", layerId)));
 						PublishProgressed?.Invoke(this, new PublishProgressEventArgs((i + 1) * 100 / dwg.Layers.Count));
 					}

@@ -86,10 +86,19 @@ namespace CsTests
                 Autodesk.Gis.Map.Platform.DataConnect.Run("MAPOBJECTCLASS");
                 MetadataCatalogExtApp.MapMetadataViewerCmd();
                 Assert.Equal(new[] { "Hydrants" }, objectClasses());
+                var hydrants = tree.Nodes[0].Nodes.Cast<TreeNode>().Single(n => n.Text == "Object classes").Nodes[0];
+                var record = new Autodesk.Map.Metadata.Metadata(MetadataViewer.KeyOf((CatalogResource)hydrants.Tag));
+                record.Fields["Inspector"] = "county";
+                MetadataService.Instance.SetMetadata(record);
+                tree.SelectedNode = hydrants;
+                var fields = (ListView)split.Panel2.Controls[0];
+                Assert.Equal(1, fields.Items.Count);
                 HostInput.Use(new StringReader("Delete\nHydrants\n"));
                 Autodesk.Gis.Map.Platform.DataConnect.Run("MAPOBJECTCLASS");
                 MetadataCatalogExtApp.MapMetadataViewerCmd();
                 Assert.Empty(objectClasses());
+                // the deleted class's fields go with it
+                Assert.Empty(fields.Items);
             }
             finally
             {

@@ -79,7 +79,13 @@ namespace CsTests
             var previous = AcMapMap.GetCurrentMap();
             DrawingWithMap("Part025Old");
             var timer = new Timer { Interval = 50 };
-            timer.Tick += (s, e) => System.Windows.Forms.Application.OpenForms.OfType<ResultInfoDialog>().FirstOrDefault()?.Close();
+            string summary = null;
+            timer.Tick += (s, e) =>
+            {
+                var result = System.Windows.Forms.Application.OpenForms.OfType<ResultInfoDialog>().FirstOrDefault();
+                summary = result?.Controls["lbPublishComplete"].Text ?? summary;
+                result?.Close();
+            };
             Environment.SetEnvironmentVariable("OLDPUBLISHUI", "yes");
             Autodesk.AutoCAD.ApplicationServices.HostInput.Use(new StringReader("fs-secret\n"));
             timer.Start();
@@ -98,6 +104,8 @@ namespace CsTests
             Assert.Contains("<ResourceId>Library://Old025/Roads.LayerDefinition</ResourceId>", site.NewResourceInfo("Library://Old025/Part025Old.MapDefinition").Content);
             Assert.Equal("fs-secret", site.GetResourceData("Library://Old025/Roads.FeatureSource", "MG_USER_CREDENTIALS"));
             Assert.False(site.NewResourceInfo("Library://Old025/Pipes.LayerDefinition").Exists);
+            // layer 0 and Roads; Pipes goes with its source
+            Assert.Equal("2 layers were published; 1 layer could not be published.", summary);
         }
 
         /// <summary>A saved drawing, active, whose current map has a layer of a BMS source (Pipes) and one of an SDF source (Roads).</summary>
