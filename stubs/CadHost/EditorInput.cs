@@ -300,7 +300,8 @@ namespace Autodesk.AutoCAD.EditorInput
             HostInput.WriteRaw(prompt);
             var line = HostInput.ReadLine();
             if (line != null) HostInput.Echo(line);
-            return line;
+            // ESC cancels the prompt, as the key does in the host.
+            return string.Equals(line?.Trim(), "ESC", StringComparison.OrdinalIgnoreCase) ? null : line;
         }
         private static string WithKeywords(PromptOptions o) => o.Keywords.Count > 0 && o.AppendKeywordsToMessage && !o.Message.Contains("[") ? o.Message + " " + o.Keywords.GetDisplayString(false) + ": " : o.Message;
 

@@ -128,7 +128,7 @@ Public Class Part026_HydroFeatures
         Assert.Contains("950.00, 900.00, 115.00", firstSection)
     End Sub
 
-    ''' <summary>The export in a runner session: the dialog hides itself for the save dialog and for each bank pick.</summary>
+    ''' <summary>The export in a runner session: the dialog hides itself for the save dialog and for each bank pick (the first one cancelled).</summary>
     <Fact> Public Sub ExportSessionWritesTheBanksPickedAfterACancelledSave()
         Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         File.WriteAllText(Path.Combine(dir, "creek.sdf"), Sdf)
@@ -139,7 +139,7 @@ Public Class Part026_HydroFeatures
             "TINSURFACE", "EG", "900,400,110", "1000,400,100", "1000,1000,100", "900,400,110", "1000,1000,100", "900,1000,110",
             "1000,400,100", "1100,400,110", "1100,1000,110", "1000,400,100", "1100,1000,110", "1000,1000,100", "",
             "SAMPLELINES", "117", "Sections", "950,800", "1050,800", "", "PLINE", "980,950", "980,450", "", "PLINE", "1030,950", "1030,450", "",
-            "AeccExportHECRAS", "CLICK Export", "CLICK Cancel", "CLICK CHKBanks", "CLICK TB_LeftBank", "125", "CLICK TB_RightBank", "126",
+            "AeccExportHECRAS", "CLICK Export", "CLICK Cancel", "CLICK CHKBanks", "CLICK TB_LeftBank", "ESC", "CLICK TB_LeftBank", "125", "CLICK TB_RightBank", "126",
             "CLICK Export", "FILE " & geo, "CLICK Button_OK")
         Assert.Contains("Stream exported to " & geo, output)
         Dim text As String = File.ReadAllText(geo)
