@@ -7,15 +7,15 @@ Partial Class PondForm
             Case 1
                 Dim ComboList As String = String.Empty
                 If eventArgs.Col = 1 Then
-                    For Each i As Enums.EnumWTYPE In [Enum].GetValues(GetType(Enums.EnumWTYPE))
+                    For Each i As Enums.EnumWTYPE In [Enum].GetValues(GetType(Enums.EnumWTYPE)).Cast(Of Enums.EnumWTYPE)().Distinct()
                         ' The first weir column offers every type, including Riser. The other
-                        ' columns exclude Riser (see below).
+                        ' columns exclude Riser (see below). Each value once: the range ends alias a V-notch.
                         If Not i = Enums.EnumWTYPE.NONE And Not i = Enums.EnumWTYPE.PondForm_Choose___ Then
                             ComboList += "|" & EnumFuncs.EnumToString(GetType(Enums.EnumWTYPE), i, True)
                         End If
                     Next
                 Else
-                    For Each i As Enums.EnumWTYPE In [Enum].GetValues(GetType(Enums.EnumWTYPE))
+                    For Each i As Enums.EnumWTYPE In [Enum].GetValues(GetType(Enums.EnumWTYPE)).Cast(Of Enums.EnumWTYPE)().Distinct()
                         If Not i = Enums.EnumWTYPE.NONE And Not i = Enums.EnumWTYPE.HydroApp_Riser And Not i = Enums.EnumWTYPE.PondForm_Choose___ Then
                             ComboList += "|" & EnumFuncs.EnumToString(GetType(Enums.EnumWTYPE), i, True)
                         End If

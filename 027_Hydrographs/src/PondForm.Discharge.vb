@@ -55,14 +55,14 @@ Partial Friend Class PondForm
                 End If
                 QWEIR(z, k, RNO).EngValue = 0
                 WeirRegime(z, k, RNO) = EnumWeirRegime.NONE
-                If ActiveWeir(k, RNO) And WTYPE(k, RNO) > EnumWTYPE.PondForm_Choose___ And elev > WSEL(k, RNO).EngValue And WSEL(k, RNO).EngValue > 0 Then
+                If ActiveWeir(k, RNO) And WTYPE(k, RNO) > EnumWTYPE.NONE And elev > WSEL(k, RNO).EngValue And WSEL(k, RNO).EngValue > 0 Then
                     Dim h As Single = elev - WSEL(k, RNO).EngValue
                     Dim c As Single = If(WSC(k, RNO) > 0, WSC(k, RNO), 3.33!)
                     Dim q As Single
                     Select Case WTYPE(k, RNO)
                         Case EnumWTYPE.HydroApp_5_deg_V_notch To EnumWTYPE.HydroApp_120_deg_V_notch
-                            Dim angle As Single = 5 * (WTYPE(k, RNO) - EnumWTYPE.HydroApp_5_deg_V_notch + 1)
-                            q = CSng(2.5 * Math.Tan(angle * Math.PI / 360) * h ^ 2.5)
+                            ' Q = Cw H^2.5, Cw set from the angle as the type is picked (2.54 tan(angle / 2)).
+                            q = CSng(c * h ^ 2.5)
                         Case EnumWTYPE.HydroApp_Riser
                             q = CSng(c * Math.PI * WSL(k, RNO).EngValue * h ^ 1.5)
                         Case Else

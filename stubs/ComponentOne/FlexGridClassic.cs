@@ -416,7 +416,7 @@ namespace C1.Win.C1FlexGrid.Classic
         // ---------- editing ----------
         public EditableSettings Editable { get; set; } = EditableSettings.flexEDKbdMouse;
 
-        /// <summary>The choices of the current cell's editor: "" a text box, "a|b|c" a drop-down list, "..." a cell button.</summary>
+        /// <summary>The choices of the current cell's editor: "" a text box, "a|b|c" a drop-down list, "|a|b" a drop-down combo, "..." a cell button.</summary>
         public string ComboList
         {
             get { return comboLists.TryGetValue(row + "," + col, out var s) ? s : ""; }
@@ -444,9 +444,12 @@ namespace C1.Win.C1FlexGrid.Classic
                 if (list == "...") { editor = null; return; }
                 list = list.Substring(0, list.Length - 3);
             }
+            // A leading pipe makes the list a drop-down combo: its items, or any text typed.
+            bool combo = list.StartsWith("|");
+            if (combo) list = list.Substring(1);
             if (list.Length > 0)
             {
-                var cb = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Bounds = rect, Font = view.Font };
+                var cb = new ComboBox { DropDownStyle = combo ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList, Bounds = rect, Font = view.Font };
                 foreach (var item in list.Split('|'))
                 {
                     cb.Items.Add(item);
@@ -454,6 +457,7 @@ namespace C1.Win.C1FlexGrid.Classic
                     cb.DropDownWidth = Math.Max(cb.DropDownWidth, TextRenderer.MeasureText(item, cb.Font).Width + SystemInformation.VerticalScrollBarWidth + 4);
                 }
                 cb.SelectedItem = GetCellText(r, c);
+                if (combo) cb.Text = typed ?? GetCellText(r, c);
                 cb.SelectionChangeCommitted += (s, e) => { FinishEdit(true); view.Focus(); };
                 cb.KeyDown += EditorKeyDown;
                 cb.PreviewKeyDown += EditorPreviewKeyDown;
@@ -495,7 +499,7 @@ namespace C1.Win.C1FlexGrid.Classic
             if (editor == null) { editRow = editCol = -1; return; }
             var ed = editor; editor = null;
             int r = editRow, c = editCol; editRow = editCol = -1;
-            string text = ed is ComboBox cb ? Convert.ToString(cb.SelectedItem ?? cb.Text) : ed.Text;
+            string text = ed is ComboBox cb && cb.DropDownStyle == ComboBoxStyle.DropDownList ? Convert.ToString(cb.SelectedItem ?? cb.Text) : ed.Text;
             view.Controls.Remove(ed);
             ed.Dispose();
             if (!commit) return;

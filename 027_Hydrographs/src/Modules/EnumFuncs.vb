@@ -18,6 +18,8 @@ Public Module EnumFuncs
     Public Function EnumToString(ByVal enumType As Type, ByVal enumValue As Object, Optional ByVal IsSpecCult As Boolean = False) As String
         Dim name As String = [Enum].GetName(enumType, enumValue)
         If name Is Nothing OrElse name = "NONE" Then Return String.Empty
+        ' An alias with no text of its own (EnumWTYPE's range ends) gives the text of the member of its value that has one.
+        If My.Resources.ResourceManager.GetString(name) Is Nothing Then name = If([Enum].GetNames(enumType).FirstOrDefault(Function(n) [Enum].Parse(enumType, n).Equals([Enum].ToObject(enumType, enumValue)) AndAlso My.Resources.ResourceManager.GetString(n) IsNot Nothing), name)
         If IsSpecCult Then Return My.Resources.ResourceManager.GetString(name)
         Return My.Resources.ResourceManager.GetString(name, System.Globalization.CultureInfo.InvariantCulture)
     End Function

@@ -80,38 +80,40 @@ Public Module Enums
 
     Public Enum EnumWTYPE
         [NONE]
-        PondForm_Choose___
+        PondForm_Choose___ = -1
         HydroApp_Choose___ = PondForm_Choose___
-        HydroApp_Rectangular
+        HydroApp_Rectangular = 1
         HydroApp_Riser
         HydroApp_Cipoletti
         HydroApp_Broad_crested
-        HydroApp_3_sided_weir
-        HydroApp_5_deg_V_notch
-        HydroApp_10_deg_V_notch
-        HydroApp_15_deg_V_notch
-        HydroApp_20_deg_V_notch
-        HydroApp_25_deg_V_notch
-        HydroApp_30_deg_V_notch
-        HydroApp_35_deg_V_notch
-        HydroApp_40_deg_V_notch
-        HydroApp_45_deg_V_notch
-        HydroApp_50_deg_V_notch
-        HydroApp_55_deg_V_notch
-        HydroApp_60_deg_V_notch
-        HydroApp_65_deg_V_notch
-        HydroApp_70_deg_V_notch
-        HydroApp_75_deg_V_notch
-        HydroApp_80_deg_V_notch
-        HydroApp_85_deg_V_notch
-        HydroApp_90_deg_V_notch
-        HydroApp_95_deg_V_notch
-        HydroApp_100_deg_V_notch
-        HydroApp_105_deg_V_notch
-        HydroApp_110_deg_V_notch
-        HydroApp_115_deg_V_notch
-        HydroApp_120_deg_V_notch
-        HydroApp_120
+        ' A V-notch's value is its angle in degrees (the pond editor reads the angle from it, and takes 5 to 120 as
+        ' the V-notches); HydroApp_3_sided_weir and HydroApp_120 name the ends of that range.
+        HydroApp_3_sided_weir = 5
+        HydroApp_5_deg_V_notch = 5
+        HydroApp_10_deg_V_notch = 10
+        HydroApp_15_deg_V_notch = 15
+        HydroApp_20_deg_V_notch = 20
+        HydroApp_25_deg_V_notch = 25
+        HydroApp_30_deg_V_notch = 30
+        HydroApp_35_deg_V_notch = 35
+        HydroApp_40_deg_V_notch = 40
+        HydroApp_45_deg_V_notch = 45
+        HydroApp_50_deg_V_notch = 50
+        HydroApp_55_deg_V_notch = 55
+        HydroApp_60_deg_V_notch = 60
+        HydroApp_65_deg_V_notch = 65
+        HydroApp_70_deg_V_notch = 70
+        HydroApp_75_deg_V_notch = 75
+        HydroApp_80_deg_V_notch = 80
+        HydroApp_85_deg_V_notch = 85
+        HydroApp_90_deg_V_notch = 90
+        HydroApp_95_deg_V_notch = 95
+        HydroApp_100_deg_V_notch = 100
+        HydroApp_105_deg_V_notch = 105
+        HydroApp_110_deg_V_notch = 110
+        HydroApp_115_deg_V_notch = 115
+        HydroApp_120_deg_V_notch = 120
+        HydroApp_120 = 120
     End Enum
 
     ''' <summary>Flow regime of a culvert at one stage: inlet control, outlet control, submerged.</summary>
