@@ -234,6 +234,45 @@ Public Class Part027_Hydrographs
         Assert.Equal(MEL(2, Ten).EngValue, top, 1)
     End Sub
 
+    <Fact> Public Sub Pond_editor_weir_types_are_named_once_and_each_takes_its_own_length_coefficient_and_flow()
+        Model()
+        RNO = 1
+        Dim f As New PondForm()
+        f.Show()
+        Try
+            f.GridIn.EditCell(2, 1, "100")
+            f.StorApplyBut.PerformClick()
+            For r As Integer = 0 To 2
+                f.GridOut.EditCell(r + 2, 2, CStr(100 + r))
+                f.GridOut.EditCell(r + 2, 3, CStr(10000 * (r + 1)))
+            Next
+            f.DoneBut.PerformClick()
+            f.SSTab1.SelectedIndex = 1
+            f.GridWeir.Row = 1 : f.GridWeir.Col = 1
+            f.GridWeir.EditCell(1, 1, "90 deg V notch")
+            ' Rectangular, Riser, Cipoletti, Broad crested and the 24 V-notches, each once by name.
+            Dim items As String() = f.GridWeir.ComboList.Substring(1).Split("|"c)
+            Assert.Equal(28, items.Distinct().Count())
+            Assert.DoesNotContain("", items)
+            ' A 90 degree notch: no length, Cw = 2.54 tan 45; a broad crest keeps its 2 ft.
+            Assert.Equal("n/a", f.GridWeir.TextMatrix(3, 1))
+            Assert.Equal("2.540", f.GridWeir.TextMatrix(4, 1))
+            f.GridWeir.EditCell(2, 1, "100.5")
+            f.GridWeir.EditCell(1, 2, "Broad crested")
+            f.GridWeir.EditCell(2, 2, "101")
+            f.GridWeir.EditCell(3, 2, "2")
+            Assert.Equal("2", f.GridWeir.TextMatrix(3, 2))
+            f.GridWeir.EditCell(6, 1, "Yes")
+            f.GridWeir.EditCell(6, 2, "Yes")
+            f.ComputeBut.PerformClick()
+            ' At 102 ft: 2.54 x 1.5^2.5 = 7.00 cfs through the notch, 2.6 x 2 x 1^1.5 = 5.20 over the crest.
+            Assert.Equal(2.54 * 1.5 ^ 2.5, QWEIR(20, 1, 1).EngValue, 2)
+            Assert.Equal(5.2, QWEIR(20, 2, 1).EngValue, 2)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>The visible controls that reach past the form's client area, with their bounds.</summary>
     Private Shared Function Outside(ByVal f As Form, ByVal parent As Control) As String
         Dim s As String = ""
