@@ -62,7 +62,7 @@ Partial Public Class MainMenu
                         Case 8
                             .ComboList = "1|2|3|4"   ' Number of Lines
                         Case 9
-                            ' The leading pipe adds a blank first choice. The 16 values run from
+                            ' The leading pipe makes the list editable (a value may be typed). The 16 values run from
                             ' 0.009 to 0.024 in steps of 0.001, each with three decimals.
                             .ComboList = "|" &
                                 String.Format("{0:F3}|{1:F3}|{2:F3}|{3:F3}|{4:F3}|{5:F3}|{6:F3}|{7:F3}|{8:F3}|{9:F3}|{10:F3}|{11:F3}|{12:F3}|{13:F3}|{14:F3}|{15:F3}",
