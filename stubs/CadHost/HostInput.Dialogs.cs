@@ -4,7 +4,7 @@
 //   CLICK <name or caption>   clicks a button, tool strip button or menu item, checks a radio button or toggles a check box
 //   SET <name> <value>        types into a text box or number box (then validated, as leaving it does), picks a combo box (also in a tool strip) or list item, sets a check box
 //   SET <grid> <row> <column> <value>  types a value into a grid cell and commits it (row from 0, column by index or name)
-//   SET <list view> <row> on|off       ticks or unticks a list view row (row by index or the text of one of its cells)
+//   SET <list view> <row> on|off       ticks or unticks a list view or checked list row (row by index or the text of one of its cells)
 //   FILE <path>               types a file name into an open or save file dialog and accepts it
 //   DUMP                      prints the window's controls, tool strip and menu items, list view and grid rows, tree nodes
 //   CLOSE                     closes the window
@@ -214,6 +214,15 @@ namespace Autodesk.AutoCAD.ApplicationServices
                         item.Checked = On(value.Substring(k + 1));
                         break;
                     }
+                case CheckedListBox cl:
+                    {
+                        int k = value.LastIndexOf(' ');
+                        string row = value.Substring(0, Math.Max(k, 0));
+                        int n = int.TryParse(row, out var i) ? i : cl.Items.Cast<object>().ToList().FindIndex(o => cl.GetItemText(o) == row);
+                        if (n < 0 || n >= cl.Items.Count) throw new InvalidOperationException("no row " + row + " in " + cl.Name);
+                        cl.SetItemChecked(n, On(value.Substring(k + 1)));
+                        break;
+                    }
                 case ListBox lb: lb.SelectedIndex = lb.Items.Cast<object>().ToList().FindIndex(o => lb.GetItemText(o) == value); break;
                 case CheckBox k: k.Checked = On(value); break;
                 case RadioButton r: r.Checked = value != "0" && !value.Equals("false", StringComparison.OrdinalIgnoreCase); break;
@@ -285,7 +294,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
                 if (k is TreeView tv) DumpNodes(tv, tv.Nodes, indent + "  ");
                 if (k.ContextMenuStrip != null) { Console.WriteLine("; " + indent + "  menu " + k.ContextMenuStrip.Name + ":"); DumpItems(k.ContextMenuStrip.Items, indent + "    "); }
                 if (k is ListBox list && list.Items.Count > 0)
-                    Console.WriteLine("; " + indent + "  items: " + string.Join(", ", list.Items.Cast<object>().Select(o => list.GetItemText(o))) + (list.SelectedIndex >= 0 ? " (" + list.Text + ")" : ""));
+                    Console.WriteLine("; " + indent + "  items: " + string.Join(", ", list.Items.Cast<object>().Select((o, i) => (list is CheckedListBox cl ? (cl.GetItemChecked(i) ? "[x] " : "[ ] ") : "") + list.GetItemText(o))) + (list.SelectedIndex >= 0 ? " (" + list.Text + ")" : ""));
                 if (k is ComboBox combo && combo.Items.Count > 0)
                     Console.WriteLine("; " + indent + "  items: " + string.Join(", ", combo.Items.Cast<object>().Select(o => combo.GetItemText(o))));
                 // A tool strip's controls are those its items host.
