@@ -498,6 +498,8 @@ namespace C1.Win.C1FlexGrid.Classic
             editor.PreviewKeyDown += (s, e) => e.IsInputKey |= e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab;
             editor.Focus();
             if (editor is TextBox t) t.SelectionStart = t.Text.Length;
+            // A drop-down combo opened by a key goes on after that key's character (focus selected it, the next key replaced it).
+            else if (combo && typed != null && editor is ComboBox ct) ct.Select(ct.Text.Length, 0);
             if (editor is ComboBox cbx && typed == null) try { cbx.DroppedDown = true; } catch (Exception) { }
         }
 
