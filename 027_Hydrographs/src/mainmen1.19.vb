@@ -67,6 +67,9 @@ Partial Public Class mainmen1
 				UseAcrefeetToolStripMenuItemCON.Checked = True
 				UnitVol = My.Resources.HydroApp_acft
 		End Select
+		' The volume headings name the new unit, as they do after the units switch.
+		FillGridHead_PGrid()
+		FillGridHead_TGrid()
 		' Only the tab on screen is refilled: 1 is the hydrograph table and 2 is the pond table.
 		If GridOn Then
 			Activate_Renamed = True

@@ -53,6 +53,19 @@ Public Class Part027_Hydrographs
         Assert.True(QPK(2, Ten).EngValue > 5)
     End Sub
 
+    <Fact> Public Sub Volumes_in_acre_feet_show_under_an_acre_feet_heading()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Run(screen)
+        FIndex = Ten : screen.Initialize_TGrid() : screen.CreateControl() : screen.Tab1.SelectedIndex = 1
+        screen.UseAcrefeetToolStripMenuItem.PerformClick()
+        Assert.Equal(Vol(1, Ten).EngValue / 43560, CDbl(screen.Grid.TextMatrix(2, 6)), 2)
+        Assert.Contains("ac-ft", screen.Grid.TextMatrix(1, 6))
+        screen.UseAcrefeetToolStripMenuItem.PerformClick()
+        Assert.Contains("cuft", screen.Grid.TextMatrix(1, 6))
+    End Sub
+
     <Fact> Public Sub Rational_and_modified_rational()
         Model()
         HN = 1 : AR(1) = 10 : CN(1) = 0.5 : TC(1) = 10 : ALF(1) = 1 : RLF(1) = 1
