@@ -118,7 +118,7 @@ Partial Public Class MainMenu
                             ' A zero or blank cell defaults to 1.0.
                             Grid.Text = VB6.Format(1.0, "0.0")
                         Case 18
-                            ' The choices are a blank entry, a numeric 0.00, and four named
+                            ' An editable list (leading pipe): a numeric 0.00 and four named
                             ' options.
                             .ComboList = "|" &
                                     String.Format("{0:F2}|", 0.0) &

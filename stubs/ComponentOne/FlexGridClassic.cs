@@ -581,7 +581,7 @@ namespace C1.Win.C1FlexGrid.Classic
                 for (int c = fixedToo ? 0 : fixedCols; c < view.ColumnCount; c++)
                 {
                     string t = GetCellText(r, c);
-                    if (sep == ',' && (t.Contains(",") || t.Contains("\"") || t.Contains("\n"))) t = "\"" + t.Replace("\"", "\"\"") + "\"";
+                    if (t.IndexOf(sep) >= 0 || t.Contains("\n") || (sep == ',' && t.Contains("\""))) t = "\"" + t.Replace("\"", "\"\"") + "\"";
                     parts.Add(t);
                 }
                 sb.Append(string.Join(sep.ToString(), parts)).Append("\r\n");
