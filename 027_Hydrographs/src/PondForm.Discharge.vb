@@ -10,13 +10,19 @@ Partial Friend Class PondForm
     ''' Fills DIS(z, RNO) for every stage point z: the flow through each active culvert or orifice
     ''' (the lesser of inlet control, an orifice or weir at the inlet, and outlet control, a full
     ''' barrel by Manning or, under more head, with entrance and friction losses), each active
-    ''' weir, exfiltration over the wetted area and the known flow.
+    ''' weir, exfiltration over the wetted area and the known flow. Multi-stage structures discharge
+    ''' into Culvert A, which then passes their flow up to its own at that stage.
     ''' </summary>
     Private Sub Discharge()
         Dim z, k As Short
+        Dim multi As Boolean = False
+        For k = 1 To 4
+            multi = multi Or (k > 1 And CSM(k, RNO) And ActiveCulv(k, RNO)) Or (WSM(k, RNO) And ActiveWeir(k, RNO))
+        Next k
         For z = 0 To PondPts
             Dim elev As Single = ELE(z, RNO).EngValue
             Dim total As Single = 0
+            Dim ms As Single = 0
             For k = 1 To 4
                 QCULV(z, k, RNO).EngValue = 0
                 REGIME(z, k, RNO) = EnumREGIME.NONE
@@ -51,7 +57,7 @@ Partial Friend Class PondForm
                         QCULV(z, k, RNO).EngValue = qic * barrels
                         REGIME(z, k, RNO) = If(head >= rise, EnumREGIME.pondcalc_ics, EnumREGIME.pondcalc_ic)
                     End If
-                    total = total + QCULV(z, k, RNO).EngValue
+                    If k > 1 And CSM(k, RNO) Then ms = ms + QCULV(z, k, RNO).EngValue Else total = total + QCULV(z, k, RNO).EngValue
                 End If
                 QWEIR(z, k, RNO).EngValue = 0
                 WeirRegime(z, k, RNO) = EnumWeirRegime.NONE
@@ -69,9 +75,20 @@ Partial Friend Class PondForm
                             q = c * WSL(k, RNO).EngValue * h ^ 1.5
                     End Select
                     QWEIR(z, k, RNO).EngValue = q
-                    total = total + q
+                    If WSM(k, RNO) Then ms = ms + q Else total = total + q
                 End If
             Next k
+            If multi Then
+                ' Beyond Culvert A's flow the multi-stage flows are cut in proportion (s: adjusted
+                ' for submergence); below it Culvert A passes just theirs, with no control shown.
+                Dim qa As Single = QCULV(z, 1, RNO).EngValue
+                For k = 1 To 4
+                    If ms > qa And k > 1 And CSM(k, RNO) And QCULV(z, k, RNO).EngValue > 0 Then QCULV(z, k, RNO).EngValue *= qa / ms : REGIME(z, k, RNO) = EnumREGIME.pondcalc_s
+                    If ms > qa And WSM(k, RNO) And QWEIR(z, k, RNO).EngValue > 0 Then QWEIR(z, k, RNO).EngValue *= qa / ms : WeirRegime(z, k, RNO) = EnumWeirRegime.pondcalc_s
+                Next k
+                If ms < qa Then QCULV(z, 1, RNO).EngValue = ms : REGIME(z, 1, RNO) = EnumREGIME.NONE
+                total = total - qa + QCULV(z, 1, RNO).EngValue
+            End If
             QEXFIL(z, RNO).EngValue = 0
             If EXFILRATE(RNO).EngValue > 0 And z > 0 Then
                 Dim dh As Single = ELE(z, RNO).EngValue - ELE(z - 1, RNO).EngValue

@@ -286,6 +286,39 @@ Public Class Part027_Hydrographs
         End Try
     End Sub
 
+    <Fact> Public Sub Pond_editor_multi_stage_riser_flows_through_culvert_A()
+        Model()
+        RNO = 1
+        Dim f As New PondForm()
+        f.Show()
+        Try
+            f.GridIn.EditCell(2, 1, "100")
+            f.StorApplyBut.PerformClick()
+            For r As Integer = 0 To 6
+                f.GridOut.EditCell(r + 2, 2, CStr(100 + r))
+                f.GridOut.EditCell(r + 2, 3, CStr(10000 + 2000 * r))
+            Next
+            f.DoneBut.PerformClick()
+            ' An 18 in Culvert A at 100 ft and a 4 ft riser at 103 ft, multi-stage as a riser is: it discharges into the culvert.
+            f.SSTab1.SelectedIndex = 1
+            f.GridCulv.EditCell(1, 1, "18") : f.GridCulv.EditCell(2, 1, "18") : f.GridCulv.EditCell(3, 1, "1") : f.GridCulv.EditCell(4, 1, "100") : f.GridCulv.EditCell(10, 1, "Yes")
+            f.GridWeir.EditCell(1, 1, "Riser") : f.GridWeir.EditCell(2, 1, "103") : f.GridWeir.EditCell(3, 1, "4")
+            f.GridWeir.EditCell(6, 1, "Yes")
+            f.ComputeBut.PerformClick()
+            Dim z As Short = 0
+            Do While ELE(z, 1).EngValue < 104.999 : z += 1S : Loop
+            ' At 105 ft the riser alone takes 3.33 x pi x 4 x 2^1.5 = 118 cfs, the culvert 0.6 x 1.767 x
+            ' (2g x 4.25)^0.5 = 17.54 cfs: that is all the pond lets out, the riser's share marked s.
+            Assert.Equal(17.54, DIS(z, 1).EngValue, 2)
+            Assert.Equal(DIS(z, 1).EngValue, QWEIR(z, 1, 1).EngValue, 3)
+            Assert.Equal(Enums.EnumWeirRegime.pondcalc_s, WeirRegime(z, 1, 1))
+            ' Below the crest nothing enters the riser, so nothing leaves through the culvert.
+            Assert.Equal(0.0!, DIS(z - 25S, 1).EngValue)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>The visible controls that reach past the form's client area, with their bounds.</summary>
     Private Shared Function Outside(ByVal f As Form, ByVal parent As Control) As String
         Dim s As String = ""
