@@ -198,19 +198,9 @@ Public Class Part027_Hydrographs
         Dim screen As New mainmen1()
         Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff) : AR(1) = 2
         Run(screen)
-        RNO = 1
-        Dim f As New PondForm()
-        f.Show()
+        ' Contours at 100, 101 and 102 ft of 10,000, 20,000 and 30,000 sqft, typed as a user does.
+        Dim f As PondForm = PondWithContours(10000, 20000, 30000)
         Try
-            ' Contours at 100, 101 and 102 ft of 10,000, 20,000 and 30,000 sqft, typed as a user does.
-            f.GridIn.EditCell(2, 1, "100")
-            f.StorApplyBut.PerformClick()
-            Dim r As Integer
-            For r = 0 To 2
-                f.GridOut.EditCell(r + 2, 2, CStr(100 + r))
-                f.GridOut.EditCell(r + 2, 3, CStr(10000 * (r + 1)))
-            Next
-            f.DoneBut.PerformClick()
             ' Conic volumes: (10,000 + 20,000 + 14,142) / 3 = 14,713 and 24,829 more to 102 ft.
             Assert.Equal("14,713", f.GridOut.TextMatrix(3, 5))
             Assert.Equal("39,542", f.GridOut.TextMatrix(4, 5))
@@ -249,17 +239,8 @@ Public Class Part027_Hydrographs
 
     <Fact> Public Sub Pond_editor_weir_types_are_named_once_and_each_takes_its_own_length_coefficient_and_flow()
         Model()
-        RNO = 1
-        Dim f As New PondForm()
-        f.Show()
+        Dim f As PondForm = PondWithContours(10000, 20000, 30000)
         Try
-            f.GridIn.EditCell(2, 1, "100")
-            f.StorApplyBut.PerformClick()
-            For r As Integer = 0 To 2
-                f.GridOut.EditCell(r + 2, 2, CStr(100 + r))
-                f.GridOut.EditCell(r + 2, 3, CStr(10000 * (r + 1)))
-            Next
-            f.DoneBut.PerformClick()
             f.SSTab1.SelectedIndex = 1
             f.GridWeir.Row = 1 : f.GridWeir.Col = 1
             f.GridWeir.EditCell(1, 1, "90 deg V notch")
@@ -288,17 +269,8 @@ Public Class Part027_Hydrographs
 
     <Fact> Public Sub Pond_editor_multi_stage_riser_flows_through_culvert_A()
         Model()
-        RNO = 1
-        Dim f As New PondForm()
-        f.Show()
+        Dim f As PondForm = PondWithContours(10000, 12000, 14000, 16000, 18000, 20000, 22000)
         Try
-            f.GridIn.EditCell(2, 1, "100")
-            f.StorApplyBut.PerformClick()
-            For r As Integer = 0 To 6
-                f.GridOut.EditCell(r + 2, 2, CStr(100 + r))
-                f.GridOut.EditCell(r + 2, 3, CStr(10000 + 2000 * r))
-            Next
-            f.DoneBut.PerformClick()
             ' An 18 in Culvert A at 100 ft and a 4 ft riser at 103 ft, multi-stage as a riser is: it discharges into the culvert.
             f.SSTab1.SelectedIndex = 1
             f.GridCulv.EditCell(1, 1, "18") : f.GridCulv.EditCell(2, 1, "18") : f.GridCulv.EditCell(3, 1, "1") : f.GridCulv.EditCell(4, 1, "100") : f.GridCulv.EditCell(10, 1, "Yes")
@@ -318,6 +290,21 @@ Public Class Part027_Hydrographs
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>The pond editor of reservoir 1 with contours typed from 100 ft, a foot apart, as a user does.</summary>
+    Private Shared Function PondWithContours(ByVal ParamArray areas() As Integer) As PondForm
+        RNO = 1
+        Dim f As New PondForm()
+        f.Show()
+        f.GridIn.EditCell(2, 1, "100")
+        f.StorApplyBut.PerformClick()
+        For r As Integer = 0 To areas.Length - 1
+            f.GridOut.EditCell(r + 2, 2, CStr(100 + r))
+            f.GridOut.EditCell(r + 2, 3, CStr(areas(r)))
+        Next
+        f.DoneBut.PerformClick()
+        Return f
+    End Function
 
     ''' <summary>The visible controls that reach past the form's client area, with their bounds.</summary>
     Private Shared Function Outside(ByVal f As Form, ByVal parent As Control) As String
