@@ -127,12 +127,15 @@ Public Module ExportFuncs
             Next
             PrintLine(fnum, "    SURFACE LINE:")
             If sl.m_Section.m_Points IsNot Nothing AndAlso sl.m_Section.m_Points.Count > 0 Then
-                ' Section offsets are measured from the alignment; the cut line starts at the
-                ' first section point's offset.
-                Dim first As Double = sl.m_Section.m_Points(0).m_Offset
+                ' Section offsets run along the cut line from where it crosses the reach, negative
+                ' to the left; the cut line may start on either side.
+                Dim cx As Double, cy As Double, sta As Double, firstOffset As Double
+                Reach.PointLocation(sl.m_Station, 0, cx, cy)
+                Reach.StationOffset(sl.m_Vertices(0).m_X, sl.m_Vertices(0).m_Y, sta, firstOffset)
+                Dim crossing As Double = DistanceAlong(sl.m_Vertices, cx, cy)
                 For Each p As C3DFuncs.SectionPointLocation In sl.m_Section.m_Points
                     Dim x As Double, y As Double
-                    PointAlong(sl.m_Vertices, p.m_Offset - first, x, y)
+                    PointAlong(sl.m_Vertices, crossing + If(firstOffset < 0, p.m_Offset, -p.m_Offset), x, y)
                     PrintLine(fnum, "      " & Num(x) & ", " & Num(y) & ", " & Num(p.m_Elevation))
                 Next
             End If
@@ -141,6 +144,24 @@ Public Module ExportFuncs
         Next
         PrintLine(fnum, "END CROSS-SECTIONS:")
     End Sub
+
+    ''' <summary>Distance along the vertices to the point of them nearest to X, Y.</summary>
+    Private Function DistanceAlong(ByVal Vertices As List(Of C3DFuncs.PointData), ByVal X As Double, ByVal Y As Double) As Double
+        Dim best As Double = Double.MaxValue, run As Double = 0.0, result As Double = 0.0
+        For k As Integer = 0 To Vertices.Count - 2
+            Dim a As C3DFuncs.PointData = Vertices(k)
+            Dim b As C3DFuncs.PointData = Vertices(k + 1)
+            Dim l As Double = Math.Sqrt((b.m_X - a.m_X) ^ 2 + (b.m_Y - a.m_Y) ^ 2)
+            Dim t As Double = If(l = 0, 0, Math.Max(0, Math.Min(1, ((X - a.m_X) * (b.m_X - a.m_X) + (Y - a.m_Y) * (b.m_Y - a.m_Y)) / (l * l))))
+            Dim d As Double = Math.Sqrt((a.m_X + (b.m_X - a.m_X) * t - X) ^ 2 + (a.m_Y + (b.m_Y - a.m_Y) * t - Y) ^ 2)
+            If d < best Then
+                best = d
+                result = run + t * l
+            End If
+            run += l
+        Next
+        Return result
+    End Function
 
     ''' <summary>
     ''' The plan point at Distance along the vertices (the last vertex past the end).

@@ -188,7 +188,7 @@ namespace Autodesk.Civil.DatabaseServices
 
     public partial class SectionPoint
     {
-        /// <summary>X: offset from the alignment (negative to the left); Y: elevation.</summary>
+        /// <summary>X: distance along the sample line from the alignment (negative to the left); Y: elevation.</summary>
         public Point3d Location { get; set; }
     }
 
@@ -214,7 +214,12 @@ namespace Autodesk.Civil.DatabaseServices
             var group = (SampleLineGroup)line.GroupId.GetObject(OpenMode.ForRead);
             var al = (Alignment)group.ParentAlignmentId.GetObject(OpenMode.ForRead);
             var v = line.Vertices.Select(x => x.Location.Convert2d()).ToList();
-            for (int i = 0; i + 1 < v.Count; i++)
+            // Offsets run along the sample line from where it crosses the alignment, negative to the left.
+            double cx = 0, cy = 0; al.PointLocation(line.Station, 0, ref cx, ref cy);
+            var c = new Point2d(cx, cy);
+            int seg = Enumerable.Range(0, v.Count - 1).OrderBy(i => v[i].GetDistanceTo(c) + c.GetDistanceTo(v[i + 1]) - v[i].GetDistanceTo(v[i + 1])).First();
+            double crossing = Enumerable.Range(0, seg).Sum(i => v[i].GetDistanceTo(v[i + 1])) + v[seg].GetDistanceTo(c), run = 0;
+            for (int i = 0; i + 1 < v.Count; run += v[i].GetDistanceTo(v[i + 1]), i++)
                 for (int k = 0; k <= 10; k++)
                 {
                     if (k == 10 && i + 2 < v.Count) continue;
@@ -222,7 +227,8 @@ namespace Autodesk.Civil.DatabaseServices
                     double z;
                     try { z = surface.FindElevationAtXY(p.X, p.Y); } catch (PointNotOnEntityException) { continue; }
                     double s = 0, off = 0; al.StationOffset(p.X, p.Y, ref s, ref off);
-                    SectionPoints.items.Add(new SectionPoint { Location = new Point3d(off, z, 0) });
+                    double along = run + v[i].GetDistanceTo(v[i + 1]) * k / 10.0;
+                    SectionPoints.items.Add(new SectionPoint { Location = new Point3d(Math.Sign(off) * Math.Abs(along - crossing), z, 0) });
                 }
         }
     }

@@ -134,18 +134,37 @@ Public Class Part026_HydroFeatures
         File.WriteAllText(Path.Combine(dir, "creek.sdf"), Sdf)
         Dim geo As String = Path.Combine(dir, "creek.geo")
         ' A V-shaped ground 100 + |x - 1000| / 10; handles of a fresh session: alignment 117, bank polylines 125 (x = 980) and 126 (x = 1030).
-        Dim output As String = RunSession("NETLOAD CivilHost.dll", "NETLOAD AeccHydroFeatures.dll", "SAVEAS " & Path.Combine(dir, "creek.dwg"),
-            "AeccImportHECRAS", "CLICK Browse", "FILE " & Path.Combine(dir, "creek.sdf"), "CLICK ImportButton", "CLICK OK", "CLICK OKButton",
-            "TINSURFACE", "EG", "900,400,110", "1000,400,100", "1000,1000,100", "900,400,110", "1000,1000,100", "900,1000,110",
-            "1000,400,100", "1100,400,110", "1100,1000,110", "1000,400,100", "1100,1000,110", "1000,1000,100", "",
+        Dim output As String = RunSession(CreekSession(dir).Concat({
             "SAMPLELINES", "117", "Sections", "950,800", "1050,800", "", "PLINE", "980,950", "980,450", "", "PLINE", "1030,950", "1030,450", "",
             "AeccExportHECRAS", "CLICK Export", "CLICK Cancel", "CLICK CHKBanks", "CLICK TB_LeftBank", "ESC", "CLICK TB_LeftBank", "125", "CLICK TB_RightBank", "126",
-            "CLICK Export", "FILE " & geo, "CLICK Button_OK")
+            "CLICK Export", "FILE " & geo, "CLICK Button_OK"}).ToArray())
         Assert.Contains("Stream exported to " & geo, output)
         Dim text As String = File.ReadAllText(geo)
         ' Banks at 30 and 80 of the 100 across the sample line.
         Assert.Contains("BANK POSITIONS: 0.3000, 0.8000", text)
         Assert.Contains("1050.00, 800.00, 105.00", text)
+    End Sub
+
+    ''' <summary>The first lines of a session: the creek imported from dir's creek.sdf and a V-shaped ground "EG" 100 + |x - 1000| / 10.</summary>
+    Private Shared Function CreekSession(ByVal dir As String) As String()
+        Return {"NETLOAD CivilHost.dll", "NETLOAD AeccHydroFeatures.dll", "SAVEAS " & Path.Combine(dir, "creek.dwg"),
+            "AeccImportHECRAS", "CLICK Browse", "FILE " & Path.Combine(dir, "creek.sdf"), "CLICK ImportButton", "CLICK OK", "CLICK OKButton",
+            "TINSURFACE", "EG", "900,400,110", "1000,400,100", "1000,1000,100", "900,400,110", "1000,1000,100", "900,1000,110",
+            "1000,400,100", "1100,400,110", "1100,1000,110", "1000,400,100", "1100,1000,110", "1000,1000,100", ""}
+    End Function
+
+    ''' <summary>Surface line points lie on the cut line where the surface was read: a sample line drawn from the reach's right (east) to its left, and a skewed one.</summary>
+    <Fact> Public Sub ExportSessionPlacesSurfacePointsOnTheCutLine()
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        File.WriteAllText(Path.Combine(dir, "creek.sdf"), Sdf)
+        Dim geo As String = Path.Combine(dir, "creek.geo")
+        RunSession(CreekSession(dir).Concat({"SAMPLELINES", "117", "Sections", "1050,800", "950,800", "960,560", "1040,620", "",
+            "AeccExportHECRAS", "CLICK Export", "FILE " & geo, "CLICK Button_OK"}).ToArray())
+        Dim text As String = File.ReadAllText(geo).Replace(vbCr, "")
+        Assert.Contains("SURFACE LINE:" & vbLf & "      1050.00, 800.00, 105.00" & vbLf & "      1040.00, 800.00, 104.00" & vbLf, text)
+        Assert.Contains("      960.00, 800.00, 104.00" & vbLf & "      950.00, 800.00, 105.00" & vbLf & "  END:", text)
+        Assert.Contains("SURFACE LINE:" & vbLf & "      960.00, 560.00, 104.00" & vbLf & "      968.00, 566.00, 103.20" & vbLf, text)
+        Assert.Contains("      1040.00, 620.00, 104.00" & vbLf & "  END:", text)
     End Sub
 
     <Fact> Public Sub DefineBasinFillsTheStageStorageTableFromPickedContours()
