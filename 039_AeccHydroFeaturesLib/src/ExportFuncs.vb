@@ -128,14 +128,17 @@ Public Module ExportFuncs
             PrintLine(fnum, "    SURFACE LINE:")
             If sl.m_Section.m_Points IsNot Nothing AndAlso sl.m_Section.m_Points.Count > 0 Then
                 ' Section offsets run along the cut line from where it crosses the reach, negative
-                ' to the left; the cut line may start on either side.
-                Dim cx As Double, cy As Double, sta As Double, firstOffset As Double
+                ' to the left; the cut line may start on either side, or on the reach. It runs to
+                ' the right when it goes the way of the reach's right normal (nx, ny) there.
+                Dim cx As Double, cy As Double, nx As Double, ny As Double
                 Reach.PointLocation(sl.m_Station, 0, cx, cy)
-                Reach.StationOffset(sl.m_Vertices(0).m_X, sl.m_Vertices(0).m_Y, sta, firstOffset)
+                Reach.PointLocation(sl.m_Station, 1, nx, ny)
+                Dim a As C3DFuncs.PointData = sl.m_Vertices(0), b As C3DFuncs.PointData = sl.m_Vertices(sl.m_Vertices.Count - 1)
+                Dim toRight As Boolean = (b.m_X - a.m_X) * (nx - cx) + (b.m_Y - a.m_Y) * (ny - cy) > 0
                 Dim crossing As Double = DistanceAlong(sl.m_Vertices, cx, cy)
                 For Each p As C3DFuncs.SectionPointLocation In sl.m_Section.m_Points
                     Dim x As Double, y As Double
-                    PointAlong(sl.m_Vertices, crossing + If(firstOffset < 0, p.m_Offset, -p.m_Offset), x, y)
+                    PointAlong(sl.m_Vertices, crossing + If(toRight, p.m_Offset, -p.m_Offset), x, y)
                     PrintLine(fnum, "      " & Num(x) & ", " & Num(y) & ", " & Num(p.m_Elevation))
                 Next
             End If

@@ -215,7 +215,7 @@ namespace Autodesk.Civil.DatabaseServices
             var al = (Alignment)group.ParentAlignmentId.GetObject(OpenMode.ForRead);
             var v = line.Vertices.Select(x => x.Location.Convert2d()).ToList();
             // Offsets run along the sample line from where it crosses the alignment, negative to the left.
-            double cx = 0, cy = 0; al.PointLocation(line.Station, 0, ref cx, ref cy);
+            double cx = 0, cy = 0, nx = 0, ny = 0; al.PointLocation(line.Station, 0, ref cx, ref cy); al.PointLocation(line.Station, 1, ref nx, ref ny);
             var c = new Point2d(cx, cy);
             int seg = Enumerable.Range(0, v.Count - 1).OrderBy(i => v[i].GetDistanceTo(c) + c.GetDistanceTo(v[i + 1]) - v[i].GetDistanceTo(v[i + 1])).First();
             double crossing = Enumerable.Range(0, seg).Sum(i => v[i].GetDistanceTo(v[i + 1])) + v[seg].GetDistanceTo(c), run = 0;
@@ -226,7 +226,8 @@ namespace Autodesk.Civil.DatabaseServices
                     var p = new Point2d(v[i].X + (v[i + 1].X - v[i].X) * k / 10.0, v[i].Y + (v[i + 1].Y - v[i].Y) * k / 10.0);
                     double z;
                     try { z = surface.FindElevationAtXY(p.X, p.Y); } catch (PointNotOnEntityException) { continue; }
-                    double s = 0, off = 0; al.StationOffset(p.X, p.Y, ref s, ref off);
+                    // The side of the crossing: that of the alignment's right normal (nx, ny) there.
+                    double off = (p.X - cx) * (nx - cx) + (p.Y - cy) * (ny - cy);
                     double along = run + v[i].GetDistanceTo(v[i + 1]) * k / 10.0;
                     SectionPoints.items.Add(new SectionPoint { Location = new Point3d(Math.Sign(off) * Math.Abs(along - crossing), z, 0) });
                 }

@@ -167,6 +167,18 @@ Public Class Part026_HydroFeatures
         Assert.Contains("      1040.00, 620.00, 104.00" & vbLf & "  END:", text)
     End Sub
 
+    ''' <summary>A reach bent at 1000,700 (from 1120,540): a line drawn from the reach to its right, and a skewed one crossing the lower tangent whose end passes the reach's upstream end (995,977.5).</summary>
+    <Fact> Public Sub ExportSessionPlacesSurfacePointsOfLinesFromTheReachAndPastItsEnd()
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        File.WriteAllText(Path.Combine(dir, "creek.sdf"), Sdf.Replace(" 1000.0, 500.0, 0.0", " 1120.0, 540.0, 0.0"))
+        Dim geo As String = Path.Combine(dir, "creek.geo")
+        RunSession(CreekSession(dir).Concat({"SAMPLELINES", "117", "Sections", "1000,800", "1050,800", "1075,537.5", "995,977.5", "",
+            "AeccExportHECRAS", "CLICK Export", "FILE " & geo, "CLICK Button_OK"}).ToArray())
+        Dim text As String = File.ReadAllText(geo).Replace(vbCr, "")
+        Assert.Contains("SURFACE LINE:" & vbLf & "      1000.00, 800.00, 100.00" & vbLf & "      1005.00, 800.00, 100.50" & vbLf, text)
+        Assert.Contains("      1003.00, 933.50, 100.30" & vbLf & "      995.00, 977.50, 100.50" & vbLf & "  END:", text)
+    End Sub
+
     <Fact> Public Sub DefineBasinFillsTheStageStorageTableFromPickedContours()
         Dim ms As BlockTableRecord = CType(Db().CurrentSpaceId.GetObject(OpenMode.ForWrite), BlockTableRecord)
         Dim picks As New List(Of String)
