@@ -153,28 +153,29 @@ Public Class Part026_HydroFeatures
             "1000,400,100", "1100,400,110", "1100,1000,110", "1000,400,100", "1100,1000,110", "1000,1000,100", ""}
     End Function
 
-    ''' <summary>Surface line points lie on the cut line where the surface was read: a sample line drawn from the reach's right (east) to its left, and a skewed one.</summary>
-    <Fact> Public Sub ExportSessionPlacesSurfacePointsOnTheCutLine()
+    ''' <summary>The .geo written by a session that exports the sample lines (start and end pairs) drawn across the reach of sdfText.</summary>
+    Private Shared Function ExportedGeo(ByVal sdfText As String, ByVal ParamArray sampleLines() As String) As String
         Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        File.WriteAllText(Path.Combine(dir, "creek.sdf"), Sdf)
+        File.WriteAllText(Path.Combine(dir, "creek.sdf"), sdfText)
         Dim geo As String = Path.Combine(dir, "creek.geo")
-        RunSession(CreekSession(dir).Concat({"SAMPLELINES", "117", "Sections", "1050,800", "950,800", "960,560", "1040,620", "",
+        RunSession(CreekSession(dir).Concat({"SAMPLELINES", "117", "Sections"}).Concat(sampleLines).Concat({"",
             "AeccExportHECRAS", "CLICK Export", "FILE " & geo, "CLICK Button_OK"}).ToArray())
-        Dim text As String = File.ReadAllText(geo).Replace(vbCr, "")
+        Return File.ReadAllText(geo).Replace(vbCr, "")
+    End Function
+
+    ''' <summary>
+    ''' Surface line points lie on the cut line where the surface was read: a sample line drawn from the reach's right (east) to
+    ''' its left and a skewed one; then, on a reach bent at 1000,700 (from 1120,540), a line drawn from the reach to its right and
+    ''' a skewed one crossing the lower tangent whose end passes the reach's upstream end (995,977.5).
+    ''' </summary>
+    <Fact> Public Sub ExportSessionPlacesSurfacePointsOnTheCutLine()
+        Dim text As String = ExportedGeo(Sdf, "1050,800", "950,800", "960,560", "1040,620")
         Assert.Contains("SURFACE LINE:" & vbLf & "      1050.00, 800.00, 105.00" & vbLf & "      1040.00, 800.00, 104.00" & vbLf, text)
         Assert.Contains("      960.00, 800.00, 104.00" & vbLf & "      950.00, 800.00, 105.00" & vbLf & "  END:", text)
         Assert.Contains("SURFACE LINE:" & vbLf & "      960.00, 560.00, 104.00" & vbLf & "      968.00, 566.00, 103.20" & vbLf, text)
         Assert.Contains("      1040.00, 620.00, 104.00" & vbLf & "  END:", text)
-    End Sub
 
-    ''' <summary>A reach bent at 1000,700 (from 1120,540): a line drawn from the reach to its right, and a skewed one crossing the lower tangent whose end passes the reach's upstream end (995,977.5).</summary>
-    <Fact> Public Sub ExportSessionPlacesSurfacePointsOfLinesFromTheReachAndPastItsEnd()
-        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        File.WriteAllText(Path.Combine(dir, "creek.sdf"), Sdf.Replace(" 1000.0, 500.0, 0.0", " 1120.0, 540.0, 0.0"))
-        Dim geo As String = Path.Combine(dir, "creek.geo")
-        RunSession(CreekSession(dir).Concat({"SAMPLELINES", "117", "Sections", "1000,800", "1050,800", "1075,537.5", "995,977.5", "",
-            "AeccExportHECRAS", "CLICK Export", "FILE " & geo, "CLICK Button_OK"}).ToArray())
-        Dim text As String = File.ReadAllText(geo).Replace(vbCr, "")
+        text = ExportedGeo(Sdf.Replace(" 1000.0, 500.0, 0.0", " 1120.0, 540.0, 0.0"), "1000,800", "1050,800", "1075,537.5", "995,977.5")
         Assert.Contains("SURFACE LINE:" & vbLf & "      1000.00, 800.00, 100.00" & vbLf & "      1005.00, 800.00, 100.50" & vbLf, text)
         Assert.Contains("      1003.00, 933.50, 100.30" & vbLf & "      995.00, 977.50, 100.50" & vbLf & "  END:", text)
     End Sub
