@@ -40,13 +40,28 @@ namespace CsTests
             return HostApplicationServices.WorkingDatabase = db;
         }
 
-        [Fact]
-        public void PlusCommandSelectsTheFeatureClassUnderTheDrawingsFeatureResources()
+        /// <summary>Runs body with the drawing of Drawing() and the plug-in loaded, then unloads it.</summary>
+        private static void WithViewer(System.Action body)
         {
             Drawing();
             var app = new MetadataCatalogExtApp();
             app.Initialize();
             try
+            {
+                body();
+            }
+            finally
+            {
+                app.Terminate();
+                HostInput.Use(null);
+                HostApplicationServices.WorkingDatabase = null;
+            }
+        }
+
+        [Fact]
+        public void PlusCommandSelectsTheFeatureClassUnderTheDrawingsFeatureResources()
+        {
+            WithViewer(() =>
             {
                 var viewer = (MetadataViewer)MetadataCatalogExtApp.PaletteSet[0].Control;
                 HostInput.Use(new StringReader("Nowhere\nDefault\nLots\n\n"));
@@ -59,22 +74,13 @@ namespace CsTests
                 viewer.SelectData("Parcels016", "Default", "Nowhere", "");
                 Assert.Equal("site016.dwg/Feature resources/Parcels016/Default/Lots", MetadataViewer.PathOf(viewer.SelectedResource));
                 Assert.True(MetadataCatalogExtApp.PaletteSet.Visible);
-            }
-            finally
-            {
-                app.Terminate();
-                HostInput.Use(null);
-                HostApplicationServices.WorkingDatabase = null;
-            }
+            });
         }
 
         [Fact]
         public void EachViewerCommandListsTheCatalogAsItIsThen()
         {
-            Drawing();
-            var app = new MetadataCatalogExtApp();
-            app.Initialize();
-            try
+            WithViewer(() =>
             {
                 var split = (SplitContainer)MetadataCatalogExtApp.PaletteSet[0].Control.Controls[0];
                 var tree = (TreeView)split.Panel1.Controls[0];
@@ -99,13 +105,7 @@ namespace CsTests
                 Assert.Empty(objectClasses());
                 // the deleted class's fields go with it
                 Assert.Empty(fields.Items);
-            }
-            finally
-            {
-                app.Terminate();
-                HostInput.Use(null);
-                HostApplicationServices.WorkingDatabase = null;
-            }
+            });
         }
 
         [Fact]
