@@ -436,7 +436,7 @@ namespace Autodesk.Gis.Map.UI
 			// ignored there.
 			textBoxPassword.Enabled = radioButtonArcSDELogin.Checked;
 			textBoxUserName.Enabled = radioButtonArcSDELogin.Checked;
-			checkBoxRememberPassword.Enabled = radioButtonArcSDELogin.Checked;
+			checkBoxRememberPassword.Enabled = radioButtonArcSDELogin.Checked && RememberPasswordEnabled;
 		}
 
 		protected virtual void OnOk( EventArgs e )
