@@ -245,10 +245,10 @@ namespace ObreRix
                   }
                   if (actual_num == 7)
                   {
-                     // The modulus is 255, not 256, so 255 maps to 0 and 300 maps to 45.
-                     red = (byte)((int.Parse(m_tokens[4])) % byte.MaxValue);
-                     grn = (byte)((int.Parse(m_tokens[5])) % byte.MaxValue);
-                     blu = (byte)((int.Parse(m_tokens[6])) % byte.MaxValue);
+                     // The modulus is 256, so 255 stays 255 and 300 maps to 44.
+                     red = (byte)((int.Parse(m_tokens[4])) % (byte.MaxValue + 1));
+                     grn = (byte)((int.Parse(m_tokens[5])) % (byte.MaxValue + 1));
+                     blu = (byte)((int.Parse(m_tokens[6])) % (byte.MaxValue + 1));
                   }
 
                   if (m_fileType == FileType.kPTX)
