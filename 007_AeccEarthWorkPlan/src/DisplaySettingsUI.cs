@@ -186,7 +186,7 @@ namespace AeccEarthWorkPlan
 				// A stored colour of -1 stands for ByLayer, and the swatch shows the selected
 				// layer's colour. This is why the layer combos must be built before the colour
 				// buttons.
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb11.Text).TrueColor);
+				current_color=cb11.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb11.Text).TrueColor);
 				AddButton(ref b9, "BYLAYER", 2, 0, EmbeddedFont);
 			}
 			b9.Click+=new System.EventHandler(b_Click);
@@ -198,7 +198,7 @@ namespace AeccEarthWorkPlan
 			}
 			else
 			{
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb12.Text).TrueColor);
+				current_color=cb12.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb12.Text).TrueColor);
 				AddButton(ref b10, "BYLAYER", 2, 1, EmbeddedFont);
 			}
 			b10.Click+=new System.EventHandler(b_Click);
@@ -210,7 +210,7 @@ namespace AeccEarthWorkPlan
 			}
 			else
 			{
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb13.Text).TrueColor);
+				current_color=cb13.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb13.Text).TrueColor);
 				AddButton(ref b11, "BYLAYER", 2, 2, EmbeddedFont);
 			}
 			b11.Click+=new System.EventHandler(b_Click);
@@ -222,7 +222,7 @@ namespace AeccEarthWorkPlan
 			}
 			else
 			{
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb14.Text).TrueColor);
+				current_color=cb14.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb14.Text).TrueColor);
 				AddButton(ref b12, "BYLAYER", 2, 3, EmbeddedFont);
 			}
 			b12.Click+=new System.EventHandler(b_Click);
@@ -234,7 +234,7 @@ namespace AeccEarthWorkPlan
 			}	
 			else
 			{
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb15.Text).TrueColor);
+				current_color=cb15.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb15.Text).TrueColor);
 				AddButton(ref b13, "BYLAYER", 2, 4, EmbeddedFont);
 			}
 			b13.Click+=new System.EventHandler(b_Click);
@@ -246,7 +246,7 @@ namespace AeccEarthWorkPlan
 			}
 			else
 			{
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb16.Text).TrueColor);
+				current_color=cb16.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb16.Text).TrueColor);
 				AddButton(ref b14, "BYLAYER", 2, 5, EmbeddedFont);
 			}
 			b14.Click+=new System.EventHandler(b_Click);
@@ -258,7 +258,7 @@ namespace AeccEarthWorkPlan
 			}
 			else
 			{
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb17.Text).TrueColor);
+				current_color=cb17.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb17.Text).TrueColor);
 				AddButton(ref b15, "BYLAYER", 2, 6, EmbeddedFont);
 			}
 			b15.Click+=new System.EventHandler(b_Click);
@@ -270,7 +270,7 @@ namespace AeccEarthWorkPlan
 			}
 			else
 			{
-				current_color=Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb18.Text).TrueColor);
+				current_color=cb18.SelectedIndex<0 ? new Autodesk.AutoCAD.Colors.Color() : Utilities.AcadAcCmColorToColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(cb18.Text).TrueColor);
 				AddButton(ref b16, "BYLAYER", 2, 7, EmbeddedFont);
 			}
 			b16.Click+=new System.EventHandler(b_Click);
@@ -475,13 +475,14 @@ namespace AeccEarthWorkPlan
 
 		/// <summary>
 		/// Picking another layer makes the colour button show ByLayer with the new layer's colour.
-		/// The colour value already held in Setting is not changed here.
+		/// The row's colour in Setting is set to -1, the ByLayer marker.
 		/// </summary>
 		private void LayerComboBoxSelectedIndexChanged(object sender, System.EventArgs e)
 		{
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb11.TabIndex)
 			{
 				Setting.PointGrdLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.PointGrdTxtColor=-1;
 				// Height is restored first because the swatch is sized from it.
 				b9.Height=nColorBtnHeight;
 				b9.Text="BYLAYER";
@@ -490,6 +491,7 @@ namespace AeccEarthWorkPlan
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb12.TabIndex)
 			{
 				Setting.PointDgnLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.PointDgnTxtColor=-1;
 				b10.Height=nColorBtnHeight;
 				b10.Text="BYLAYER";
 				SetImageForButton(ref b10, Utilities.AcadAcCmColorToSystemColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(Setting.PointDgnLayerName).TrueColor));
@@ -497,6 +499,7 @@ namespace AeccEarthWorkPlan
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb13.TabIndex)
 			{
 				Setting.PointNetLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.PointNetTxtColor=-1;
 				b11.Height=nColorBtnHeight;
 				b11.Text="BYLAYER";
 				SetImageForButton(ref b11, Utilities.AcadAcCmColorToSystemColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(Setting.PointNetLayerName).TrueColor));
@@ -504,6 +507,7 @@ namespace AeccEarthWorkPlan
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb14.TabIndex)
 			{
 				Setting.VolumeFillLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.VolumeFillTxtColor=-1;
 				b12.Height=nColorBtnHeight;
 				b12.Text="BYLAYER";
 				SetImageForButton(ref b12, Utilities.AcadAcCmColorToSystemColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(Setting.VolumeFillLayerName).TrueColor));
@@ -511,6 +515,7 @@ namespace AeccEarthWorkPlan
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb15.TabIndex)
 			{
 				Setting.VolumeCutLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.VolumeCutTxtColor=-1;
 				b13.Height=nColorBtnHeight;
 				b13.Text="BYLAYER";
 				SetImageForButton(ref b13, Utilities.AcadAcCmColorToSystemColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(Setting.VolumeCutLayerName).TrueColor));
@@ -518,6 +523,7 @@ namespace AeccEarthWorkPlan
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb16.TabIndex)
 			{
 				Setting.StatAxisLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.StatAxisTxtColor=-1;
 				b14.Height=nColorBtnHeight;
 				b14.Text="BYLAYER";
 				SetImageForButton(ref b14, Utilities.AcadAcCmColorToSystemColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(Setting.StatAxisLayerName).TrueColor));
@@ -525,6 +531,7 @@ namespace AeccEarthWorkPlan
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb17.TabIndex)
 			{
 				Setting.StatTableLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.StatTableTxtColor=-1;
 				b15.Height=nColorBtnHeight;
 				b15.Text="BYLAYER";
 				SetImageForButton(ref b15, Utilities.AcadAcCmColorToSystemColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(Setting.StatTableLayerName).TrueColor));
@@ -532,6 +539,7 @@ namespace AeccEarthWorkPlan
 			if(((System.Windows.Forms.ComboBox)sender).TabIndex==cb18.TabIndex)
 			{
 				Setting.GridLineLayerName=((System.Windows.Forms.ComboBox)sender).Text;
+				Setting.GridLineColor=-1;
 				b16.Height=nColorBtnHeight;
 				b16.Text="BYLAYER";
 				SetImageForButton(ref b16, Utilities.AcadAcCmColorToSystemColor(EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(Setting.GridLineLayerName).TrueColor));
@@ -684,8 +692,8 @@ namespace AeccEarthWorkPlan
 				current_color=colorDlg.Color;
 				
 				// 256 is AutoCAD's ByLayer colour index. The button keeps the ByLayer caption, but
-				// the swatch and the value passed to SetRGBValue come from the selected layer's
-				// true colour at the time of the pick.
+				// the swatch comes from the selected layer's true colour at the time of the pick;
+				// Setting stores -1, the ByLayer marker.
 				if(current_color.ColorIndex==256) //BYLAYER
 				{
 					if(((Button)sender).TabIndex==b9.TabIndex)
@@ -712,21 +720,21 @@ namespace AeccEarthWorkPlan
 				b.Height=nColorBtnHeight;
 				SetImageForButton(ref b,current_color.ColorValue);
 				if(b.TabIndex==b9.TabIndex)
-					Setting.PointGrdTxtColor=Utilities.SetRGBValue(current_color);
+					Setting.PointGrdTxtColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 				if(b.TabIndex==b10.TabIndex)
-					Setting.PointDgnTxtColor=Utilities.SetRGBValue(current_color);
+					Setting.PointDgnTxtColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 				if(b.TabIndex==b11.TabIndex)
-					Setting.PointNetTxtColor=Utilities.SetRGBValue(current_color);
+					Setting.PointNetTxtColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 				if(b.TabIndex==b12.TabIndex)
-					Setting.VolumeFillTxtColor=Utilities.SetRGBValue(current_color);
+					Setting.VolumeFillTxtColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 				if(b.TabIndex==b13.TabIndex)
-					Setting.VolumeCutTxtColor=Utilities.SetRGBValue(current_color);
+					Setting.VolumeCutTxtColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 				if(b.TabIndex==b14.TabIndex)
-					Setting.StatAxisTxtColor=Utilities.SetRGBValue(current_color);
+					Setting.StatAxisTxtColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 				if(b.TabIndex==b15.TabIndex)
-					Setting.StatTableTxtColor=Utilities.SetRGBValue(current_color);
+					Setting.StatTableTxtColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 				if(b.TabIndex==b16.TabIndex)
-					Setting.GridLineColor=Utilities.SetRGBValue(current_color);
+					Setting.GridLineColor=colorDlg.Color.ColorIndex==256 ? -1 : Utilities.SetRGBValue(current_color);
 			}	
 		}
 		
