@@ -479,8 +479,8 @@ namespace AeccEarthWorkPlan
 				if (!bFound)
 				{
 					// A fixed colour is given only to a layer created here, and the switch has no
-					// case for the symbol layer at index 8. The colour block below then overwrites
-					// this colour anyway, whether the layer is new or already existed.
+					// case for the symbol layer at index 8. The colour block below overwrites
+					// this colour when a configured colour other than -1 is set.
 					oAcadLayer = ThisDrawing.Layers.Add(strLayerName[i]);
 
 					CAD2010Common.AcadAcCmColor Color = new CAD2010Common.AcadAcCmColorClass();
@@ -522,12 +522,12 @@ namespace AeccEarthWorkPlan
 				}
 
 				//设定图层颜色
-				if (oAcadLayer != null)
+				if (oAcadLayer != null && nColor[i] != -1)
 				{
 					int nR = 0, nG = 0, nB = 0;
 					CAD2010Common.AcadAcCmColor Color = new CAD2010Common.AcadAcCmColorClass();
-                    // A value of -1 means ByLayer. Any other value is split with GetRGBValue, so
-                    // the layer colour always ends up as the configured value.
+                    // A value of -1 means ByLayer and leaves the layer colour as it is. Any other
+                    // value is split with GetRGBValue and set as the layer colour.
                     if (nColor[i] != -1)
                     {
                         GetRGBValue(nColor[i], ref nR, ref nG, ref nB);
@@ -637,11 +637,17 @@ namespace AeccEarthWorkPlan
 				{
 					int nR = 0, nG = 0, nB = 0;
 					CAD2010Common.AcadAcCmColor txtColor = new CAD2010Common.AcadAcCmColorClass();
-					// The style colour is built without the -1 check that InitLayer makes. A
-					// ByLayer text colour of -1 therefore goes through GetRGBValue, fails the
-					// six-digit test and is set as black (0,0,0).
-					GetRGBValue(nValue, ref nR, ref nG, ref nB);
-					txtColor.SetRGB(nR, nG, nB);
+					// A text colour of -1 is set as ByLayer. Any other value is split with
+					// GetRGBValue.
+					if (nValue != -1)
+					{
+						GetRGBValue(nValue, ref nR, ref nG, ref nB);
+						txtColor.SetRGB(nR, nG, nB);
+					}
+					else
+					{
+						txtColor.ColorIndex = CAD2010Common.AcColor.acByLayer;
+					}
 
 					oStat.Description = (i == 1 ? Properties.Resources.str_EarthWorkSettings_StatisticsTableStyle : Properties.Resources.str_EarthWorkSettings_BorderTableStyle);
 					oStat.TitleSuppressed = (i == 1 ? true : false);
@@ -1437,16 +1443,10 @@ namespace AeccEarthWorkPlan
 			{
 				Directory.CreateDirectory(this.m_sAppFolder);//创建文件夹
 			}
-			// The file is deleted so the writer, opened in append mode, starts empty. When no file
-			// exists yet, Initialize resets every numeric and flag setting to its default first,
-			// so values set before the first save are not written.
+			// The file is deleted so the writer, opened in append mode, starts empty.
 			if (File.Exists(this.m_sFileName)) //如果存在，则删除之
 			{
 				File.Delete(this.m_sFileName);
-			}
-			else
-			{
-				Initialize();
 			}
 
 			StreamWriter sw = new StreamWriter(this.m_sFileName, true);
