@@ -40,10 +40,11 @@ namespace AeccEarthWorkPlan
         {
             if ( disposed )
                 return;
+            disposed = true;
 
             try
             {
-                if (transaction != null)
+                if (disposing && transaction != null)
                 {
                     transaction.Commit();
                 }
@@ -56,8 +57,8 @@ namespace AeccEarthWorkPlan
             }
             finally
             {
-                // From the finalizer only the commit runs; the transaction is disposed only on an
-                // explicit Dispose.
+                // From the finalizer nothing runs; the transaction is committed and disposed only
+                // on an explicit Dispose.
                 if (disposing)
                 {
                     if (transaction != null)
