@@ -542,7 +542,7 @@ namespace AeccEarthWorkPlan
             }
             Collection oLineJn = new Collection();
             // This turns the boundary into EO_Line segments carrying the bulge of each start
-            // vertex. The closing segment below gets no bulge, so it is treated as straight.
+            // vertex. The closing segment below takes the bulge of the last vertex.
             for (i = 0; i <= iGridLines - 3; i = i + 2)
             {
                 EO_Line oSegLn = new EO_Line();
@@ -554,6 +554,7 @@ namespace AeccEarthWorkPlan
             {
                 EO_Line oSegLn = new EO_Line();
                 oSegLn.SetValue(((double[])oContourPl.Coordinates)[iGridLines - 1], ((double[])oContourPl.Coordinates)[iGridLines], ((double[])oContourPl.Coordinates)[0], ((double[])oContourPl.Coordinates)[1]);
+                oSegLn.Bulge = oContourPl.GetBulge((iGridLines - 1) / 2);
                 oLineJn.Add(oSegLn);
             }
             CurProgressBar.Maximum = iMxNo * iMyNo;
