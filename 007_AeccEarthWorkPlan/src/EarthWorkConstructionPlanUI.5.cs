@@ -428,7 +428,7 @@ namespace AeccEarthWorkPlan
                 oHorTable = EWPApplication.AeccXApplication.ActiveDocument.ModelSpace.AddTable(arBasePoint, nCellColumn + 2, 2, nYSpace, nCellWidth);
                 oHorTable.TitleSuppressed = true;
                 oHorTable.HeaderSuppressed = true;
-                oHorTable.UnmergeCells(0, 0, 0, nCellRows + 1);
+                oHorTable.UnmergeCells(0, 0, 0, 1);
                 AcadEntity oHorTableEntity = (AcadEntity)oHorTable;
                 EO_General.SetXData(ref oHorTableEntity, sXDataName);
                 oHorTable = (AcadTable)oHorTableEntity;
@@ -531,6 +531,9 @@ namespace AeccEarthWorkPlan
                 catch (Autodesk.AutoCAD.Runtime.Exception)
                 {
                 }
+                catch (System.Runtime.InteropServices.COMException)
+                {
+                }
             }
 
             nCollectCount = oCollect.Count;
@@ -547,6 +550,9 @@ namespace AeccEarthWorkPlan
                     }
                 }
                 catch (Autodesk.AutoCAD.Runtime.Exception)
+                {
+                }
+                catch (System.Runtime.InteropServices.COMException)
                 {
                 }
             }
