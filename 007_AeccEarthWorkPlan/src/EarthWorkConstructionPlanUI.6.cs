@@ -434,7 +434,7 @@ namespace AeccEarthWorkPlan
 			/// </summary>
 			public static void FourPrismNearArithmetic(double nXSpace, double nYSpace, double[] arElev, ref double nFillVolume, ref double nCutVolume)
 			{
-				int nMulSpace = (int)(nXSpace*nYSpace);
+				double nMulSpace = nXSpace*nYSpace;
 				int i;
 				double nTemp, nH1, nH2, nH3;
 				nTemp = 0.0;
