@@ -92,9 +92,9 @@ namespace AeccEarthWorkPlan
 			}
 			else
 			{
-				// Grid lines that are not perpendicular draw nothing, yet this still counts as
-				// success.
-				bSucceed=true;
+				// Grid lines that are not perpendicular draw nothing, so this counts as a
+				// failure.
+				bSucceed=false;
 			}
 			m_buttonclick=ButtonStatus.Others;
 			if (bSucceed)
