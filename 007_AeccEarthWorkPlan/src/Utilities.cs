@@ -523,6 +523,8 @@ namespace AeccEarthWorkPlan
             {
                 // The service is stored for each edit so the selection handler can close this
                 // drop-down.
+                this.service = null;
+                this.listBox.SelectedIndex = -1;
                 service = (IWindowsFormsEditorService)provider.GetService(typeof(IWindowsFormsEditorService));
                 if (service != null)
                 {
