@@ -197,8 +197,8 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
 
         /// <summary>
         /// Settings are saved before the DGN check and before output names are built. The window
-        /// stays disabled from here until the finally block, which also runs on the early return
-        /// when ExportCommand is null.
+        /// is disabled only inside the try block, whose finally re-enables it, also on the early
+        /// return when ExportCommand is null.
         /// </summary>
         private void Export_Click(object sender, RoutedEventArgs e)
         {
@@ -214,7 +214,6 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
             }
 
             CloseProgressWindow();
-            IsEnabled = false;
 
             List<string> outputFileNames = traitsOutputFileNames(viewModel);
             Utils.OriginalNameResolvedName_Map = new Dictionary<string, string>();
@@ -273,6 +272,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
 
             try
             {
+                IsEnabled = false;
                 StartProgressWindowThread();
                 if (ExportCommand == null)
                 {
