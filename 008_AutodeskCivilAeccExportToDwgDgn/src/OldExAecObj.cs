@@ -21,12 +21,13 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
         {
             try
             {
-                // Checked before detaching, so a drawing whose xrefs were just detached still
-                // follows the xref branch of the prompt script.
+                // Checked again after detaching, so a drawing whose xrefs were all detached
+                // follows the branch of the prompt script without the xref prompt.
                 bool bHasXref = Source.Utils.HasXref(AcAp.Application.DocumentManager.CurrentDocument);
                 if (bHasXref && xrefOption == ViewModel.ViewModelEnum.XREFOption.Detach)
                 {
                     DetachXrefs();
+                    bHasXref = Source.Utils.HasXref(AcAp.Application.DocumentManager.CurrentDocument);
                 }
 
                 using (AcAp.Application.DocumentManager.CurrentDocument.LockDocument())
