@@ -739,7 +739,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source
                 case ViewModelEnum.AcadColorBookRemapOption.UseAcadColorIndex:
                     try
                     {
-                        dbObj.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(dbObj.Color.ColorMethod  , dbObj.Color.ColorIndex);
+                        dbObj.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(ColorMethod.ByAci, dbObj.Color.ColorIndex);
                     }
 					catch
 					{
@@ -766,7 +766,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source
 			    case ViewModelEnum.AcadColorBookRemapOption.UseAcadColorIndex:
 			        try
 			        {
-			            dbObj.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(dbObj.Color.ColorMethod, dbObj.Color.ColorIndex);
+			            dbObj.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(ColorMethod.ByAci, dbObj.Color.ColorIndex);
 			        }
 			        catch
 			        {
