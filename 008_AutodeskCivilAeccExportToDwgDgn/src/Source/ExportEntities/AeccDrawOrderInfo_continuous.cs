@@ -34,7 +34,10 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                     objectIds.Add(fullDrawOrder[i]);
                 }
                 this.m_iOldEntCount = count;
-                this.m_drawOrderTable.UpgradeOpen();
+                if (!this.m_drawOrderTable.IsWriteEnabled)
+                {
+                    this.m_drawOrderTable.UpgradeOpen();
+                }
                 this.m_drawOrderTable.MoveAbove(objectIds, this.m_baseObjId);
             }
         }
