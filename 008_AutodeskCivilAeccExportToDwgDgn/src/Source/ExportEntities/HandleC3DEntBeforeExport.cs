@@ -286,8 +286,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                 info2.MoveAddedEntAboveBaseObj();
                 if (eraseOldEntity)
                 {
-                    obj2.UpgradeOpen();
-                    obj2.Erase();
+                    obj2.ObjectId.GetObject(OpenMode.ForWrite).Erase();
                 }
             }
         }
