@@ -16,10 +16,11 @@ namespace AeccPipeBuilder
 		{
 			if (System.IO.File.Exists(sSrcFile))
 			{
-				// The source image is never disposed, so the file stays locked until collection.
+				// The source image is disposed once resized, so the file is not kept locked.
 				Image imgToResize = Image.FromFile(sSrcFile);
 				Size size = new Size(200, 200);
 				Image imgResized = resizeImage(imgToResize, size);
+				imgToResize.Dispose();
 
 				// resizeImage returns null on failure, in which case this call throws.
 				imgResized.Save(sDestFile, ImageFormat.Png);
