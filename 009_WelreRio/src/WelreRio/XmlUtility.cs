@@ -33,7 +33,7 @@ namespace WelreRio
 				T doc = null;
 
 				XmlSerializer serializer = new XmlSerializer(typeof(T));
-				using (FileStream fs = new FileStream(inputXmlFileName, FileMode.Open))
+				using (FileStream fs = new FileStream(inputXmlFileName, FileMode.Open, FileAccess.Read))
 				{
 					doc = (T)serializer.Deserialize(fs);
 				}
