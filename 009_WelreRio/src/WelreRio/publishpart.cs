@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Globalization;
 using System.Xml.Serialization;
 using Autodesk.AutoCAD.ApplicationServices;
 using Autodesk.AutoCAD.DatabaseServices;
@@ -97,9 +98,8 @@ namespace WelreRio
         }
 
         /// <summary>
-        /// Writes the XML by hand rather than through XmlSerializer. Values are inserted as they
-        /// are, with no escaping, so a quote, '&lt;' or '&amp;' in a description or family name
-        /// yields malformed XML. Every listed property is emitted even when empty, and only ANGLE,
+        /// Writes the XML by hand rather than through XmlSerializer. Text values are escaped
+        /// before they are inserted. Every listed property is emitted even when empty, and only ANGLE,
         /// COMPATIBLE_STANDARD, DESCRIPTION, ID_MATERIAL, PART_FAMILY_NAME and PRESSURE_CLASS are
         /// filled.
         /// </summary>
@@ -121,12 +121,12 @@ namespace WelreRio
             sw.WriteLine("<Property Name=\"ANGLE\" Value=\"{0}\" />", partInfo.Angle);
             sw.WriteLine("<Property Name=\"BRANCH_ANGLE_1\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"BRANCH_ANGLE_2\" Value=\"\" />");
-            sw.WriteLine("<Property Name=\"COMPATIBLE_STANDARD\" Value=\"{0}\" />", partInfo.Standard);
+            sw.WriteLine("<Property Name=\"COMPATIBLE_STANDARD\" Value=\"{0}\" />", EscapeXml(partInfo.Standard));
             sw.WriteLine("<Property Name=\"CONNECTION_POINT_COUNT\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"CURVE_RADIUS\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"CUT_LENGTH\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"CUTBACK_ANGLE\" Value=\"\" />");
-            sw.WriteLine("<Property Name=\"DESCRIPTION\" Value=\"{0}\" />", partInfo.Description);
+            sw.WriteLine("<Property Name=\"DESCRIPTION\" Value=\"{0}\" />", EscapeXml(partInfo.Description));
             sw.WriteLine("<Property Name=\"DIAMETER_INSIDE\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"DIAMETER_NOMINAL\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"DIAMETER_OUTSIDE\" Value=\"\" />");
@@ -134,7 +134,7 @@ namespace WelreRio
             sw.WriteLine("<Property Name=\"ID_COATING_INSIDE\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"ID_COATING_OUTSIDE\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"ID_COOLING_METHOD\" Value=\"\" />");
-            sw.WriteLine("<Property Name=\"ID_MATERIAL\" Value=\"{0}\" />", partInfo.Material);
+            sw.WriteLine("<Property Name=\"ID_MATERIAL\" Value=\"{0}\" />", EscapeXml(partInfo.Material));
             sw.WriteLine("<Property Name=\"ID_POWER_REQUIREMENT\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"ID_PRIMING_METHOD\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"ID_SIZE\" Value=\"\" />");
@@ -146,9 +146,9 @@ namespace WelreRio
             sw.WriteLine("<Property Name=\"OUTCON2DIA\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"OUTCON3DIA\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"PART_FAMILY_ID\" Value=\"\" />");
-            sw.WriteLine("<Property Name=\"PART_FAMILY_NAME\" Value=\"{0}\" />", partInfo.FamilyName);
+            sw.WriteLine("<Property Name=\"PART_FAMILY_NAME\" Value=\"{0}\" />", EscapeXml(partInfo.FamilyName));
             sw.WriteLine("<Property Name=\"PID\" Value=\"\" />");
-            sw.WriteLine("<Property Name=\"PRESSURE_CLASS\" Value=\"{0}\" />", partInfo.PressureClass);
+            sw.WriteLine("<Property Name=\"PRESSURE_CLASS\" Value=\"{0}\" />", EscapeXml(partInfo.PressureClass));
             sw.WriteLine("<Property Name=\"PRESSURE_MAX\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"PRIMING_REQUIRED\" Value=\"\" />");
             sw.WriteLine("<Property Name=\"SCHEDULE\" Value=\"\" />");
@@ -175,6 +175,13 @@ namespace WelreRio
             // The writer is not in a using block, so an exception while writing leaves the file
             // handle open until finalisation.
             sw.Close();
+        }
+
+        private static string EscapeXml(object value)
+        {
+            if (value == null)
+                return "";
+            return System.Security.SecurityElement.Escape(value.ToString());
         }
 
         /// <summary>
@@ -204,17 +211,17 @@ namespace WelreRio
         private static void WriteConnection(StreamWriter sw, int i, PartConnection pc)
         {
             sw.WriteLine(string.Format("<ConnectionPoint Name=\"S{0}\">", i));
-            sw.WriteLine(string.Format("<Location x=\"{0}\" y=\"{1}\" z=\"{2}\" /> ", pc.location.X.ToString("F20"), pc.location.Y.ToString("F20"), pc.location.Z.ToString("F20")));
-            sw.WriteLine(string.Format("<Direction x=\"{0}\" y=\"{1}\" z=\"{2}\" /> ", pc.direction.X.ToString("F20"), pc.direction.Y.ToString("F20"), pc.direction.Z.ToString("F20")));
+            sw.WriteLine(string.Format("<Location x=\"{0}\" y=\"{1}\" z=\"{2}\" /> ", pc.location.X.ToString("F20", CultureInfo.InvariantCulture), pc.location.Y.ToString("F20", CultureInfo.InvariantCulture), pc.location.Z.ToString("F20", CultureInfo.InvariantCulture)));
+            sw.WriteLine(string.Format("<Direction x=\"{0}\" y=\"{1}\" z=\"{2}\" /> ", pc.direction.X.ToString("F20", CultureInfo.InvariantCulture), pc.direction.Y.ToString("F20", CultureInfo.InvariantCulture), pc.direction.Z.ToString("F20", CultureInfo.InvariantCulture)));
             sw.WriteLine("<Properties>");
             sw.WriteLine(string.Format("<Property Name=\"Description\" Value=\"Port{0}\" /> ", i));
-            sw.WriteLine(string.Format("<Property Name=\"NOMINAL_DIAMETER\" Value=\"{0}\" /> ", pc.nominalDiameter.ToString("F5")));
-            sw.WriteLine(string.Format("<Property Name=\"OUTER_DIAMETER\" Value=\"{0}\" /> ", pc.outerDiameter.ToString("F5")));
+            sw.WriteLine(string.Format("<Property Name=\"NOMINAL_DIAMETER\" Value=\"{0}\" /> ", pc.nominalDiameter.ToString("F5", CultureInfo.InvariantCulture)));
+            sw.WriteLine(string.Format("<Property Name=\"OUTER_DIAMETER\" Value=\"{0}\" /> ", pc.outerDiameter.ToString("F5", CultureInfo.InvariantCulture)));
             // An end type other than flanged or push on is written as an empty value.
             sw.WriteLine("<Property Name=\"ID_JOINT_END_TYPE\" Value=\"{0}\" /> ", pc.EndName());
-            sw.WriteLine(string.Format("<Property Name=\"ENGAGEMENT_LENGTH\" Value=\"{0}\" /> ", pc.engagementLength.ToString("F5")));
-            sw.WriteLine(string.Format("<Property Name=\"DEFLECTION\" Value=\"{0}\" /> ", pc.deflection.ToString("F5")));
-            sw.WriteLine(string.Format("<Property Name=\"WALL_THICKNESS\" Value=\"{0}\" />", pc.thickness.ToString("F5")));
+            sw.WriteLine(string.Format("<Property Name=\"ENGAGEMENT_LENGTH\" Value=\"{0}\" /> ", pc.engagementLength.ToString("F5", CultureInfo.InvariantCulture)));
+            sw.WriteLine(string.Format("<Property Name=\"DEFLECTION\" Value=\"{0}\" /> ", pc.deflection.ToString("F5", CultureInfo.InvariantCulture)));
+            sw.WriteLine(string.Format("<Property Name=\"WALL_THICKNESS\" Value=\"{0}\" />", pc.thickness.ToString("F5", CultureInfo.InvariantCulture)));
             sw.WriteLine("</Properties>");
             sw.WriteLine("</ConnectionPoint>");
         }
