@@ -996,7 +996,7 @@ namespace Autodesk.Civil.Windows
                     }
                 }
             }
-            if (count < 2)
+            if (count < 2 && selection.Count > 0)
             {
                 Autodesk.AutoCAD.DatabaseServices.ObjectId firstId = GetPlanProdVFGId(selection[0]);
                 foreach (ICustomTypeDescriptor curType in selection)
