@@ -304,8 +304,12 @@ namespace Autodesk.Aec.Content.CatalogEditor.AddPartWizard.BatchImport
                         else
                         {
                             // Other columns look up the model property by column name; a column
-                            // missing from the XML throws KeyNotFoundException, which no handler
-                            // here catches.
+                            // missing from the XML is validated as an empty value.
+                            if (!cpModelProperties.ContainsKey(pcdvm.Name))
+                            {
+                                cpModelProperties[pcdvm.Name] = null;
+                            }
+
                             if (pcdvm.DataType == UIDataType.DATA_LIST)
                             {
                                 bool isIDFind = false;
