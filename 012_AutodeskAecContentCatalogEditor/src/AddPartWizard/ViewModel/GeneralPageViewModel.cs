@@ -109,6 +109,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.AddPartWizard.ViewModel
                 {
                     this.contentFilePath = value;
                     this.pageData.ContentFilePath = value;
+                    this.pageData.PartFamilyName = null;
                     this.OnPropertyChanged("ContentFilePath");
                     this.FormViewModel.ResetStateFromCurrentPage();
                 }
@@ -250,7 +251,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.AddPartWizard.ViewModel
 
                 if (root != null)
                 {
-                    if (root.Parts != null)
+                    if (root.Parts != null && root.Parts.Any())
                     {
                         string partSizeID = root.Parts[0].PartSizeID;
                         // A missing part size ID is reported the same way as a duplicate, so the
@@ -318,9 +319,9 @@ namespace Autodesk.Aec.Content.CatalogEditor.AddPartWizard.ViewModel
 
                     if (null != part.ModelProperties && part.ModelProperties.Count > 0)
                     {
-                        // First throws if the model properties hold no family name entry. An empty
-                        // family name leaves the previous PartFamilyName in place.
-                        var model = part.ModelProperties.First(obj => string.Equals(obj.Name, ConstStringDefinition.PARTFAMILYNAME_COL, StringComparison.Ordinal)).Value;
+                        // A missing or empty family name entry leaves PartFamilyName as it is; choosing
+                        // another package has cleared it.
+                        var model = part.ModelProperties.Where(obj => string.Equals(obj.Name, ConstStringDefinition.PARTFAMILYNAME_COL, StringComparison.Ordinal)).Select(obj => obj.Value).FirstOrDefault();
                         if (string.IsNullOrEmpty(model))
                         {
                             break;
