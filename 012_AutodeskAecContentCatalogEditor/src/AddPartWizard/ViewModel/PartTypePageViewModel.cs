@@ -184,6 +184,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.AddPartWizard.ViewModel
 
                     selectedIndustryTypeName = value.Name;
                     selectedIndustryType = value;
+                    availablePartTypes = null;
 
                     OnPropertyChanged("SelectedIndustryType");
                     // The part type list depends on the industry type, so bindings are told to
