@@ -77,7 +77,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.CER
         private static void dumpMiniDump(IntPtr ExceptionInfo)
         {
             CCERWrapper.MINIDUMP_EXCEPTION_INFORMATION eif;
-            eif.ThreadId = System.Threading.Thread.CurrentThread.ManagedThreadId;
+            eif.ThreadId = AppDomain.GetCurrentThreadId();
 
             eif.ClientPointers = 1;  // If true, meaning data is used by calling process 
             eif.Exception = ExceptionInfo;
