@@ -90,6 +90,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.Common
                         cb.SelectedValuePath = "ID";
                         cb.ToolTip = row.Tooltip;
                         cb.IsReadOnly = row.IsReadOnly;
+                        cb.IsEnabled = !row.IsReadOnly;
                         cb.SetBinding(ComboBox.SelectedValueProperty, binding);
 
                         gridView.Children.Add(cb);
@@ -126,9 +127,10 @@ namespace Autodesk.Aec.Content.CatalogEditor.Common
             {
                 ObservableCollection<PartColumnDefinitionViewModel> rows = e.NewValue as ObservableCollection<PartColumnDefinitionViewModel>;
 
-                // Only row definitions are cleared, while children already added stay in the grid.
+                // Row definitions and children already added are both cleared.
                 // Required rows go first, then optional ones.
                 gridView.RowDefinitions.Clear();
+                gridView.Children.Clear();
 
                 int uncheckBeginRowId = 0;
                 AddRowsToGrid(gridView, rows, ref uncheckBeginRowId, true);
