@@ -77,9 +77,13 @@ namespace Autodesk.Aec.Content.CatalogEditor.DataValidation
                             break;
 
                         case CaMgdMeasuringUnit.eRadian:
-                        case CaMgdMeasuringUnit.eMil6400:
                             limitLower = -pi;
                             limitUpper = pi;
+                            break;
+
+                        case CaMgdMeasuringUnit.eMil6400:
+                            limitLower = -6400;
+                            limitUpper = 6400;
                             break;
                     }
                     break;
