@@ -20,6 +20,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.EditReference
     {
         private EditReferenceViewModel referenceDialogViewModel;
         private bool dialogResult = false;
+        private bool saveFailed = false;
         private string referenceDataDialogId = string.Empty;
 
         public EditReferenceDataDialog(CatalogViewModel catalogViewModel,string referenceDataDialogId)
@@ -134,9 +135,9 @@ namespace Autodesk.Aec.Content.CatalogEditor.EditReference
         }
 
         /// <summary>
-        /// If there are unsaved changes, Yes saves and closes, No discards them and closes, and
-        /// Cancel keeps the window open. DialogResult is true only if a save during this session
-        /// succeeded.
+        /// If there are unsaved changes, Yes saves and closes (a failed save keeps the window
+        /// open), No discards them and closes, and Cancel keeps the window open. DialogResult is
+        /// true only if a save during this session succeeded.
         /// </summary>
         private void Window_Closing(object sender, CancelEventArgs e)
         {
@@ -149,7 +150,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.EditReference
                 {
                     case MessageBoxResult.Yes:
                         SaveReferenceData();
-                        shouldClose = true;
+                        shouldClose = !saveFailed;
                         break;
                     case MessageBoxResult.No:
                         shouldClose = true;
@@ -188,6 +189,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.EditReference
             List<CaMgdReferenceDataSet> insertedSetList = new List<CaMgdReferenceDataSet>();
             List<CaMgdReferenceDataSet> removedSetList = new List<CaMgdReferenceDataSet>();
             referenceDialogViewModel.GetModifiedDataSets(ref updatedSetList, ref insertedSetList, ref removedSetList);
+            saveFailed = false;
             try
             {
                 if (updatedSetList != null || insertedSetList != null || removedSetList != null)
@@ -200,6 +202,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.EditReference
             }
             catch (Exception ex)
             {
+                saveFailed = true;
                 MessageBox.Show(this, Properties.Resources.MsgSaveReferenceDataFailed, this.Title, MessageBoxButton.OK, MessageBoxImage.Error);
                 EditorHelper.LogErrorTrace(ex.Message);
             }
