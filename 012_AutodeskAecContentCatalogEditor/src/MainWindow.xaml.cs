@@ -520,7 +520,7 @@ namespace Autodesk.Aec.Content.CatalogEditor
                 {
                     case MessageBoxResult.Yes:
                         SaveAsFileExecuted();
-                        ret = true;
+                        ret = !catalogViewModel.IsNewCatalog;
                         break;
                     case MessageBoxResult.No:
                         ret = true;
@@ -540,7 +540,7 @@ namespace Autodesk.Aec.Content.CatalogEditor
                 {
                     case MessageBoxResult.Yes:
                         SaveFileExecuted();
-                        ret = true;
+                        ret = !catalogViewModel.IsDirty;
                         break;
                     case MessageBoxResult.No:
                         ret = true;
