@@ -215,6 +215,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
                 if (value != this.catalog)
                 {
                     this.catalog = value;
+                    this.matchingTreeNodeEnumerator = null;
                     if (this.catalog != null)
                     {
                         // Catalog name is need for title
@@ -1259,6 +1260,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
             string selectedThirdNode = null;
             // The path is saved as names, because the tree is rebuilt below and the old node
             // objects will not be in the new tree.
+            if (selecetedNode != null)
             switch (selecetedNode.NodeType)
             {
                 case TreeNodeType.IndustryNode:
@@ -1276,6 +1278,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
             }
 
             //Re-create tree view to refresh with changes
+            this.matchingTreeNodeEnumerator = null;
             this.TreeViewModel = new TreeViewViewModel(this.CatalogMediator, this.AttributeDisplayViewModel);
             this.TreeViewModel.PropertyDataChangedEvent += this.part_PropertyDataChangedEvent;
 
@@ -1599,7 +1602,19 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
                         if (!String.IsNullOrEmpty(this.SearchText))
                         {
                             // fix CXSD00104682 Catalog: in catalog editor can't find parts
-                            if (this.matchingTreeNodeEnumerator == null || !this.matchingTreeNodeEnumerator.MoveNext())
+                            bool hasNext = false;
+                            if (this.matchingTreeNodeEnumerator != null)
+                            {
+                                try
+                                {
+                                    hasNext = this.matchingTreeNodeEnumerator.MoveNext();
+                                }
+                                catch (InvalidOperationException)
+                                {
+                                    hasNext = false;
+                                }
+                            }
+                            if (!hasNext)
                             {
                                 // If HasNext is false, reset and loop again
                                 matchingTreeNodeEnumerator = Search().GetEnumerator();
