@@ -224,7 +224,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
         {
             // Returns null until SetColumnFilters has built the dictionary, and null for unknown
             // keys.
-            get { return items.ContainsKey(key) ? items[key] : null; }
+            get { return (items != null && items.ContainsKey(key)) ? items[key] : null; }
         }
 
         /// <summary>
