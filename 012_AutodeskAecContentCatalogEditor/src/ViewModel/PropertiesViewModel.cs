@@ -221,7 +221,8 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
 
                 // The value "-1" in the manufacturer column requests the manufacturer dialog
                 // instead of storing anything.
-                if (string.Equals(definition.Definition.ColumnName, ConstStringDefinition.FIDMANUFACTURER_COL, StringComparison.Ordinal) &&
+                if (definition.Definition != null &&
+                    string.Equals(definition.Definition.ColumnName, ConstStringDefinition.FIDMANUFACTURER_COL, StringComparison.Ordinal) &&
                     string.Equals(value, "-1", StringComparison.Ordinal))
                 {
                     if (ReferenceDataDialogShownEvent != null)
@@ -258,7 +259,7 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
                     return;
                 }
 
-                string newValidatedData = definition.ValidatedValue;
+                string newValidatedData = definition.Definition != null ? definition.ValidatedValue : validateValue;
                 // The normalized value from validation is stored, while the event reports the
                 // trimmed input as the new value.
                 definition.ColumnValue.Reset(newValidatedData, true);
