@@ -798,9 +798,8 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
                     {
                         ColumnFilterViewModel filter = new ColumnFilterViewModel(this, column);
                         this.columnFilters.Add(column.Name, filter);
-                        // Add throws if two columns share a display name, and that exception is
-                        // swallowed by the catch below.
-                        this.columnNameDisplayNameMapping.Add(column.DisplayName, column.Name);
+                        // If two columns share a display name, the later column takes the mapping.
+                        this.columnNameDisplayNameMapping[column.DisplayName] = column.Name;
                     }
                 }
             }
@@ -906,6 +905,11 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
                             {
                                 if (string.Equals(attributeDisplayItem.Name, column.Name))
                                 {
+                                    if (!this.columnFilters.ContainsKey(column.Name))
+                                    {
+                                        this.columnFilters[column.Name] = new ColumnFilterViewModel(this, column);
+                                        this.columnNameDisplayNameMapping[column.DisplayName] = column.Name;
+                                    }
                                     Binding selectedValueBinding = new Binding(string.Format("Properties[{0}]", column.Name));
                                     selectedValueBinding.UpdateSourceTrigger = UpdateSourceTrigger.LostFocus;
 
@@ -920,10 +924,9 @@ namespace Autodesk.Aec.Content.CatalogEditor.ViewModel
                                             DataGridComboBoxColumn comboColumn = new DataGridComboBoxColumn();
 
                                             // The header is the column's filter, so the header
-                                            // template can reach the filter view model. This
-                                            // requires InitializeColumnFilter to have built a
-                                            // filter for every column. Otherwise this indexer
-                                            // throws.
+                                            // template can reach the filter view model. A filter
+                                            // missing from InitializeColumnFilter is created
+                                            // above before this indexer is used.
                                             comboColumn.Header = this.columnFilters[column.Name];
                                             comboColumn.ItemsSource = column.SelectOptions;
                                             comboColumn.DisplayMemberPath = "ReferenceData";
