@@ -93,13 +93,14 @@ namespace Autodesk.Gis.Map.Survey.UI.Utils
                 if (res != null)
                 {
                     ICollection resList = res as ICollection;
-                    // Enum target types take the collection branch even when the result is not a
-                    // collection.
-                    if (resList == null && !retAsType.IsEnum)
+                    // Enum target types are parsed from the text of a single value; other single
+                    // values go through the object constructor.
+                    if (resList == null)
                     {
                         ConstructorInfo ctor
                             = retAsType.GetConstructor(new Type[] { typeof(object) });
-                        value = ctor != null ? ctor.Invoke(new object[] { res }) : null;
+                        value = retAsType.IsEnum ? Enum.Parse(retAsType, res.ToString())
+                            : ctor != null ? ctor.Invoke(new object[] { res }) : null;
                     }
                     else
                     {
