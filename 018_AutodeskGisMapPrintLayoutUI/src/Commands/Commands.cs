@@ -872,14 +872,18 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Commands
             }
             else if (list.Length == 2)
             {
-                // The id token must be a nonzero invariant-culture integer. Unlike
-                // TryParseObjectId, there is no database or type check here.
+                // The id token must be a nonzero invariant-culture integer that TryParseObjectId
+                // accepts as a legend in the active drawing.
                 if (!long.TryParse(list[1], NumberStyles.Integer, CultureInfo.InvariantCulture, out nId) || IntPtr.Zero.ToInt64() == nId)
                 {
                     return;
                 }
 
-                legendId = new ObjectId(new IntPtr(nId));
+                legendId = TryParseObjectId<AcMapLegend>(list[1]);
+                if (legendId.IsNull)
+                {
+                    return;
+                }
             }
             else
             {
