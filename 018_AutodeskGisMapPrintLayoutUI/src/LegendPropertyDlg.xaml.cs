@@ -78,7 +78,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
         private bool IsLegendTitleChanaged()
         {
             // Case-insensitive, so a title edit that only changes letter case counts as no change.
-            return !txtTitle.Text.Equals(_legend.Title, StringComparison.InvariantCultureIgnoreCase);
+            return _legend != null && !txtTitle.Text.Equals(_legend.Title, StringComparison.InvariantCultureIgnoreCase);
         }
 
         private void FocusDisplayText()
@@ -120,6 +120,9 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
         /// </summary>
         private void btnOk_Click(object sender, RoutedEventArgs e)
         {
+            if (_legend == null)
+                return;
+
             MgLegendItemCollection legendItemsCollection = _legend.LegendItems;
 
             try
