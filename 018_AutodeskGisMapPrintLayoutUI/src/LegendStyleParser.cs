@@ -381,7 +381,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
             string strVerticalMargin = GetStringValue(style.Element(LegendStyle_Node_VerticalMargin));
             string strTransparency = GetStringValue(style.Element(LegendStyle_Node_Transparency));
 
-            using (Database db = HostApplicationServices.WorkingDatabase)
+            Database db = HostApplicationServices.WorkingDatabase;
             {
                 using (Transaction trans = db.TransactionManager.StartTransaction())
                 {
