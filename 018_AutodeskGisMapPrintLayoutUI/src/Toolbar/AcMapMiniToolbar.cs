@@ -124,7 +124,9 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Toolbar
             lastChangedUiState = currentUiState;
             var stateName = Enum.GetName(typeof(AcMapLayoutToolbarUiState), currentUiState);
             // ControlButton is null when the element type was Unknown or the toolbar is disposed.
-            VisualStateManager.GoToState(ControlButton.btnDefault, stateName, false);
+            var controlButton = ControlButton;
+            if (null == controlButton) return;
+            VisualStateManager.GoToState(controlButton.btnDefault, stateName, false);
         }
 
         private void HandleButtonUnchecked(object sender, RoutedEventArgs e)
@@ -483,8 +485,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Toolbar
                             if (value)
                             {
                                 OnFirstRealization(new AcMapToolbarWindowRealizationEventArgs(this.ToolbarObservable, this.toolbarWindow.Value));
-                                this.toolbarWindow.Value.Left = toolbarTargetPosition.Value.X;
-                                this.toolbarWindow.Value.Top = toolbarTargetPosition.Value.Y;
+                                this.ScreenPosition = toolbarTargetPosition.Value;
                                 Autodesk.AutoCAD.ApplicationServices.Core.Application.ShowModelessWindow(Autodesk.AutoCAD.ApplicationServices.Core.Application.MainWindow.Handle, this.toolbarWindow.Value, false);
                                 windowShown = true;
                             }
