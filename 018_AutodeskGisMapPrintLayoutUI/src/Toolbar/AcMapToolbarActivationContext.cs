@@ -608,16 +608,15 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Toolbar
                 return;
 
             // Check, if to destroy
-            var contextsToDestroy = selectForDeactivation == null ? knownContextsForDocument :
+            var contextsToDestroy = selectForDeactivation == null ? new HashSet<AcMapToolbarActivationContext<TToolbarType, TObservableType>>(knownContextsForDocument) :
                                             new HashSet<AcMapToolbarActivationContext<TToolbarType, TObservableType>>(
                                                 knownContextsForDocument.Where(selectForDeactivation));
 
             if (0 == contextsToDestroy.Count)
                 return;
 
-            // When selectForDeactivation is null, contextsToDestroy is the live set itself;
-            // Deactivate removes contexts from that set during this loop, which the set's
-            // enumerator does not allow.
+            // contextsToDestroy is always a copy of the live set, so Deactivate may remove
+            // contexts from the live set during this loop.
             foreach (var ctx in contextsToDestroy)
                 if (forceDeactivate || !ctx.OnCheckContextApplicable())
                     // Try to deactivate context
