@@ -145,8 +145,8 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                 }
 
                 PromptEntityResult entityResult;
-                // The prompt repeats until a pick passes IsExpectedElementType or the user
-                // cancels; any other status such as an error or keyword also loops again.
+                // The prompt repeats until a pick passes IsExpectedElementType or the prompt
+                // returns any status other than OK, such as a cancel or an error.
                 while (true)
                 {
                     entityResult = ed.GetEntity(peo);
@@ -161,7 +161,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                         return objectId;
                     }
 
-                    if (PromptStatus.Cancel == entityResult.Status)
+                    if (PromptStatus.OK != entityResult.Status)
                         break;
                 }
             }
