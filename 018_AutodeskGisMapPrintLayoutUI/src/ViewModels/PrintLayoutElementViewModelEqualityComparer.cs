@@ -35,7 +35,7 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.ViewModels
         public int GetHashCode(PrintLayoutElementViewModel obj)
         {
             if (null != obj)
-                return obj.GetHashCode();
+                return unchecked(((obj.DwgPath ?? string.Empty).GetHashCode() * 397) ^ (obj.BlockName ?? string.Empty).GetHashCode());
             // A null element always hashes to -1.
             return -1;
         }
