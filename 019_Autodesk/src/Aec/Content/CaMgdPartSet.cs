@@ -66,6 +66,7 @@ namespace Autodesk.Aec.Content{
             {
                 // The destructor must run before the memory is released. Reversing the order would
                 // run it on freed memory.
+                m_caPartSet = null;
                 NativeMethods.delete_CaPartSet(caPartSet);
                 NativeMethods.operator_delete((void*)caPartSet);
             }
