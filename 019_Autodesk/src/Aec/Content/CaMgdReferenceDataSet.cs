@@ -85,6 +85,7 @@ namespace Autodesk.Aec.Content{
             {
                 // Destructor first, then release of the storage, mirroring the in-place
                 // construction.
+                m_referenceDataSet = null;
                 NativeMethods.CaReferenceDataSet_dtor0(referenceDataSet);
                 NativeMethods.operator_delete((void*)referenceDataSet);
             }
