@@ -107,7 +107,8 @@ namespace Autodesk.Gis.Map.TextEdit.UI
         private void enableOKButton()
         {
             // OK needs at least one selected object and a chosen target feature source.
-            OKButton.IsEnabled = _selectionSet != null && _selectionSet.Count > 0 && null != featureSourceControl.SelectedFeatureSource;
+            var selSet = _filteredSelectionSet != null ? _filteredSelectionSet : _selectionSet;
+            OKButton.IsEnabled = selSet != null && selSet.Count > 0 && null != featureSourceControl.SelectedFeatureSource;
         }
 
         /// <summary>
@@ -290,6 +291,7 @@ namespace Autodesk.Gis.Map.TextEdit.UI
         /// </summary>
         private void setSelectionSet(PromptSelectionResult result)
         {
+            _filteredSelectionSet = null;
             if (result != null && result.Status == PromptStatus.OK)
             {
                 _selectionSet = result.Value;
@@ -356,7 +358,7 @@ namespace Autodesk.Gis.Map.TextEdit.UI
                                     .Select(a => a.objId));
                             }
                             editor.SetImpliedSelection(objIds.ToArray());
-                            _filteredSelectionSet = editor.SelectImplied().Value;
+                            _filteredSelectionSet = editor.SelectImplied().Value ?? SelectionSet.FromObjectIds(objIds.ToArray());
                             setSelectedCount(_filteredSelectionSet);
                         }
                     }
