@@ -67,8 +67,8 @@ namespace Autodesk.Gis.Map.TextEdit.UI
 
         /// <summary>
         /// Null unless "Pick point" is chosen. The X/Y text is parsed with the current culture,
-        /// which matches how pickBasePointButton_Click writes it. Text that is not a number makes
-        /// Convert throw when this is read.
+        /// which matches how pickBasePointButton_Click writes it. OkButton_Click accepts only text
+        /// that parses as a number.
         /// </summary>
         public System.Windows.Point? BasePoint
         {
@@ -112,6 +112,22 @@ namespace Autodesk.Gis.Map.TextEdit.UI
                 Utils.ShowWarningDialog((string)this.FindResource("Warning"),
                     (string)this.FindResource("NameIsInvalidate.MainMessage"), (string)this.FindResource("NameIsInvalidate.ContentText"), new WindowInteropHelper(this).Handle);
                 return;
+            }
+
+            // With "Pick point" chosen, both X and Y must parse as numbers before OK is accepted.
+            if (pickBasePointRadioButton != null && pickBasePointRadioButton.IsChecked == true)
+            {
+                double coordinate;
+                foreach (TextBox box in new TextBox[] { pickBasePointXTextBox, pickBasePointYTextBox })
+                {
+                    if (!double.TryParse(box.Text, System.Globalization.NumberStyles.Float | System.Globalization.NumberStyles.AllowThousands,
+                                System.Globalization.NumberFormatInfo.CurrentInfo, out coordinate))
+                    {
+                        box.Focus();
+                        box.SelectAll();
+                        return;
+                    }
+                }
             }
 
             // Setting DialogResult on a modal window already closes it. ShowModalWindow then
