@@ -140,10 +140,11 @@ namespace Autodesk.Gis.Map.Utils
             {
                 throw new ArgumentNullException("converter");
             }
+            Thread progressThread = null;
             try
             {
                 //build thread, which is abortable while the converting
-                Thread progressThread = new Thread(new ParameterizedThreadStart(ShowProgressBar));
+                progressThread = new Thread(new ParameterizedThreadStart(ShowProgressBar));
                 // WPF windows need an STA thread, so this is set before Start.
                 progressThread.SetApartmentState(ApartmentState.STA);
 
@@ -166,6 +167,10 @@ namespace Autodesk.Gis.Map.Utils
             }
             catch (Exception ex)
             {
+                if (progressThread != null)
+                {
+                    progressThread.Abort();
+                }
                 MessageBox.Show(ex.Message);
             }
         }
