@@ -420,6 +420,7 @@ namespace Autodesk.Gis.Map.Workflow.Manager
                                             AllowDialogCancellation = true
                                         }.Show();
                                     }
+                                    reader.Close();
                                 }
                             }
 
@@ -602,7 +603,7 @@ namespace Autodesk.Gis.Map.Workflow.Manager
 
                             // The log sits next to the workflow file as <name>.RunResult.log. For
                             // example, C:\wf\clean.xoml gives C:\wf\clean.RunResult.log.
-                            logStream = new FileStream(logPath, FileMode.OpenOrCreate);
+                            logStream = new FileStream(logPath, FileMode.Create);
                             traceListener = new System.Diagnostics.TextWriterTraceListener(logStream, "WorkflowListener");
                             traceListener.TraceOutputOptions = System.Diagnostics.TraceOptions.Callstack;
                             Trace.Listeners.Add(traceListener);
@@ -1004,8 +1005,14 @@ namespace Autodesk.Gis.Map.Workflow.Manager
                 // Notifications are suppressed while opening, so the open does not raise another
                 // open request and loop.
                 WorkflowCmdStorage.SuppressedCurrentWorkflowChanged = true;
-                this.WorkflowHost.OpenWorkflow(WorkflowCmdStorage.CurrentWorkflow);
-                WorkflowCmdStorage.SuppressedCurrentWorkflowChanged = false;
+                try
+                {
+                    this.WorkflowHost.OpenWorkflow(WorkflowCmdStorage.CurrentWorkflow);
+                }
+                finally
+                {
+                    WorkflowCmdStorage.SuppressedCurrentWorkflowChanged = false;
+                }
             }
         }
 
