@@ -200,8 +200,8 @@ namespace Autodesk.Gis.Map.MapPublish.UI
 						m_settings.UserName = dialog.UserName;
 						m_settings.RememberPassword = dialog.IsPasswordRemembered;
 						m_settings.OverWriteExisting = dialog.OverwriteExisting; 
-						// The password is replaced only when remembering is on. WriteSettings also
-						// writes it only in that case.
+						// The password is replaced only when remembering is on. WriteSettings writes
+						// it only in that case and clears the stored one otherwise.
 						if (dialog.IsPasswordRemembered)
 						{
 							m_settings.Password = dialog.Password;
@@ -566,9 +566,12 @@ namespace Autodesk.Gis.Map.MapPublish.UI
                 if (m_settings.RememberPassword)
                 {
                     string encryptPassword = Convert.ToString(Registry.GetValue(keyName, valueNamePassWord, string.Empty));
-                    // Decrypted only when remembering is on; otherwise Password keeps its earlier
-                    // value.
+                    // Decrypted only when remembering is on; otherwise Password is cleared.
                     m_settings.Password = Cryptography.Decrypt(encryptPassword);
+                }
+                else
+                {
+                    m_settings.Password = string.Empty;
                 }
             }
             catch (System.Exception exc)
@@ -590,6 +593,10 @@ namespace Autodesk.Gis.Map.MapPublish.UI
                 {
                     string encryptPassword = Cryptography.Encrypt(m_settings.Password);
                     Registry.SetValue(keyName, valueNamePassWord, encryptPassword);
+                }
+                else
+                {
+                    Registry.SetValue(keyName, valueNamePassWord, string.Empty);
                 }
             }
             catch (System.Exception exc)
