@@ -205,7 +205,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
             IterationVariable = enumerator.Current;
 
             //Set the value of the IterationString
-            IterationString = IterationVariable.ToString();
+            IterationString = IterationVariable == null ? null : IterationVariable.ToString();
 
             //Set the value of the IterationInteger
             int intValue = 0;
