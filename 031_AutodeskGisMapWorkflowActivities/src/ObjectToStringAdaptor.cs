@@ -35,9 +35,9 @@ namespace Autodesk.Gis.Map.Workflow.Activities
         protected override void SubExecute(System.Workflow.ComponentModel.ActivityExecutionContext executionContext)
         {
             base.SubExecute(executionContext);
-            // Null input throws a NullReferenceException; other values use their own ToString,
+            // Null input yields a null string; other values use their own ToString,
             // which may give only the type name.
-            StringObject = Object.ToString();
+            StringObject = Object == null ? null : Object.ToString();
         }
 
         [MapCategory("Required Input Parameters")]
