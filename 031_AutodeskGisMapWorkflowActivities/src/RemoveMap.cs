@@ -83,14 +83,17 @@ namespace Autodesk.Gis.Map.Workflow.Activities
         {
             var doc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument;
 
-            // Inside a replicator the first initial child item overrides any configured map name.
+            // Inside a replicator the instance's own initial child item overrides any configured map name.
             if (this.Parent is System.Workflow.Activities.ReplicatorActivity)
             {
                 var replicator = this.Parent as ReplicatorActivity;
-                // Only item 0 is used, so every replicated instance removes the same map.
-                if (replicator.InitialChildData.Count > 0)
+                // Each replicated instance uses the item at its own index.
+                int index = replicator.ExecutionType == ExecutionType.Parallel
+                    ? new List<Activity>(replicator.DynamicActivities).IndexOf(this)
+                    : replicator.CurrentIndex;
+                if (index >= 0 && index < replicator.InitialChildData.Count)
                 {
-                    this.Map = (replicator.InitialChildData[0] as string);
+                    this.Map = (replicator.InitialChildData[index] as string);
                 }
             }
 
