@@ -194,7 +194,7 @@ namespace Autodesk.Gis.Map.Workflow.Activities
         {
             asyncCommandActivity.UseSendCommand = true;
 
-            string cmd = ExecAcadCommandHelper.GetGlobalCommandName(Command);
+            string cmd = ExecAcadCommandHelper.GetGlobalCommandName(Command).ToUpper();
 
             // if the command is one of the special commands then check for execution context
             // the Close & Quit commands disable the command system while the document
