@@ -277,7 +277,7 @@ namespace Autodesk.Gis.Map.PointCloud.UI
             
             var resourceService = Autodesk.Gis.Map.Platform.Utils.Util.ResourceService;
 
-            var featureSourceDefinition = CreateRasterFeatureSourceDefinition(fi.FullName, fi.Name);
+            var featureSourceDefinition = CreateRasterFeatureSourceDefinition(fi.FullName, "config.xml");
 
             var newFeatureSourceId =
                 new MgResourceIdentifier(PopulateUniqueFeatureSourceName(Path.GetFileNameWithoutExtension(pathName)));
@@ -294,8 +294,7 @@ namespace Autodesk.Gis.Map.PointCloud.UI
             var rasterConfigByteSource = new MgByteSource(rasterConfig, rasterConfig.Length);
 
             // The config is stored as "config.xml" resource data on the new feature source. The
-            // definition made above refers to a configuration document built from the file name
-            // (fi.Name).
+            // definition made above refers to a configuration document of this same name.
             resourceService.SetResourceData(newFeatureSourceId, "config.xml", "Stream", rasterConfigByteSource.GetReader());
 
             return newFeatureSourceId;
