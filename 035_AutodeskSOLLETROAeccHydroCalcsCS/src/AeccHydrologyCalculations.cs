@@ -76,6 +76,10 @@ namespace Autodesk.SOLLETRO.AeccHydroCalcsCS
                                     rtnCode = true;
                                 }
                             }   
+                            else
+                            {
+                                rtnCode = true;
+                            }
                         }
                         else
                         {
@@ -267,9 +271,9 @@ namespace Autodesk.SOLLETRO.AeccHydroCalcsCS
                 if (PerviousAreaCurveNumber >= 40 && PerviousAreaCurveNumber <= 100)
                 {
                     // The composite curve number is cut to a whole number, not rounded. For
-                    // example, a fraction of 0.3 on CN 80 gives 0.68 * 80 = 54.4, which becomes
-                    // 54.
-                    CompositeCurveNumber = (uint)(((0.98 - PercentImperviousArea) / 1) * PerviousAreaCurveNumber);
+                    // example, a fraction of 0.3 on CN 80 gives 80 + 0.3 * 18 = 85.4, which becomes
+                    // 85.
+                    CompositeCurveNumber = (uint)(PerviousAreaCurveNumber + PercentImperviousArea * (98.0 - PerviousAreaCurveNumber));
                     rtnCode = true;
                 }
                 else
@@ -510,7 +514,7 @@ namespace Autodesk.SOLLETRO.AeccHydroCalcsCS
                 totalArea += entry.Value;
             }
 
-            uint iCurrentCN = 0;
+            double iCurrentCN = 0;
 
             foreach (KeyValuePair<AeccHydroProperties, double> entry in PropertyAreaPairs)
             {
@@ -539,9 +543,9 @@ namespace Autodesk.SOLLETRO.AeccHydroCalcsCS
                             {
                                 // Weighted average
                                 double weightedCN = area / totalArea * compositeCN;
-                                // Each entry's share is cut to a whole number before it is added.
-                                // With shares of 37.6 and 39.7, the sum is 37 + 39 = 76, not 77.3.
-                                iCurrentCN += (uint)weightedCN;
+                                // Each entry's share is added without being cut to a whole number.
+                                // With shares of 37.6 and 39.7, the sum is 77.3.
+                                iCurrentCN += weightedCN;
 
                                 rtnCode = true;
                             }
@@ -1164,7 +1168,8 @@ namespace Autodesk.SOLLETRO.AeccHydroCalcsCS
                     else if (cf.FlowLength.CurValue == 0)
                     {
                         // Ignore
-                        valid = true;
+                        rtnCode = true;
+                        continue;
                     }
                     else
                     {
@@ -1176,9 +1181,8 @@ namespace Autodesk.SOLLETRO.AeccHydroCalcsCS
                     // All validation pass
                     if(valid)
                     {
-                        // A zero-length segment is marked valid without reading its geometry. It
-                        // uses values left from an earlier segment, and with none, 0 / 0 gives
-                        // NaN.
+                        // A zero-length segment is skipped above, so only segments whose
+                        // geometry was read reach this step.
                         double r = (areaInSquarFeet / wettedPerimeterInFeet);
                         velocityInFeetPerSec = ((1.49 * Math.Pow(r, (2.0 / 3.0)) * Math.Pow(slope, 0.5)) / cf.ManningsN);
 
