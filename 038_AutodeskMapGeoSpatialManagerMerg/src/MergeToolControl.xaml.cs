@@ -296,9 +296,12 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool
             if (e.LeftButton == MouseButtonState.Pressed)
             {
                 var vm = GetViewModelOfView();
-                object li = lbx_filterResult.SelectedItem;
-                if (vm != null && li != null)
+                var source = e.OriginalSource as DependencyObject;
+                var clickedItem = source == null ? null : ItemsControl.ContainerFromElement(lbx_filterResult, source) as ListBoxItem;
+                object li = clickedItem == null ? null : lbx_filterResult.ItemContainerGenerator.ItemFromContainer(clickedItem);
+                if (vm != null && li != null && li != DependencyProperty.UnsetValue)
                 {
+                    lbx_filterResult.SelectedItem = li;
                     ApplyFeatureClassFilter(li.ToString());
                     // Handled so the ListBox does not process this press any further.
                     e.Handled = true;
