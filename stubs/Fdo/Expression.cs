@@ -8,6 +8,13 @@ namespace OSGeo.FDO.Expression
     {
     }
 
+    public class Int32Value : ValueExpression
+    {
+        public Int32Value() { }
+        public Int32Value(int value) { Int32 = value; }
+        public int Int32 { get; set; }
+    }
+
     public class Int64Value : ValueExpression
     {
         public Int64Value() { }

@@ -772,14 +772,15 @@ namespace Autodesk.Map.GeoSpatialManager.MergeTool.ViewModel
 
                         // Create identity property collection for this feature
                         OSGeo.FDO.Commands.PropertyValueCollection identityProps = reader.Identity;
-                        // A single identity property is read as an Int64 value and will throw if
-                        // it is of another type. When there are several identity properties, the
-                        // FID column is read instead.
+                        // A single identity property is read as an Int32 or Int64 value and will
+                        // throw if it is of another type. When there are several identity
+                        // properties, the FID column is read instead.
                         if (identityProps.Count == 1)
                         {
                             //Valid FID only
                             OSGeo.FDO.Commands.PropertyValue p = identityProps.GetItem(0);
-                            id = ((FDO.Expression.Int64Value)p.Value).Int64;
+                            FDO.Expression.Int32Value i32 = p.Value as FDO.Expression.Int32Value;
+                            id = (i32 != null) ? i32.Int32 : ((FDO.Expression.Int64Value)p.Value).Int64;
 
                         }
                         else//Composite ID, Use FID
