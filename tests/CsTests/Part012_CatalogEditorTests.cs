@@ -71,6 +71,46 @@ namespace CsTests
         }
 
         [Fact]
+        public void AngleColumnInMils_TakesAQuarterTurn()
+        {
+            string file;
+            CaMgdCatalog catalog = NewCatalog(out file);
+            CaMgdCatalogService.Instance.ReleaseCatalog(catalog);
+            string face = "<Column ColumnName=\"Length\" DisplayName=\"Face to Face\"";
+            File.WriteAllText(file, File.ReadAllText(file).Replace(face, "<Column ColumnName=\"BendAngle\" DisplayName=\"Bend Angle\" Type=\"2\" Unit=\"11\" UnitType=\"2\" IsRequired=\"false\" IsReadOnly=\"false\" IsReferenceKey=\"false\"><DefaultValue t=\"null\" /></Column>" + face));
+            catalog = CaMgdCatalogService.Instance.LoadCatalog(file, false);
+            try
+            {
+                IInputValidation angle = InputValidationFactory.CreateInputValidator(Column(new CatalogMediator(catalog).GetPartDefinition("Piping", "Valve"), "BendAngle"));
+                Assert.True(angle.Validate("1600"));   // 6400 mils to a full circle
+                Assert.False(angle.Validate("7000"));
+            }
+            finally
+            {
+                CaMgdCatalogService.Instance.ReleaseCatalog(catalog);
+            }
+        }
+
+        [Fact]
+        public void PropertyWithoutColumn_KeepsEachValueSet()
+        {
+            string file;
+            CaMgdCatalog catalog = NewCatalog(out file);
+            try
+            {
+                var mediator = new CatalogMediator(catalog);
+                var properties = new PropertiesViewModel(mediator.CreateNewPart("Piping", "Pipe", 2), mediator.GetPartDefinition("Piping", "Pipe"));
+                properties["Remark"] = "first";
+                properties["Remark"] = "second";
+                Assert.Equal("second", properties["Remark"]);
+            }
+            finally
+            {
+                CaMgdCatalogService.Instance.ReleaseCatalog(catalog);
+            }
+        }
+
+        [Fact]
         public void Extract_UnpacksContentPackage_AndSkipsEntriesLeavingTheFolder()
         {
             string dir = TempDir();
