@@ -270,6 +270,18 @@ namespace CsTests
         }
 
         [Fact]
+        public void ImportsALegendStyleFileAndLeavesTheDrawingOpen()
+        {
+            string xml = Path.GetTempFileName();
+            File.WriteAllText(xml, "<Root><LegendStyle><Style><Name>Imported</Name><HorizontalMargin>1.5</HorizontalMargin><VerticalMargin>0.75</VerticalMargin></Style></LegendStyle></Root>");
+            var styleId = ObjectId.Null;
+            Run(() => styleId = LegendStyleParser.GetTableStyleId(xml));
+            File.Delete(xml);
+            Assert.Equal(1.5, ((TableStyle)styleId.GetObject(OpenMode.ForRead)).HorizontalCellMargin);
+            Assert.False(doc.Database.IsDisposed);
+        }
+
+        [Fact]
         public void ExportedCellStylesParseBackIntoTheTableStyle()
         {
             var title = new CellStyle { CellType = "Title", CellAlignment = "TopLeft", CellFillColor = "0x00FF00", TextHeight = 5, TextColor = "0x0000FF", BorderLineWeight = 35, BorderColor = "0xFF0000", BorderVisibility = false };
