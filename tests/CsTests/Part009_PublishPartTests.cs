@@ -55,5 +55,35 @@ namespace CsTests
                     Assert.Equal(new Size(200, 50), thumbnail.Size);
             }
         }
+
+        [Fact]
+        public void CreateContentFile_WritesWellFormedXmlUnderAnyCulture()
+        {
+            string folder = PublishPartUtils.CreateTempFolder(Guid.Empty);
+            string target = Path.Combine(Path.GetTempPath(), "part009_" + Path.GetRandomFileName() + ".content");
+            var part = new PartInformation { Description = "Tee & Wye" };
+            var port = new PartConnection { location = new Autodesk.AutoCAD.Geometry.Point3d(1.5, 0, 0), nominalDiameter = 0.25 };
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            HostInput.Use(new StringReader(target + "\n"));
+            try
+            {
+                new PublishPart(folder).CreateContentFile(part, new[] { port }, Path.Combine(folder, "no capture.png"));
+            }
+            finally
+            {
+                HostInput.Use(null);
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+
+            using (var zip = new ZipFile(target))
+            {
+                var xml = System.Xml.Linq.XDocument.Load(zip.GetInputStream(zip.GetEntry(part.PartGuid + ".xml")));
+                var values = xml.Descendants("Property").ToDictionary(e => (string)e.Attribute("Name"), e => (string)e.Attribute("Value"));
+                Assert.Equal("Tee & Wye", values["DESCRIPTION"]);
+                Assert.Equal("0.25000", values["NOMINAL_DIAMETER"]);
+                Assert.StartsWith("1.5000", (string)xml.Descendants("Location").Single().Attribute("x"));
+            }
+        }
     }
 }
