@@ -71,6 +71,12 @@ public class Part034_ContextTabRulesTests
     }
 
     [Fact]
+    public void ViewFrameGroupRuleTakesAnEmptySelection()
+    {
+        Assert.True(ContextTabRuleForwarder.IsInSameVFG(Select()));
+    }
+
+    [Fact]
     public void ModeRulesFollowTheDocumentsModes()
     {
         var civil = CivilApplication.ActiveDocument;
