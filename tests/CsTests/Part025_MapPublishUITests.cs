@@ -140,12 +140,15 @@ namespace CsTests
                 var read = p.StandardOutput.ReadToEndAsync();
                 p.StandardInput.Write(string.Join("\n", "NETLOAD Autodesk.Gis.Map.MapPublish.UI.dll", "MAPSITEACCOUNT http://part025.test/dots admin pw",
                     "SAVEAS " + Path.Combine(home, "dots.dwg"), "MAPPUBLISHTOMAPGUIDE", "CLICK ...", "SET site http://part025.test/dots", "SET user admin", "SET password pw",
-                    "SET folder Library://Dots/", "CLICK OK", "DUMP", "CLICK Close", "QUIT", ""));
+                    "SET remember on", "SET folder Library://Dots/", "CLICK OK", "DUMP",
+                    // remembering turned off again: the next dialog is not prefilled with the password
+                    "CLICK ...", "SET remember off", "CLICK OK", "CLICK ...", "DUMP", "CLICK Cancel", "CLICK Close", "QUIT", ""));
                 p.StandardInput.Close();
                 if (!p.WaitForExit(90000)) { p.Kill(); throw new TimeoutException("the session did not end: " + read.Result); }
                 output = read.Result;
             }
             Assert.Contains("; folder: http://part025.test/dots Library://Dots/", output);
+            Assert.Matches(@"; password: *\r?\n; remember \[ \]", output);
         }
 
         [Fact]
