@@ -38,14 +38,14 @@ namespace CsTests
         {
             uint cn = 0;
             Assert.True(calc.CompositeCNFromConnectedImperviousArea(0.3, 80, ref cn, ref emsg));
-            Assert.Equal(54u, cn);
+            Assert.Equal(85u, cn);
             Assert.True(calc.CompositeCNFromUnconnectedImperviousArea(0.4, 0.2, 70, ref cn, ref emsg));
             Assert.Equal(74u, cn);
             Assert.Equal(63u, calc.AdjustCurveNumber(80, 1));
             Assert.Equal(80u, calc.AdjustCurveNumber(80, 2));
 
             // Shares 1/4 of CN 82 (80 with 20 % impervious, 40 % of it unconnected) and 3/4 of
-            // CN 70, each cut to a whole number: 20 + 52 = 72.
+            // CN 70: 20.5 + 52.5 = 73.
             var pairs = new List<KeyValuePair<AeccHydroProperties, double>>
             {
                 new KeyValuePair<AeccHydroProperties, double>(new AeccHydroProperties(2, 80, 0, 0, AeccHydroProperties.eHydrologicalSoilGroups.kB, 0.2, 0.4), 1),
@@ -53,7 +53,7 @@ namespace CsTests
             };
             var runoff = In(0);
             Assert.True(calc.RunoffByWtCurveNumber_AssumedInitial(In(4), pairs, ref runoff, ref emsg));
-            double s = 1000.0 / 72 - 10, q = 4 - 0.2 * s;
+            double s = 1000.0 / 73 - 10, q = 4 - 0.2 * s;
             Assert.Equal(q * q / (q + s), runoff.CurValue, 9);
         }
 
@@ -136,7 +136,7 @@ namespace CsTests
 
             // Rain below the initial abstraction gives no runoff and no message.
             emsg = "";
-            Assert.False(calc.RunoffBySCS(In(0.3), 2, 0.4, ref runoff, ref emsg));
+            Assert.True(calc.RunoffBySCS(In(0.3), 2, 0.4, ref runoff, ref emsg));
             Assert.Equal(0, runoff.CurValue);
             Assert.Equal("", emsg);
         }
@@ -166,6 +166,11 @@ namespace CsTests
             // Woodland: 5 * 0.2 = 1 ft/s over 360 ft.
             Assert.Equal(0.1, t.CurValue, 9);
             Assert.Equal("Invalid input for slope\n", emsg);
+
+            // A channel of one zero-length segment has no velocity.
+            var v = new DoubleValue(0, eUnits.kFeetPerSecond);
+            Assert.True(calc.Velocity_ChannelFlow(new List<AeccChannelFlowData> { new AeccChannelFlowData(Ft(0), 0.03, Ratio(0.001), new DoubleValue(10, eUnits.kSqFeet), Ft(10)) }, ref v, ref emsg));
+            Assert.Equal(0, v.CurValue);
         }
     }
 }
