@@ -61,7 +61,11 @@ namespace CsTests
             Assert.Equal("default:surface_1", layer.FeatureClassName);
             var definition = Autodesk.Gis.Map.Platform.Utils.Util.ResourceService.GetResourceContent(layer.LayerDefinition).ToString();
             Assert.Contains("<Filter>(Height(1) &gt; -1.7976931348623158e+308)", definition);
-            Assert.Contains("Autodesk.Raster", Autodesk.Gis.Map.Platform.Utils.Util.ResourceService.GetResourceContent(source).ToString());
+            var sourceDefinition = Autodesk.Gis.Map.Platform.Utils.Util.ResourceService.GetResourceContent(source).ToString();
+            Assert.Contains("Autodesk.Raster", sourceDefinition);
+            // The definition names the configuration stored with the source.
+            var configName = System.Xml.Linq.XElement.Parse(sourceDefinition).Element("ConfigurationDocument").Value.Substring("config://".Length);
+            Assert.NotNull(Autodesk.Gis.Map.Platform.Utils.Util.ResourceService.GetResourceData(source, configName));
             AcMapMap.GetCurrentMap().GetLayers().Remove(layer);
         }
     }
