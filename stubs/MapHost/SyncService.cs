@@ -14,6 +14,8 @@ namespace Autodesk.Gis.Map.Platform.SyncService
     public partial class SyncFeature
     {
         public long FID { get; set; }
+        /// <summary>The class's identity is a 32-bit integer (Int32Value), not a 64-bit one.</summary>
+        public bool Int32Identity { get; set; }
         public string ClassName { get; set; }
         public string ClassCaption { get; set; }
         public EditStateType EditState { get; set; }
@@ -78,7 +80,7 @@ namespace Autodesk.Gis.Map.Platform.SyncService
                 get
                 {
                     var c = new PropertyValueCollection();
-                    c.Add(new PropertyValue("FID", new Int64Value(Current.FID)));
+                    c.Add(new PropertyValue("FID", Current.Int32Identity ? (ValueExpression)new Int32Value((int)Current.FID) : new Int64Value(Current.FID)));
                     return c;
                 }
             }

@@ -28,12 +28,12 @@ namespace CsTests
             public string GetUiRepresentationOfFeature(long featureId) => "#" + featureId;
         }
 
-        // Parcels: new 1, 2 and modified 3; Roads: deleted 4, in conflict.
+        // Parcels: new 1, 2 and modified 3; Roads (32-bit identity): deleted 4, in conflict.
         private static Client Changes()
         {
             var c = new Client();
             c.Service.Features.Add(new SyncFeature { FID = 1, ClassName = "PARCEL", ClassCaption = "Parcels", EditState = EditStateType.New });
-            c.Service.Features.Add(new SyncFeature { FID = 4, ClassName = "ROAD", ClassCaption = "Roads", EditState = EditStateType.Deleted, Conflict = ConflictType.Deleted });
+            c.Service.Features.Add(new SyncFeature { FID = 4, ClassName = "ROAD", ClassCaption = "Roads", EditState = EditStateType.Deleted, Conflict = ConflictType.Deleted, Int32Identity = true });
             c.Service.Features.Add(new SyncFeature { FID = 3, ClassName = "PARCEL", ClassCaption = "Parcels", EditState = EditStateType.Modified });
             c.Service.Features.Add(new SyncFeature { FID = 2, ClassName = "PARCEL", ClassCaption = "Parcels", EditState = EditStateType.New });
             MergeToolDialog.ClientService = c;
