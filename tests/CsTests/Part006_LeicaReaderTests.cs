@@ -46,6 +46,14 @@ namespace CsTests
         }
 
         [Fact]
+        public void Pts_KeepsFullColourChannels()
+        {
+            VectorDataInfo info;
+            Point p = Assert.Single(ReadAll(".pts", "1\n1 2 3 50 255 128 0\n", out info));
+            Assert.Equal(new byte[] { 255, 128, 0 }, new[] { p.Red, p.Green, p.Blue });
+        }
+
+        [Fact]
         public void Ptx_AppliesTheScanTransform()
         {
             string ptx = "1\n2\n0 0 0\n1 0 0\n0 1 0\n0 0 1\n" +
