@@ -87,6 +87,25 @@ namespace CsTests
         }
 
         [Fact]
+        public void InitLayer_KeepsTheColourOfANewPlanLayerWhenTheSettingIsByLayer()
+        {
+            var setting = NewDrawingWithSurfaces();
+            setting.InitLayer();
+            var color = EWPApplication.AcadXApplication.ActiveDocument.Layers.Item(setting.GridLineLayerName).TrueColor;
+            Assert.Equal(new[] { 255, 0, 0 }, new[] { color.Red, color.Green, color.Blue });
+        }
+
+        [Fact]
+        public void DisplaySettings_OpensInADrawingWithoutThePlanLayers()
+        {
+            NewDrawingWithSurfaces();
+            using (var dialog = new DisplaySettingsUI())
+            {
+                Assert.NotNull(dialog);
+            }
+        }
+
+        [Fact]
         public void PrismFormulas_GiveFillForPositiveAndCutForNegativeHeights()
         {
             double fill = 0, cut = 0;
@@ -98,6 +117,9 @@ namespace CsTests
             Assert.Equal(100, cut, 6);
             EarthWorkConstructionPlanUI.EO_Arithmetic.ThreePrismNearArithmetic(10, new double[] { 0, -1, -1, -1, -1 }, 3, ref fill, ref cut);
             Assert.Equal(100, cut, 6);
+            // A 2.5 x 2.5 cell, all corners 1 ft of fill: 6.25 ft3, not the area truncated to 6.
+            EarthWorkConstructionPlanUI.EO_Arithmetic.FourPrismNearArithmetic(2.5, 2.5, new double[] { 0, 1, 1, 1, 1 }, ref fill, ref cut);
+            Assert.Equal(6.25, fill, 6);
         }
 
         [Fact]
@@ -130,6 +152,20 @@ namespace CsTests
             Assert.Equal(0, read.LabelVolumeFlag);
             Assert.False(read.DrawVolumeTxtFrame);
             Assert.Equal(65280, read.StatTableLnColor);
+        }
+
+        [Fact]
+        public void Setting_FirstSaveWithoutAFileKeepsTheUsersValues()
+        {
+            var setting = new EO_Setting();
+            setting.Initialize();
+            System.IO.File.Delete(System.IO.Path.GetTempPath() + @"\EarthworkConfig.dat");
+            setting.XSpace = 12.5;
+            setting.WriteToFile();
+
+            var read = new EO_Setting();
+            read.ReadFromFile();
+            Assert.Equal(12.5, read.XSpace);
         }
     }
 }
