@@ -122,20 +122,20 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                         entity = (Entity)id.GetObject(OpenMode.ForRead);
                         if (entity != null)
                         {
-                            bool flag = this.IsIntersection(entity);
-                            bool flag2 = this.IsCatchment(entity);
-                            bool flag3 = this.IsCatchmentLabel(entity);
-                            if (flag2 || flag3)
+                            bool isIntersection = this.IsIntersection(entity);
+                            bool isCatchment = this.IsCatchment(entity);
+                            bool isCatchmentLabel = this.IsCatchmentLabel(entity);
+                            if (isCatchment || isCatchmentLabel)
                             {
-                                LayerTableRecord record = (LayerTableRecord)entity.LayerId.GetObject(OpenMode.ForRead);
+                                LayerTableRecord layer = (LayerTableRecord)entity.LayerId.GetObject(OpenMode.ForRead);
                                 // Catchments and labels that are invisible, or on a frozen, off or
                                 // hidden layer, are erased instead of exploded, so they never
                                 // reach the exported file.
-                                if (((!entity.Visible || record.IsFrozen) || record.IsOff) || record.IsHidden)
+                                if (((!entity.Visible || layer.IsFrozen) || layer.IsOff) || layer.IsHidden)
                                 {
                                     this.dbocTobeDeleted.Add(entity);
                                 }
-                                else if (flag3)
+                                else if (isCatchmentLabel)
                                 {
                                     this.dbocExCatchmentLabel.Add(entity);
                                 }
@@ -146,18 +146,18 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                             }
                             else
                             {
-                                bool flag5 = this.IsCogoPoint(entity);
-                                LayerTableRecord record2 = (LayerTableRecord)entity.LayerId.GetObject(OpenMode.ForRead);
+                                bool isCogoPoint = this.IsCogoPoint(entity);
+                                LayerTableRecord pointLayer = (LayerTableRecord)entity.LayerId.GetObject(OpenMode.ForRead);
                                 // COGO points that are hidden are neither exploded nor erased;
                                 // they stay as they are.
-                                if ((flag5 && entity.Visible) && ((!record2.IsFrozen && !record2.IsOff) && !record2.IsHidden))
+                                if ((isCogoPoint && entity.Visible) && ((!pointLayer.IsFrozen && !pointLayer.IsOff) && !pointLayer.IsHidden))
                                 {
                                     this.dbocCogoPoint.Add(entity);
                                 }
                             }
                             // Intersections are checked separately from the branches above, so
                             // they are collected whatever their visibility.
-                            if (flag)
+                            if (isIntersection)
                             {
                                 this.dbocIntersection.Add(entity);
                             }
@@ -193,7 +193,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                 if (((this.dbocExCatchmentLabel.Count > 0) || (this.dbocExCatchment.Count > 0)) || ((this.dbocTobeDeleted.Count > 0) || (this.dbocCogoPoint.Count > 0)))
                 {
                     // The document is locked because the explode step writes to the database.
-                    using (DocumentLock lock2 = AcApi.CurDoc.LockDocument())
+                    using (DocumentLock docLock = AcApi.CurDoc.LockDocument())
                     {
                         this.Explode1X();
                     }
@@ -214,9 +214,9 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                     this.ExplodeDbObjs(this.dbocExCatchmentLabel, true, true);
                     this.ExplodeDbObjs(this.dbocExCatchment, false, true);
                     this.ExplodeCogoPoints(this.dbocCogoPoint);
-                    foreach (DBObject obj2 in this.dbocTobeDeleted)
+                    foreach (DBObject dbObj in this.dbocTobeDeleted)
                     {
-                        Entity entity = (Entity)obj2.ObjectId.GetObject(OpenMode.ForWrite);
+                        Entity entity = (Entity)dbObj.ObjectId.GetObject(OpenMode.ForWrite);
                         if (entity != null)
                         {
                             entity.Erase();
@@ -240,23 +240,23 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
         {
             DrawOrderTable table = this.m_btr.DrawOrderTableId.GetObject(OpenMode.ForRead) as DrawOrderTable;
             ObjectIdCollection fullDrawOrder = table.GetFullDrawOrder(0);
-            int num = -100;
-            ObjectIdCollection collection2 = null;
-            foreach (DBObject obj2 in dbObjs)
+            int previousIndex = -100;
+            ObjectIdCollection run = null;
+            foreach (DBObject dbObj in dbObjs)
             {
-                ObjectId item = obj2.ObjectId;
-                int num2 = fullDrawOrder.IndexOf(item);
-                if ((num + 1) == num2)
+                ObjectId item = dbObj.ObjectId;
+                int index = fullDrawOrder.IndexOf(item);
+                if ((previousIndex + 1) == index)
                 {
-                    collection2.Add(item);
+                    run.Add(item);
                 }
                 else
                 {
-                    collection2 = new ObjectIdCollection();
-                    collection2.Add(item);
-                    objIdsList.Add(collection2);
+                    run = new ObjectIdCollection();
+                    run.Add(item);
+                    objIdsList.Add(run);
                 }
-                num = num2;
+                previousIndex = index;
             }
         }
 
@@ -264,11 +264,11 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
         {
             // Everything appended after this snapshot counts as new and is moved above the source
             // object, which keeps the exploded pieces at the original's place in the draw order.
-            AeccDrawOrderInfo info2 = new AeccDrawOrderInfo(this.m_btr);
-            foreach (DBObject obj2 in dbObjs)
+            AeccDrawOrderInfo drawOrderInfo = new AeccDrawOrderInfo(this.m_btr);
+            foreach (DBObject dbObj in dbObjs)
             {
-                info2.SetBaseObjId(obj2.ObjectId);
-                DBObjectCollection collection = Utils.ExplodeEntityAtCurDB(obj2.ObjectId);
+                drawOrderInfo.SetBaseObjId(dbObj.ObjectId);
+                DBObjectCollection collection = Utils.ExplodeEntityAtCurDB(dbObj.ObjectId);
                 for (int i = 0; i < collection.Count; i++)
                 {
                     Entity entity = (Entity)collection[i];
@@ -283,10 +283,10 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                 }
                 // Must run after the pieces are appended and before the next object, because the
                 // snapshot count moves forward each time.
-                info2.MoveAddedEntAboveBaseObj();
+                drawOrderInfo.MoveAddedEntAboveBaseObj();
                 if (eraseOldEntity)
                 {
-                    obj2.ObjectId.GetObject(OpenMode.ForWrite).Erase();
+                    dbObj.ObjectId.GetObject(OpenMode.ForWrite).Erase();
                 }
             }
         }
@@ -307,9 +307,9 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
         {
             if ((dbObjIds != null) && (dbObjIds.Count != 0))
             {
-                AeccDrawOrderInfo_continuous info2 = new AeccDrawOrderInfo_continuous(this.m_btr);
+                AeccDrawOrderInfo_continuous drawOrderInfo = new AeccDrawOrderInfo_continuous(this.m_btr);
                 // The last id in the run is the base, so the new pieces land above the whole run.
-                info2.SetLastBaseObjId(dbObjIds[dbObjIds.Count - 1]);
+                drawOrderInfo.SetLastBaseObjId(dbObjIds[dbObjIds.Count - 1]);
                 foreach (ObjectId id in dbObjIds)
                 {
                     DBObjectCollection collection = Utils.ExplodeEntityAtCurDB(id);
@@ -322,29 +322,29 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                         DBObjectCollection objects = ExBlockReference.ExplodePointBlockReferenceLevel1(this.m_tr, this.m_btr, ent as BlockReference);
                         for (int j = 0; j < objects.Count; j++)
                         {
-                            Entity entity2 = (Entity)objects[j];
+                            Entity piece = (Entity)objects[j];
                             // The first level-1 piece is kept as a block reference unless its
                             // block definition has no valid entity. In that case it is replaced by
                             // a DBPoint at the same position.
                             if (j == 0)
                             {
-                                if (!(entity2 is BlockReference))
+                                if (!(piece is BlockReference))
                                 {
                                     continue;
                                 }
-                                BlockReference entity = (BlockReference)entity2;
+                                BlockReference entity = (BlockReference)piece;
                                 ObjectId blockTableRecord = entity.BlockTableRecord;
                                 BlockTableRecord record = (BlockTableRecord)blockTableRecord.GetObject(OpenMode.ForRead);
-                                bool flag = false;
-                                foreach (ObjectId id3 in record)
+                                bool hasValidEntity = false;
+                                foreach (ObjectId blockEntityId in record)
                                 {
-                                    if (id3.IsValid)
+                                    if (blockEntityId.IsValid)
                                     {
-                                        flag = true;
+                                        hasValidEntity = true;
                                         break;
                                     }
                                 }
-                                if (!flag)
+                                if (!hasValidEntity)
                                 {
                                     DBPoint point = new DBPoint(entity.Position);
                                     this.m_btr.AppendEntity(point);
@@ -355,11 +355,11 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                                 continue;
                             }
                             // Every later block reference piece is fully exploded.
-                            if (!(entity2 is BlockReference))
+                            if (!(piece is BlockReference))
                             {
                                 continue;
                             }
-                            BlockReference entityAsBR = (BlockReference)entity2;
+                            BlockReference entityAsBR = (BlockReference)piece;
                             entityAsBR.UpgradeOpen();
                             ExBlockReference.ExplodeBlockReference(this.m_tr, this.m_btr, entityAsBR);
                         }
@@ -367,7 +367,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source.ExportEntities
                 }
                 // The source points are not erased here; the exploded geometry is only placed
                 // above them in the draw order.
-                info2.MoveAddedEntAboveBaseObj();
+                drawOrderInfo.MoveAddedEntAboveBaseObj();
             }
         }
     }
