@@ -262,7 +262,7 @@ namespace AeccEarthWorkPlan
 			/// </summary>
 			public static void AddPoint(ref double[] arPoint, ref int nCount, double nX, double nY)
 			{
-				nCount += (int)2;
+				nCount += 2;
 				arPoint = (double[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(arPoint, new double[nCount]);
 				arPoint[nCount - 2] = nX;
 				arPoint[nCount - 1] = nY;
@@ -615,7 +615,7 @@ namespace AeccEarthWorkPlan
 						// volume and the rest of the prism is the other. With a = 1 and all
 						// heights 1: 1/6*1/4 = 0.0417 and 1/6*(0.25-1+2) = 0.2083.
 						double nCutV = System.Math.Abs(nSpace*nSpace/6*nTemp3*nTemp3*nTemp3/((nTemp1 + nTemp3)*(nTemp2 + nTemp3)));
-                        double nFillV = System.Math.Abs(nSpace*nSpace/6*(System.Math.Pow((double)nTemp3, (double)2)*nTemp3/((nTemp1 + nTemp3)*(nTemp2 + nTemp3)) - nTemp3 + nTemp2 + nTemp1));
+                        double nFillV = System.Math.Abs(nSpace*nSpace/6*(System.Math.Pow(nTemp3, 2)*nTemp3/((nTemp1 + nTemp3)*(nTemp2 + nTemp3)) - nTemp3 + nTemp2 + nTemp1));
 						if (nFlag == 2)
 						{
 							nFillVolume = nFillV;

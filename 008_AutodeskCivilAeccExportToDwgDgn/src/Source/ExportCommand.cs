@@ -49,7 +49,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source
             {
                 ExportViewModel.PregressInfo.Info1 = string.Format(Properties.Resources.ProgressingFileInfo, string.Empty);
                 ExportViewModel.PregressInfo.Info2 = string.Format(Properties.Resources.ExportedFilesInfo, 0, 0);
-                ExportViewModel.PregressInfo.ProgressValue = (double)1;
+                ExportViewModel.PregressInfo.ProgressValue = 1;
                 ExportViewModel.PregressInfo.OKButtonIsEnabled = true;
 				ExportViewModel.PregressInfo.CancelButtonIsEnabled = false;
                 return;
@@ -77,7 +77,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source
 		    {
                 Utils.WriteLog(string.Format("--- Export Start ---"));
 		        ExportViewModel.DocsShouldBeClosed.Clear();
-		        var dExportedFilesNum = (double)0;
+		        double dExportedFilesNum = 0;
                 
 		        ExportViewModel.PregressInfo.Info1 = string.Format(Properties.Resources.ProgressingFileInfo, string.Empty);
 		        ExportViewModel.PregressInfo.Info2 = string.Format(Properties.Resources.ExportedFilesInfo, dExportedFilesNum, dTotalOutputFilesNum);
