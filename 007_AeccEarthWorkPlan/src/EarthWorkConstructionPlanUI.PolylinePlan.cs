@@ -626,9 +626,9 @@ namespace AeccEarthWorkPlan
                             EO_Line oLn = new EO_Line();
                             double x1 = aryTemp[k];
                             double x2 = aryTemp[k + 1];
-                            bool flag1 = EO_General.IsBetween(dCellMinY, x1, x2);
-                            bool flag2 = EO_General.IsBetween(dCellMaxY, x1, x2);
-                            if (flag1 & flag2)
+                            bool minInSpan = EO_General.IsBetween(dCellMinY, x1, x2);
+                            bool maxInSpan = EO_General.IsBetween(dCellMaxY, x1, x2);
+                            if (minInSpan & maxInSpan)
                             {
                                 iSide11 = 1;
                                 oLn.SetValue(dCellMinX, dCellMaxY, dCellMinX, dCellMinY);
@@ -637,13 +637,13 @@ namespace AeccEarthWorkPlan
                                 // other spans are not needed.
                                 break;
                             }
-                            else if (flag1)
+                            else if (minInSpan)
                             {
                                 iSide11 = 0;
                                 oLn.SetValue(dCellMinX, x2, dCellMinX, dCellMinY);
                                 oSpatialLines.Add(oLn);
                             }
-                            else if (flag2)
+                            else if (maxInSpan)
                             {
                                 iSide11 = 0;
                                 oLn.SetValue(dCellMinX, dCellMaxY, dCellMinX, x1);
@@ -653,9 +653,9 @@ namespace AeccEarthWorkPlan
                             {
                                 // Here the span lies wholly within the side, touching at most one
                                 // of its corners.
-                                bool flag3 = EO_General.IsBetween(x1, dCellMinY, dCellMaxY);
-                                bool flag4 = EO_General.IsBetween(x2, dCellMinY, dCellMaxY);
-                                if ((flag3 & flag4) | (flag3 & EO_General.IsEqual(x2, dCellMaxY)) | (flag4 & EO_General.IsEqual(x1, dCellMinY)))
+                                bool startInCell = EO_General.IsBetween(x1, dCellMinY, dCellMaxY);
+                                bool endInCell = EO_General.IsBetween(x2, dCellMinY, dCellMaxY);
+                                if ((startInCell & endInCell) | (startInCell & EO_General.IsEqual(x2, dCellMaxY)) | (endInCell & EO_General.IsEqual(x1, dCellMinY)))
                                 {
                                     iSide11 = 0;
                                     oLn.SetValue(dCellMinX, x2, dCellMinX, x1);
@@ -672,22 +672,22 @@ namespace AeccEarthWorkPlan
                             EO_Line oLn = new EO_Line();
                             double x1 = aryTemp2[k];
                             double x2 = aryTemp2[k + 1];
-                            bool flag1 = EO_General.IsBetween(dCellMinY, x1, x2);
-                            bool flag2 = EO_General.IsBetween(dCellMaxY, x1, x2);
-                            if (flag1 & flag2)
+                            bool minInSpan = EO_General.IsBetween(dCellMinY, x1, x2);
+                            bool maxInSpan = EO_General.IsBetween(dCellMaxY, x1, x2);
+                            if (minInSpan & maxInSpan)
                             {
                                 iSide12 = 1;
                                 oLn.SetValue(dCellMaxX, dCellMinY, dCellMaxX, dCellMaxY);
                                 oSpatialLines.Add(oLn);
                                 break;
                             }
-                            else if (flag1)
+                            else if (minInSpan)
                             {
                                 iSide12 = 0;
                                 oLn.SetValue(dCellMaxX, dCellMinY, dCellMaxX, x2);
                                 oSpatialLines.Add(oLn);
                             }
-                            else if (flag2)
+                            else if (maxInSpan)
                             {
                                 iSide12 = 0;
                                 oLn.SetValue(dCellMaxX, x1, dCellMaxX, dCellMaxY);
@@ -695,9 +695,9 @@ namespace AeccEarthWorkPlan
                             }
                             else
                             {
-                                bool flag3 = EO_General.IsBetween(x1, dCellMinY, dCellMaxY);
-                                bool flag4 = EO_General.IsBetween(x2, dCellMinY, dCellMaxY);
-                                if ((flag3 & flag4) | (flag3 & EO_General.IsEqual(x2, dCellMaxY)) | (flag4 & EO_General.IsEqual(x1, dCellMinY)))
+                                bool startInCell = EO_General.IsBetween(x1, dCellMinY, dCellMaxY);
+                                bool endInCell = EO_General.IsBetween(x2, dCellMinY, dCellMaxY);
+                                if ((startInCell & endInCell) | (startInCell & EO_General.IsEqual(x2, dCellMaxY)) | (endInCell & EO_General.IsEqual(x1, dCellMinY)))
                                 {
                                     iSide12 = 0;
                                     oLn.SetValue(dCellMaxX, x1, dCellMaxX, x2);
@@ -714,22 +714,22 @@ namespace AeccEarthWorkPlan
                             EO_Line oLn = new EO_Line();
                             double x1 = aryTemp2_local[k];
                             double x2 = aryTemp2_local[k + 1];
-                            bool flag1 = EO_General.IsBetween(dCellMinX, x1, x2);
-                            bool flag2 = EO_General.IsBetween(dCellMaxX, x1, x2);
-                            if (flag1 & flag2)
+                            bool minInSpan = EO_General.IsBetween(dCellMinX, x1, x2);
+                            bool maxInSpan = EO_General.IsBetween(dCellMaxX, x1, x2);
+                            if (minInSpan & maxInSpan)
                             {
                                 iSide21 = 1;
                                 oLn.SetValue(dCellMaxX, dCellMaxY, dCellMinX, dCellMaxY);
                                 oSpatialLines.Add(oLn);
                                 break;
                             }
-                            else if (flag1)
+                            else if (minInSpan)
                             {
                                 iSide21 = 0;
                                 oLn.SetValue(x2, dCellMaxY, dCellMinX, dCellMaxY);
                                 oSpatialLines.Add(oLn);
                             }
-                            else if (flag2)
+                            else if (maxInSpan)
                             {
                                 iSide21 = 0;
                                 oLn.SetValue(dCellMaxX, dCellMaxY, x1, dCellMaxY);
@@ -737,9 +737,9 @@ namespace AeccEarthWorkPlan
                             }
                             else
                             {
-                                bool flag3 = EO_General.IsBetween(x1, dCellMinX, dCellMaxX);
-                                bool flag4 = EO_General.IsBetween(x2, dCellMinX, dCellMaxX);
-                                if ((flag3 & flag4) | (flag3 & EO_General.IsEqual(x2, dCellMaxX)) | (flag4 & EO_General.IsEqual(x1, dCellMinX)))
+                                bool startInCell = EO_General.IsBetween(x1, dCellMinX, dCellMaxX);
+                                bool endInCell = EO_General.IsBetween(x2, dCellMinX, dCellMaxX);
+                                if ((startInCell & endInCell) | (startInCell & EO_General.IsEqual(x2, dCellMaxX)) | (endInCell & EO_General.IsEqual(x1, dCellMinX)))
                                 {
                                     iSide21 = 0;
                                     oLn.SetValue(x2, dCellMaxY, x1, dCellMaxY);
@@ -756,22 +756,22 @@ namespace AeccEarthWorkPlan
                             EO_Line oLn = new EO_Line();
                             double x1 = temp[k];
                             double x2 = temp[k + 1];
-                            bool flag1 = EO_General.IsBetween(dCellMinX, x1, x2);
-                            bool flag2 = EO_General.IsBetween(dCellMaxX, x1, x2);
-                            if (flag1 & flag2)
+                            bool minInSpan = EO_General.IsBetween(dCellMinX, x1, x2);
+                            bool maxInSpan = EO_General.IsBetween(dCellMaxX, x1, x2);
+                            if (minInSpan & maxInSpan)
                             {
                                 iSide22 = 1;
                                 oLn.SetValue(dCellMinX, dCellMinY, dCellMaxX, dCellMinY);
                                 oSpatialLines.Add(oLn);
                                 break;
                             }
-                            else if (flag1)
+                            else if (minInSpan)
                             {
                                 iSide22 = 0;
                                 oLn.SetValue(dCellMinX, dCellMinY, x2, dCellMinY);
                                 oSpatialLines.Add(oLn);
                             }
-                            else if (flag2)
+                            else if (maxInSpan)
                             {
                                 iSide22 = 0;
                                 oLn.SetValue(x1, dCellMinY, dCellMaxX, dCellMinY);
@@ -779,9 +779,9 @@ namespace AeccEarthWorkPlan
                             }
                             else
                             {
-                                bool flag3 = EO_General.IsBetween(x1, dCellMinX, dCellMaxX);
-                                bool flag4 = EO_General.IsBetween(x2, dCellMinX, dCellMaxX);
-                                if ((flag3 & flag4) | (flag3 & EO_General.IsEqual(x2, dCellMaxX)) | (flag4 & EO_General.IsEqual(x1, dCellMinX)))
+                                bool startInCell = EO_General.IsBetween(x1, dCellMinX, dCellMaxX);
+                                bool endInCell = EO_General.IsBetween(x2, dCellMinX, dCellMaxX);
+                                if ((startInCell & endInCell) | (startInCell & EO_General.IsEqual(x2, dCellMaxX)) | (endInCell & EO_General.IsEqual(x1, dCellMinX)))
                                 {
                                     iSide22 = 0;
                                     oLn.SetValue(x1, dCellMinY, x2, dCellMinY);

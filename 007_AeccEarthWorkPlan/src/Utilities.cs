@@ -45,19 +45,19 @@ namespace AeccEarthWorkPlan
         /// </summary>
         public static double StringToAngle2(string angle)
         {
-            System.Double num1 = 0;
-            System.Double num2 = 0;
+            System.Double totalDegrees = 0;
+            System.Double degrees = 0;
             System.String temp;
-            System.Double num3 = 0;
+            System.Double minutes = 0;
             System.String str = null;
-            System.Double num4 = 0;
+            System.Double seconds = 0;
             System.Int32 index;
 
             try
             {
                 // A plain number is taken as decimal degrees, parsed with the current culture.
                 // Only when this throws is the text read as degrees, minutes and seconds.
-                num1 = Convert.ToDouble(angle);
+                totalDegrees = Convert.ToDouble(angle);
             }
             catch (System.Exception)
             {
@@ -72,8 +72,8 @@ namespace AeccEarthWorkPlan
                     {
                         try
                         {
-                            num2 = Convert.ToDouble(temp);
-                            num1 =  num1 + num2;
+                            degrees = Convert.ToDouble(temp);
+                            totalDegrees =  totalDegrees + degrees;
                         }
                         catch (System.Exception e)
                         {
@@ -84,8 +84,8 @@ namespace AeccEarthWorkPlan
                     {
                         try
                         {
-                            num2 = Convert.ToInt32(temp);
-                            num1 =  num1 + num2;
+                            degrees = Convert.ToInt32(temp);
+                            totalDegrees =  totalDegrees + degrees;
                             // Drops the degree field with its one-character symbol, so the minutes
                             // search starts after it.
                             angle =  angle.Remove(0, index - 0 + 1);
@@ -96,8 +96,8 @@ namespace AeccEarthWorkPlan
                                 str =  angle.Remove(index);
                                 try
                                 {
-                                    num3 = Convert.ToInt32(str);
-                                    num1 =  num1 + num3 / 60 ;
+                                    minutes = Convert.ToInt32(str);
+                                    totalDegrees =  totalDegrees + minutes / 60 ;
                                     angle =  angle.Remove(0, index - 0 + 1);
 
                                     index =  angle.IndexOf("\"");
@@ -106,8 +106,8 @@ namespace AeccEarthWorkPlan
                                         temp =  angle.Remove(index);
                                         try
                                         {
-                                            num4 = Convert.ToDouble(temp);
-                                            num1 =  num1 + num4 / 3600 ;
+                                            seconds = Convert.ToDouble(temp);
+                                            totalDegrees =  totalDegrees + seconds / 3600 ;
                                             angle =  angle.Remove(0, index - 0 + 1);
 
                                             // Anything left after the seconds mark makes the whole
@@ -166,8 +166,8 @@ namespace AeccEarthWorkPlan
                         {
                             try
                             {
-                                num3 = Convert.ToDouble(str);
-                                num1 =  num1 + num3 / 60 ;
+                                minutes = Convert.ToDouble(str);
+                                totalDegrees =  totalDegrees + minutes / 60 ;
                             }
                             catch (System.Exception e)
                             {
@@ -178,8 +178,8 @@ namespace AeccEarthWorkPlan
                         {
                             try
                             {
-                                num3 = Convert.ToInt32(str);
-                                num1 =  num1 + num3 / 60 ;
+                                minutes = Convert.ToInt32(str);
+                                totalDegrees =  totalDegrees + minutes / 60 ;
                                 angle =  angle.Remove(0, index - 0 + 1);
 
                                 index =  angle.IndexOf("\"");
@@ -188,8 +188,8 @@ namespace AeccEarthWorkPlan
                                     temp =  angle.Remove(index);
                                     try
                                     {
-                                        num4 = Convert.ToDouble(temp);
-                                        num1 =  num1 + num4 / 3600 ;
+                                        seconds = Convert.ToDouble(temp);
+                                        totalDegrees =  totalDegrees + seconds / 3600 ;
                                         angle =  angle.Remove(0, index - 0 + 1);
 
                                         if (angle.Length != 0)
@@ -221,8 +221,8 @@ namespace AeccEarthWorkPlan
                             temp =  angle.Remove(index);
                             try
                             {
-                                num4 = Convert.ToDouble(temp);
-                                num1 =  num1 + num4 / 3600 ;
+                                seconds = Convert.ToDouble(temp);
+                                totalDegrees =  totalDegrees + seconds / 3600 ;
                             }
                             catch (System.Exception e)
                             {
@@ -239,8 +239,8 @@ namespace AeccEarthWorkPlan
                 }
             }
             // Every accepted form arrives here in degrees, so the result is always in radians.
-            num1 =  num1 * PI / 180 ;
-            return num1;
+            totalDegrees =  totalDegrees * PI / 180 ;
+            return totalDegrees;
         }
 
         /// <summary>
