@@ -743,21 +743,21 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                 }
                 return value;
             };
-            // get the viewport map scale (ie 1000) and then
-            // obtain the scale ratio (0.001)
-            double mapScale = Utils.GetAssociatedMapScaleRatio(viewportId);
-            // The map scale is turned into a ratio, rounded to the drawing's linear precision
+            // get the viewport scale ratio (ie 0.001 for a map
+            // scale of 1000)
+            double scaleRatio = Utils.GetAssociatedMapScaleRatio(viewportId);
+            // The ratio is turned into the map scale, rounded to the drawing's linear precision
             // (Luprec), and then turned back, so the scale shown in the dialog is the rounded one.
-            // For example, a scale of 1000 with Luprec 4 gives 0.001, which rounds to 0.001, and
-            // back to 1000.
-            double scaleRatio = dblTruncate(1.0 / mapScale);
-            // From here on mapScale holds the value derived from the rounded ratio, not the raw
-            // viewport scale. If the ratio rounded to zero, the helper returned 1.0 and mapScale
-            // becomes 1.
-            mapScale = 1.0 / scaleRatio;
+            // For example, a ratio of 0.001 with Luprec 4 gives 1000, which rounds to 1000, and
+            // back to 0.001.
+            double mapScale = dblTruncate(1.0 / scaleRatio);
+            // From here on scaleRatio holds the value derived from the rounded map scale, not the
+            // raw viewport ratio. If the map scale rounded to zero, the helper returned 1.0 and
+            // scaleRatio becomes 1.
+            scaleRatio = 1.0 / mapScale;
             //
             string scaleRatioStr;
-            ScaleRatioValidationRule.ConvertFromScaleRatioToString(mapScale, out scaleRatioStr, true);
+            ScaleRatioValidationRule.ConvertFromScaleRatioToString(scaleRatio, out scaleRatioStr, true);
             //
             UnitsValue displayUnits = Utils.GetAssociatedOrCurrentMapUnits(viewportId);
             if (!ScaleBarPropertyViewModel.IsValidUnits(displayUnits))
@@ -775,10 +775,10 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
                 // display units before it is scaled to map size.
                 double bld = UnitsConverter.GetConversionFactor(fromDwgUnits, displayUnits);
                 divValueInDwgUnits *= bld;
-                // Turns the length into the value shown in the dialog. For example, a 10 m
-                // division with meter display units and a map scale of 1000 gives 10 / 1000 =
-                // 0.01. The result is rounded to Luprec and never falls below or at zero.
-                divValue = dblTruncate(divValueInDwgUnits/mapScale);
+                // Turns the length into the value shown in the dialog. For example, a 0.01 m
+                // division with meter display units and a scale ratio of 0.001 gives 0.01 / 0.001 =
+                // 10. The result is rounded to Luprec and never falls below or at zero.
+                divValue = dblTruncate(divValueInDwgUnits/scaleRatio);
             }
             //
             CreateScaleBarDialog winDlg = new CreateScaleBarDialog(divValue, scaleRatioStr, displayUnits);
