@@ -38,22 +38,22 @@ namespace Microsoft.Office.Interop.Word
         public object DisplayAlerts { get; set; } = WdAlertLevel.wdAlertsAll;
         public bool Visible { get; set; }
         public float InchesToPoints(float inches) => inches * 72f;
-        public void Quit(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null) { foreach (var d in Documents.Open_.ToList()) d.Close(); }
+        public void Quit(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null) { foreach (var d in Documents.openDocuments.ToList()) d.Close(); }
     }
 
     public class Documents : IEnumerable
     {
         private readonly Application app;
-        internal readonly List<Document> Open_ = new List<Document>();
+        internal readonly List<Document> openDocuments = new List<Document>();
         internal Documents(Application app) { this.app = app; }
         public Document Open(object FileName, object ConfirmConversions = null, object ReadOnly = null, object AddToRecentFiles = null)
         {
             var d = new Document(app, File.ReadAllText(Convert.ToString(FileName)));
-            Open_.Add(d);
+            openDocuments.Add(d);
             return d;
         }
-        public int Count => Open_.Count;
-        public IEnumerator GetEnumerator() => Open_.GetEnumerator();
+        public int Count => openDocuments.Count;
+        public IEnumerator GetEnumerator() => openDocuments.GetEnumerator();
     }
 
     /// <summary>A block of the body: a paragraph of text or a table of cells.</summary>
@@ -116,7 +116,7 @@ namespace Microsoft.Office.Interop.Word
         public void Close(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null)
         {
             Closed = true;
-            Application.Documents.Open_.Remove(this);
+            Application.Documents.openDocuments.Remove(this);
         }
     }
 
