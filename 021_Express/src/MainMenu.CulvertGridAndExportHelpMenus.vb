@@ -199,13 +199,13 @@ Partial Public Class MainMenu
         ' Tasks 1-3 need a current calculation. In point mode they also need at least 2 points.
         ' Task 4 and any other value export without a check.
         Select Case Task
-            Case CStr(1)
+            Case "1"
                 If CurrentCalc(sc) = False Or (PCBut.Checked = True And NPoints < 2) Then Msg = My.Resources.MainMenu_Nothing_to_export_ : MsgBox(Msg, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export) : Exit Sub
-            Case CStr(2)
+            Case "2"
                 If (ChCurrentCalc(sc) = False) Or (PCBut.Checked = True And ChNPoints < 2) Then Msg = My.Resources.MainMenu_Nothing_to_export_ : MsgBox(Msg, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export) : Exit Sub
-            Case CStr(3)
+            Case "3"
                 If (InCurrentCalc(sc) = False) Or (PCBut.Checked = True And InlNPoints < 2) Then Msg = My.Resources.MainMenu_Nothing_to_export_ : MsgBox(Msg, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export) : Exit Sub
-            Case CStr(4)
+            Case "4"
         End Select
         CMDialog1Save.FileName = String.Empty
 
@@ -230,15 +230,15 @@ Partial Public Class MainMenu
     End Sub
     Sub MNUExportTab_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUExportTab.Click
         Select Case Task
-            Case CStr(1)
+            Case "1"
                 ' And binds tighter than Or, so this tests the same as the parenthesized form in
                 ' the comma export.
                 If CurrentCalc(sc) = False Or PCBut.Checked = True And NPoints < 2 Then Msg = My.Resources.MainMenu_Nothing_to_export_ : MsgBox(Msg, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export) : Exit Sub
-            Case CStr(2)
+            Case "2"
                 If ChCurrentCalc(sc) = False Or PCBut.Checked = True And ChNPoints < 2 Then Msg = My.Resources.MainMenu_Nothing_to_export_ : MsgBox(Msg, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export) : Exit Sub
-            Case CStr(3)
+            Case "3"
                 If InCurrentCalc(sc) = False Or PCBut.Checked = True And InlNPoints < 2 Then Msg = My.Resources.MainMenu_Nothing_to_export_ : MsgBox(Msg, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export) : Exit Sub
-            Case CStr(4)
+            Case "4"
         End Select
         CMDialog1Save.FileName = String.Empty
 

@@ -521,7 +521,7 @@ Partial Public Class MainMenu
                                     .Text = String.Format(My.Resources.MainMenu_Max_Depth__0____, UnitIn)
                                     .Col = 2
                                     If HHVal(Grid.Text) <= 0 Then
-                                        .Text = CStr(6)
+                                        .Text = "6"
                                     End If
                                     InlMaxD(Sc).Value = HHVal(Grid.Text)
                                 Case EnumInlMethod.ExpressApp_Known_Q
@@ -538,7 +538,7 @@ Partial Public Class MainMenu
                             Select Case InlMethod(Sc)
                                 Case EnumInlMethod.ExpressApp_Q_vs_Depth
                                     If HHVal(Grid.Text) <= 0 Then
-                                        .Text = CStr(6)
+                                        .Text = "6"
                                     End If
                                     InlMaxD(Sc).Value = HHVal(Grid.Text)
                                 Case Else

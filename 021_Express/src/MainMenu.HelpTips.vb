@@ -36,7 +36,7 @@ Partial Public Class MainMenu
         Select Case Task
             ' Culvert rows. The case numbers follow the row order of the input grid, so
             ' inserting or moving a grid row means renumbering every case after it here.
-            Case CStr(1)
+            Case "1"
                 Select Case Row
                     Case 0
                         'Case of the Data Type
@@ -95,7 +95,7 @@ Partial Public Class MainMenu
             ' Channel rows. Rows 2 to 4 hold different quantities per section type. For a
             ' gutter, row 2 is the roadway cross slope Sx, row 3 is the gutter cross slope Sw
             ' and row 4 is the gutter width.
-            Case CStr(2)
+            Case "2"
                 Select Case Row
                     Case 0
                         'Case of the Data Type
@@ -181,7 +181,7 @@ Partial Public Class MainMenu
             ' Inlet rows. Most rows from 3 to 12 show the "not required" text for types
             ' outside their list. Adding an inlet type therefore means checking every row's
             ' type list, since unlisted types fall to Case Else.
-            Case CStr(3)
+            Case "3"
                 Select Case Row
                     Case 0
                         'Case of the Data Type
@@ -319,7 +319,7 @@ Partial Public Class MainMenu
 
             ' Hydrograph rows. Rows 3, 6, 7 and 8 change meaning with the hydrograph type
             ' chosen in row 1.
-            Case CStr(4)
+            Case "4"
                 Select Case Row
                     Case 0
                         'Case of the Data Type
@@ -417,7 +417,7 @@ Partial Public Class MainMenu
                 End Select
 
             ' Weir rows. Rows 2, 3, 5 and 6 change meaning with the weir type chosen in row 1.
-            Case CStr(5)
+            Case "5"
                 Select Case Row
                     Case 0
                         'Case of the Data Type

@@ -835,7 +835,7 @@ EndCalc:
                             If INLSAG(Sc) = ExpressEnums.EnumINLSAG.ExpressApp_Sag Then INGS(Sc) = 0
 
                         Case 3
-                            If HHVal(Grid.Text) < 0 Then Grid.Text = CStr(0)
+                            If HHVal(Grid.Text) < 0 Then Grid.Text = "0"
                             INL(Sc).Value = HHVal(Grid.Text)
 
                         Case 4
@@ -849,7 +849,7 @@ EndCalc:
                             INTH(Sc).Value = HHVal(Grid.Text)
 
                         Case 5
-                            If HHVal(Grid.Text) < 0 Then Grid.Text = CStr(0)
+                            If HHVal(Grid.Text) < 0 Then Grid.Text = "0"
                             GAREA(Sc).Value = HHVal(Grid.Text)
 
                         Case 6
@@ -863,7 +863,7 @@ EndCalc:
                             GTW(Sc).Value = HHVal(Grid.Text)
 
                         Case 7
-                            If HHVal(Grid.Text) < 0 Then Grid.Text = CStr(0)
+                            If HHVal(Grid.Text) < 0 Then Grid.Text = "0"
                             ' For combination inlets the grate cannot be longer than the length
                             ' read in row 3.
                             If InlType(Sc) = ExpressEnums.EnumInlType.ExpressApp_Combination And HHVal(Grid.Text) > INL(Sc).Value Then
@@ -1270,7 +1270,7 @@ EndInCalc:
 
                         Case 10
                             ' A negative target becomes 0, which later skips the storage estimate.
-                            If HHVal(Grid.Text) < 0 Then Grid.Text = CStr(0)
+                            If HHVal(Grid.Text) < 0 Then Grid.Text = "0"
                             QTarget(Sc).Value = HHVal(Grid.Text)
 
                     End Select

@@ -359,7 +359,7 @@ Partial Public Class MainMenu
                 Pic1.DrawStyle = 0
                 H = XMINV
                 K = StartY + 2.5 * Pic1.TextHeight(GridText)
-                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), CInt(-1), False, False)
+                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), -1, False, False)
 
                 Pic1.CurrentY = CSng(K - 0.5 * Pic1.TextHeight(GridText))
                 Pic1.ForeColor = QBColor(0)
@@ -373,7 +373,7 @@ Partial Public Class MainMenu
                 ' only after this line.
                 H = XMINV + FromLeft + Pic1.TextWidth(GridText) + 1.0 * FromLeft
                 K = StartY + 2.5 * Pic1.TextHeight(GridText)
-                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), CInt(-1), False, False)
+                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), -1, False, False)
 
                 Pic1.CurrentY = CSng(K - 0.5 * Pic1.TextHeight(GridText))
                 Pic1.ForeColor = QBColor(0)
@@ -385,7 +385,7 @@ Partial Public Class MainMenu
 
                 H = H + FromLeft + Pic1.TextWidth(GridText) + 1.0 * FromLeft
                 K = StartY + 2.5 * Pic1.TextHeight(GridText)
-                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), CInt(-1), False, False)
+                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), -1, False, False)
 
                 Pic1.CurrentY = CSng(K - 0.5 * Pic1.TextHeight(GridText))
                 Pic1.ForeColor = QBColor(0)
@@ -399,7 +399,7 @@ Partial Public Class MainMenu
 
                     H = H + FromLeft + Pic1.TextWidth(GridText) + 1.0 * FromLeft
                     K = StartY + 2.5 * Pic1.TextHeight(GridText)
-                    Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), CInt(-1), False, False)
+                    Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), -1, False, False)
 
 
                     Pic1.CurrentY = CSng(K - 0.5 * Pic1.TextHeight(GridText))
@@ -446,7 +446,7 @@ Partial Public Class MainMenu
 
                 H = XMINV
                 K = StartY + 2.5 * Pic1.TextHeight(GridText)
-                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), CInt(-1), False, False)
+                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), -1, False, False)
 
                 Pic1.CurrentY = CSng(K - 0.5 * Pic1.TextHeight(GridText))
                 Pic1.ForeColor = QBColor(0)
@@ -458,7 +458,7 @@ Partial Public Class MainMenu
 
                 H = XMINV + FromLeft + Pic1.TextWidth(GridText) + 1.0 * FromLeft
                 K = StartY + 2.5 * Pic1.TextHeight(GridText)
-                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), CInt(-1), False, False)
+                Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), -1, False, False)
 
                 Pic1.CurrentY = CSng(K - 0.5 * Pic1.TextHeight(GridText))
                 Pic1.ForeColor = QBColor(0)
@@ -472,7 +472,7 @@ Partial Public Class MainMenu
 
                     H = H + FromLeft + Pic1.TextWidth(GridText) + 1.0 * FromLeft
                     K = StartY + 2.5 * Pic1.TextHeight(GridText)
-                    Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), CInt(-1), False, False)
+                    Pic1.Line(CSng(H), CSng(K), CSng(H + FromLeft), CSng(K), -1, False, False)
 
 
                     Pic1.CurrentY = CSng(K - 0.5 * Pic1.TextHeight(GridText))
