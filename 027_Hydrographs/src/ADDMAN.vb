@@ -144,7 +144,7 @@ Friend Class ADDMAN
 
     TABLEGRID()
 
-    MULT.Text = CStr(1)
+    MULT.Text = "1"
     ' The graph stays disabled until OK saves the changed flows.
     GRAPH.Enabled = False
     Cursor = Cursors.Default
@@ -255,7 +255,7 @@ Friend Class ADDMAN
     ' A zero step defaults to 6 min.
     If DUR(HN) = 0 Then DUR(HN) = 6
     TIM2.Text = Str(DUR(HN))
-    MULT.Text = CStr(1)
+    MULT.Text = "1"
 
     For I = 1 To IDF
       Frequency(I - 1).Enabled = ACTIVEP(I)

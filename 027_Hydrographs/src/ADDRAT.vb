@@ -192,7 +192,7 @@ Friend Class ADDRAT
         ' This normalizes the text to its numeric value. Zero or negative entries become 0 so that
         ' OK rejects them.
         CR.Text = CStr(HHVal(CR.Text))
-        If (HHVal(CR.Text) <= 0) Then CR.Text = CStr(0)
+        If (HHVal(CR.Text) <= 0) Then CR.Text = "0"
     End Sub
     Private Sub DekalbBut_CheckedChanged(ByVal eventSender As Object , ByVal eventArgs As System.EventArgs ) Handles DekalbBut.CheckedChanged
         
@@ -227,7 +227,7 @@ Friend Class ADDRAT
 
 
         DREA.Text = CStr(HHVal(DREA.Text))
-        If (HHVal(DREA.Text) <= 0) Then DREA.Text = CStr(0)
+        If (HHVal(DREA.Text) <= 0) Then DREA.Text = "0"
 
     End Sub
     Private Sub EDITHYD()

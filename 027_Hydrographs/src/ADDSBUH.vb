@@ -17,7 +17,7 @@ Friend Class ADDSBUH
         BSLOPE.Text = CStr(HHVal(BSLOPE.Text))
         ' Zero or negative values become 0, which OK rejects for the lag and Kirpich methods.
         If HHVal(BSLOPE.Text) <= 0 Then
-            BSLOPE.Text = CStr(0)
+            BSLOPE.Text = "0"
         End If
 
     End Sub
@@ -60,7 +60,7 @@ Friend Class ADDSBUH
         'Validate Text
         CNUM.Text = CStr(HHVal(CNUM.Text))
         If HHVal(CNUM.Text) <= 0 Then
-            CNUM.Text = CStr(0)
+            CNUM.Text = "0"
         End If
 
     End Sub
@@ -235,7 +235,7 @@ Friend Class ADDSBUH
     Private Sub HYLEN_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HYLEN.Leave
         HYLEN.Text = CStr(HHVal(HYLEN.Text))
         If HHVal(HYLEN.Text) <= 0 Then
-            HYLEN.Text = CStr(0)
+            HYLEN.Text = "0"
         End If
 
     End Sub
@@ -477,7 +477,7 @@ Friend Class ADDSBUH
     End Sub
     Private Sub TCONC_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TCONC.Leave
         ' Only negative values are clamped, so a Tc of 0 stays allowed.
-        If HHVal(TCONC.Text) < 0 Then TCONC.Text = CStr(0)
+        If HHVal(TCONC.Text) < 0 Then TCONC.Text = "0"
         TCONC.Text = CStr(HHVal(TCONC.Text))
     End Sub
     Private Sub TIM_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TIM.Enter

@@ -33,7 +33,7 @@ Friend Class COMPC
         ' number.
         Area1.Text = HHVal(Area1.Text)
         ' A negative area is reset to 0 so it cannot lower the total area or the weighted sum.
-        If CDbl(Area1.Text) < 0 Then Area1.Text = CStr(0)
+        If CDbl(Area1.Text) < 0 Then Area1.Text = "0"
         ' Recomputes on every area change, so the composite box always reflects the current
         ' entries.
         CalcC()
@@ -51,7 +51,7 @@ Friend Class COMPC
 
 
         Area2.Text = HHVal(Area2.Text)
-        If CDbl(Area2.Text) < 0 Then Area2.Text = CStr(0)
+        If CDbl(Area2.Text) < 0 Then Area2.Text = "0"
         CalcC()
     End Sub
 	
@@ -67,7 +67,7 @@ Friend Class COMPC
 
 
         Area3.Text = HHVal(Area3.Text)
-        If CDbl(Area3.Text) < 0 Then Area3.Text = CStr(0)
+        If CDbl(Area3.Text) < 0 Then Area3.Text = "0"
         CalcC()
     End Sub
 	
@@ -83,7 +83,7 @@ Friend Class COMPC
 
 
         Area4.Text = HHVal(Area4.Text)
-        If CDbl(Area4.Text) < 0 Then Area4.Text = CStr(0)
+        If CDbl(Area4.Text) < 0 Then Area4.Text = "0"
         CalcC()
     End Sub
 	
@@ -99,7 +99,7 @@ Friend Class COMPC
 
 
         Area5.Text = HHVal(Area5.Text)
-        If CDbl(Area5.Text) < 0 Then Area5.Text = CStr(0)
+        If CDbl(Area5.Text) < 0 Then Area5.Text = "0"
         CalcC()
     End Sub
 	
@@ -115,7 +115,7 @@ Friend Class COMPC
 
 
         Area6.Text = HHVal(Area6.Text)
-        If CDbl(Area6.Text) < 0 Then Area6.Text = CStr(0)
+        If CDbl(Area6.Text) < 0 Then Area6.Text = "0"
         CalcC()
     End Sub
 	
@@ -133,7 +133,7 @@ Friend Class COMPC
         C1.Text = HHVal(C1.Text)
         ' Zero and negative values both become 0, so an empty or invalid entry counts as a subarea
         ' that adds nothing to the weighted sum.
-        If HHVal(C1.Text) <= 0 Then C1.Text = CStr(0)
+        If HHVal(C1.Text) <= 0 Then C1.Text = "0"
         ' The upper limit depends on the caller: a runoff coefficient for Rational, a curve number
         ' otherwise.
         If myOrigin = My.Resources.HydroApp_Rational Then
@@ -169,7 +169,7 @@ Friend Class COMPC
     Private Sub C2_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles C2.Leave
 
         C2.Text = HHVal(C2.Text)
-        If HHVal(C2.Text) <= 0 Then C2.Text = CStr(0)
+        If HHVal(C2.Text) <= 0 Then C2.Text = "0"
         If myOrigin = My.Resources.HydroApp_Rational Then
 
             If HHVal(C2.Text) > 1 Then
@@ -201,7 +201,7 @@ Friend Class COMPC
     Private Sub C3_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles C3.Leave
 
         C3.Text = HHVal(C3.Text)
-        If HHVal(C3.Text) <= 0 Then C3.Text = CStr(0)
+        If HHVal(C3.Text) <= 0 Then C3.Text = "0"
         If myOrigin = My.Resources.HydroApp_Rational Then
 
             If HHVal(C3.Text) > 1 Then
@@ -289,7 +289,7 @@ Friend Class COMPC
     Private Sub C4_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles C4.Leave
 
         C4.Text = HHVal(C4.Text)
-        If HHVal(C4.Text) <= 0 Then C4.Text = CStr(0)
+        If HHVal(C4.Text) <= 0 Then C4.Text = "0"
         If myOrigin = My.Resources.HydroApp_Rational Then
 
             If HHVal(C4.Text) > 1 Then
@@ -321,7 +321,7 @@ Friend Class COMPC
     Private Sub C5_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles C5.Leave
 
         C5.Text = HHVal(C5.Text)
-        If HHVal(C5.Text) <= 0 Then C5.Text = CStr(0)
+        If HHVal(C5.Text) <= 0 Then C5.Text = "0"
         If myOrigin = My.Resources.HydroApp_Rational Then
 
             If HHVal(C5.Text) > 1 Then
@@ -353,7 +353,7 @@ Friend Class COMPC
     Private Sub C6_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles C6.Leave
 
         C6.Text = HHVal(C6.Text)
-        If HHVal(C6.Text) <= 0 Then C6.Text = CStr(0)
+        If HHVal(C6.Text) <= 0 Then C6.Text = "0"
         If myOrigin = My.Resources.HydroApp_Rational Then
 
             If HHVal(C6.Text) > 1 Then
@@ -392,20 +392,20 @@ Friend Class COMPC
 
         'Clear all entries
 
-        Area1.Text = CStr(0)
+        Area1.Text = "0"
         ' Setting Text in code does not raise Leave, so the reset values bypass the range checks.
         ' All of them are 0, which is within range.
-        Area2.Text = CStr(0)
-        Area3.Text = CStr(0)
-        Area4.Text = CStr(0)
-        Area5.Text = CStr(0)
-        Area6.Text = CStr(0)
-        C1.Text = CStr(0)
-        C2.Text = CStr(0)
-        C3.Text = CStr(0)
-        C4.Text = CStr(0)
-        C5.Text = CStr(0)
-        C6.Text = CStr(0)
+        Area2.Text = "0"
+        Area3.Text = "0"
+        Area4.Text = "0"
+        Area5.Text = "0"
+        Area6.Text = "0"
+        C1.Text = "0"
+        C2.Text = "0"
+        C3.Text = "0"
+        C4.Text = "0"
+        C5.Text = "0"
+        C6.Text = "0"
         ' With every area at 0, CalcC takes the zero-area branch and the composite shows 0.
         CalcC()
         Area1.Focus()

@@ -265,9 +265,9 @@ Partial Friend Class HYDPLOT
         ' These are the standard factors: 28.317 litres per cubic foot turns cfs into m3/s (10 cfs
         ' gives 0.283 cms), 0.3048 m per foot, 25.4 mm per inch and 0.40468565 ha per acre.
         MAINMOD1.SIQFactor = CSng(28.317 / 1000)
-        MAINMOD1.SIElevFactor = CSng(0.3048)
+        MAINMOD1.SIElevFactor = 0.3048!
         MAINMOD1.SIPrecipFactor = 25.4
-        MAINMOD1.SIAcreFactor = CSng(0.40468565)
+        MAINMOD1.SIAcreFactor = 0.40468565!
         MAINMOD1.SFPAC = 1
         MAINMOD1.UnitFormat = "0.000"
 

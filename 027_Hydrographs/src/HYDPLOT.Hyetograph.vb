@@ -146,11 +146,11 @@ Partial Friend Class HYDPLOT
         ' A single tick is replaced by ten ticks of 0.1, which are refined below for small peaks.
         If YScaleTicks = 1 Then
             YScaleTicks = 10
-            YSCALE = CSng(0.1)
+            YSCALE = 0.1!
         End If
-        If YScaleTicks = 10 And QMax < 0.5 Then YSCALE = CSng(0.05)
-        If YScaleTicks = 10 And QMax < 0.25 Then YSCALE = CSng(0.025)
-        If YScaleTicks = 10 And QMax < 0.1 Then YSCALE = CSng(0.01)
+        If YScaleTicks = 10 And QMax < 0.5 Then YSCALE = 0.05!
+        If YScaleTicks = 10 And QMax < 0.25 Then YSCALE = 0.025!
+        If YScaleTicks = 10 And QMax < 0.1 Then YSCALE = 0.01!
 
         ' Now change Y-Scale ticks for SI
         Dim converter As CoordinateConverter

@@ -19,7 +19,7 @@ Partial Friend Class PondForm
 
         If StorageType(0, RNO) = True Then
             ' Start at row 1 or later because row I-1 is read.
-            Dim K As Short = If(StartRow(0, RNO) > 0, CShort(0), CShort(1))
+            Dim K As Short = If(StartRow(0, RNO) > 0, 0S, 1S)
             For I As Short = CShort(StartRow(0, RNO) + K) To GRows
                 If HHVal(STG(I).EngValue) > 0 And HHVal(CNT(I).EngValue) > 0 Then
                     Dim DeltaH As Single = STG(I).EngValue - STG(I - 1).EngValue
