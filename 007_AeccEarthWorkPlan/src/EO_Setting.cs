@@ -528,15 +528,8 @@ namespace AeccEarthWorkPlan
 					CAD2010Common.AcadAcCmColor Color = new CAD2010Common.AcadAcCmColorClass();
                     // A value of -1 means ByLayer and leaves the layer colour as it is. Any other
                     // value is split with GetRGBValue and set as the layer colour.
-                    if (nColor[i] != -1)
-                    {
-                        GetRGBValue(nColor[i], ref nR, ref nG, ref nB);
-                        Color.SetRGB(nR, nG, nB);
-                    }
-                    else
-                    {
-                        Color.ColorIndex = CAD2010Common.AcColor.acByLayer;
-                    }
+                    GetRGBValue(nColor[i], ref nR, ref nG, ref nB);
+                    Color.SetRGB(nR, nG, nB);
 					oAcadLayer.TrueColor = Color;
 					Color = null;
 				}

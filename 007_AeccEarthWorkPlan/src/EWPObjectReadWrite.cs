@@ -67,7 +67,6 @@ namespace AeccEarthWorkPlan
                     }
                 }
             }
-            disposed = true;
         }
     }
 }
