@@ -864,7 +864,6 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Commands
             }
 
             ObjectId legendId;
-            long nId;
             string file;
             if (list.Length == 1)
             {
@@ -874,11 +873,6 @@ namespace Autodesk.Gis.Map.PrintLayout.UI.Commands
             {
                 // The id token must be a nonzero invariant-culture integer that TryParseObjectId
                 // accepts as a legend in the active drawing.
-                if (!long.TryParse(list[1], NumberStyles.Integer, CultureInfo.InvariantCulture, out nId) || IntPtr.Zero.ToInt64() == nId)
-                {
-                    return;
-                }
-
                 legendId = TryParseObjectId<AcMapLegend>(list[1]);
                 if (legendId.IsNull)
                 {
