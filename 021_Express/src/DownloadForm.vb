@@ -67,6 +67,7 @@ ErrorHandler:
 		MsgBox("An error ocurred while downloading.", MsgBoxStyle.Information)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		ProgressBar1.Visible = False
+		cmdDownload.Text = "Download"
 		' FileClose with no arguments closes every file opened with FileOpen.
 		FileClose()
         On Error GoTo 0
@@ -78,7 +79,9 @@ ErrorHandler:
 	Private Sub DownloadForm_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
 		' Minor and Revision are joined without a separator: 2, 0, 12 gives "2.012", read as
 		' 2.012.
-		Me.Label1.Text = Me.Label1.Text & " This version = " & CDbl(CStr(My.Application.Info.Version.Major) & "." & CStr(My.Application.Info.Version.Minor) & CStr(My.Application.Info.Version.Revision))
+		If InStr(Me.Label1.Text, " This version = ") = 0 Then
+			Me.Label1.Text = Me.Label1.Text & " This version = " & Val(CStr(My.Application.Info.Version.Major) & "." & CStr(My.Application.Info.Version.Minor) & CStr(My.Application.Info.Version.Revision))
+		End If
 		cmdDownload.Text = "Download"
 		cmdDownload.Enabled = False
         ' An unknown assembly name leaves all three file names Nothing.
