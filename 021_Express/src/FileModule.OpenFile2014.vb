@@ -147,7 +147,7 @@ Partial Module FileModule
         ' The 51 station/elevation rows are shared and read once after the six sets, each with one
         ' label followed by three values.
         For Seg = 0 To 50
-            MainMenu.GetCurrentInstance.ProgressBar.Value += 0.4
+            MainMenu.GetCurrentInstance.ProgressBar.Value = 20 + CInt((Seg + 1) * 0.4)
             Input(1, Caption)
             Input(1, StaEl(Seg, 0, Sc).Value)
             Input(1, StaEl(Seg, 1, Sc).Value)
