@@ -156,7 +156,7 @@ Partial Module FileModule
         Next K
         ' Reads 51 station-elevation rows, indices 0 to 50, each preceded by one label.
         For L = 0 To 50
-            MainMenu.GetCurrentInstance.ProgressBar.Value = MainMenu.GetCurrentInstance.ProgressBar.Value + 0.4
+            MainMenu.GetCurrentInstance.ProgressBar.Value = 20 + CInt(L * 0.4)
             Input(1, SaveInput)
             Input(1, StaEl(L, 0, Sc).Value)
             Input(1, StaEl(L, 1, Sc).Value)
