@@ -195,7 +195,7 @@ Partial Friend Module FileModule
         ' ChUNVC value.
         For J = 0 To 50
             ' Read Channel Array data
-            MainMenu.GetCurrentInstance.ProgressBar.Value += 0.4
+            MainMenu.GetCurrentInstance.ProgressBar.Value = 20 + CInt((J + 1) * 0.4)
             Input(1, DummyStr)
             Input(1, StaEl(J, 0, SC).Value)
 
