@@ -134,7 +134,7 @@ Partial Module FileModule
 		
 		' 51 station/elevation rows, indices 0 to 50, each with its own label and three values.
 		For s = 0 To 50
-			MainMenu.GetCurrentInstance.ProgressBar.Value += 0.4
+			MainMenu.GetCurrentInstance.ProgressBar.Value = 20 + CInt(s * 0.4)
 			Input(1, FileTitle)
 			Input(1, StaEl(s, 0, Sc).Value)
 			Input(1, StaEl(s, 1, Sc).Value)
