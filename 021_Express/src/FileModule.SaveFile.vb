@@ -24,6 +24,7 @@ Partial Module FileModule
 
     Public Sub SaveFile()
         'Save opened file.
+        Dim wasWatching As Boolean = MainMenu.GetCurrentInstance.FileSystemWatcher1.EnableRaisingEvents
 
         If (MainMenu.GetCurrentInstance.FileSystemWatcher1.EnableRaisingEvents) Then
             ' Watching stops before writing so the save does not raise change events on its own
@@ -40,7 +41,9 @@ Partial Module FileModule
         MainMenu.GetCurrentInstance.ProgressBar.Maximum = 100
         ' False overwrites any existing file. With ASCII encoding, any non-ASCII character in
         ' names or titles is written as '?'.
-        Dim w As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(FILN, False, System.Text.Encoding.ASCII)
+        Dim w As IO.StreamWriter = Nothing
+        Try
+        w = My.Computer.FileSystem.OpenTextFileWriter(FILN, False, System.Text.Encoding.ASCII)
         ' Every line is positional. Adding, removing or reordering writes changes the file layout,
         ' including the fixed counts of the loops below.
         HHWriteLine(w, "Hydraflow Express for AutoCAD Civil 3D 2014")
@@ -119,7 +122,7 @@ Partial Module FileModule
 
         'User defined channel x-sn shape
         For i As Int16 = 0 To 50
-            MainMenu.GetCurrentInstance.ProgressBar.Value = MainMenu.GetCurrentInstance.ProgressBar.Value + 0.4
+            MainMenu.GetCurrentInstance.ProgressBar.Value = 20 + CInt(i * 0.4)
             HHWriteLine(w, "User Sta/Elev/n = ", StaEl(i, 0, Sc).Value, StaEl(i, 1, Sc).Value, ChUNVC(i, Sc))
         Next
 
@@ -257,6 +260,17 @@ Partial Module FileModule
 
         MainMenu.GetCurrentInstance.ProgressBar.Value = MainMenu.GetCurrentInstance.ProgressBar.Maximum
         HHWriteLine(w, "End of file")
+        Catch
+            If w IsNot Nothing Then w.Close()
+            MainMenu.GetCurrentInstance.ProgressBar.Value = MainMenu.GetCurrentInstance.ProgressBar.Minimum
+            MainMenu.GetCurrentInstance.Cursor = Cursors.Default
+            If wasWatching Then
+                AddHandler MainMenu.GetCurrentInstance.FileSystemWatcher1.Changed, AddressOf MainMenu.OnEXPFileChanged
+                MainMenu.GetCurrentInstance.FileSystemWatcher1.EnableRaisingEvents = True
+                MainMenu.GetCurrentInstance.Timer1.Enabled = True
+            End If
+            Throw
+        End Try
         ' Closing flushes the buffered text. The file is complete only after this call.
         w.Close()
 
