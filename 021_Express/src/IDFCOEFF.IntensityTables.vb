@@ -340,9 +340,9 @@ Partial Friend Class IDFCOEFF
 		Cursor = System.Windows.Forms.Cursors.WaitCursor
 		
 		For I = 1 To 8
-			' A row without positive 15, 30 and 60 minute values gets zero for its offset, slope
-			' and intensity.
-			If MIN15(I).EngValue > 0 And MIN30(I).EngValue > 0 And MIN60(I).EngValue > 0 Then
+			' A row without positive 5, 15, 30 and 60 minute values gets zero for its offset,
+			' slope and intensity.
+			If MIN5(I).EngValue > 0 And MIN15(I).EngValue > 0 And MIN30(I).EngValue > 0 And MIN60(I).EngValue > 0 Then
 				X = 0.1
 				' Searches for the time offset X, in steps of 0.1, at which the log-log slope from
 				' 5 to 30 minutes is at least the slope from 30 to 60 minutes.
