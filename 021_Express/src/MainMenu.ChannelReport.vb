@@ -20,7 +20,7 @@ Partial Public Class MainMenu
         GridCR.FixedCols = 0
         ' The grid keeps at least 10 rows so a short table still fills it; otherwise it has two
         ' header rows plus one per point.
-        If ChNPoints < 5 Then
+        If ChNPoints < 8 Then
             GridCR.Rows = 10
         Else
             GridCR.Rows = ChNPoints + 2  '11/21/06
