@@ -16,7 +16,7 @@ Partial Public Class MainMenu
         GridCR.FixedCols = 0
         ' The three fixed header rows come first, with one row per point after them. There are
         ' never fewer than 10 rows, so a short report still fills the grid.
-        If InlNPoints < 5 Then GridCR.Rows = 10 Else GridCR.Rows = InlNPoints + 3
+        If InlNPoints < 7 Then GridCR.Rows = 10 Else GridCR.Rows = InlNPoints + 3
         GridCR.FixedRows = 3
         GridCR.Height = (Me.Bottom - Pic1.Bottom) * 0.8
 
