@@ -336,7 +336,7 @@ Partial Public Class MainMenu
             ' traced and filled.
             If D = DepthDia(Sc).EngValue + ChInvEl(Sc).EngValue And ChType(Sc) = ExpressEnums.EnumChType.ExpressApp_Circular And HHVal(FillPxls) = 0 Then
                 Pic1.ForeColor = WaterFill
-                Pic1.PSet(SCX + (0.5 * DepthDia(Sc).Value), DepthDia(Sc).Value + ChInvEl(Sc).Value)
+                Pic1.PSet(SCX + (0.5 * DepthDia(Sc).EngValue), DepthDia(Sc).EngValue + ChInvEl(Sc).EngValue)
                 For F = 1 To 50
                     If StaEl(F, 0, Sc).EngValue > 0 Or StaEl(F, 1, Sc).EngValue > 0 Then
                         K = StaEl(F, 1, Sc).EngValue
@@ -386,7 +386,7 @@ Partial Public Class MainMenu
                         Pic1.ForeColor = EmbankColor
                     End If
                     Pic1.DrawWidth = 1
-                    H = StaEl(1, 0, Sc).EngValue
+                    H = StaEl(1, 0, Sc).EngValue + SCX
                     K = StaEl(1, 1, Sc).EngValue
                     Pic1.PSet(H, K)
                     Pic1.DrawWidth = 3
