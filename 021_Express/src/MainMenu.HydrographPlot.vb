@@ -219,7 +219,7 @@ Partial Public Class MainMenu
                     TimeUnit = 1 'min
                 End If
                 If TimeUnit = 60 Then ' hours
-                    If (LIMIT * SCX - XMINV) * DUR(Sc) / TimeUnit = 60 >= 24 Then
+                    If (LIMIT * SCX - XMINV) * DUR(Sc) / TimeUnit >= 24 Then
                         MINt = "0"
                     Else
                         MINt = "0.0"
