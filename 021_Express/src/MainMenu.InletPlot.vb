@@ -394,7 +394,7 @@ Partial Public Class MainMenu
                     Gut(15, 1) = Gut(14, 1) : Gut(15, 2) = Gut(14, 2) : Gut(15, 3) = Gut(14, 3)
                     Gut(16, 1) = Gut(14, 1) : Gut(16, 2) = Gut(14, 2) : Gut(16, 3) = Gut(14, 3)
                 End If
-                Gut(17, 1) = Gut(5, 1) + (Gut(13, 1) - Gut(5, 1)) : Gut(17, 2) = Gut(5, 2) : Gut(17, 1) = 0 'FILL POINT
+                Gut(17, 1) = Gut(5, 1) + (Gut(13, 1) - Gut(5, 1)) : Gut(17, 2) = Gut(5, 2) : Gut(17, 3) = 0 'FILL POINT
 
                 ' The perspective projection runs only while ThreeDBut is unchecked. With it
                 ' checked, every point list keeps its X and Y and is drawn as a flat section.
@@ -675,7 +675,7 @@ Partial Public Class MainMenu
                 For i = 9 To 17 : Gut(i, 1) = 0 : Gut(i, 2) = 0 : Gut(i, 3) = 0 : Next i   'CLEAR ALL UNUSED GUTTER ARRAY POINTS
                 Gut(9, 1) = Gut(1, 1) + (Gut(3, 1) - Gut(1, 1)) * 0.5
                 Gut(9, 2) = Gut(3, 2) + (Gut(1, 2) - Gut(3, 2)) * 0.5
-                Gut(9, 3) = Gut(1, 2) + (Gut(2, 2) - Gut(1, 2)) * 0.5
+                Gut(9, 3) = Gut(1, 3) + (Gut(2, 3) - Gut(1, 3)) * 0.5
                 Gut(10, 1) = Gut(4, 1) + (Gut(7, 1) - Gut(4, 1)) * 0.5
                 Gut(10, 2) = Gut(4, 2) + (Gut(2, 2) - Gut(4, 2)) * 0.5
                 Gut(10, 3) = BaseGutterWidth + H * 0.5
@@ -970,7 +970,7 @@ Partial Public Class MainMenu
                     For i = 9 To 17 : Gut(i, 1) = 0 : Gut(i, 2) = 0 : Gut(i, 3) = 0 : Next i   'CLEAR ALL UNUSED GUTTER ARRAY POINTS
                     Gut(9, 1) = Gut(1, 1) + (Gut(3, 1) - Gut(1, 1)) * 0.5
                     Gut(9, 2) = Gut(3, 2) + (Gut(1, 2) - Gut(3, 2)) * 0.5
-                    Gut(9, 3) = Gut(1, 2) + (Gut(2, 2) - Gut(1, 2)) * 0.5
+                    Gut(9, 3) = Gut(1, 3) + (Gut(2, 3) - Gut(1, 3)) * 0.5
                     Gut(10, 1) = Gut(3, 1) + (Gut(5, 1) - Gut(3, 1)) * 0.5
                     Gut(10, 2) = Gut(3, 2) + (Gut(4, 2) - Gut(3, 2)) * 0.5
                     Gut(10, 3) = 0
@@ -991,7 +991,7 @@ Partial Public Class MainMenu
                     For i = 9 To 17 : Gut(i, 1) = 0 : Gut(i, 2) = 0 : Gut(i, 3) = 0 : Next i   'CLEAR ALL UNUSED GUTTER ARRAY POINTS
                     Gut(9, 1) = Gut(1, 1) + (Gut(3, 1) - Gut(1, 1)) * 0.5
                     Gut(9, 2) = Gut(3, 2) + (Gut(1, 2) - Gut(3, 2)) * 0.5
-                    Gut(9, 3) = Gut(1, 2) + (Gut(2, 2) - Gut(1, 2)) * 0.5
+                    Gut(9, 3) = Gut(1, 3) + (Gut(2, 3) - Gut(1, 3)) * 0.5
                     Gut(10, 1) = Gut(4, 1) + (Gut(7, 1) - Gut(4, 1)) * 0.5
                     Gut(10, 2) = Gut(4, 2) + (Gut(2, 2) - Gut(4, 2)) * 0.5
                     Gut(10, 3) = BaseGutterWidth + H * 0.5
