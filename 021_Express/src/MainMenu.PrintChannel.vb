@@ -466,15 +466,15 @@ Partial Public Class MainMenu
                             ' The energy line is dashed over the same span. The solid style is
                             ' restored afterwards so the rest of the drawing is unaffected.
                             Printer.DrawStyle = 1
-                            Printer.Line(X0 + SCX, ChInvEl(Sc).Value + ChEGL(0).Value, x01 + SCX, ChInvEl(Sc).Value + ChEGL(0).Value, QBColor(0))
+                            Printer.Line(X0 + SCX, ChInvEl(Sc).EngValue + ChEGL(0).EngValue, x01 + SCX, ChInvEl(Sc).EngValue + ChEGL(0).EngValue, QBColor(0))
                             Printer.DrawStyle = 0
                         End If
                         ' Converts the water width to inches. The surface symbol is drawn only
                         ' when the water is wider than 0.2 inch on paper.
-                        X2 = Pic1.ScaleX(x01 - X0, VB6Constants.vbUser, VB6Constants.vbInches)
+                        X2 = Printer.ScaleX(x01 - X0, VB6Constants.vbUser, VB6Constants.vbInches)
                         If X2 > 0.2 Then
                             'Spread Symbol
-                            If Y = DepthDia(Sc).Value + ChInvEl(Sc).Value And (ChType(Sc) = ExpressEnums.EnumChType.ExpressApp_Circular) Then
+                            If Y = DepthDia(Sc).EngValue + ChInvEl(Sc).EngValue And (ChType(Sc) = ExpressEnums.EnumChType.ExpressApp_Circular) Then
                                 Exit For
                             Else
                                 If ChType(Sc) = ExpressEnums.EnumChType.ExpressApp_Gutter Then
