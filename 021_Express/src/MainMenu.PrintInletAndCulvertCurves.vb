@@ -397,7 +397,7 @@ Partial Public Class MainMenu
         If InlCtl(1) = True Then Y = PCurveIcColor Else Y = PCurveOcColor
 
         'OVERTOPPING COLOR
-        If QT(1).EngValue > 0 Then Y = RGB(153, 0, 0)
+        If QT(1).EngValue > 0 Or HGE(1).EngValue > TOPELEV(Sc).EngValue Then Y = RGB(153, 0, 0)
 
         Printer.PSet((H), (K), Y)
         If InlCtl(0) = False Then Printer.Circle((H), (K), 0.003 * Printer.ScaleWidth, Y, , , 1)
