@@ -15,7 +15,7 @@ Partial Class MainMenu
         GridCR.FixedCols = 0
         ' Three fixed header rows plus one row per point, with at least ten rows in total, so a
         ' short result list still fills a readable grid.
-        If NPoints < 5 Then
+        If NPoints < 7 Then
             GridCR.Rows = 10
         Else
             GridCR.Rows = NPoints + 3
@@ -113,7 +113,7 @@ Partial Class MainMenu
         GridCR.Row = 2
         If NPoints <> 0 Then
             For I = 1 To NPoints
-                GridCR.RowHeight(I + 1) = GridRowHt * HMDFfactor
+                GridCR.RowHeight(I + 2) = GridRowHt * HMDFfactor
                 ' Only points with positive discharge get a row. Skipped points leave no gap, so
                 ' later points move up and trailing rows stay blank.
                 If Q(I).EngValue > 0.0# Then
