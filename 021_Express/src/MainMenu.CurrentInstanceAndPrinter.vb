@@ -60,6 +60,7 @@ Partial Public Class MainMenu
                 tmpString = words(intLoop)
             End If
         Next intLoop
+        dc.Dispose()
         WrapText = s
     End Function
 
