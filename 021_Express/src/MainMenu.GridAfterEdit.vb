@@ -71,7 +71,11 @@ Partial Public Class MainMenu
                                 .Text = VB6.Format(INVU(Sc).Value, UnitFormat)
                                 ' This needs a non-zero RLC EngValue. For example, INVU 101, INVD
                                 ' 100 and RLC 200 give 0.005, which row 3 shows as 0.5.
-                                SLINV(Sc) = (INVU(Sc).EngValue - INVD(Sc).EngValue) / RLC(Sc).EngValue ' in feet/feet
+                                If RLC(Sc).EngValue <> 0 Then
+                                    SLINV(Sc) = (INVU(Sc).EngValue - INVD(Sc).EngValue) / RLC(Sc).EngValue ' in feet/feet
+                                Else
+                                    SLINV(Sc) = 0.0F
+                                End If
                                 .Row = 3
                                 .Text = VB6.Format(SLINV(Sc) * 100, UnitFormat)
                                 ' Puts the cursor back on the edited row after row 3 has been
@@ -185,7 +189,7 @@ Partial Public Class MainMenu
                             If HHVal(Grid.Text) <= HHVal(QMIN(Sc).Value) Then
                                 QMax(Sc).EngValue = QMIN(Sc).EngValue
                                 .Text = VB6.Format(QMax(Sc).Value, UnitFormat)
-                                .Row = 16
+                                .Row = 17
                                 QINCR(Sc).EngValue = 0
                                 .Text = VB6.Format(QINCR(Sc).Value, UnitFormat)
                                 Return
@@ -298,6 +302,9 @@ Partial Public Class MainMenu
                                         ' whole. For example, 7.8 becomes 7.
                                         ChQINCR(Sc) = Int(HHVal(Grid.Text))
                                     End If
+                                    If ChQINCR(Sc) > 50 Then
+                                        ChQINCR(Sc) = 50
+                                    End If
                                     .Text = VB6.Format(ChQINCR(Sc), "0")
                                 Case EnumChMethod.ExpressApp_Known_Depth
                                     .Text = String.Format(My.Resources.MainMenu_Depth__0____, UnitFeet)
@@ -392,6 +399,7 @@ Partial Public Class MainMenu
                             ' For curb-type inlets, an exact zero means the length is to be
                             ' designed.
                             If (InlType(Sc) = EnumInlType.ExpressApp_Curb Or InlType(Sc) = EnumInlType.ExpressApp_Drop_Curb Or InlType(Sc) = EnumInlType.ExpressApp_Combination) And HHVal(Grid.Text) = 0 Then
+                                INL(Sc).EngValue = 0.0F
                                 .Text = My.Resources.MainMenu_Design
                             Else
                                 INL(Sc).Value = HHVal(Grid.Text) ' in problem unit/input unit
@@ -411,6 +419,7 @@ Partial Public Class MainMenu
                             ' For grate types in sag, a zero or negative area shows the Design
                             ' label. In every other case the entry is stored as given.
                             If INLSAG(Sc) = EnumINLSAG.ExpressApp_Sag And (InlType(Sc) = EnumInlType.ExpressApp_Grate Or InlType(Sc) = EnumInlType.ExpressApp_Drop_Grate Or InlType(Sc) = EnumInlType.ExpressApp_Combination) And HHVal(Grid.Text) <= 0 Then
+                                GAREA(Sc).EngValue = 0.0F
                                 .Text = My.Resources.MainMenu_Design
                             Else
                                 GAREA(Sc).Value = HHVal(Grid.Text) ' in problem unit/input unit
@@ -426,6 +435,7 @@ Partial Public Class MainMenu
                             End If
                         Case 7 'g-area width Wg= (Optional)
                             If (InlType(Sc) = EnumInlType.ExpressApp_Grate Or InlType(Sc) = EnumInlType.ExpressApp_Drop_Grate Or InlType(Sc) = EnumInlType.ExpressApp_Combination Or InlType(Sc) = EnumInlType.ExpressApp_Slotted) And HHVal(Grid.Text) = 0 Then
+                                GTL(Sc).EngValue = 0.0F
                                 .Text = My.Resources.MainMenu_Design
                             Else
                                 GTL(Sc).Value = HHVal(Grid.Text)
@@ -697,6 +707,9 @@ Partial Public Class MainMenu
                             If HHVal(Grid.Text) <= 0 Then
                                 'v1.65 ' these are options will be sent out from the hidding file
                                 WeirCoeff(Sc) = GetWeirCoeff()
+                                .Text = VB6.Format(WeirCoeff(Sc), UnitFormat)
+                            Else
+                                WeirCoeff(Sc) = HHVal(Grid.Text)
                                 .Text = VB6.Format(WeirCoeff(Sc), UnitFormat)
                             End If
                         Case 8 ' increment/ known depth/QPK known?
