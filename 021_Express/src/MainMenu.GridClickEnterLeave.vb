@@ -133,7 +133,7 @@ Partial Public Class MainMenu
 						HVJ2(Sc) = VHJ2(Row)
 						Jump(Sc) = Jmp(Row)
 						InlControl(Sc) = InlCtl(Row)
-						InletControl(Sc) = InletCtl(Col)
+						InletControl(Sc) = InletCtl(Row)
 						JmpLoc(Sc) = JmpL(Row)
 						JmpLen(Sc) = JmpTh(Row)
 						ErrorHGL = NoHGL(Row)
@@ -202,7 +202,7 @@ Partial Public Class MainMenu
 					If WeirQ.Length > 1 Then
 						Dim ctr As Integer = 0
 						'skip the initial zeros for the min Q
-						While (WeirQ(ctr + 1).EngValue <= 0)
+						While (ctr + 1 < WeirQ.Length AndAlso WeirQ(ctr + 1).EngValue <= 0)
 							ctr = ctr + 1
 						End While
 						Row += ctr
