@@ -192,7 +192,9 @@ Partial Public Class MainMenu
         If CMDialog1Save.FileName = String.Empty Then Exit Sub
         ' Lets the dialog finish closing before the bitmap is written.
         System.Windows.Forms.Application.DoEvents()
+        Err.Clear()
         Pic1.Image.Save(CMDialog1Save.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export)
 100:  On Error GoTo 0
 	End Sub
     Sub MNUExportCom_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUExportCom.Click
@@ -220,9 +222,11 @@ Partial Public Class MainMenu
         If CMDialog1Save.FileName = String.Empty Then On Error GoTo 0 : Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         ' Fixed rows and columns go into the file, so headers are exported with the data.
+        Err.Clear()
         GridCR.SaveGrid(CMDialog1Save.FileName,
                         C1.Win.C1FlexGrid.FileFormatEnum.TextComma,
                         C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
+        If Err.Number <> 0 Then Me.Cursor = System.Windows.Forms.Cursors.Default : MsgBox(Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export)
 105:  On Error GoTo 0
         ' Resume Next is still active through the save, so the cursor is reset even if the save
         ' fails.
@@ -251,9 +255,11 @@ Partial Public Class MainMenu
         If Err.Number = 32755 Then Exit Sub
         If CMDialog1Save.FileName = String.Empty Then On Error GoTo 0 : Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        Err.Clear()
         GridCR.SaveGrid(CMDialog1Save.FileName,
                         C1.Win.C1FlexGrid.FileFormatEnum.TextTab,
                         C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
+        If Err.Number <> 0 Then Me.Cursor = System.Windows.Forms.Cursors.Default : MsgBox(Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Resources.MainMenu_Cannot_export)
 105:  On Error GoTo 0
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
