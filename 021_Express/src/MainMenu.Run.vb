@@ -212,13 +212,14 @@ Partial Public Class MainMenu
                             If QMax(Sc).EngValue > QMIN(Sc).EngValue And QINCR(Sc).EngValue > 0 Then
                                 ' NW is the number of steps. More than 100 stops the run before
                                 ' the arrays are sized.
-                                NW = (QMax(Sc).EngValue - QMIN(Sc).EngValue) / QINCR(Sc).EngValue
-                                If NW > 100 Then
+                                YW = (QMax(Sc).EngValue - QMIN(Sc).EngValue) / QINCR(Sc).EngValue
+                                If Math.Round(YW) > 100 Then
                                     Msg = My.Resources.MainMenu_Range_of_Qs_cannot_exceed_100__Try_larger_increment_
                                     MsgBox(Msg, MsgBoxStyle.Critical, My.Resources.ExpressApp_Data_Error)
                                     Grid.Focus()
                                     Exit Sub
                                 End If
+                                NW = YW
                             End If
 
                         Case 18
@@ -310,7 +311,7 @@ Partial Public Class MainMenu
                             If CRESTWIDTH(Sc).EngValue <= 0 Then
                                 Msg = My.Resources.MainMenu_Overtopping_ocurred__Crest_Width_must_be_greater_than_0_
                                 MsgBox(Msg, MsgBoxStyle.Critical, My.Resources.ExpressApp_Data_Error)
-                                Grid.Row = 13
+                                Grid.Row = 14
                                 Grid.Focus()
                                 CurrentCalc(Sc) = False
                                 Exit Sub
@@ -1344,6 +1345,7 @@ EndHyd:
                     ' outflow.
                     If HydType(Sc) = ExpressEnums.EnumHydType.ExpressApp_Mod_Rational And FindMax Then
                         QM = 0
+                        X4 = SHF(Sc)
                         SHF(Sc) = SHF(Sc) + 0.01
                         Do While SHF(Sc) <= 20
                             RAT()
@@ -1510,7 +1512,7 @@ EndHyd4:
                         Case 5
                             Select Case WeirType(Sc)
                                 Case ExpressEnums.EnumWeirType.ExpressApp_Compound
-                                    If HHVal(Grid.Text) <= 0 Or HHVal(Grid.Text) > WeirL(Sc).EngValue Then
+                                    If HHVal(Grid.Text) <= 0 Or HHVal(Grid.Text) > WeirL(Sc).Value Then
                                         Msg = My.Resources.MainMenu_Length__x_must_be_greater_than_0_and_less_than & VB6.Format(WeirL(Sc).Value, UnitFormat)
                                         MsgBox(Msg, MsgBoxStyle.Critical, My.Resources.ExpressApp_Data_Error)
                                         Grid.Focus()
@@ -1528,8 +1530,8 @@ EndHyd4:
                                     End If
                                     Weirz(Sc) = HHVal(Grid.Text)
                                 Case ExpressEnums.EnumWeirType.ExpressApp_Proportional
-                                    If HHVal(Grid.Text) <= 0 Or HHVal(Grid.Text) >= WeirD(Sc).EngValue Then
-                                        Msg = My.Resources.ExpressApp_Depth__a_must_be_greater_than_0_and_less_ & VB6.Format(WeirD(Sc).EngValue, UnitFormat)
+                                    If HHVal(Grid.Text) <= 0 Or HHVal(Grid.Text) >= WeirD(Sc).Value Then
+                                        Msg = My.Resources.ExpressApp_Depth__a_must_be_greater_than_0_and_less_ & VB6.Format(WeirD(Sc).Value, UnitFormat)
                                         MsgBox(Msg, MsgBoxStyle.Critical, My.Resources.ExpressApp_Data_Error)
                                         Grid.Focus()
                                         Exit Sub
@@ -1538,8 +1540,8 @@ EndHyd4:
                             End Select
                         Case 6
                             If WeirType(Sc) = ExpressEnums.EnumWeirType.ExpressApp_Compound Then
-                                If HHVal(Grid.Text) <= 0 Or HHVal(Grid.Text) >= WeirD(Sc).EngValue Then
-                                    Msg = My.Resources.ExpressApp_Depth__a_must_be_greater_than_0_and_less_ & VB6.Format(WeirD(Sc).EngValue, UnitFormat)
+                                If HHVal(Grid.Text) <= 0 Or HHVal(Grid.Text) >= WeirD(Sc).Value Then
+                                    Msg = My.Resources.ExpressApp_Depth__a_must_be_greater_than_0_and_less_ & VB6.Format(WeirD(Sc).Value, UnitFormat)
                                     MsgBox(Msg, MsgBoxStyle.Critical, My.Resources.ExpressApp_Data_Error)
                                     Grid.Focus()
                                     Exit Sub
@@ -1680,7 +1682,7 @@ EndHyd4:
                 End Select
 EndWeirCalc:
                 ProgressBar.Value = ProgressBar.Minimum
-                If ErrorCalcStop = False Then
+                If ErrorCalcStop = False And WeirCurrentCalc(Sc) Then
                     WeirCurrentCalc(Sc) = True
                 Else
                     ErrorCalcStop = False
