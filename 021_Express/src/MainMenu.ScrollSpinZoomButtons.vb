@@ -391,7 +391,9 @@ Partial Public Class MainMenu
 
     Private Sub ZOOMBUT_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ZOOMBUT.Click
         If ZoomOn Then
-            Call Pic1_MouseUp(eventSender, CType(eventArgs, System.Windows.Forms.MouseEventArgs))
+            ' Pic1_MouseUp disposes the plot's bitmap, which still shows: the plot gets a new one first.
+            Pic1.CreateHydroGraphics()
+            Call Pic1_MouseUp(eventSender, If(TryCast(eventArgs, System.Windows.Forms.MouseEventArgs), New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)))
             Cursor = Cursors.Default
         Else
             ZoomOn = True
