@@ -24,6 +24,7 @@ Partial Public Class MainMenu
 
         Pic1.CreateHydroGraphics()
         Pic1.Cls()
+        If Sc = 0 Then Sc = 1
 
         ' With no positive target flow, only a centred message is drawn on a 0–100 scale and
         ' nothing else runs.
@@ -36,7 +37,6 @@ Partial Public Class MainMenu
             Return
         End If
 
-        If Sc = 0 Then Sc = 1
         If UnitConvertersManager.IsSI Then 'Metric
             ' In SI each stage is raised by its index times mdf when plotted. Depth labels are
             ' scaled by increm.
