@@ -170,7 +170,7 @@ Partial Public Class MainMenu
             GridCR.FixedCols = 0
             ' There are 3 heading rows plus ordinates 0 to HydNPoints, with at least 10 rows. For
             ' example, HydNPoints = 24 gives 28 rows, with data in rows 3 to 27.
-            If HydNPoints < 5 Then
+            If HydNPoints < 6 Then
                 GridCR.Rows = 10
             Else
                 GridCR.Rows = HydNPoints + 4
@@ -222,7 +222,7 @@ Partial Public Class MainMenu
             GridCR.Row = 2
             GridCR.RowHeight(2) = GridRowHt * HMDFfactor
             GridCR.Col = 0
-            If STDUR(Sc) >= 6 Then
+            If STDUR(Sc) >= 6 And HydType(Sc) = EnumHydType.ExpressApp_SCS Then
                 GridCR.Text = My.Resources.ExpressApp__hrs_
             Else
                 GridCR.Text = My.Resources.ExpressApp__min_
