@@ -142,7 +142,7 @@ Partial Public Class MainMenu
     Private Const INTERNET_AUTODIAL_FORCE_UNATTENDED As Short = 2
 
     ' This procedure takes care of calling the ShellExecute API function
-    Private Declare Function ShellExecute Lib "shell.dll" _
+    Private Declare Function ShellExecute Lib "shell32.dll" _
     (ByVal hWnd As Integer, ByVal lpOperation As String, _
     ByVal lpFile As String, ByVal lpParameters As String, _
     ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
