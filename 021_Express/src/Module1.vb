@@ -1899,8 +1899,8 @@ I120:
                 If JmpLen(x) < 0 Then JmpLen(x) = 0
                 HGJ2(x) = INVD(x).EngValue + SLINV(x) * JmpLoc(x) + DepthD(L1)
                 HVJ2(x) = VHeadD(L1)
-                HGJ1(x) = INVD(x).EngValue + SLINV(x) * (JmpLoc(x) + JmpLen(x)) + DepthU(L1)
-                HVJ1(x) = VHeadU(L1)
+                HGJ1(x) = INVD(x).EngValue + SLINV(x) * (JmpLoc(x) + JmpLen(x)) + DepthU(NPTS - L1)
+                HVJ1(x) = VHeadU(NPTS - L1)
                 Jump(x) = True
                 Exit Sub
             End If
@@ -2461,11 +2461,10 @@ I120:
         ReDim a_table(N)
         Call FillElipticalAreas(AreaFull, a_table)
 
-        ' Row heights come from PRISE(Sc), not from Rise; Rise only enters the full area. The
-        ' result is the area of the first row at or above the depth, rounded up to a 4 % step. A
-        ' depth of 0 still returns row 1.
+        ' Row heights come from Rise. The result is the area of the first row at or above the
+        ' depth, rounded up to a 4 % step. A depth of 0 still returns row 1.
         For K = 1 To N
-            If CSng(K * (1 / N) * PRISE(Sc).EngValue) >= DepthInPipe Then _
+            If CSng(K * (1 / N) * Rise) >= DepthInPipe Then _
                 Exit For
         Next K
 
@@ -2829,6 +2828,8 @@ I120:
         Else
             ' In the free-surface case, the scan starts 0.01 radian above the critical angle.
             T = TCR + 0.01
+            Method = ExpressEnums.EnumResetT_HGUPMethod.ResetHGUP_T
+            ITemp = T
         End If
 
         'CALCULATE CULVERT STAGE KNOWING UPSTREAM FLOW CONDITIONS
@@ -2927,6 +2928,9 @@ I120:
                 If T > 6.28 Then
                     KN = 1
                     T = Best
+                    Method = ExpressEnums.EnumResetT_HGUPMethod.ResetHGUP_T
+                    ITemp = T
+                Else
                     Method = ExpressEnums.EnumResetT_HGUPMethod.ResetHGUP_T
                     ITemp = T
                 End If
