@@ -287,6 +287,7 @@ Module Module3
                         ' Length needed to take all flow, from CurbK Q^0.42 S^0.3 (1/(n Sx))^0.6.
                         SPRDx = CurbK * TOTQ ^ (0.42) * INGS(J) ^ (0.3)
                         SPRDx = SPRDx * (1 / (NVI * INSX(J))) ^ (0.6)
+                        If GTL(J).EngValue > SPRDx Then SPRDx = GTL(J).EngValue
                         ' Efficiency 1 - (1 - L/LT)^1.8. L = 10 and LT = 20 give 1 - 0.287 =
                         ' 0.713.
                         ALD = 1 - (1 - GTL(J).EngValue / SPRDx) ^ (1.8)
