@@ -554,9 +554,13 @@ Module Module4
             ' Past step 1440 a non-positive cumulative depth ends the runoff pass; earlier
             ' steps are always transformed.
             If K > 24 * 60 And PT(K) <= 0 Then Exit Do
-            Num = (PT(K) - 0.2 * G) ^ 2
-            Den = PT(K) + 0.8 * G
-            PT(K) = Num / Den
+            If PT(K) <= 0.2 * G Then
+                PT(K) = 0
+            Else
+                Num = (PT(K) - 0.2 * G) ^ 2
+                Den = PT(K) + 0.8 * G
+                PT(K) = Num / Den
+            End If
         Loop Until K = PN - 1
         If PT(2) = 0 And DIST(Sc) <> ExpressEnums.EnumDIST.ExpressApp_Synthetic Then PT(1) = 0
         ' Walking backwards lets each step subtract the previous cumulative runoff before that
