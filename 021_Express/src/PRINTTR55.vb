@@ -231,7 +231,7 @@ Module PRINTTR55
 
             .CurrentX = 5
             .FontBold = True
-            .Print(My.Resources.PRINTTR5_Travel_Time__min_)
+            .Write(My.Resources.PRINTTR5_Travel_Time__min_)
             .CurrentX = 28
             .Write("=")
 
@@ -301,7 +301,7 @@ Module PRINTTR55
                     Temp = 0 'this may cuase a run time error, as area could be m^2
                 End If
 
-                If Temp > 0 And CHANNELNV(Sc, Ind) > 0 Then
+                If Temp > 0 And CHANNELNV(Sc, Ind) > 0 And CHANNELSLOPE(Sc, Ind) > 0 Then
                     ' Temp is the hydraulic radius, area over wetted perimeter. For example, A =
                     ' 10, WP = 10, R = 1, slope 1% and n = 0.05 give 1.49 × 1 × 0.1 / 0.05 = 2.98
                     ' ft/s. A flow length of 1000 ft then takes 1000 / (60 × 2.98) ≈ 5.6 min.
