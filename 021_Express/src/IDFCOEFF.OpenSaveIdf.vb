@@ -12,9 +12,9 @@ Partial Friend Class IDFCOEFF
 		Dim TESTER As String = String.Empty
 		Dim EXITTER As String = String.Empty
 
-		' From here to On Error GoTo 0 a failing FileOpen or Input does not stop the sub;
-		' execution carries on with the next statement.
-		On Error Resume Next
+		' From here to On Error GoTo 0 a failing FileOpen or Input jumps to OpenFailed,
+		' which closes the file, restores the unit mode and reports the error.
+		On Error GoTo OpenFailed
 		CMDialog1Open.InitialDirectory = LocalRootFolderIDF
 		CMDialog1Open.Filter = My.Resources.idfcoeff__IDF_Files____IDF
 		CMDialog1Open.FilterIndex = 1
@@ -27,7 +27,7 @@ Partial Friend Class IDFCOEFF
 		Dim x, yy, ZZZ As Single
 		Dim AAA As String
 
-		Dim BBB As Boolean
+		Dim BBB As Boolean = UnitConvertersManager.IsSI
 		Dim CCC As Single
 
 		If Err.Number <> 32755 Then
@@ -291,6 +291,12 @@ Partial Friend Class IDFCOEFF
 				GraphOn = True
 				PlotIDF()
 		End Select
+		Exit Sub
+
+OpenFailed:
+		FileClose()
+		UnitConvertersManager.IsSI = BBB
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.idfcoeff_Open_IDF_File)
 	End Sub
 
 	Private Sub SAVEIDF_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles SAVEIDF.Click
