@@ -107,16 +107,19 @@ Public Class BreakingCheckList
                 ' skipped, and the remaining projects are still listed.
                 Try
                     oSurveyProject.OpenEx(True)
-                    For Each oSurveyFig As IAeccSurveyFigure In oSurveyProject.Figures
-                        ' Only breakline figures present in the current drawing are listed, by
-                        ' name only and with no Tag.
-                        If oSurveyFig.IsBreakline And oSurveyFig.IsInDrawing(ReportUtilities.AeccDb) Then
-                            Dim item As New ListViewItem
-                            item.Text = oSurveyFig.Name
-                            ListView_CheckSource.Items.Add(item)
-                        End If
-                    Next
-                    oSurveyProject.Close()
+                    Try
+                        For Each oSurveyFig As IAeccSurveyFigure In oSurveyProject.Figures
+                            ' Only breakline figures present in the current drawing are listed, by
+                            ' name only and with no Tag.
+                            If oSurveyFig.IsBreakline And oSurveyFig.IsInDrawing(ReportUtilities.AeccDb) Then
+                                Dim item As New ListViewItem
+                                item.Text = oSurveyFig.Name
+                                ListView_CheckSource.Items.Add(item)
+                            End If
+                        Next
+                    Finally
+                        oSurveyProject.Close()
+                    End Try
                 Catch ex As Runtime.InteropServices.COMException
 
                 End Try
