@@ -120,6 +120,7 @@ Public Class UI_BreakingCheck
 
         Catch ex As Exception
             ctlProgressBar.ProgressEnd()
+            ReportUtilities.ACADMsgBox(ex.Message)
             Return
         End Try
 
@@ -288,17 +289,20 @@ Public Class UI_BreakingCheck
                 ' The project must be open before its name, path and GUID are read and before the
                 ' database is checked.
                 project.OpenEx(True)
-                Dim resItem As New SegmentCheckResult()
-                resItem.mDescriptions.Add(LocalizedStrings.BreakingCheck_Html_SurveyDBName & " " & project.Name)
-                resItem.mDescriptions.Add(LocalizedStrings.BreakingCheck_Html_SurveyDBPath & " " & project.Path)
-                addCheckRulesDescription(resItem.mDescriptions)
+                Try
+                    Dim resItem As New SegmentCheckResult()
+                    resItem.mDescriptions.Add(LocalizedStrings.BreakingCheck_Html_SurveyDBName & " " & project.Name)
+                    resItem.mDescriptions.Add(LocalizedStrings.BreakingCheck_Html_SurveyDBPath & " " & project.Path)
+                    addCheckRulesDescription(resItem.mDescriptions)
 
-                BreakingTools.getSurveyDBCheckReport(project.ProjectGUID, _
-                                                          getCheckParameter(), _
-                                                          resItem.mCheckDatas)
-                reportResults.Add(resItem)
+                    BreakingTools.getSurveyDBCheckReport(project.ProjectGUID, _
+                                                              getCheckParameter(), _
+                                                              resItem.mCheckDatas)
+                    reportResults.Add(resItem)
 
-                project.Close()
+                Finally
+                    project.Close()
+                End Try
             Catch ex As COMException
                 ' Open Failed
             End Try
