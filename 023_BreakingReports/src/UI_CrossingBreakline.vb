@@ -69,9 +69,10 @@ Partial Public Class UI_CrossingBreakline
                 ReportConverter.GenerateReportFileFromHTML(sReportPathHTML, ctlSaveReport.SavePath, ctlSaveReport.ReportFileType)
 
             Catch ex As Exception
-                ' Any failure ends the progress bar and returns without opening a file. No message
-                ' is shown.
+                ' Any failure ends the progress bar, shows the error message and returns without
+                ' opening a file.
                 ctlProgressBar.ProgressEnd()
+                ReportUtilities.ACADMsgBox(ex.Message)
                 Exit Sub
             End Try
             ctlProgressBar.ProgressEnd()
@@ -200,14 +201,16 @@ Partial Public Class UI_CrossingBreakline
             ' and moves on to the next checked project.
             Try
                 surveyProject.OpenEx(True)
-
-                Dim surveyReport As New CrossingCheckResult()
-                surveyReport.mDescriptions.Add(My.Resources.LocalizedStrings.BreakingCheck_Html_SurveyDBName & " " & surveyProject.Name)
-                surveyReport.mDescriptions.Add(My.Resources.LocalizedStrings.BreakingCheck_Html_SurveyDBPath & " " & surveyProject.Path)
-                BreakingTools.getSurveyDBCrossingReport(surveyProject.ProjectGUID, Me.numericElevationDifferenceThreshold.Value, surveyReport.mCrossingDatas)
-                reportResults.Add(surveyReport)
-                ctlProgressBar.PerformStep()
-                surveyProject.Close()
+                Try
+                    Dim surveyReport As New CrossingCheckResult()
+                    surveyReport.mDescriptions.Add(My.Resources.LocalizedStrings.BreakingCheck_Html_SurveyDBName & " " & surveyProject.Name)
+                    surveyReport.mDescriptions.Add(My.Resources.LocalizedStrings.BreakingCheck_Html_SurveyDBPath & " " & surveyProject.Path)
+                    BreakingTools.getSurveyDBCrossingReport(surveyProject.ProjectGUID, Me.numericElevationDifferenceThreshold.Value, surveyReport.mCrossingDatas)
+                    reportResults.Add(surveyReport)
+                    ctlProgressBar.PerformStep()
+                Finally
+                    surveyProject.Close()
+                End Try
             Catch ex As System.Runtime.InteropServices.COMException
 
             End Try
