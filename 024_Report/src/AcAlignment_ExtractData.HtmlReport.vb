@@ -44,7 +44,6 @@ Partial Friend Class AcAlignment_ExtractData
 
             '   Create a AutoCAD.NET transaction manager object
             Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = oAcadDoc.Database.TransactionManager
-            Dim myT As Transaction = tm.StartTransaction
 
             '   Get the ObjectId of the AeCC Alignment
             Dim lngval As Long = System.Convert.ToInt64(oAlign.Handle, 16)
@@ -69,7 +68,7 @@ Partial Friend Class AcAlignment_ExtractData
 
 
             '   Start a transaction
-            Using myT
+            Using myT As Transaction = tm.StartTransaction
 
                 '   Get the alignment object
                 Dim oAlign_Out As Alignment
@@ -112,10 +111,10 @@ Partial Friend Class AcAlignment_ExtractData
                     Dim dSavedStation As Double = 0.0
 
                     ' The flag is set when the rounded alignment start lies below dStaStart or the
-                    ' rounded alignment end lies below dStaEnd. It decides how the closing point
-                    ' is chosen after the loop.
+                    ' rounded alignment end lies above the rounded dStaEnd. It decides how the
+                    ' closing point is chosen after the loop.
                     If Math.Round(oAlign.StartingStation, nStatPrec) < dStaStart Or _
-                        Math.Round(oAlign.EndingStation, nStatPrec) < dStaEnd Then
+                        Math.Round(oAlign.EndingStation, nStatPrec) > Math.Round(dStaEnd, nStatPrec) Then
                         bPrintedOutOfRange = True
                     End If
 
@@ -367,7 +366,7 @@ Partial Friend Class AcAlignment_ExtractData
                                         rw.RenderLine(sRadialBearingOut, False)
                                     End If
                                 Else
-                                    bIsFirstEntity = True
+                                    bIsFirstEntity = False
                                 End If
 
                                 ' This runs between the two Line header lines, so anything it
