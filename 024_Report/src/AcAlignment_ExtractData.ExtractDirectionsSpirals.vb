@@ -41,6 +41,10 @@ Partial Friend Class AcAlignment_ExtractData
         Catch
         End Try
 
+        If o Is Nothing Then
+            Return LastAlignmentPoint(entity(entity.SubEntityCount - 1), oAlign, dSta)
+        End If
+
         dSta = o.EndStation
         s2 = "  N " & _
                 FormatCoordinate(o.EndPoint.Y, "") & _
