@@ -42,9 +42,10 @@ Partial Friend Class AcAlignment_ExtractData
         End If
 
         Dim pntStart As Point2d
+        curSegStrt = line.StartStation
         For Each seb In objSE
             ' The comparisons are strict, so an equation exactly at the segment's start or end
-            ' station takes the Else branch and the full length is printed. The segment is split
+            ' station does not split it and the full length is printed. The segment is split
             ' only when the equation lies strictly inside it.
             If line.StartStation < seb.RawStationBack And seb.RawStationBack < line.EndStation Then
                 'This particular Station Equation occurs within the largest _
@@ -52,10 +53,11 @@ Partial Friend Class AcAlignment_ExtractData
 
                 'Write the first line:
                 rw.RenderLine("  " & FormatDirection(dAzDnsion, True) & "   " &
-                                  FormatDistance(seb.RawStationBack - line.StartStation) & "", False)
-                sToStation = oAlignment.GetStationStringWithEquations(line.EndStation)
-                sLine = "" & "  N " & FormatCoordinate(line.EndPoint.Y) & "  E " _
-                        & FormatCoordinate(line.EndPoint.X) & sSpaces & sToStation
+                                  FormatDistance(seb.RawStationBack - curSegStrt) & "", False)
+                pntStart = line.StartPoint + line.StartPoint.GetVectorTo(line.EndPoint).GetNormal() * (seb.RawStationBack - line.StartStation)
+                sToStation = oAlignment.GetStationStringWithEquations(seb.RawStationBack - 0.0001)
+                sLine = "" & "  N " & FormatCoordinate(pntStart.Y) & "  E " _
+                        & FormatCoordinate(pntStart.X) & sSpaces & sToStation
                 rw.RenderLine(sLine, False)
                 rw.RenderLine("", False)
                 ' The Station Back label is taken 0.0001 before the raw equation station so the
@@ -66,17 +68,19 @@ Partial Friend Class AcAlignment_ExtractData
                               "    Station Ahead: " &
                               oAlignment.GetStationStringWithEquations(seb.RawStationBack), False)
                 rw.RenderLine("", False)
-            Else
-                'This particular Station Equation occurs outside the largest _
-                'e.g., Segment Length or the straight is after the last station equation
-                rw.RenderLine("  " & FormatDirection(dAzDnsion, True) & "   " &
-                              FormatDistance(line.Length) & "", False)
-                sToStation = oAlignment.GetStationStringWithEquations(line.EndStation)
-                sLine = "" & "  N " & FormatCoordinate(line.EndPoint.Y) & "  E " _
-                        & FormatCoordinate(line.EndPoint.X) & sSpaces & sToStation
-                rw.RenderLine(sLine, False)
+                curSegStrt = seb.RawStationBack
             End If
         Next
+        If objSE.Count > 0 Then
+            'Write the part of the segment after the last Station Equation within it, _
+            'or the whole segment when no Station Equation lies within it
+            rw.RenderLine("  " & FormatDirection(dAzDnsion, True) & "   " &
+                          FormatDistance(line.EndStation - curSegStrt) & "", False)
+            sToStation = oAlignment.GetStationStringWithEquations(line.EndStation)
+            sLine = "" & "  N " & FormatCoordinate(line.EndPoint.Y) & "  E " _
+                    & FormatCoordinate(line.EndPoint.X) & sSpaces & sToStation
+            rw.RenderLine(sLine, False)
+        End If
     End Sub  'CheckStationEquations_Html
 
     Private Shared Sub WriteTangent(line As Object, align As Autodesk.Civil.DatabaseServices.Alignment, sw As System.IO.StreamWriter)
