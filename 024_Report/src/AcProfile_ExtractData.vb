@@ -270,7 +270,7 @@ Friend Class AcProfile_ExtractData
                 Dim outData As New PVIData
                 ' The two station strings are joined by an HTML line break, matching the
                 ' two-line label in pvi.
-                outData.station = oProfile.Alignment.GetStationStringWithEquations(oStationEquation.StationBack - 0.00001) & "<BR>" & oProfile.Alignment.GetStationStringWithEquations(oStationEquation.RawStationBack)
+                outData.station = oProfile.Alignment.GetStationStringWithEquations(oStationEquation.RawStationBack - 0.00001) & "<BR>" & oProfile.Alignment.GetStationStringWithEquations(oStationEquation.RawStationBack)
                 outData.pvi = "Sta. Back<BR>Sta. Ahead"
                 ' Keyed by RawStationBack so the equation row sorts among the PVI rows.
                 If Not (pviList.Contains(oStationEquation.RawStationBack)) Then
