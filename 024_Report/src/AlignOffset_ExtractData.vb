@@ -42,7 +42,6 @@ Friend Class AlignOffset_ExtractData
 
         Dim stDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
         Dim outlist As ObjectIdCollection = CivilApplication.ActiveDocument.GetAlignmentIds()
-        Dim trans As Transaction = stDoc.TransactionManager.StartTransaction()
 
         Dim dCurrentStation As Double
         Dim dEndStation As Double
@@ -55,6 +54,7 @@ Friend Class AlignOffset_ExtractData
         ' convert throws to the caller.
         dCurrentStation = sStartStation.Replace(sStaDelim, "")
         dEndStation = sEndStation.Replace(sStaDelim, "")
+        Dim trans As Transaction = stDoc.TransactionManager.StartTransaction()
 
         Dim sKey As Double
 
@@ -153,7 +153,7 @@ Friend Class AlignOffset_ExtractData
             dCurrentStation = sStartStation.Replace(sStaDelim, "")
             dEndStation = sEndStation.Replace(sStaDelim, "")
             dStationOnAlign1 = dCurrentStation
-            While dStationOnAlign1 <= dEndStation
+            While dStationOnAlign1 <= dEndStation OrElse bEndPointTreatment
 
                 algData = New AlignmentData
 
@@ -333,7 +333,7 @@ Friend Class AlignOffset_ExtractData
             Next alignEnt
 
             ' The ending station is not the start of any sub-entity, so it is handled on its
-            ' own. Unlike the loop above, it is not tested against dStartSta and dEndSta.
+            ' own. Unlike the loop above, it is tested against dStartSta and dEndSta by its rounded key.
             dSta1 = a1.EndingStation
 
             Try
@@ -365,7 +365,7 @@ Friend Class AlignOffset_ExtractData
 
                     Dim dKey As Double = Math.Round(dSta1, iStationPrecision)
 
-                    If _data.ContainsKey(dKey) = False Then
+                    If _data.ContainsKey(dKey) = False AndAlso dKey >= dStartSta AndAlso dKey <= dEndSta Then
                         _data.Add(dKey, algData)
                     End If
                 End If
@@ -417,7 +417,7 @@ Friend Class AlignOffset_ExtractData
             dSta1 = a2.EndingStation
 
             Try
-                a2.PointLocation(dSta1, dOffset2, dNewEasting, dNewNorthing)
+                a2.PointLocation(dSta1, 0.0, dNewEasting, dNewNorthing)
                 a1.StationOffset(dNewEasting, dNewNorthing, dTemp, dOffset2)
                 algData = New AlignmentData
                 algData.Sta1_Raw = ReportUtilities.GetStationString(a1, dTemp, Nothing)
