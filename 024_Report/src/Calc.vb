@@ -231,7 +231,7 @@ Public NotInheritable Class Calc
         ' counterclockwise. Example: pt1(0,0), pt2(1,0), pt3(0,1) gives -0.5.
         Det = 0.5 * (x1 * (y2 - y3) + x2 * (y3 - y1) + x3 * (y1 - y2))
         ' Collinear or repeated points give Det = 0, which returns False here.
-        If (Det < 0) Then
+        If (Det > 0) Then
             dOut = True
         Else
             dOut = False
@@ -681,6 +681,9 @@ Public NotInheritable Class Calc
         If dDelta > 180 Then
             ce = -1 * ce
         End If
+        If Not Arc_IsCW(ptPC, ptPOC, ptPT) Then
+            ce = -1 * ce
+        End If
 
         ' The turn is clockwise from the PC→PT direction. In the example above the centre lands at
         ' (8.66, 5), one radius from both ends.
@@ -706,6 +709,9 @@ Public NotInheritable Class Calc
 
         ' Beyond 180 degrees the centre is on the opposite side of the chord.
         If dDelta > 180 Then
+            ce = -1 * ce
+        End If
+        If Not Arc_IsCW(ptPC, ptPOC, ptPT) Then
             ce = -1 * ce
         End If
 
