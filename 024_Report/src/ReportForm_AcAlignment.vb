@@ -68,8 +68,8 @@ Friend Class ReportForm_AcAlignment
         ' Set up the progress bar
         Me.m_ctlProgressBar.ProgressBegin(Me.m_ctlAlignmentListView.WinListView.CheckedItems.Count)
 
-        ' Any exception in writing, converting or opening is swallowed here, so ProgressEnd and
-        ' the opening of the file are skipped and the user gets no message.
+        ' Any exception in writing, converting or opening ends the progress bar here and is
+        ' shown to the user; the file is then not opened.
         Try
             Dim sHtmlTempPath As String = String.Empty
             ' Html, Doc, Excel and Pdf are all written first as HTML to a random temp path and
@@ -101,7 +101,8 @@ Friend Class ReportForm_AcAlignment
             ' This opens the converted file at SavePath, never the temp HTML file.
             ReportUtilities.OpenFileByDefaultBrowser(m_ctlSaveReport.SavePath)
         Catch ex As Exception
-
+            Me.m_ctlProgressBar.ProgressEnd()
+            ReportUtilities.ACADMsgBox(ex.Message, Nothing, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -128,7 +129,8 @@ Friend Class ReportForm_AcAlignment
                 AppendReport_Txt(CType(lvi.Tag, AeccAlignment), dStartSta, dEndSta, sw)
                 m_ctlProgressBar.PerformStep()
             Catch ex As Exception
-
+                sw.WriteLine("")
+                sw.WriteLine(lvi.SubItems(1).Text & ": " & ex.Message)
             End Try
         Next
 
@@ -162,7 +164,7 @@ Friend Class ReportForm_AcAlignment
                 ' Update the progress bar
                 m_ctlProgressBar.PerformStep()
             Catch ex As Exception
-
+                rw.RenderLine(lvi.SubItems(1).Text & ": " & ex.Message, False)
             End Try
         Next
 
