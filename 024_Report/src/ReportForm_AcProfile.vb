@@ -114,7 +114,9 @@ Friend Class ReportForm_AcProfile
             End Select
 
         Catch ex As Exception
-            ' A failure returns here, so ProgressEnd does not run and no file is opened.
+            ' A failure ends the progress display, shows the error and returns, so no file is opened.
+            m_ctlProgressBar.ProgressEnd()
+            Call ReportUtilities.ACADMsgBox(ex.Message, Nothing, MsgBoxStyle.OkOnly)
             Exit Sub
         End Try
 
@@ -407,7 +409,8 @@ Friend Class ReportForm_AcProfile
 
             oDoc.SaveAs(fileTo, Word.WdSaveFormat.wdFormatDocument)
         Catch
-            'do nothing
+            ' Pass the error to the caller.
+            Throw
         Finally
             ' Word is closed and quit even after a failure, so no hidden Word process is left
             ' running.
