@@ -204,6 +204,8 @@ Friend Class ReportForm_OffsetAlignment
             End If
         Catch ex As System.Exception
             ' On any failure the method returns without opening the saved file.
+            MessageBox.Show(ex.Message, My.Resources.ProjectResources.Str_Caption_Civil_3D_Reports, _
+                            MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
         ReportUtilities.OpenFileByDefaultBrowser(m_ctlSavePath.SavePath)
@@ -448,7 +450,7 @@ Friend Class ReportForm_OffsetAlignment
 
         Try
             ' This is late-bound through COM, so Word must be installed on the machine. Any
-            ' failure in the conversion is swallowed and no .doc is written.
+            ' failure in the conversion is passed on to the caller and no .doc is written.
             appWord = CType(CreateObject("Word.Application"), Word.Application)
             appWord.DisplayAlerts = Word.WdAlertLevel.wdAlertsNone
 
@@ -595,7 +597,7 @@ Friend Class ReportForm_OffsetAlignment
 
             ' Word numbers tables in document order, and RenderUserSetting writes its table before
             ' AppendReport writes the station table.
-            Dim tab As Word.Table = docWord.Tables(1)
+            Dim tab As Word.Table = docWord.Tables(2)
 
             tab.Rows(1).HeadingFormat = True
 
@@ -613,6 +615,7 @@ Friend Class ReportForm_OffsetAlignment
             docWord.SaveAs(fileTo,  _
                            Word.WdSaveFormat.wdFormatDocument)
         Catch
+            Throw
         Finally
             If docWord IsNot Nothing Then
                 ' Casting to _Document and _Application selects the Close and Quit methods rather
