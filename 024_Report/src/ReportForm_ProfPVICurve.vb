@@ -103,6 +103,8 @@ Friend Class ReportForm_ProfPVICurve
 					ReportConverter.GenerateReportFileFromHTML(strTempHtmlFileName, Me.m_ctlSaveReport.SavePath, ReportConverter.FileType.Pdf)
 			End Select
 		Catch ex As Exception
+			m_ctlProgressBar.ProgressEnd()
+			ReportUtilities.ACADMsgBox(ex.Message, Nothing, MsgBoxStyle.OkOnly)
 			Return
 		End Try
 
@@ -191,9 +193,8 @@ Friend Class ReportForm_ProfPVICurve
             For i = 0 To UBound(ProfPVICurve_ExtractData.ProfileDataArr)
                 If ProfPVICurve_ExtractData.ProfileDataArr(i) Is Nothing Then Exit For
                 oHtmlWriter.TrBegin()
-                ' Format "N" prints the index with group separators and two decimals in the
-                ' current culture, so PVI 3 shows as "3.00".
-                oHtmlWriter.RenderTd(i.ToString("N"), False, "left")
+                ' The index prints as a plain integer, so PVI 3 shows as "3".
+                oHtmlWriter.RenderTd(i.ToString(), False, "left")
                 oHtmlWriter.RenderTd(ProfPVICurve_ExtractData.ProfileDataArr(i)(0), False, "left")
                 oHtmlWriter.RenderTd(ProfPVICurve_ExtractData.ProfileDataArr(i)(2), False, "left")
                 oHtmlWriter.TrEnd()
@@ -232,7 +233,7 @@ Friend Class ReportForm_ProfPVICurve
                 End If
 
                 oHtmlWriter.TrBegin()
-                oHtmlWriter.RenderTd(nEntity.ToString("N"), False, "left")
+                oHtmlWriter.RenderTd(nEntity.ToString(), False, "left")
                 oHtmlWriter.RenderTd(ProfPVICurve_ExtractData.ProfileDataArr(nEntity)(0), False, "left")
                 oHtmlWriter.RenderTd(ProfPVICurve_ExtractData.ProfileDataArr(nEntity)(2), False, "left")
                 oHtmlWriter.RenderTd(sCurveLength, False, "left")
