@@ -104,9 +104,11 @@ Public Class AeccC3DCOM
                                         For Each Pline As Autodesk.AutoCAD.Interop.Common.AcadLWPolyline In objMinors
                                             Pline.Delete()
                                         Next
-                                        For Each Pline As Autodesk.AutoCAD.Interop.Common.AcadLWPolyline In objMajors
-                                            Pline.Delete()
-                                        Next
+                                        If objMajors IsNot Nothing Then
+                                            For Each Pline As Autodesk.AutoCAD.Interop.Common.AcadLWPolyline In objMajors
+                                                Pline.Delete()
+                                            Next
+                                        End If
                                     End If
                                 End If
                             End If
