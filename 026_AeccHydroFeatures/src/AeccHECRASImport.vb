@@ -60,6 +60,7 @@ Public Class AeccHECRASImport
         Dim varWholeLine As String = ""
         Dim FileNum As Integer = FreeFile()
         Try
+            Streamnames.Items.Clear()
             m_dictStreamToCrossSections.Clear()
             m_Profnames.Clear()
 
@@ -135,9 +136,9 @@ Public Class AeccHECRASImport
 
                             Dim tempStreamName As String = varWholeLine.Substring(i + StreamText.Length)
                             tempStreamName = tempStreamName.Trim
-                            ' FindString matches by prefix, ignoring case, so a name that begins
-                            ' an already listed name is treated as present.
-                            Dim temp As Integer = Streamnames.FindString(tempStreamName)
+                            ' FindStringExact matches the whole name, ignoring case, so only a name
+                            ' already listed is treated as present.
+                            Dim temp As Integer = Streamnames.FindStringExact(tempStreamName)
                             If temp = -1 Then
 
                                 Streamnames.Items.Add(tempStreamName)
@@ -300,8 +301,8 @@ Public Class AeccHECRASImport
                                     LeftLength = InStr(1, varWholeLine, ",")
                                     XYstr = varWholeLine.Substring(0, LeftLength - 1)
 
-                                    CenterLinePointList(tempLength) = CDbl(CleanString(Xstr))
-                                    CenterLinePointList(tempLength + 1) = CDbl(CleanString(XYstr))
+                                    CenterLinePointList(tempLength) = Double.Parse(CleanString(Xstr), System.Globalization.CultureInfo.InvariantCulture)
+                                    CenterLinePointList(tempLength + 1) = Double.Parse(CleanString(XYstr), System.Globalization.CultureInfo.InvariantCulture)
 
                                     tempLength = tempLength + 2
 
@@ -360,12 +361,11 @@ Public Class AeccHECRASImport
                         Dim stationstring As Double = 0
                         Dim QL As Integer = InStr(1, varWholeLine, ":")
                         If varWholeLine.Length >= QL Then
-                            ' Keeps only the last QL characters, QL being the 1-based colon
-                            ' position, and CleanString drops the letters. For example, "
-                            ' STATION: 105.2" has length 20 and its colon at 14, so Substring(6)
-                            ' gives "STATION: 105.2", which cleans to "105.2". A value longer than
-                            ' the text up to the colon loses its leading digits.
-                            stationstring = CDbl(CleanString(varWholeLine.Substring(varWholeLine.Length - QL)))
+                            ' Keeps only the text after the colon, QL being the 1-based colon
+                            ' position, and CleanString drops any letters. For example, "
+                            ' STATION: 105.2" has its colon at 14, so Substring(14)
+                            ' gives " 105.2", which cleans to "105.2".
+                            stationstring = Double.Parse(CleanString(varWholeLine.Substring(QL)), System.Globalization.CultureInfo.InvariantCulture)
                         End If
 
                         SearchString = "WATER ELEVATION:"
@@ -438,7 +438,7 @@ Public Class AeccHECRASImport
                                 QL = InStr(1, varWholeLine, ",")
 
                                 If QL > 1 Then
-                                    XYStart(0) = CDbl(CleanString(varWholeLine.Substring(0, QL - 1)))
+                                    XYStart(0) = Double.Parse(CleanString(varWholeLine.Substring(0, QL - 1)), System.Globalization.CultureInfo.InvariantCulture)
                                     If varWholeLine.Length >= QL Then
                                         varWholeLine = varWholeLine.Substring(QL)
                                         QL = InStr(1, varWholeLine, ",")
@@ -543,7 +543,7 @@ Public Class AeccHECRASImport
 
     ''' <summary>
     ''' Keeps only digits, "-" and ".". For example, "X= -12.5ft" gives "-12.5". An exponent letter
-    ''' is dropped too, so "1.2E+03" becomes "1.203". With nothing kept it returns "", which CDbl
+    ''' is dropped too, so "1.2E+03" becomes "1.203". With nothing kept it returns "", which Double.Parse
     ''' cannot convert.
     ''' </summary>
     Private Function CleanString(ByRef ToClean As String) As String
@@ -617,7 +617,9 @@ Public Class AeccHECRASImport
     End Function
 
     Private Sub Streamnames_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Streamnames.SelectedIndexChanged
-        UpdateSectionCount()
+        If Streamnames.SelectedItem IsNot Nothing Then
+            UpdateSectionCount()
+        End If
     End Sub
 
     ''' <summary>
