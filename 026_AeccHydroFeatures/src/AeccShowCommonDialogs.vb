@@ -53,6 +53,7 @@ Module AeccShowCommonDialogs
 
         Dim dialog As New System.Windows.Forms.FolderBrowserDialog
         If Not (dialog Is Nothing) Then
+            dialog.Description = title
             dialog.SelectedPath = start
             If (dialog.ShowDialog(Owner) = System.Windows.Forms.DialogResult.OK) _
             Then GetFolder = dialog.SelectedPath
