@@ -222,7 +222,7 @@ Public Class AeccVbFormDefineBasins
             'see if already have the impact on the list
             If numEntries > 0 Then
                 Dim cnt2 As Integer = 0
-                For cnt2 = 0 To numEntries
+                For cnt2 = 0 To numEntries - 1
                     If ((dElev = Impacts(0, cnt2))) Then
                         If dArea = Impacts(1, cnt2) Then
                             If planDist(0) = Impacts(2, cnt2) Then
