@@ -285,14 +285,16 @@ Friend Class ADDMAN
 
   Private Sub IMPORTBUT_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles IMPORTBUT.Click
 
-    Dim I As Short
+    Dim I, J As Short
     Dim TIME As Single
+    Dim Flow(PN) As Single
+    Dim Stp As Short
     Dim Garbage As String = String.Empty
     Dim UseHr As Boolean
 
     CMDialog1Open.FileName = String.Empty
-    ' This stays in force through the whole import, so a failed read or parse is skipped and the
-    ' next statement still runs.
+    ' This stays in force while the open dialog is shown, so a cancelled dialog can be detected
+    ' below.
     On Error Resume Next
     CMDialog1Open.Title = String.Empty
     CMDialog1Open.Filter = My.Resources.addman__csv_Files____csv__txt_Files____txt
@@ -306,6 +308,8 @@ Friend Class ADDMAN
     End If
 
     If CMDialog1Open.FileName = String.Empty Then Exit Sub
+
+    On Error GoTo 1001
 
     FileOpen(1, CMDialog1Open.FileName, OpenMode.Input)
 
@@ -333,22 +337,26 @@ Friend Class ADDMAN
     End If
 
     I = 0
-    ' Reads at most PN - 1 rows. The time on the second row (I = 1) sets the step, e.g. 0.25 hr
+    ' Reads at most PN + 1 rows. The time on the second row (I = 1) sets the step, e.g. 0.25 hr
     ' becomes 15 min.
-    Do While Not (EOF(1) Or I >= PN - 1)
+    Do While Not (EOF(1) Or I > PN)
       Input(1, TIME)
-      Input(1, H(I, HN, FIndex))
-      H(I, HN, FIndex) = H(I, HN, FIndex) / FlowCfs2Cms.Factor
+      Input(1, Flow(I))
       If I = 1 Then
         If UseHr Then
-          DUR(HN) = CShort(TIME * 60)
+          Stp = CShort(TIME * 60)
         Else
-          DUR(HN) = CShort(TIME)
+          Stp = CShort(TIME)
         End If
       End If
       I = I + 1
     Loop
     FileClose()
+    ' The flows and the step are taken only once the whole file has been read.
+    For J = 0 To I - 1
+      H(J, HN, FIndex) = Flow(J) / FlowCfs2Cms.Factor
+    Next J
+    If I > 1 Then DUR(HN) = Stp
     TIM2.Text = Str(DUR(HN))
     Cursor = Cursors.Default
     Application.DoEvents()
@@ -359,7 +367,11 @@ Friend Class ADDMAN
     Msg = My.Resources.addman_Import_Complete_
     Beep()
     MsgBox(Msg, MsgBoxStyle.OkOnly, My.Resources.addman_Import_Hydrograph)
+    Exit Sub
 1001:
+    FileClose()
+    Cursor = Cursors.Default
+    MsgBox(Err.Description, MsgBoxStyle.Critical, My.Resources.addman_Import_Hydrograph)
     On Error GoTo 0
   End Sub
 
