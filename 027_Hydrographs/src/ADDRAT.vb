@@ -101,6 +101,7 @@ Friend Class ADDRAT
         Grid.Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
     End Sub
     Private Sub TcOption()
+        EDITHYD()
         If OptionTcUser.Checked     Then
             TCBUT.Text = String.Empty
             TCBUT.Enabled = False
@@ -586,6 +587,7 @@ Friend Class ADDRAT
                 MyOrigin = My.Resources.HydroApp_Rational
                 My.Forms.TR55.ShowDialog()
         End Select
+        EDITHYD()
 
 
     End Sub
@@ -594,6 +596,7 @@ Friend Class ADDRAT
         Dim TEMP_REFERRED_TO As System.Windows.Forms.TextBox
         TEMP_REFERRED_TO = TCONC
         AutoSelectText(TEMP_REFERRED_TO)
+        EDITHYD()
 
 
     End Sub
