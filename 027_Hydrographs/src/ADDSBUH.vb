@@ -207,10 +207,10 @@ Friend Class ADDSBUH
                     USER.Checked = True
                     TCONC.Enabled = True
                     TR55COMPBUT.Enabled = False
-                    BSLOPE.Enabled = True
-                    HYLEN.Enabled = True
-                    Label8.Enabled = True
-                    Label10.Enabled = True
+                    BSLOPE.Enabled = False
+                    HYLEN.Enabled = False
+                    Label8.Enabled = False
+                    Label10.Enabled = False
 
             End Select
         End If
@@ -294,7 +294,8 @@ Friend Class ADDSBUH
         If CMDialog1Open.FileName = String.Empty Then Exit Sub
         CDSFILN = CMDialog1Open.FileName
         ' OK compares CDSTITLE with HydroApp_New_CDS to tell whether a storm has been loaded.
-        CDSTITLE = CMDialog1Open.FileName
+        CDSTITLE = My.Resources.HydroApp_New_CDS
+        Err.Clear()
 
         'Read Custom File and Count Values Entered
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -309,6 +310,11 @@ Friend Class ADDSBUH
                 Exit For
             End If
         Next J
+        If Err.Number = 0 Then
+            CDSTITLE = CMDialog1Open.FileName
+        Else
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
+        End If
         ' With no arguments this closes every file opened with FileOpen, not only file number 1.
         FileClose()
 
@@ -370,7 +376,7 @@ Friend Class ADDSBUH
                 Else
                     ' Compares against the whole-number part of the interval, so 2.5 typed in TIM
                     ' is checked as 2.
-                    If CDSTITLE <> My.Resources.HydroApp_New_CDS And PCUST(0) <> HHVal(VB.Int(CDbl(TIM.Text))) Then 'does not equal
+                    If CDSTITLE <> My.Resources.HydroApp_New_CDS And PCUST(0) <> VB.Int(HHVal(TIM.Text)) Then 'does not equal
                         Msg = My.Resources.HydroApp_Custom_Design_Storm_time_interval__ & Str(PCUST(0)) & My.Resources.HydroApp__min__The_selected_time_interval_must_match_this_
                         MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
                         TIM.Focus()
@@ -492,6 +498,7 @@ Friend Class ADDSBUH
     End Sub
     Private Sub TR55OPTION_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TR55OPTION.CheckedChanged
         If eventSender.Checked Then
+            EDITHYD()
 
             Select Case True
 
