@@ -536,10 +536,10 @@ Friend Class ADDSCS
                     USER.Checked = True
                     TCONC.Enabled = True
                     TR55COMPBUT.Enabled = False
-                    BSLOPE.Enabled = True
-                    Label8.Enabled = True
-                    HYLEN.Enabled = True
-                    Label10.Enabled = True
+                    BSLOPE.Enabled = False
+                    Label8.Enabled = False
+                    HYLEN.Enabled = False
+                    Label10.Enabled = False
             End Select
 
             ' DUR and SHF are divisors below, so both must be positive. Otherwise the unit
@@ -666,8 +666,8 @@ Friend Class ADDSCS
             Case My.Resources.HydroApp_Synthetic
                 IDFCOEFF.ShowDialog()
             Case My.Resources.HydroApp_Custom
-                ' Errors from the file dialog and the read are skipped. Error 32755 jumps past the
-                ' read.
+                ' Errors from the file dialog and the read do not stop the handler, and a failed
+                ' read leaves the storm marked as not loaded. Error 32755 jumps past the read.
                 On Error Resume Next
                 CMDialog1Open.Filter = My.Resources.HydroApp__CDS_Files____CDS
                 CMDialog1Open.FilterIndex = 1
@@ -687,6 +687,7 @@ Friend Class ADDSCS
 
                 ' Fills PCUST(0) through PCUST(PN), stopping at end of file. The first value is
                 ' the interval that OK_Click compares with TIM.
+                Err.Clear()
                 FileOpen(1, MAINMOD1.CDSFILN, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
                 For J = 0 To MAINMOD1.PN
                     Input(1, MAINMOD1.PCUST(J))
@@ -694,6 +695,9 @@ Friend Class ADDSCS
                         Exit For
                     End If
                 Next J
+                If Err.Number <> 0 Then
+                    MAINMOD1.CDSTITLE = My.Resources.HydroApp_New_CDS
+                End If
                 FileClose()
 201:
                 On Error GoTo 0
@@ -843,7 +847,7 @@ Friend Class ADDSCS
                 If MAINMOD1.CDSTITLE = My.Resources.HydroApp_New_CDS Then
                     MAINMOD1.Msg = My.Resources.HydroApp_WARNING__A_Custom_Design_Storm_has_not_been_loaded_
                     MsgBox(MAINMOD1.Msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
-                ElseIf MAINMOD1.CDSTITLE <> My.Resources.HydroApp_New_CDS And MAINMOD1.PCUST(0) <> MAINMOD1.HHVal(CStr(Int(CDbl(TIM.Text)))) Then
+                ElseIf MAINMOD1.CDSTITLE <> My.Resources.HydroApp_New_CDS And MAINMOD1.PCUST(0) <> MAINMOD1.HHVal(CStr(Int(MAINMOD1.HHVal(TIM.Text)))) Then
                     MAINMOD1.Msg = My.Resources.HydroApp_Custom_Design_Storm_time_interval__ & Str(MAINMOD1.PCUST(0)) & My.Resources.HydroApp__min__The_selected_time_interval_must_match_this_
                     MsgBox(MAINMOD1.Msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
                     TIM.Focus()
@@ -1038,6 +1042,7 @@ Friend Class ADDSCS
 
     Private Sub TR55OPTION_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TR55OPTION.CheckedChanged
         If eventSender.Checked Then
+            EDITHYD()
             Select Case TR55OPTION.Checked
                 Case True
                     TCONC.Enabled = False
