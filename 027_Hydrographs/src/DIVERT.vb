@@ -382,6 +382,7 @@ Friend Class DIVERT
 		BS(HN) = 0
 		HYL(HN).EngValue = 0
 		DIST(HN) = Enums.EnumDIST.NONE
+		TcMethod(HN) = Enums.EnumTcMethod.NONE
 		TC(HN) = 0
 		DUR(HN) = DUR(a(HN))
 		STDUR(HN) = 0
@@ -404,7 +405,7 @@ Friend Class DIVERT
 		BS(B(HN)) = 0
 		HYL(B(HN)).EngValue = 0
 		DIST(B(HN)) = Enums.EnumDIST.NONE
-		TcMethod(HN) = Enums.EnumTcMethod.NONE
+		TcMethod(B(HN)) = Enums.EnumTcMethod.NONE
 		TC(B(HN)) = 0
 		DUR(B(HN)) = DUR(a(HN))
 		STDUR(B(HN)) = 0
