@@ -137,8 +137,14 @@ Friend Class FAA
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			Application.DoEvents()
 		End If
+		Exit Sub
 		
 ErrHand: 
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+		On Error GoTo -1
+		On Error Resume Next
+		mainmen1.Printer.EndDoc()
+		Me.Cursor = System.Windows.Forms.Cursors.Default
 		On Error GoTo 0
 	End Sub
 	
