@@ -122,7 +122,7 @@ Partial Friend Class HYDPLOT
             Grid.ColAlignment(1) = AlignmentSettings.flexAlignCenterCenter
             Select Case GraphType
                 Case 0
-                    Grid.Text = My.Resources.HydroApp_Outflow & vbNewLine &
+                    Grid.Text = My.Resources.HydroApp_Inflow & vbNewLine &
                                 String.Format(My.Resources.HydroApp_format_p0p, UnitQ)
                 Case 1
                     Grid.Text = My.Resources.HydroApp_Elev & vbNewLine &
