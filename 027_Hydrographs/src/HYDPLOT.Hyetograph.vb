@@ -130,6 +130,7 @@ Partial Friend Class HYDPLOT
         SCX = CShort(Points / 10)
         SCX = CShort(SCX / 10) * 10
         If SCX <= 0 Then SCX = CShort(Points / 10)
+        If SCX <= 0 Then SCX = 1
         ' The axis aims for 7 ticks. Example: HT 3 and QMax 2.3 give a step of 1, which is trimmed
         ' to 3 ticks (0 to 3).
         YScaleTicks = 7
