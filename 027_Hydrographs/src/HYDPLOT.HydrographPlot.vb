@@ -851,7 +851,7 @@ Partial Friend Class HYDPLOT
                             Pic.CurrentX = CenterOfMass(B(HX), FIndex, 0) / DUR(HX)    'center of mass of the INFLOW hydrograph to the reservoir
                             Pic.CurrentY = CenterOfMass(B(HX), FIndex, 1)
                             Iy = StartY + YSCALE * YScaleTicks
-                            Iy = ((QPK(B(HX), FIndex).EngValue) * SIQFactor) + ((Iy - (QPK(B(HX), FIndex).EngValue)) * 0.5)
+                            Iy = (QPK(B(HX), FIndex).EngValue) + ((Iy - (QPK(B(HX), FIndex).EngValue)) * 0.5)
                             Ix = CenterOfMass(B(HX), FIndex, 0) / DUR(HX)
                             Pic.Line(Ix, Iy, RGB(0, 0, 0))
                             Pic.DrawStyle = 0
@@ -866,7 +866,7 @@ Partial Friend Class HYDPLOT
                             Pic.FillStyle = 0
                             Ix = CenterOfMass(B(HX), FIndex, 0) / DUR(HX)
                             Iy = StartY + YSCALE * YScaleTicks
-                            Iy = (QPK(B(HX), FIndex).EngValue) + ((Iy - QPK(B(HX), FIndex).EngValue * SIQFactor) * 0.25)
+                            Iy = (QPK(B(HX), FIndex).EngValue) + ((Iy - QPK(B(HX), FIndex).EngValue) * 0.25)
                             ' Keeps the small centroid marker at least one text height below the
                             ' top gridline.
                             If Iy > StartY + YSCALE * YScaleTicks - 1 * System.Math.Abs(Pic.TextHeight("A")) Then
@@ -898,7 +898,7 @@ Partial Friend Class HYDPLOT
                             Pic.FillStyle = 0
                             Ix = CenterOfMass(HX, FIndex, 0) / DUR(HX)
                             Iy = StartY + YSCALE * YScaleTicks
-                            Iy = (QPK(B(HX), FIndex).EngValue) + ((Iy - (QPK(B(HX), FIndex).EngValue * SIQFactor)) * 0.25)
+                            Iy = (QPK(B(HX), FIndex).EngValue) + ((Iy - (QPK(B(HX), FIndex).EngValue)) * 0.25)
                             If Iy > StartY + YSCALE * YScaleTicks - 1 * System.Math.Abs(Pic.TextHeight("A")) Then
                                 Iy = StartY + YSCALE * YScaleTicks - 1 * System.Math.Abs(Pic.TextHeight("A"))
                             End If
