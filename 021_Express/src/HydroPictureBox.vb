@@ -32,7 +32,9 @@ Public Class HydroPictureBox
     Public Overridable Sub Cls()
         If Me.Image IsNot Nothing AndAlso Me.Image.PixelFormat <> System.Drawing.Imaging.PixelFormat.DontCare Then
             Dim bmp As System.Drawing.Image = Me.Image
-            System.Drawing.Graphics.FromImage(bmp).Clear(Me.BackColor)
+            Using gClear As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
+                gClear.Clear(Me.BackColor)
+            End Using
             Me.Image = bmp
         End If
 
@@ -54,6 +56,7 @@ Public Class HydroPictureBox
         If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
         ' The value measured here is a height in pixels, despite the variable name.
         Dim pixelWidth As Single = Me.MeasureStringInternal(Me.G, text, format).Height
+        format.Dispose()
         Return m_coordinateSpace.FromPixelsHeight(pixelWidth)
 
     End Function
@@ -88,6 +91,7 @@ Public Class HydroPictureBox
         Dim format As StringFormat = m_graphicsFactory.CreateStringFormat()
         If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
         Dim pixelWidth As Single = Me.MeasureStringInternal(Me.G, text, format).Width
+        format.Dispose()
         Return m_coordinateSpace.FromPixelsWidth(pixelWidth)
     End Function
 
@@ -143,7 +147,7 @@ Public Class HydroPictureBox
     Public Overridable Sub CreateHydroGraphics()
         ' Only the previous bitmap and Graphics are released here. The new ones are built below.
         If m_isInitialized Then
-            m_bmp.Dispose()
+            If m_bmp IsNot Nothing Then m_bmp.Dispose()
             G.Dispose()
         End If
         ' If either side is zero, the bitmap keeps the last size at which both sides were
@@ -205,6 +209,7 @@ Public Class HydroPictureBox
         If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
 
         G.DrawString(text, Me.Font, br, pixelX, pixelY)
+        br.Dispose()
         CurrentX = CurrentX + m_coordinateSpace.FromPixelsWidth(G.MeasureString(text, Me.Font).Width)
     End Sub
 
@@ -219,6 +224,7 @@ Public Class HydroPictureBox
         If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
 
         G.DrawString(text, Me.Font, br, pixelX, pixelY)
+        br.Dispose()
         CurrentY = CurrentY + m_coordinateSpace.FromPixelsHeight(G.MeasureString(text, Me.Font).Height)
     End Sub
 
@@ -228,6 +234,7 @@ Public Class HydroPictureBox
     ''' </summary>
     Public Sub Print()
         CurrentX = 0.0F
+        If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
         CurrentY = CurrentY + m_coordinateSpace.FromPixelsHeight(G.MeasureString("W", Me.Font).Height)
     End Sub
 
@@ -257,6 +264,7 @@ Public Class HydroPictureBox
         If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
 
         G.DrawString(text, Me.Font, br, x, y)
+        br.Dispose()
     End Sub
 
     Public Sub Scale()
@@ -307,12 +315,16 @@ Public Class HydroPictureBox
             pixel_points(i).Y = m_coordinateSpace.ToPixelsY(points(i).Y)
         Next i
 
-        G.FillPolygon(New SolidBrush(ColorTranslator.FromOle(color)),
-            pixel_points)
+        If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
+
+        Using fillBrush As New SolidBrush(ColorTranslator.FromOle(color))
+            G.FillPolygon(fillBrush, pixel_points)
+        End Using
     End Sub
 
     Public Sub PaintPicture(ByVal picture As Image, ByVal x1 As Single, ByVal y1 As Single)
         ' x1 and y1 are used as pixels, without scale conversion.
+        If Me.m_hdc <> IntPtr.Zero Then ReleaseHDC()
         G.DrawImage(picture, x1, y1)
     End Sub
 
@@ -369,14 +381,16 @@ Public Class HydroPictureBox
         ' A 1 x 1 bitmap sets exactly one pixel. Wider points are drawn as a one-pixel-long line
         ' with the DrawWidth pen.
         If DrawWidth = 1 Then
-            Dim bmp As New Bitmap(1, 1)
-            bmp.SetPixel(0, 0, ColorTranslator.FromOle(color))
-            G.DrawImage(bmp, pixelX, pixelY)
+            Using bmp As New Bitmap(1, 1)
+                bmp.SetPixel(0, 0, ColorTranslator.FromOle(color))
+                G.DrawImage(bmp, pixelX, pixelY)
+            End Using
             Return
         End If
 
         Dim py As Pen = Me.m_graphicsFactory.CreateDrawPen(color)
         G.DrawLine(py, pixelX, pixelY, pixelX + 1, pixelY)
+        py.Dispose()
     End Sub
 
     Public Sub Line(ByVal relativeStart As Boolean, ByVal x1 As Single, ByVal y1 As Single, ByVal relativeEnd As Boolean, ByVal x2 As Single, ByVal y2 As Single, Optional ByVal color As Integer = -1, Optional ByVal box As Boolean = False, Optional ByVal fill As Boolean = False)
@@ -409,11 +423,14 @@ Public Class HydroPictureBox
 
                 Dim drawBrush As Brush = Me.m_graphicsFactory.CreateDrawBrush(color)
                 G.FillRectangle(drawBrush, rect)
+                drawBrush.Dispose()
             Else
                 Dim brush As Brush = Me.m_graphicsFactory.CreateFillBrush()
                 G.FillRectangle(brush, rect)
+                brush.Dispose()
                 Dim pen As Pen = Me.m_graphicsFactory.CreateDrawPen(color)
                 G.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height)
+                pen.Dispose()
             End If
             Return
         End If
@@ -438,6 +455,7 @@ Public Class HydroPictureBox
 
         Dim re As Pen = m_graphicsFactory.CreateDrawPen(color)
         G.DrawLine(re, p1, p2)
+        re.Dispose()
     End Sub
 
     Public Property DrawStyle As Short
@@ -571,8 +589,10 @@ Public Class HydroPictureBox
         If (Single.IsNaN(startAngle) And Single.IsNaN(endAngle)) Then
             Dim brush As Brush = Me.m_graphicsFactory.CreateFillBrush()
             G.FillEllipse(brush, rect)
+            brush.Dispose()
             Dim pen As Pen = Me.m_graphicsFactory.CreateDrawPen(color)
             G.DrawEllipse(pen, rect)
+            pen.Dispose()
             Return
         End If
 
@@ -587,6 +607,7 @@ Public Class HydroPictureBox
         If (startAngle < 0 AndAlso endAngle < 0) Then
             Dim brushPie As Brush = Me.m_graphicsFactory.CreateFillBrush()
             G.FillPie(brushPie, rect.X, rect.Y, rect.Width, rect.Height, pieAngleStart, pieAngleSweep)
+            brushPie.Dispose()
         End If
         Dim p As Pen = Me.m_graphicsFactory.CreateDrawPen(color)
         G.DrawArc(p, rect, pieAngleStart, pieAngleSweep)
@@ -600,6 +621,7 @@ Public Class HydroPictureBox
             Dim pEnd As PointF = PointOnCircle(rect, endAngle)
             G.DrawLine(p, xo, yo, pEnd.X, pEnd.Y)
         End If
+        p.Dispose()
     End Sub
 
     Private Function PointOnCircle(ByVal rect As RectangleF, ByVal angle As Single) As PointF
@@ -833,6 +855,7 @@ Public Class HydroPictureBox
         If Not Me.m_IsScreenMode Then Me.Invalidate()
         ' Only screen drawing needs copying. In bitmap mode, Image already holds the drawing.
         If Me.m_IsScreenMode Then
+            Dim oldBmp As Bitmap = Me.m_bmp
             If (Me.Width <> 0 And Me.Height <> 0) = True Then
                 Me.m_preWidth = Me.Width
                 Me.m_preHeight = Me.Height
@@ -850,9 +873,11 @@ Public Class HydroPictureBox
             ' drawing survives repaints.
             APIs.BitBlt(g2.GetHdc(), 0, 0, m_preWidth, m_preHeight, hdc, 0, 0, 13369376)
             g2.ReleaseHdc()
+            g2.Dispose()
             If (Me.m_hdc <> IntPtr.Zero) Then ReleaseHDC()
             If (Me.m_hgdiBrush <> IntPtr.Zero) Then APIs.DeleteObject(Me.m_hgdiBrush)
             Me.Image = m_bmp
+            If oldBmp IsNot Nothing Then oldBmp.Dispose()
         End If
     End Sub
 
