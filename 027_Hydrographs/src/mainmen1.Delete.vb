@@ -102,13 +102,16 @@ Partial Public Class mainmen1
         For HN = ToHyd To FromHyd Step -1
             DivFlag = 0
             Start2 = 0
-            ' Each hydrograph in the range is checked again here. Answering No exits at once, and
-            ' hydrographs already removed higher in the range stay removed.
+            ' Each hydrograph in the range is checked again here. Answering No stops the deletion
+            ' at once, and hydrographs already removed higher in the range stay removed.
             For HydIndex = HN + 1 To DX
                 If a(HydIndex) = HN Or B(HydIndex) = HN Or COMBOSEL(HydIndex, HN) Then
                     Msg = String.Format(My.Resources.Resources.mainmen1_Hydrograph_0__is_an_inflow_hydrograph_to_hydrograph_1___Continue_, Str(HN), Str(HydIndex))
                     Beep()
-                    If MsgBox(Msg, VB.MsgBoxStyle.Critical + VB.MsgBoxStyle.YesNo, My.Resources.Resources.mainmen1_Delete_Inflow_Hydrograph) <> VB.MsgBoxResult.Yes Then Exit Sub
+                    If MsgBox(Msg, VB.MsgBoxStyle.Critical + VB.MsgBoxStyle.YesNo, My.Resources.Resources.mainmen1_Delete_Inflow_Hydrograph) <> VB.MsgBoxResult.Yes Then
+                        If HN = ToHyd Then Exit Sub
+                        GoTo DeleteDone
+                    End If
                 End If
             Next HydIndex
             ' Assigning HN also moves the For counter, so the next pass continues from one below
@@ -522,6 +525,7 @@ Partial Public Class mainmen1
             ' Keeps the window responsive between hydrographs of a range.
             System.Windows.Forms.Application.DoEvents()
         Next HN
+DeleteDone:
         DivFlag = 0
         Start2 = 0
         ' Marks the project as changed so it counts as unsaved.
