@@ -498,7 +498,11 @@ Friend Class POND
                     Qtemp(i, j) = H(i, B(HN), j)
                     H(i, B(HN), j) = H(i, HN, j)
                     If a(HN) > 0 Then
-                        H(i, B(HN), j) = H(i, B(HN), j) + H(i, a(HN), j)
+                        If a(HN) = B(HN) Then
+                            H(i, B(HN), j) = H(i, B(HN), j) + Qtemp(i, j)
+                        Else
+                            H(i, B(HN), j) = H(i, B(HN), j) + H(i, a(HN), j)
+                        End If
                     End If
                     InH(i, HN, j) = H(i, HN, j)
                     IEvT(i, HN, j) = H(i, 0, j)
@@ -550,12 +554,14 @@ Friend Class POND
 
         If Index = 0 Then 'UPPER POND
 
-            ' RN(HN) and Inflow are written before the check, so they change even when the pond is
-            ' rejected.
+            ' Inflow is written before the check, so it changes even when the pond is rejected.
+            ' RN(HN) holds the edited pond only while the editor is open: OK stores the choice.
+            Dim RNKeep As Short = RN(HN)
             RNO = PONDLIST.SelectedIndex + 1
             RN(HN) = RNO
             Inflow = HHVal(INFLOW1.Text)
             If RNO <= 0 Or RNO > MaxPonds Or RV(RNO) = vbNullString Then
+                RN(HN) = RNKeep
                 Msg = My.Resources.Pond_Invalid_pond_
                 Call MsgBox(Msg, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
                 PONDLIST.Focus()
@@ -565,13 +571,16 @@ Friend Class POND
             System.Windows.Forms.Application.DoEvents()
             PondForm.ShowDialog()
             System.Windows.Forms.Application.DoEvents()
+            RN(HN) = RNKeep
 
         Else 'CONNECTION POND
 
+            Dim InterRNKeep As Short = InterRN(HN)
             RNO = ConnectPond.SelectedIndex + 1
             InterRN(HN) = RNO
             Inflow = HHVal(INFLOW1.Text)
             If RNO <= 0 Or RNO > MaxPonds Or RV(RNO) = vbNullString Then
+                InterRN(HN) = InterRNKeep
                 Msg = My.Resources.Pond_Invalid_Connected_pond_
                 Call MsgBox(Msg, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
                 ConnectPond.Focus()
@@ -581,6 +590,7 @@ Friend Class POND
             System.Windows.Forms.Application.DoEvents()
             PondForm.ShowDialog()
             System.Windows.Forms.Application.DoEvents()
+            InterRN(HN) = InterRNKeep
 
         End If
 		
