@@ -159,6 +159,7 @@ Partial Friend Class PondForm
                                 TS(I).EngValue = 0
                                 GridOut.Col = 4
                                 GridOut.Focus()
+                                Exit Select
                             End If
                         Else
                             GridOut.Text = "0"
