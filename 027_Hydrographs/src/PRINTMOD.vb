@@ -26,6 +26,7 @@ Module PRINTMOD
 
     Sub ConfigPrinter(ByRef OPr As Printing.Compatibility.VB6.Printer)
         Try
+            If graphics IsNot Nothing Then graphics.Dispose()
             graphics = PrinterSelect.PrinterSettingsProperty.CreateMeasurementGraphics()
         Catch ex As NotImplementedException
             ' Mono's printer settings give no measurement graphics; the screen measures the text.
