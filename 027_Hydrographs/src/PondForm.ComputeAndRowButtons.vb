@@ -73,7 +73,7 @@ Partial Friend Class PondForm
 			' Riser top is invert plus length, e.g. 100 + 6 = 106 against a top of 105 is
 			' rejected.
 			If CSI(4, RNO).EngValue + RL(4, RNO).EngValue > ELE(J, RNO).EngValue Then 
-				msg = String.Format(My.Resources.PondForm_Perforated_riser_top_cannot_exceed_top_of_pond_at__0__1, HHVB6.Format(ELE(J, RNO).Value, UnitFormat))
+				msg = String.Format(My.Resources.PondForm_Perforated_riser_top_cannot_exceed_top_of_pond_at__0__1, HHVB6.Format(ELE(J, RNO).Value, UnitFormat), LengthFt2M.Unit)
 				MsgBox(msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
 				GridCulv.Col = 4
 				GridCulv.Row = 5
@@ -130,7 +130,7 @@ Partial Friend Class PondForm
 					If OGR(I) = Enums.EnumOGR.HydroApp_Diversion1 Or OGR(I) = Enums.EnumOGR.HydroApp_Diversion2 Then
 						' Weirs are numbered 5 to 8 in DivertStruct, hence J + 4.
 						If DivertMethod(I) = 3 AndAlso RN(a(I)) = RNO AndAlso DivertStruct(I) = J + 4 Then
-							msg = My.Resources.PondForm_This_structure_is_currently_being_used_as_a_diversion_structure_in_hydrograph_0___ & Str(I) & " ."
+							msg = String.Format(My.Resources.PondForm_This_structure_is_currently_being_used_as_a_diversion_structure_in_hydrograph_0___, Str(I))
 							msg = msg & My.Resources.PondForm__Multi_stage_structures_are_not_allowed_in_diversions_
 							MsgBox(msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Warning)
 							GridWeir.Col = J
