@@ -204,13 +204,14 @@ Partial Friend Class PondForm
         T = (eventArgs.Row - GridResults.FixedRows) * 10
 
         If eventArgs.Col = 12 And T > 0 Then
+            Dim OldQ As Double = KnownQ(T, RNO).Value
             KnownQ(T, RNO).Value = HHVal(GridResults.Text)
             Previous = GridResults.Text
             GridResults.Col = 13
 
-            ' Column 13 becomes its existing value plus the amount just entered in column 12.
-            ' Column 13 at 5.0 and an entry of 2.0 gives 7.0, so each further edit adds again.
-            GridResults.Text = HHVB6.Format(HHVal(GridResults.Text) + HHVal(Previous), FormatCode(HHVal(GridResults.Text) + HHVal(Previous)))
+            ' Column 13 becomes its existing value plus the change in the column 12 entry.
+            ' Column 13 at 5.0 and an entry changed from 0.0 to 2.0 gives 7.0.
+            GridResults.Text = HHVB6.Format(HHVal(GridResults.Text) + HHVal(Previous) - OldQ, FormatCode(HHVal(GridResults.Text) + HHVal(Previous) - OldQ))
 
             GridResults.Col = 12
 
