@@ -20,7 +20,7 @@ Partial Friend Class PondForm
 		End If
 		Activate_Renamed = True
 		'Previewing or Printing - the current HTAB DPI value is used(fixed value)
-		On Error GoTo NORMAL_EXIT
+		On Error GoTo PRINT_ERROR
 		PrinterSelect.SetDefaultPrinter(PrinterSelect.ShowPrinter(Me, 0))
 		' Cancel resets the copy count and skips printing.
 		If PrinterSelect.PrintCancel Then
@@ -76,6 +76,20 @@ NORMAL_EXIT:
 		On Error GoTo 0
         PondForm_Activated(Me, New System.EventArgs())
         Activate_Renamed = False
+        Exit Sub
+PRINT_ERROR:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.PondForm_Print_Pond_Report)
+        Resume PRINT_RESET
+PRINT_RESET:
+        On Error Resume Next
+        mainmen1.Printer.EndDoc()
+        If ImPrinting Then
+            OPr = mainmen1.Printer
+            OPr.Orientation = PrinterOrientationConstants.vbPRORPortrait
+            ImPrinting = False
+            SetLineWidths()
+        End If
+        GoTo NORMAL_EXIT
     End Sub
 
     'Handles PToolsComputeBut.Click
@@ -199,18 +213,18 @@ NORMAL_EXIT:
                     H(B + DECRAT, 0, RFIndex) = H(B, Inflow, RFIndex) * TOTHYDR
                 Next
                 'APPENDIX
-                For B = CShort(Tdur) To 0 Step -DUR(Inflow)
+                For B = CShort(Tdur / DUR(Inflow)) To 0 Step -1
                     ' Rebuild the rising limb so the shift tapers linearly from DECRAT at time
                     ' zero to none at Tdur, letting the estimated outflow rise from the start. B
                     ' runs downward, so ABCREST runs upward and each read at ABCREST + PKCRE lands
                     ' on a slot not yet rewritten.
-                    PKCRE = (DECRAT / Tdur) * B
-                    ABCREST = Tdur - B
+                    PKCRE = (DECRAT / Tdur) * B * DUR(Inflow)
+                    ABCREST = CShort(Tdur / DUR(Inflow)) - B
                     H(ABCREST, 0, RFIndex) = H(ABCREST + PKCRE, 0, RFIndex)
                 Next B
                 ' Integer shifts can repeat a value; averaging with the next step removes these
                 ' flat spots.
-                For B = 1 To Tdur - 1
+                For B = 1 To CShort(Tdur / DUR(Inflow)) - 1
                     If H(B, 0, RFIndex) = H(B - 1, 0, RFIndex) Then
                         H(B, 0, RFIndex) = (H(B + 1, 0, RFIndex) + H(B, 0, RFIndex)) / 2
                     End If
