@@ -504,7 +504,6 @@ Partial Friend Class PondForm
 
         CSI(N + 1, RNO).EngValue = MultipleofSpin(CSI(N + 1, RNO).EngValue)
         CSI(N + 1, RNO).EngValue = CSI(N + 1, RNO).EngValue + SpinValue
-        Invert.Text = HHVB6.Format(CSI(N + 1, RNO).Value, "0.00")
 
         ' Only structure 4 has this check, on the riser top, CSI + RL. The invert is pulled back
         ' so the top sits exactly at TopofPond. For example, with TopofPond 100.00 and RL(4) 6.00
@@ -514,6 +513,7 @@ Partial Friend Class PondForm
             MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
             CSI(N + 1, RNO).EngValue = TopofPond - (RL(4, RNO).EngValue)
         End If
+        Invert.Text = HHVB6.Format(CSI(N + 1, RNO).Value, "0.00")
         INeedSaved = True
 
         If AutoRefreshCheck.CheckState = 1 Then
