@@ -307,13 +307,13 @@ Partial Friend Class PondForm
 					STG(Manual).EngValue = 0
 				End If
 				For I = StartRow(StorageIndex, RNO) + 1 To EndRow(StorageIndex, RNO)
-					X1 = BtmLength(RNO).EngValue + (2 * I * INCDEPTH * BtmSS(RNO))
-					Y1 = BtmWidth(RNO).EngValue + (2 * I * INCDEPTH * BtmSS(RNO))
+					X1 = BtmLength(RNO).EngValue + (2 * (I - Manual) * INCDEPTH * BtmSS(RNO))
+					Y1 = BtmWidth(RNO).EngValue + (2 * (I - Manual) * INCDEPTH * BtmSS(RNO))
 					
 					CNT(I).EngValue = X1 * Y1 'Calculate the area of the trapezoid
-					TS(I).EngValue = (BtmLength(RNO).EngValue * BtmWidth(RNO).EngValue * I)
+					TS(I).EngValue = (BtmLength(RNO).EngValue * BtmWidth(RNO).EngValue * (I - Manual))
 					If TS(I).EngValue <= 0 Then Exit For 'If the volume for this trpezoid is zero, don't calculate stage and elevation
-					INCFract = I * INCDEPTH
+					INCFract = (I - Manual) * INCDEPTH
 					' Volume of a rectangular basin with side slope z at depth h is L·W·h +
 					' (L+W)·z·h² + 4/3·z²·h³, with 1.3333 standing for 4/3. For L = 20, W = 10, z
 					' = 3 and h = 1 this is 200 + 90 + 12 = 302, which is then divided by SFPAC
@@ -327,7 +327,7 @@ Partial Friend Class PondForm
 					'be sure to take the volume in acre-feet
 					INS(I).EngValue = TS(I).EngValue - TS(I - 1).EngValue
 					STG(I).EngValue = STG(I - 1).EngValue + INCDEPTH 'Stage increases one per row
-					ELEV(I).EngValue = ELEV(Manual).EngValue + STG(I).EngValue
+					ELEV(I).EngValue = ELEV(Manual).EngValue + STG(I).EngValue - STG(Manual).EngValue
 				Next I
 				
 				
@@ -572,19 +572,24 @@ Partial Friend Class PondForm
 					WP1 = UGSpan(RNO).EngValue * 0.5
 					AT = ArchRise * WP1 * PI * 0.5 'total area of the arch portion
 				End If
-				ELEV(0).EngValue = Bottom
+				ELEV(UGManual).EngValue = Bottom
+				If UGManual > 0 Then
+					STG(UGManual).EngValue = STG(UGManual - 1).EngValue + (ELEV(UGManual).EngValue - ELEV(UGManual - 1).EngValue)
+				Else
+					STG(UGManual).EngValue = 0
+				End If
 				For I = StartRow(StorageIndex, RNO) + 1 To EndRow(StorageIndex, RNO)
 					' Each of the 10 rows adds a tenth of the height from Bottom to the top plus
 					' length times slope percent. For example, bottom 99.5, top 103.0, length 100
 					' and slope 0.5 give (3.5 + 0.5)/10 = 0.4 per row.
 					STG(I).EngValue = STG(I - 1).EngValue + (Rise - Bottom + UGLength(RNO).EngValue * UGSlope(RNO) * 0.01) / UGRows(RNO)
 					CNT(I).EngValue = 0
-					ELEV(I).EngValue = ELEV(0).EngValue + STG(I).EngValue
+					ELEV(I).EngValue = ELEV(UGManual).EngValue + STG(I).EngValue - STG(UGManual).EngValue
 					' Depths are taken above the invert at the low end. Length1 and Max2 subtract
 					' half and all of the length times the slope percent to give the water depth
 					' at mid-length and at the far end, each floored at 0. For L = 100, slope 0.5
 					' and Max1 = 1.0, Length1 = 0.75 and Max2 = 0.5.
-					Max1 = Bottom + STG(I).EngValue - UGInv(RNO).EngValue 'total depth of water at this stage
+					Max1 = ELEV(I).EngValue - UGInv(RNO).EngValue 'total depth of water at this stage
 					If Max1 < 0 Then Max1 = 0
 					Length1 = Max1 - (UGLength(RNO).EngValue / 2 * (UGSlope(RNO) * 0.01))
 					If Length1 < 0 Then Length1 = 0
@@ -594,7 +599,7 @@ Partial Friend Class PondForm
 					Y1 = 0 'area of chord segment at max depth of water at top of the chamber half way through the chamber
 					X2 = 0 'area of chord segment at max depth of water at top of the chamber end of the chamber
 					If UGEncasement(RNO) Then
-						MaxEn = STG(I).EngValue
+						MaxEn = ELEV(I).EngValue - Bottom
 						If MaxEn < 0 Then MaxEn = 0
 						LengthEN = MaxEn - (UGLength(RNO).EngValue / 2 * (UGSlope(RNO) * 0.01))
 						If LengthEN < 0 Then LengthEN = 0
