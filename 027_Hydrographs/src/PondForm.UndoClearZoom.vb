@@ -139,9 +139,9 @@ Partial Friend Class PondForm
 
             'Move after rows up
             For J = 0 To 3
-                ' Every other active storage type has its row range pulled up by the same ROWMove,
-                ' keeping StartRow and EndRow in step with the shifted grid.
-                If (StorageType(J, RNO) = True And J <> StorageIndex) Then
+                ' Every other active storage type after the cleared block has its row range pulled
+                ' up by the same ROWMove, keeping StartRow and EndRow in step with the shifted grid.
+                If (StorageType(J, RNO) = True And J <> StorageIndex And StartRow(J, RNO) > EndRow(StorageIndex, RNO)) Then
                     StartRow(J, RNO) = StartRow(J, RNO) - ROWMove
                     EndRow(J, RNO) = EndRow(J, RNO) - ROWMove
                 End If
