@@ -667,7 +667,7 @@ Partial Friend Class PondForm
                             If STAG(Index, RNO).EngValue = 0 And Index > 0 Then
                                 .Text = String.Empty
                             ElseIf STAG(Index, RNO).EngValue = 0 And Index = 0 Then
-                                .Text = Printmod2.FormatCode(KnownQ(Index, RNO).Value)
+                                .Text = HHVB6.Format(KnownQ(Index, RNO).Value, Printmod2.FormatCode(KnownQ(Index, RNO).Value))
                             ElseIf KnownQ(Index, RNO).EngValue = 0 Then
                                 .Text = "-"
                             Else
