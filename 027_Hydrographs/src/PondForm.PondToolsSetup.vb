@@ -285,6 +285,7 @@ SkipI:
         For Val8 = 1 To PondPts
             If ACST(Val8, RNO).EngValue > TS Then TS = ACST(Val8, RNO).EngValue
         Next Val8
+        Label1(3).Visible = False
         PToolsGrid.Col = 4
         For I = 1 To IDF
             PToolsGrid.Row = I
@@ -302,7 +303,6 @@ SkipI:
                 PToolsGrid.Text = String.Empty
                 PToolsGrid.CellBackColor = System.Drawing.Color.White
             End If
-            Label1(3).Visible = False
             ' The flag is skipped when TS is 0, so a pond with no storage data never shows it. For
             ' example, with TS = 50000 and a required storage of 62000 cu ft, the cell reads
             ' "62,000*".
