@@ -129,7 +129,7 @@ Partial Friend Class PondForm
         End If
       End If 'active (2010-12-22)
 
-      If (EXFILRATE(RNO).EngValue > 0) And (ACTIVEP(freqIdx) = True) Then 'exfil (2010-12-22)
+      If (EXFILRATE(RNO).EngValue > 0) And (ACTIVEP(freqIdx) = True) And (QPK(0, freqIdx).EngValue <> -1) Then 'exfil (2010-12-22)
         ' Hydrograph slot 0 is borrowed for this storm's outflow. HN and its RN entry are saved
         ' first and restored after exfiltration.
         savedHN = MAINMOD1.HN
@@ -145,7 +145,7 @@ Partial Friend Class PondForm
         ' Peak outflow is recomputed from the hydrograph left after exfiltration.
         If ExtractExfilOutflow(RNO) = True Then
           QPK(0, freqIdx).EngValue = 0
-          For routeStep = 0 To PN - 1
+          For routeStep = 0 To PN
             If H(routeStep, HN, FI) > QPK(0, freqIdx).EngValue Then QPK(0, freqIdx).EngValue = H(routeStep, HN, FI)
           Next routeStep
         End If
@@ -209,7 +209,10 @@ Partial Friend Class PondForm
     For FIndex = 1 To IDF
       If ACTIVEP(FIndex) = True Then activeRow = activeRow + 1
     Next FIndex
-    If activeRow = 0 Then Exit Sub
+    If activeRow = 0 Then
+      RtGrid.Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
+      Exit Sub
+    End If
     ' Two fixed header rows plus one row per active storm.
     RtGrid.Rows = activeRow + 2
     For colIdx = 0 To RtGrid.Cols - 1
