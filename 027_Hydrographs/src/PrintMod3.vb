@@ -39,7 +39,7 @@ Module PrintMod3
       OPr.CurrentY = 6
       OPr.FontSize = 8 * FontScale
       s = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & _
-         CDbl(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision)
+         Val(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision)
       ' Measured after the 8-point size is set, so subtracting the width from 80 right-aligns the
       ' text on the border.
       OPr.CurrentX = 80 - TextWidthInPrinter(graphics, s, strFormat, OPr)
