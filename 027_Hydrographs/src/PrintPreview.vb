@@ -192,6 +192,8 @@ Private Sub Director()
 			PreviewPic(i).Width = (Me.Width * 0.9 / 11) * 8.5
 			PreviewPic(i).Height = (PreviewPic(i).Width / 8.5) * 11.0!
 			PreviewPic(i).SetBounds((Me.Width - PreviewPic(i).Width) * 0.5, 0, 0, 0, System.Windows.Forms.BoundsSpecified.X)
+			CType(PreviewPic(i), HydroPictureBox).CreateHydroGraphics()
+			CType(PreviewPic(i), HydroPictureBox).Cls()
 		Next i
 
 		FontScale = 0.683!
@@ -199,6 +201,7 @@ Private Sub Director()
 		PvIndexBak = PvIndex
 		PvIndex = 0
 		Cursor = System.Windows.Forms.Cursors.WaitCursor
+		PRINTSUB()
 		PvIndex = PvIndexBak
 
 		Director()
@@ -237,6 +240,8 @@ Private Sub Director()
 					PreviewPic(i).Top = TwipsToPixelsY(100.0!)
 				End If
 			End If
+			CType(PreviewPic(i), HydroPictureBox).CreateHydroGraphics()
+			CType(PreviewPic(i), HydroPictureBox).Cls()
 		Next i
 
 		FontScale = FontScale * 1.1
@@ -244,6 +249,7 @@ Private Sub Director()
 		PvIndexBak = PvIndex
 		PvIndex = 0
 		Cursor = System.Windows.Forms.Cursors.WaitCursor
+		PRINTSUB()
 		PvIndex = PvIndexBak
 
 		Director()
@@ -274,6 +280,8 @@ Private Sub Director()
 			Else
 				PreviewPic(i).SetBounds((Me.Width - PreviewPic(i).Width) * 0.5, 0, 0, 0, System.Windows.Forms.BoundsSpecified.X)
 			End If
+			CType(PreviewPic(i), HydroPictureBox).CreateHydroGraphics()
+			CType(PreviewPic(i), HydroPictureBox).Cls()
 		Next i
 
 		FontScale = FontScale / 1.1
@@ -281,6 +289,7 @@ Private Sub Director()
 		PvIndexBak = PvIndex
 		PvIndex = 0
 		Cursor = System.Windows.Forms.Cursors.WaitCursor
+		PRINTSUB()
 		PvIndex = PvIndexBak
 
 		Director()
