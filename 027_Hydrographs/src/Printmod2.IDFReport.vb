@@ -58,7 +58,7 @@ Partial Module Printmod2
         OPr.FontBold = False
         ' Minor and revision are joined with no separator before conversion. For example, version
         ' 13.2 revision 5 gives the text "13.25", which prints as 13.25.
-        Hold = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & CDbl(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision)
+        Hold = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & Val(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision)
         OPr.CurrentX = 4
         OPr.CurrentY = 7.5
 
