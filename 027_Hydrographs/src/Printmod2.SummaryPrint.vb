@@ -179,7 +179,7 @@ Partial Module Printmod2
                         End If
                     ' Only hydrographs numbered below K can feed a combine. The first three
                     ' sources go on the row line and any others go to HH2. Example: K = 7 with 1,
-                    ' 2, 4, 5, 6 selected gives HH "1, 2, 4, " and HH2 "5, 6".
+                    ' 2, 4, 5, 6 selected gives HH "1, 2, 4" and HH2 "5, 6".
                     Case EnumOGR.HydroApp_Combine
                         OPr.CurrentX = 36.25
                         HH = String.Empty
@@ -203,6 +203,8 @@ Partial Module Printmod2
                                 End If
                             End If
                         Next
+                        HH = HH.TrimEnd(","c, " "c)
+                        HH2 = HH2.TrimEnd(","c, " "c)
                     Case EnumOGR.HydroApp_Diversion2, EnumOGR.HydroApp_Diversion1
                         HH = " " & HHVB6.Format(a(K), "0")
                     Case Else
@@ -297,9 +299,9 @@ Partial Module Printmod2
                 OPr.Line(50, 99, 50, 103)
                 OPr.CurrentY = 6
                 OPr.FontSize = 8 * FontScale
-                ' Minor and Revision are joined with no separator before CDbl. For example, 1, 2
+                ' Minor and Revision are joined with no separator before Val. For example, 1, 2
                 ' and 3 give "1.23", which becomes 1.23.
-                HH = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & CDbl(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision)
+                HH = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & Val(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision)
                 ' Right-aligned to the table's right edge at 79.
                 OPr.CurrentX = 79 - PRINTMOD.TextWidthInPrinter(PRINTMOD.graphics, HH, PRINTMOD.strFormat, OPr)
                 OPr.Write(HH)
@@ -326,7 +328,7 @@ Partial Module Printmod2
                 OPr.FontSize = 8 * FontScale
                 OPr.Scale(-2, 0, 82, 105)
                 OPr.DrawStyle = 0
-                OPr.DrawWidth = PLineWidth
+                OPr.DrawWidth = PgBorderWidth
                 OPr.FillStyle = 1
             End If
         Next K
