@@ -156,6 +156,8 @@ Partial Module Printmod2
                                 End If
                             End If
                         Next
+                        Temps = Temps.TrimEnd(","c, " "c)
+                        TLI = TLI.TrimEnd(","c, " "c)
                     Case Enums.EnumOGR.HydroApp_Diversion1, Enums.EnumOGR.HydroApp_Diversion2
                         Temps = " " & HHVB6.Format(a(hydNo), "0")
                     Case Else
@@ -236,10 +238,10 @@ Partial Module Printmod2
                 OPr.CurrentY = 6
                 OPr.FontSize = 8 * FontScale
                 ' Minor and revision are joined with no separator, e.g. 12, 3, 4 gives "12.34"
-                ' before CDbl.
+                ' before Val.
                 Temps = My.Resources.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D &
                         My.Resources.Resources.HydroApp__by_Autodesk__Inc__v &
-                        CDbl(My.Application.Info.Version.Major &
+                        Val(My.Application.Info.Version.Major &
                         "." &
                         My.Application.Info.Version.Minor &
                         My.Application.Info.Version.Revision)
@@ -267,7 +269,7 @@ Partial Module Printmod2
                 OPr.FontSize = 8 * FontScale
                 OPr.Scale(-2, 0, 82, 105)
                 OPr.DrawStyle = 0
-                OPr.DrawWidth = PLineWidth
+                OPr.DrawWidth = PgBorderWidth
                 OPr.FillStyle = 1
             End If
         Next
