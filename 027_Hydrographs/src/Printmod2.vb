@@ -123,7 +123,9 @@ Partial Module Printmod2
 
         Using b As New Bitmap(CInt(r.Width), CInt(r.Height))
             Using g As Graphics = Graphics.FromImage(b)
-                g.FillPolygon(New SolidBrush(ColorTranslator.FromOle(color)), points)
+                Using br As New SolidBrush(ColorTranslator.FromOle(color))
+                    g.FillPolygon(br, points)
+                End Using
                 OPr.PaintPicture(b, r.Left, r.Top, r.Width, r.Height)
             End Using
         End Using
