@@ -576,6 +576,8 @@ Friend Class REACH
 				COEFFM.Enabled = False
 			Case My.Resources.HydroApp_Circular
 				Label_BottomWidth.Text = String.Format(My.Resources.Reach_Pipe_diameter__0______, LengthFt2M.Unit)
+				REACHS.Enabled = True
+				REACHN.Enabled = True
 				REACHB.Enabled = True
 				REACHZ.Enabled = False
 				REACHZ.Text = My.Resources.HydroApp_n_a
