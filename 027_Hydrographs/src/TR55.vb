@@ -84,7 +84,7 @@ Friend Class TR55
 				Msg = String.Format(My.Resources.TR55_Flow_lengths_greater_than_0_1_are_not_applicable_to_sheet_flow_, Maxl, LengthFt2M.Unit)
 				MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
 				SHEETL(I).Focus()
-				Exit For
+				Exit Sub
 			End If
 			If HHVal(SHEETP2(I).Text) < 0 Then SHEETP2(I).Text = 0
 			If HHVal(SHEETS(I).Text) < 0 Then SHEETS(I).Text = 0
@@ -374,7 +374,7 @@ Friend Class TR55
 		End If
 	End Sub
     Private Sub PRINTBUT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PRINTBut.Click
-        ' Any error during printing jumps to L0 and ends the sub without a message.
+        ' Any error during printing jumps to L0, which ends the document and shows the error.
         On Error GoTo L0
         PrinterSelect.SetDefaultPrinter(PrinterSelect.ShowPrinter(Me, 0))
         If PrinterSelect.PrintCancel Then
@@ -397,7 +397,14 @@ Friend Class TR55
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
 L0:
+        Msg = Err.Description
+        Resume L1
+L1:
+        On Error Resume Next
+        mainmen1.Printer.EndDoc()
         On Error GoTo 0
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Hydraflow_Hydrographs_Extension)
     End Sub
     Private Sub SHALLOWL_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _SHALLOWL_0.Enter, _SHALLOWL_1.Enter, _SHALLOWL_2.Enter
 		Dim Index As Short = SHALLOWL.IndexOf(eventSender)
