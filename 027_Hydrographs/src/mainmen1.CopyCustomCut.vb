@@ -14,10 +14,10 @@ Partial Public Class mainmen1
             Case 2
                 ' Only the pond number is recorded here; no pond data is captured at this point.
                 PondCopy = RNO
-                ' An out-of-range pond number falls back to pond 1, so a number is always
-                ' recorded.
+                ' An out-of-range pond number is recorded as 0, so no pond is taken as the
+                ' copy source.
                 If PondCopy < 1 Or PondCopy > MaxPonds Then
-                    PondCopy = 1
+                    PondCopy = 0
                 End If
                 If PondCopy > 0 Then
                     Msg = String.Format(My.Resources.mainmen1_Pond_number__0__copied_, PondCopy)
