@@ -100,9 +100,9 @@ Partial Public Class mainmen1
                     B(X) = 0S
                     C(X) = X
                 Case EnumOGR.HydroApp_Diversion1, EnumOGR.HydroApp_Diversion2
-                    ' Diversion links are always bumped by 1, with no check against HN, unlike the
-                    ' reservoir and reach case.
-                    a(X) = a(X - 1) + 1S
+                    ' The inflow link follows the reservoir and reach rule, and an empty link stays
+                    ' empty. The pair links B and C are always bumped by 1.
+                    If a(X - 1) > 0 AndAlso a(X - 1) >= HN Then a(X) = a(X - 1) + 1S Else a(X) = a(X - 1)
                     B(X) = B(X - 1) + 1S
                     C(X) = C(X - 1) + 1S
                 Case Else
