@@ -124,8 +124,8 @@ Partial Public Class mainmen1
         PrinterSelect.PrintCancel = False
         If DeviceName = String.Empty Then PrinterSelect.PrintCancel = True : Return String.Empty
         'Get the Windows Management Instrumentation (WMI) Query results in a collection
-        Dim wmiQuery As New System.Management.ManagementObjectSearcher("SELECT * FROM Win32_Printer")
-        Dim printers As System.Management.ManagementObjectCollection = wmiQuery.Get()
+        Using wmiQuery As New System.Management.ManagementObjectSearcher("SELECT * FROM Win32_Printer")
+        Using printers As System.Management.ManagementObjectCollection = wmiQuery.Get()
         'Get the default Printer
         For Each p As System.Management.ManagementObject In printers
             If CBool(p("Default")) Then
@@ -140,6 +140,8 @@ Partial Public Class mainmen1
                 Exit For
             End If
         Next
+        End Using
+        End Using
         Return oldDefault
     End Function
 
@@ -168,12 +170,14 @@ Partial Public Class mainmen1
                     If YCORD(I) < Y1 Then Y1 = YCORD(I)
                 End If
             Next I
-            ' X2 is padded with the already-widened X1, so the margins differ. For example,
-            ' 10..110 becomes X1 = 0 and X2 = 110 + 0.1 * 110 = 121.
-            X1 = CSng(X1 - 0.1 * (X2 - X1))
-            X2 = CSng(X2 + 0.1 * (X2 - X1))
-            Y1 = CSng(Y1 - 0.1 * (Y2 - Y1))
-            Y2 = CSng(Y2 + 0.1 * (Y2 - Y1))
+            ' Both ends are padded by a tenth of the original span. For example,
+            ' 10..110 becomes X1 = 0 and X2 = 120.
+            Dim SpanX As Single = X2 - X1
+            Dim SpanY As Single = Y2 - Y1
+            X1 = CSng(X1 - 0.1 * SpanX)
+            X2 = CSng(X2 + 0.1 * SpanX)
+            Y1 = CSng(Y1 - 0.1 * SpanY)
+            Y2 = CSng(Y2 + 0.1 * SpanY)
 
             ' If every visible node shares one X or one Y, the span is zero and padding adds
             ' nothing, so the stored extents are used instead.
@@ -201,9 +205,9 @@ Partial Public Class mainmen1
             Next I
             If CNT > 0 Then
                 ODDX = ODDX / CNT
-                ' This shift moves the mean X to half the view width, measured from zero. For
+                ' This shift moves the mean X to half the view width, measured from X1. For
                 ' example, X1 = 0, X2 = 200 and a mean of 60 give a shift of +40.
-                ODDX = CSng((X2 - X1) * 1 / 2 - ODDX) 'compute the net shift
+                ODDX = CSng(X1 + (X2 - X1) * 1 / 2 - ODDX) 'compute the net shift
                 For I = 1 To DX
                     If OGR(I) <> False Then XCORD(I) = XCORD(I) + ODDX
                 Next I
