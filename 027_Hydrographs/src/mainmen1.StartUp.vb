@@ -27,7 +27,7 @@ Partial Public Class mainmen1
         CutnPaste = 0
         PondCopy = 0
         FIndex = 1
-        PI = 3.1415925
+        PI = Math.PI
         g = 32.2
 
         ShowTail = 0
