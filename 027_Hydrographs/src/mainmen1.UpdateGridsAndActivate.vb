@@ -59,7 +59,7 @@ Partial Public Class mainmen1
                     Grid.Text = String.Empty
                 End If
                 Grid.Row = Grid.Row - 1
-                If QPK(k - 1, FIndex).EngValue >= 0 And OGR(k) Then
+                If QPK(k - 1, FIndex).EngValue >= 0 And OGR(k - 1) Then
                     Grid.Text = HHVB6.Format(QPK(k - 1, FIndex).Value, FormatCode(QPK(k - 1, FIndex).Value))
                 Else
                     Grid.Text = String.Empty
@@ -260,7 +260,7 @@ Partial Public Class mainmen1
         PondGrid.Col = 1
         PondGrid.Text = RV(k)
 
-        PondGrid.Row = 2
+        PondGrid.Row = k + 1
         ' The "New Pond" text is written only for pond 1 when the cell read at row 2 is empty.
         If PondGrid.Text = String.Empty And k = 1 Then PondGrid.Text = My.Resources.HydroApp__New_Pond_
         ' Columns 2 to 5 mark storage types 0 to 3 with X.
