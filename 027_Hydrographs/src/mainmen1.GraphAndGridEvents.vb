@@ -369,17 +369,19 @@ Partial Public Class mainmen1
         _Image1_19.Click, _Image1_18.Click, _Image1_17.Click, _Image1_16.Click, _Image1_15.Click, _Image1_14.Click, _Image1_13.Click, _Image1_12.Click, _Image1_11.Click, _Image1_10.Click, _
         _Image1_9.Click, _Image1_8.Click, _Image1_7.Click, _Image1_6.Click, _Image1_5.Click, _Image1_4.Click, _Image1_3.Click, _Image1_2.Click, _Image1_1.Click, _Image1_0.Click
         Dim CurrentClickTime As Date
+        Static PrevClickIndex As Short = -1
         Dim YY As Short
         Dim i As Short
         YY = CShort(Image1.IndexOf(eventSender))
 
         CurrentClickTime = Now
         ' Double clicks are detected by timing consecutive clicks against the system double-click
-        ' interval. The timestamp is shared by all icons, and the edit dialog opens before the
-        ' selection below is updated.
-        If CurrentClickTime.Subtract(PrevClickTime).TotalMilliseconds < GetDoubleClickTime() Then Image1_DoubleClick(eventSender, eventArgs)
+        ' interval. Only consecutive clicks on the same icon count, and the edit dialog opens
+        ' before the selection below is updated.
+        If YY = PrevClickIndex AndAlso CurrentClickTime.Subtract(PrevClickTime).TotalMilliseconds < GetDoubleClickTime() Then Image1_DoubleClick(eventSender, eventArgs)
 
         PrevClickTime = CurrentClickTime
+        PrevClickIndex = YY
 
         HN = CShort(YY)
         ' The loop starts at 1, so slot 0 never gets a selection border.
