@@ -258,7 +258,7 @@ Partial Public Class mainmen1
     ''' ShellExecute returns a value greater than 32 on success, and 32 or below is an error code.
     ''' String arguments are passed as ANSI, the default for a Declare with no character set given.
     ''' </summary>
-    Private Declare Function ShellExecute Lib "shell.dll" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
+    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
     ''' <summary>
     ''' Calls the ANSI entry point. With SPI_GETWORKAREA and uParam 0 it fills the RECT with the
     ''' desktop work area in pixels, excluding taskbars, and returns nonzero on success.
