@@ -31,7 +31,7 @@ Public MustInherit Class RuleTemplate
     Public Sub GetInputParameters()
         'Get the transaction
         Dim oTrans As Transaction = Nothing
-        ' Any exception aborts the transaction and is not passed on to the caller; Dispose runs
+        ' Any exception aborts the transaction and is then passed on to the caller; Dispose runs
         ' either way.
         Try
             oTrans = StartTransaction()
@@ -48,6 +48,7 @@ Public MustInherit Class RuleTemplate
             If oTrans IsNot Nothing Then
                 oTrans.Abort()
             End If
+            Throw
         Finally
             'Dispose of the transaction object
             If oTrans IsNot Nothing Then
@@ -79,6 +80,7 @@ Public MustInherit Class RuleTemplate
             If oTrans IsNot Nothing Then
                 oTrans.Abort()
             End If
+            Throw
         Finally
             'Dispose of the transaction object
             If oTrans IsNot Nothing Then
