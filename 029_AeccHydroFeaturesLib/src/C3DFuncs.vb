@@ -109,8 +109,7 @@ Public Module C3DFuncs
 
         Try
             ' Site creation changes the database, so the document is locked for writing first.
-            ' Every path, including failures, calls LockDocument again with NotLocked; a new exit
-            ' path must do the same.
+            ' Every path, including failures, disposes the lock; a new exit path must do the same.
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = _
                 Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
 
@@ -153,16 +152,16 @@ Public Module C3DFuncs
                     trans.Commit()
 
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    docLock.Dispose()
                 Catch ex As Exception
                     '   Something went wrong - Need to abort the transaction
                     trans.Abort()
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    docLock.Dispose()
                     AddSite = False
                 End Try
             Catch ex0 As Exception
-                doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                docLock.Dispose()
                 AddSite = False
             End Try
         Catch ex As Exception
@@ -341,17 +340,17 @@ Public Module C3DFuncs
                     trans.Commit()
 
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    DocLock.Dispose()
                 Catch ex As Exception
                     '   Something went wrong - Need to abort the transaction
                     trans.Abort()
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    DocLock.Dispose()
                     AddProfile = False
                 End Try
             Catch ex0 As Exception
                 '   Unlock the Document
-                doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                DocLock.Dispose()
                 AddProfile = False
             End Try
         Catch ex As Exception
@@ -426,6 +425,8 @@ Public Module C3DFuncs
                     End If
 
                     If alpros Is Nothing Then
+                        trans.Abort()
+                        DocLock.Dispose()
                         Exit Sub
                     End If
 
@@ -433,7 +434,7 @@ Public Module C3DFuncs
 
                     For Each ProfIdVal In alpros
                         Dim TProf As Autodesk.Civil.DatabaseServices.Profile = trans.GetObject(ProfIdVal, _
-                                                                                               Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+                                                                                               Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
 
                         If TProf.Name = ProfName Then
                             TProf.Erase()
@@ -443,16 +444,16 @@ Public Module C3DFuncs
                     trans.Commit()
                     
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    DocLock.Dispose()
                 Catch ex As Exception
                     '   Something went wrong - Need to abort the transaction
                     trans.Abort()
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    DocLock.Dispose()
                 End Try
             Catch ex0 As Exception
                 '   Unlock the Document
-                doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                DocLock.Dispose()
             End Try
         Catch ex As Exception
         End Try
@@ -628,17 +629,17 @@ Public Module C3DFuncs
                     trans.Commit()
 
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    DocLock.Dispose()
                 Catch ex As Exception
                     '   Something went wrong - Need to abort the transaction
                     trans.Abort()
                     '   Unlock the Document
-                    doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                    DocLock.Dispose()
                     AddAlignment = False
                 End Try
             Catch ex0 As Exception
                 '   Unlock the Document
-                doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, Nothing, Nothing, False)
+                DocLock.Dispose()
                 AddAlignment = False
             End Try
         Catch ex As Exception
@@ -717,9 +718,10 @@ Public Module C3DFuncs
 
                 AlignmentCoords(GradeBreakIndex) = Round(AlignmentEntity.Item(0).StartPoint.X, 2)
                 AlignmentCoords(GradeBreakIndex + 1) = Round(AlignmentEntity.Item(0).StartPoint.Y, 2)
-                ' Elevation is sampled at the rounded X and Y, not at the exact start point.
-                AlignmentCoords(GradeBreakIndex + 2) = Round(SurfaceObj.FindElevationAtXY(AlignmentCoords(GradeBreakIndex), _
-                                                                                         AlignmentCoords(GradeBreakIndex + 1)), 2)
+                ' Elevation is sampled at the rounded X and Y, not at the exact start point; a
+                ' point off the surface keeps elevation 0.
+                AlignmentCoords(GradeBreakIndex + 2) = ElevationOrZero(SurfaceObj, AlignmentCoords(GradeBreakIndex), _
+                                                                       AlignmentCoords(GradeBreakIndex + 1))
 
                 Dim Station As Double
                 Dim Offset As Double
@@ -737,8 +739,8 @@ Public Module C3DFuncs
             ' four slots: with 3 entities these are slots 12 to 15.
             AlignmentCoords(GradeBreakIndex) = Round(AlignmentEntity.Item(0).EndPoint.X, 2)
             AlignmentCoords(GradeBreakIndex + 1) = Round(AlignmentEntity.Item(0).EndPoint.Y, 2)
-            AlignmentCoords(GradeBreakIndex + 2) = Round(SurfaceObj.FindElevationAtXY(AlignmentCoords(GradeBreakIndex), _
-                                                                                     AlignmentCoords(GradeBreakIndex + 1)), 2)
+            AlignmentCoords(GradeBreakIndex + 2) = ElevationOrZero(SurfaceObj, AlignmentCoords(GradeBreakIndex), _
+                                                                   AlignmentCoords(GradeBreakIndex + 1))
 
 
             Dim Station2 As Double
@@ -750,6 +752,16 @@ Public Module C3DFuncs
         Catch ex As Exception
             Dim errMsg As String = "GetAlignmentEntityCoords(...) failed - " & ex.Message
             GetAlignmentEntityCoords = False
+        End Try
+    End Function
+
+    ' The surface elevation at X, Y to two decimals; 0 where the reach runs off the surface.
+    Private Function ElevationOrZero(ByVal SurfaceObj As Autodesk.Civil.DatabaseServices.Surface, _
+                                     ByVal X As Double, ByVal Y As Double) As Double
+        Try
+            ElevationOrZero = Round(SurfaceObj.FindElevationAtXY(X, Y), 2)
+        Catch ex As Autodesk.Civil.PointNotOnEntityException
+            ElevationOrZero = 0.0
         End Try
     End Function
 
@@ -1651,16 +1663,17 @@ Public Module C3DFuncs
                                     ReDim AlignCoords(0)
 
                                     '   Get the alignment grade break coordinates and add it to the coordinate array
-                                    GetAlignmentEntityCoords(alignEntity, SurfaceEntity, AlignCoords, isAlignReversed)
+                                    If GetAlignmentEntityCoords(alignEntity, SurfaceEntity, AlignCoords, isAlignReversed) Then
 
-                                    '   Export the HEC-RAS info
-                                    ExportHECRASStreamNetwork(FileNumber, strStme, isAlignReversed, strAlign, AlignCoords, alignEntity.StartingStation)
-                                    ExportHECRASSampleLines(FileNumber, SampleLines, alignEntity, strStme, strAlign, trans)
+                                        '   Export the HEC-RAS info
+                                        ExportHECRASStreamNetwork(FileNumber, strStme, isAlignReversed, strAlign, AlignCoords, alignEntity.StartingStation)
+                                        ExportHECRASSampleLines(FileNumber, SampleLines, alignEntity, strStme, strAlign, trans)
 
-                                    CmdLine(My.Resources.AeccHFL_StreamExportedTo & " " & Filename)
-                                    CmdLine("")
+                                        CmdLine(My.Resources.AeccHFL_StreamExportedTo & " " & Filename)
+                                        CmdLine("")
 
-                                    ExportHECRASInfo = True
+                                        ExportHECRASInfo = True
+                                    End If
                                 End If
                             End If
                         Else
