@@ -31,6 +31,8 @@ Public Class CurveCalculator
     Private strExternal As String = ""
     Private strMidOrd As String = ""
     Private bDeltaIsDecimal As Boolean = False      ' defect 10594
+    Private fontRegular As Font = Nothing
+    Private fontBold As Font = Nothing
     ''' <summary>
     ''' The same tolerance is compared against radians, distances and degrees of curvature alike.
     ''' </summary>
@@ -80,9 +82,11 @@ Public Class CurveCalculator
             Dim value As Double
             value = Math.Cos(dDelta / 2)
             ' The secant needs cos(Δ/2) strictly between 0 and 1, so Δ is neither 0 nor 180°.
-            ' Outside that range dExternal keeps its previous value.
+            ' At Δ = 0 it is zero; otherwise outside that range dExternal keeps its previous value.
             If (value < 1 And value > 0) Then
                 dExternal = dRadius * (1 / value - 1)
+            ElseIf value = 1 Then
+                dExternal = 0.0
             End If
             dMidOrd = dRadius * (1 - Math.Cos(dDelta / 2))
             If dRadius > 0.0 Then
@@ -159,17 +163,21 @@ Public Class CurveCalculator
     ''' share its family and size.
     ''' </summary>
     Private Sub RadioStatus()
-        DeltaText.Font = New Font(DeltaText.Font, FontStyle.Regular)
-        RadiusText.Font = New Font(DeltaText.Font, FontStyle.Regular)
-        CurvatureText.Font = New Font(DeltaText.Font, FontStyle.Regular)
+        If fontRegular Is Nothing Then
+            fontRegular = New Font(DeltaText.Font, FontStyle.Regular)
+            fontBold = New Font(DeltaText.Font, FontStyle.Bold)
+        End If
+        DeltaText.Font = fontRegular
+        RadiusText.Font = fontRegular
+        CurvatureText.Font = fontRegular
         ' Both radios' CheckedChanged run this, so one switch calls it twice. The result is the
         ' same either way.
         If DeltaHold.Checked Then
-            DeltaText.Font = New Font(DeltaText.Font, FontStyle.Bold)
+            DeltaText.Font = fontBold
             bDelta = True
         ElseIf RadiusHold.Checked Then
-            RadiusText.Font = New Font(DeltaText.Font, FontStyle.Bold)
-            CurvatureText.Font = New Font(DeltaText.Font, FontStyle.Bold)
+            RadiusText.Font = fontBold
+            CurvatureText.Font = fontBold
             bDelta = False
         End If
     End Sub
