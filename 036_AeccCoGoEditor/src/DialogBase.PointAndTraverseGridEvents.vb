@@ -90,7 +90,10 @@ Partial Public Class DialogBase
                     Dim point As New Autodesk.AutoCAD.Geometry.Point3d
                     If e.ColumnIndex = 1 Then
                         bIgnoreCoordinates = True
-                        If dataGridPoints.Item(1, e.RowIndex).Value IsNot Nothing Then
+                        ' A blanked name clears the point it named; a point typed by its
+                        ' coordinates has no name to blank.
+                        Dim controlPoint As TraversePoint = If(e.RowIndex = 0, g_Traverse.pPOB, g_Traverse.pPOC)
+                        If dataGridPoints.Item(1, e.RowIndex).Value IsNot Nothing AndAlso dataGridPoints.Item(1, e.RowIndex).Value.ToString <> "" Then
                             Dim pointName As String = dataGridPoints.Item(1, e.RowIndex).Value.ToString
                             If pointName = "" Then Return
                             If GetCogoPoint(pointName, point) Then
@@ -129,7 +132,7 @@ Partial Public Class DialogBase
                                     End If
                                 End If
                             End If
-                        Else
+                        ElseIf controlPoint.bValid AndAlso controlPoint.sName <> "" Then
                             If e.RowIndex = 0 Then
                                 bChanged = g_Traverse.SetPOB(New Autodesk.AutoCAD.Geometry.Point3d, "")
                             Else
