@@ -316,7 +316,7 @@ Partial Public Class DialogBase
 
             ' The first row cannot move up. Cell values are swapped instead of moving row objects,
             ' so each row keeps its place and only its content changes.
-            If iCurIndex > 0 Then
+            If iCurIndex > 0 AndAlso iCurIndex <> gridTraverseData.NewRowIndex Then
 
                 row1 = gridTraverseData.Rows(iCurIndex - 1)
                 row2 = gridTraverseData.CurrentRow
@@ -406,6 +406,7 @@ Partial Public Class DialogBase
             UpdateFullTraverse(True)
 
         Catch ex As Exception
+            g_bSuspendUpdate = False
             Utilities.PrintError("grid reverse button" & vbCrLf & ex.Message.ToString)
         End Try
 
@@ -597,7 +598,12 @@ Partial Public Class DialogBase
 
                 ' The extents also include side-shot end points and radial curve centres, so the
                 ' whole figure stays in view.
+                Dim bFirstPoint As Boolean = True
                 For Each leg As TraverseLeg In g_Traverse.cLegs
+                    If bFirstPoint Then
+                        ExtentZoom = New Extents3d(leg.sPt, leg.sPt)
+                        bFirstPoint = False
+                    End If
                     ExtentZoom.AddPoint (leg.sPt)
                     ExtentZoom.AddPoint (leg.ePt)
                     If leg.eSideType = SideType.eSideShot Then
@@ -634,12 +640,17 @@ Partial Public Class DialogBase
                 ' Each selected cell adds its leg's points again, so several cells in one row only
                 ' repeat points, which leaves the extents unchanged.
                 If gridTraverseData.SelectedCells.Count > 0 Then
+                    Dim bFirstPoint As Boolean = True
                     For Each cell As DataGridViewCell In gridTraverseData.SelectedCells
                         Dim icurrentLeg As TraverseLeg
                         ' Collection items are 1-based and a numeric argument picks by position
                         ' rather than by the iSide key, so grid row 0 maps to item 1. This relies
                         ' on cLegs being in grid row order.
                         icurrentLeg = g_Traverse.cLegs(cell.RowIndex + 1)
+                        If bFirstPoint Then
+                            ExtentZoom = New Extents3d(icurrentLeg.sPt, icurrentLeg.sPt)
+                            bFirstPoint = False
+                        End If
 
                         ExtentZoom.AddPoint (icurrentLeg.sPt)
                         ExtentZoom.AddPoint (icurrentLeg.ePt)
@@ -654,6 +665,7 @@ Partial Public Class DialogBase
                     ' With no selected cells, only the current row's start and end points are
                     ' used.
                     Dim icurrentLeg As TraverseLeg = g_Traverse.cLegs(gridTraverseData.CurrentRow.Index + 1)
+                    ExtentZoom = New Extents3d(icurrentLeg.sPt, icurrentLeg.sPt)
                     ExtentZoom.AddPoint (icurrentLeg.sPt)
                     ExtentZoom.AddPoint (icurrentLeg.ePt)
                 End If
