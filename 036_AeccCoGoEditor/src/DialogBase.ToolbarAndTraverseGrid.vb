@@ -26,6 +26,7 @@ Partial Public Class DialogBase
             Dim CurrentExtents As New Autodesk.AutoCAD.DatabaseServices.Extents3d
             Dim firstCorner As Point3d
             Dim secondCorner As Point3d
+            Dim bZoom As Boolean = False
 
             Me.Hide()
 
@@ -53,13 +54,14 @@ Partial Public Class DialogBase
                     ' maximum.
                     CurrentExtents.AddPoint(firstCorner)
                     CurrentExtents.AddPoint(secondCorner)
+                    bZoom = True
                 End If
             End If
 
             ' The dialog is shown again before zooming, whether or not both corners were picked.
             Me.Show()
 
-            ZoomWin(ed, CurrentExtents.MinPoint, CurrentExtents.MaxPoint)
+            If bZoom Then ZoomWin(ed, CurrentExtents.MinPoint, CurrentExtents.MaxPoint)
         Catch
             PrintError("error: zoom in drawing")
         End Try
@@ -155,9 +157,11 @@ Partial Public Class DialogBase
                     ' Kept in a Shared field, so it outlives this dialog instance.
                     g_oidPolyline = resPoly.ObjectId
                     If TypeOf ent Is Polyline2d Then
-                        poly.ConvertFrom(ent, True)
+                        poly = New Polyline()
+                        poly.ConvertFrom(ent, False)
                     ElseIf TypeOf ent Is Polyline3d Then
-                        poly.ConvertFrom(ent, True)
+                        poly = New Polyline()
+                        poly.ConvertFrom(ent, False)
                     Else
                         poly = ent
                     End If
@@ -375,11 +379,13 @@ Partial Public Class DialogBase
     End Sub
     Private Sub gridTraverseData_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles gridTraverseData.EditingControlShowing
         Try
-            Dim comboBox = CType(e.Control, ComboBox)
+            Dim comboBox = TryCast(e.Control, ComboBox)
             ' The editing control is reused between cells. Removing the handler before adding it
             ' keeps it attached only once.
-            RemoveHandler comboBox.SelectedIndexChanged, AddressOf editingComboBox_SelectedIndexChanged
-            AddHandler comboBox.SelectedIndexChanged, AddressOf editingComboBox_SelectedIndexChanged
+            If comboBox IsNot Nothing Then
+                RemoveHandler comboBox.SelectedIndexChanged, AddressOf editingComboBox_SelectedIndexChanged
+                AddHandler comboBox.SelectedIndexChanged, AddressOf editingComboBox_SelectedIndexChanged
+            End If
         Catch
             PrintError("gridTraverseData_EditingControlShowing")
         End Try
@@ -420,6 +426,7 @@ Partial Public Class DialogBase
         If gridTraverseData.RowCount > 0 Then
             Dim r As DataGridViewRow
             For Each r In gridTraverseData.Rows
+                If r.IsNewRow Then Continue For
                 Dim sType As String = r.Cells(0).Value.ToString
                 r.Cells(1).Style.BackColor = r.Cells(0).Style.BackColor
                 r.Cells(2).Style.BackColor = r.Cells(0).Style.BackColor
