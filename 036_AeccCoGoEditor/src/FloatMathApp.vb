@@ -141,10 +141,13 @@ Friend Class FloatMathApp
                 iIndex = iIndex + 1
             Loop
             'Single out the number and return it
-            Return Double.Parse(sExpression.Substring(numstart, iIndex - numstart))
+            Return Double.Parse(sExpression.Substring(numstart, iIndex - numstart), System.Globalization.CultureInfo.InvariantCulture)
+        ElseIf sExpression(iIndex) = "+"c Then
+            iIndex = iIndex + 1
+            Return EvalNumExpr(sExpression, iIndex, iDepth)
         Else
-            'Error in format so return a zero
-            Return 0
+            'Error in format so send an error
+            Throw New Exception("Unexpected character encountered in expression")
         End If
 
     End Function 'EvalNumExpr
