@@ -190,6 +190,7 @@ Public Class FormRPNCalc
       stack.Pop()
       stack.Push(0)
       bEnterPressed = True
+      bCalculated = False
    End Sub
 
    Private Sub ButtonEnter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonEnter.Click
@@ -249,6 +250,8 @@ Public Class FormRPNCalc
                   d1 /= d2
                Else
                   MsgBox(Global.AeccCoGoEditor.My.Resources.Resources.AECCTRT_STR_ERROR_DIVIDED_BY_ZERO)
+                  stack.Push(d1)
+                  stack.Push(d2)
                   Exit Sub
                End If
             Case "*"
@@ -297,6 +300,8 @@ Public Class FormRPNCalc
                   d1 = (d2 - d1) * 100 / d1
                Else
                   MsgBox(Global.AeccCoGoEditor.My.Resources.Resources.AECCTRT_STR_ERROR_DIVIDED_BY_ZERO)
+                  stack.Push(d1)
+                  stack.Push(d2)
                   Exit Sub
                End If
             Case "int"
@@ -440,9 +445,15 @@ Public Class FormRPNCalc
 
    Private Sub PercisionList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PercisionList.SelectedIndexChanged
       sFormatString = PercisionList.Text
-      ' This reformats d1, the last value Enter or a calculation left there. The stack is not
-      ' touched.
-      TextBoxDisplay.Text = d1.ToString(sFormatString)
+      ' This reformats X, the value on top of the stack, or d1 while the stack is empty. The
+      ' stack keeps the same entries.
+      If stack.IsEmpty() Then
+         TextBoxDisplay.Text = d1.ToString(sFormatString)
+      Else
+         Dim dTop As Double = CDbl(stack.Pop())
+         stack.Push(dTop)
+         TextBoxDisplay.Text = dTop.ToString(sFormatString)
+      End If
    End Sub
 #End Region
 
@@ -662,6 +673,7 @@ Public Class FormRPNCalc
       Dim yBound As Integer = CInt((ButtonEnter.Height - bmp.Height) / 2)
 
       e.Graphics.DrawImage(bmp, xBound, yBound)
+      bmp.Dispose()
    End Sub
 
    ' Pi
@@ -675,6 +687,7 @@ Public Class FormRPNCalc
       Dim yBound As Integer = CInt((ButtonPI.Height - bmp.Height) / 2)
 
       e.Graphics.DrawImage(bmp, xBound, yBound)
+      bmp.Dispose()
       ' Paint runs after the button draws its own text, so the designer label shows on the first
       ' paint. Clearing Text leaves later paints with the image alone.
       ButtonPI.Text = ""
@@ -691,6 +704,7 @@ Public Class FormRPNCalc
       Dim yBound As Integer = CInt((Button2Rectangular.Height - bmp.Height) / 2)
 
       e.Graphics.DrawImage(bmp, xBound, yBound)
+      bmp.Dispose()
       Button2Rectangular.Text = ""
    End Sub
 
@@ -705,6 +719,7 @@ Public Class FormRPNCalc
       Dim yBound As Integer = CInt((Button10x.Height - bmp.Height) / 2)
 
       e.Graphics.DrawImage(bmp, xBound, yBound)
+      bmp.Dispose()
       Button10x.Text = ""
    End Sub
 #End Region
