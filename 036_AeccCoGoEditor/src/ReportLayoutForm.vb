@@ -93,6 +93,7 @@ Public Class ReportLayoutForm
             If listUsed.Items.Count = 0 Then
                 buttonRemove.Enabled = False
                 dgColumns.Rows.Clear()
+                SectionLabel.Text = ""
             End If
             If listAvailable.Items.Count > 0 Then buttonAdd.Enabled = True
 
@@ -134,10 +135,10 @@ Public Class ReportLayoutForm
         End Try
     End Sub
     Private Sub buttonOK_Click(sender As Object, e As EventArgs) Handles buttonOK.Click
-        ' Only the section list and the report title are written here. Column names, order and
-        ' visibility reach My.Settings only through ChangeSection, which runs on section change,
-        ' check clicks, row moves and preview. The button's DialogResult closes the form after
-        ' this handler.
+        ' The grid is written back through ChangeSection, then the section list and the report
+        ' title. ChangeSection also runs on section change, check clicks, row moves and preview.
+        ' The button's DialogResult closes the form after this handler.
+        ChangeSection()
         SaveSettings()
         My.Settings.Save()
     End Sub
@@ -226,9 +227,9 @@ Public Class ReportLayoutForm
                         ' A check cell never set holds Nothing, which converts to False, so that
                         ' column is stored as hidden.
                         Dim bChecked As Boolean = row.Cells(2).Value
-                        ' Every row must carry a column name. A row its Edit method left blank
-                        ' makes ToString throw here and stops the write-back.
-                        Dim sName As String = row.Cells(0).Value.ToString
+                        ' A row its Edit method left blank has no column name, matches no case
+                        ' below and is skipped.
+                        Dim sName As String = CStr(row.Cells(0).Value)
                         If sName = My.Resources.AECCTRT_STR_CLOSURE_LENGTH Then
                             If bChecked Then : sSettings = sSettings & "1,"
                             Else : sSettings = sSettings & "-1,"
@@ -272,7 +273,7 @@ Public Class ReportLayoutForm
                 For Each row In dgColumns.Rows
                     If row.Cells.Count >= 3 Then
                         Dim bChecked As Boolean = row.Cells(2).Value
-                        Dim sName As String = row.Cells(0).Value.ToString
+                        Dim sName As String = CStr(row.Cells(0).Value)
                         If sName = My.Resources.AECCTRT_STR_POINT_OF_BEGINNING Then
                             If bChecked Then : sSettings = sSettings & "1,"
                             Else : sSettings = sSettings & "-1,"
@@ -310,7 +311,7 @@ Public Class ReportLayoutForm
                 For Each row In dgColumns.Rows
                     If row.Cells.Count >= 3 Then
                         Dim bChecked As Boolean = row.Cells(2).Value
-                        Dim sName As String = row.Cells(0).Value.ToString
+                        Dim sName As String = CStr(row.Cells(0).Value)
                         ' Codes are numbered per section, not shared: Angle is 2 here and in the
                         ' adjustment section but 3 in the traverse section. Each Edit method must
                         ' use the same numbers as its case here.
@@ -355,7 +356,7 @@ Public Class ReportLayoutForm
                 For Each row In dgColumns.Rows
                     If row.Cells.Count >= 3 Then
                         Dim bChecked As Boolean = row.Cells(2).Value
-                        Dim sName As String = row.Cells(0).Value.ToString
+                        Dim sName As String = CStr(row.Cells(0).Value)
                         If sName = My.Resources.AECCTRT_STR_SIDE Then
                             If bChecked Then : sSettings = sSettings & "1,"
                             Else : sSettings = sSettings & "-1,"
@@ -399,7 +400,7 @@ Public Class ReportLayoutForm
                 For Each row In dgColumns.Rows
                     If row.Cells.Count >= 3 Then
                         Dim bChecked As Boolean = row.Cells(2).Value
-                        Dim sName As String = row.Cells(0).Value.ToString
+                        Dim sName As String = CStr(row.Cells(0).Value)
                         If sName = My.Resources.AECCTRT_STR_SIDE Then
                             If bChecked Then : sSettings = sSettings & "1,"
                             Else : sSettings = sSettings & "-1,"
