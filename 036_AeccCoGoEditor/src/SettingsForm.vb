@@ -131,9 +131,9 @@ Friend Class SettingsForm
             My.Settings.DrawSideShot = SideShotCheckBox.Checked
 
             ' Layers are saved by name and matched back by name in LoadLayers.
-            My.Settings.ChainLayer = ChainLayerCombo.SelectedItem.ToString
-            My.Settings.TraverseLayer = TraverseLayerCombo.SelectedItem.ToString
-            My.Settings.SideShotLayer = SideShotCombo.SelectedItem.ToString
+            My.Settings.ChainLayer = If(ChainLayerCombo.SelectedItem, My.Settings.ChainLayer).ToString
+            My.Settings.TraverseLayer = If(TraverseLayerCombo.SelectedItem, My.Settings.TraverseLayer).ToString
+            My.Settings.SideShotLayer = If(SideShotCombo.SelectedItem, My.Settings.SideShotLayer).ToString
 
 
             ' Save runs only if every assignment above succeeds. An earlier exception leaves the
