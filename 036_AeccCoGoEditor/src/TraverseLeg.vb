@@ -248,8 +248,10 @@ Public Class TraverseLeg
                                 ent = tr.GetObject(DialogBase.g_oidPolyline, OpenMode.ForWrite)
 
                                 If TypeOf ent Is Polyline2d Then
+                                    pline = New Autodesk.AutoCAD.DatabaseServices.Polyline()
                                     pline.ConvertFrom(ent, True)
                                 ElseIf TypeOf ent Is Polyline3d Then
+                                    pline = New Autodesk.AutoCAD.DatabaseServices.Polyline()
                                     pline.ConvertFrom(ent, True)
                                 Else
                                     pline = ent
@@ -263,11 +265,11 @@ Public Class TraverseLeg
                                     pline.SetPointAt(iSide - 1, New Point2d(Me.oLine.StartPoint.X, Me.oLine.StartPoint.Y))
                                     pline.SetPointAt(iSide, New Point2d(Me.oLine.EndPoint.X, Me.oLine.EndPoint.Y))
                                 End If
-                            Catch
-                            End Try
 
-                            ' Commits even when the vertex update above threw and was swallowed.
-                            tr.Commit()
+                                tr.Commit()
+                            Catch
+                                Utilities.PrintError("error Draw polyline " & iSide.ToString)
+                            End Try
                         End Using
 
 
@@ -483,9 +485,9 @@ Public Class TraverseLeg
                         dDeflectionAngle = 0
                     Else
                         ' Derives a deflection so reports can show one for bearing entries.
-                        ' Example: previous direction 0 and bearing direction π/2 give π - π/2 =
+                        ' Example: previous direction 0 and bearing direction π/2 give π/2 - 0 =
                         ' π/2.
-                        dDeflectionAngle = Math.PI - (dDirection - lastAng)
+                        dDeflectionAngle = dDirection - lastAng
                     End If
             End Select
         Catch
@@ -650,7 +652,7 @@ Public Class TraverseLeg
         ' Adjusted minus entered length. Example: an adjusted length of 100.05 against an entered
         ' 100 gives 0.05.
         Dim dDistanceDiff As Double = vecA.Length - dLength
-        Dim dAngleDiff As Double = dDirA - dDirection
+        Dim dAngleDiff As Double = Math.IEEERemainder(dDirA - dDirection, 2 * Math.PI)
         Dim sAngleDiff As String = RadianAngleToDegreeString(Math.Abs(dAngleDiff), 6)
         If dAngleDiff < 0 Then
             sAngleDiff = "-" + sAngleDiff
@@ -694,6 +696,7 @@ Public Class TraverseLeg
                     sHTMLOut = sHTMLOut + "<td style=""text-align:right"">"
                     Dim s2 As String
                     s2 = RadianAngleToDegreeString(Math.Abs(dAngleDiff), DialogBase.g_iAngle)
+                    If dAngleDiff < 0 AndAlso s2 <> RadianAngleToDegreeString(0, DialogBase.g_iAngle) Then s2 = "-" + s2
                     sHTMLOut = sHTMLOut + s2
                     sTextOut = sTextOut + s2.PadLeft(24)
                 Case "7"
