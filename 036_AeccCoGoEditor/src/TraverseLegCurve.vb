@@ -96,6 +96,7 @@ Public Class TraverseLegCurveChord
             gHost.g_tm.AddTransient(oArc, TransientDrawingMode.DirectTopmost, 0, ic)
             g_drawn.Add(oArc)
         Catch
+            Utilities.PrintError("error: chord draw")
         End Try
     End Sub
 
@@ -110,14 +111,18 @@ Public Class TraverseLegCurveChord
             If Not Utilities.GetDistance(sRawRadius, dRadius) Then
                 ' On a bad radius the cell is flagged and the leg keeps its previous centre, bulge
                 ' and graphics.
-                gHost.g_Dialog.SetErrorOnCell(3, iSide + 1, My.Resources.Resources.AECCTRT_STR_INVALID_RADIUS_VALUE)
+                gHost.g_Dialog.SetErrorOnCell(3, iSide - 1, My.Resources.Resources.AECCTRT_STR_INVALID_RADIUS_VALUE)
                 Exit Sub
             Else
-                gHost.g_Dialog.ClearErrorOnCell(3, iSide + 1)
+                gHost.g_Dialog.ClearErrorOnCell(3, iSide - 1)
             End If
             Dim dRadiusABS As Double = Math.Abs(dRadius)
             Dim theta As Double = 0.0#
             If dRadiusABS > 0.0# Then
+                If dLength > 2.0# * dRadiusABS Then
+                    gHost.g_Dialog.SetErrorOnCell(3, iSide - 1, My.Resources.Resources.AECCTRT_STR_INVALID_RADIUS_VALUE)
+                    Exit Sub
+                End If
                 ' Central angle from chord and radius. Chord 10 with radius 10 gives 2·asin(0.5) =
                 ' 60°. A zero radius leaves theta at 0.
                 theta = 2.0# * Math.Asin(dLength / 2.0# / dRadiusABS)
@@ -134,7 +139,7 @@ Public Class TraverseLegCurveChord
             ' Distance from the chord midpoint to the centre, R·cos(theta/2). For example, 10·cos
             ' 30° ≈ 8.66. The next line gives it the sign of dRadius.
             Dim o As Double = dRadiusABS * Math.Cos(theta / 2.0#)
-            o *= dRadius / dRadiusABS
+            If dRadius < 0.0# Then o = -o
 
             cPt = New Point3d( _
                     (sPt.X + ePt.X) / 2.0#, _
@@ -202,14 +207,14 @@ Public Class TraverseLegCurveRadial
                 ePt = cPt + v
                 oArc.StartAngle = cPt.GetVectorTo(sPt).AngleOnPlane(xyz)
                 oArc.EndAngle = cPt.GetVectorTo(ePt).AngleOnPlane(xyz)
-                endDirection = oArc.StartAngle + Math.PI / 2.0#
+                endDirection = oArc.EndAngle + Math.PI / 2.0#
             Else
                 dDelta = dDeltaAngle * -1.0#
                 v = v.RotateBy(dDelta, Vector3d.ZAxis)
                 ePt = cPt + v
                 oArc.StartAngle = cPt.GetVectorTo(ePt).AngleOnPlane(xyz)
                 oArc.EndAngle = cPt.GetVectorTo(sPt).AngleOnPlane(xyz)
-                endDirection = oArc.EndAngle - Math.PI / 2.0#
+                endDirection = oArc.StartAngle - Math.PI / 2.0#
                 dBulge *= -1.0#
             End If
 
@@ -263,17 +268,17 @@ Public Class TraverseLegCurveRadial
             MyBase.Calculate()
 
             If Not Utilities.GetDistance(sRawRadius, dRadius) Then
-                gHost.g_Dialog.SetErrorOnCell(3, iSide + 1, My.Resources.Resources.AECCTRT_STR_INVALID_RADIUS_VALUE)
+                gHost.g_Dialog.SetErrorOnCell(3, iSide - 1, My.Resources.Resources.AECCTRT_STR_INVALID_RADIUS_VALUE)
                 Exit Sub
             Else
-                gHost.g_Dialog.ClearErrorOnCell(3, iSide + 1)
+                gHost.g_Dialog.ClearErrorOnCell(3, iSide - 1)
             End If
 
             If Not Utilities.GetAngleFromString(sRawDelta, dDeltaAngle) Then
-                gHost.g_Dialog.SetErrorOnCell(4, iSide + 1, My.Resources.Resources.AECCTRT_STR_INVALID_DELTA_ANGLE)
+                gHost.g_Dialog.SetErrorOnCell(4, iSide - 1, My.Resources.Resources.AECCTRT_STR_INVALID_DELTA_ANGLE)
                 Exit Sub
             Else
-                gHost.g_Dialog.ClearErrorOnCell(4, iSide + 1)
+                gHost.g_Dialog.ClearErrorOnCell(4, iSide - 1)
             End If
 
             Dim v As Vector3d
@@ -394,10 +399,10 @@ Public Class TraverseLegCurveTangent
             Dim v As Vector3d
 
             If Not Utilities.GetDistance(sRawRadius, dRadius) Then
-                gHost.g_Dialog.SetErrorOnCell(3, iSide + 1, My.Resources.Resources.AECCTRT_STR_INVALID_RADIUS_VALUE)
+                gHost.g_Dialog.SetErrorOnCell(3, iSide - 1, My.Resources.Resources.AECCTRT_STR_INVALID_RADIUS_VALUE)
                 Exit Sub
             Else
-                gHost.g_Dialog.ClearErrorOnCell(3, iSide + 1)
+                gHost.g_Dialog.ClearErrorOnCell(3, iSide - 1)
             End If
 
             ' dLength holds the radius until the arc length is computed below. If the delta check
@@ -405,10 +410,10 @@ Public Class TraverseLegCurveTangent
             dLength = dRadius
 
             If Not Utilities.GetAngleFromString(sRawDelta, dDeltaAngle) Then
-                gHost.g_Dialog.SetErrorOnCell(4, iSide + 1, My.Resources.Resources.AECCTRT_STR_INVALID_DELTA_ANGLE)
+                gHost.g_Dialog.SetErrorOnCell(4, iSide - 1, My.Resources.Resources.AECCTRT_STR_INVALID_DELTA_ANGLE)
                 Exit Sub
             Else
-                gHost.g_Dialog.ClearErrorOnCell(4, iSide + 1)
+                gHost.g_Dialog.ClearErrorOnCell(4, iSide - 1)
             End If
 
 
