@@ -60,6 +60,7 @@ Public Class TraverseReports
     Private Sub Save()
         Dim sw As StreamWriter = Nothing
 
+        Try
         sw = File.CreateText(strReportFileName)
         ' Each CRLF-separated piece becomes one line, and WriteLine ends every line, the last
         ' included.
@@ -70,7 +71,9 @@ Public Class TraverseReports
             sw.WriteLine(saLines(i))
         Next
 
-        sw.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+        End Try
     End Sub
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
@@ -80,6 +83,7 @@ Public Class TraverseReports
     Private Sub ReportSettingsButton_Click(sender As System.Object, e As System.EventArgs) Handles ReportSettingsButton.Click
         Dim settingsform As ReportLayoutForm = New ReportLayoutForm
         Dim dr As DialogResult = settingsform.ShowDialog()
+        settingsform.Dispose()
 
         ' Only OK rebuilds; cancelling keeps the current report and text.
         If dr = System.Windows.Forms.DialogResult.OK Then
