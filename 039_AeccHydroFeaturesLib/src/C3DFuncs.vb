@@ -161,7 +161,7 @@ Partial Public Module C3DFuncs
             acActDoc = acAppDocMgr.MdiActiveDocument
             ' Every path after the lock is taken calls LockDocument with NotLocked, whether the
             ' transaction is committed or aborted.
-            acActDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using docLock As DocumentLock = acActDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
             Try
                 Dim acTransMgr As TransactionManager = acActDoc.TransactionManager
                 Dim tr As OpenCloseTransaction = acTransMgr.StartOpenCloseTransaction()
@@ -207,6 +207,7 @@ Partial Public Module C3DFuncs
 
                 bSiteAdded = False
             End Try
+            End Using
         Catch ex2 As Exception
             bSiteAdded = False
         End Try
@@ -331,7 +332,7 @@ Partial Public Module C3DFuncs
             Dim acActDoc As Document
 
             acActDoc = acAppDocMgr.MdiActiveDocument
-            acActDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using docLock As DocumentLock = acActDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
             Try
                 Dim acTransMgr As TransactionManager = acActDoc.TransactionManager
                 Dim tr As OpenCloseTransaction = acTransMgr.StartOpenCloseTransaction()
@@ -388,6 +389,7 @@ Partial Public Module C3DFuncs
 
                 AddProfile = False
             End Try
+            End Using
         Catch ex2 As Exception
             AddProfile = False
         End Try
@@ -401,7 +403,7 @@ Partial Public Module C3DFuncs
             Dim acActDoc As Document
 
             acActDoc = acAppDocMgr.MdiActiveDocument
-            acActDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using docLock As DocumentLock = acActDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
             Try
                 Dim acTransMgr As TransactionManager = acActDoc.TransactionManager
                 Dim tr As OpenCloseTransaction = acTransMgr.StartOpenCloseTransaction()
@@ -479,6 +481,7 @@ Partial Public Module C3DFuncs
             Catch ex1 As Exception
                 acActDoc.LockDocument(DocumentLockMode.NotLocked, Nothing, Nothing, False)
             End Try
+            End Using
         Catch ex2 As Exception
         End Try
     End Sub
@@ -562,7 +565,7 @@ Partial Public Module C3DFuncs
 
         Try
             acDoc = Application.DocumentManager.MdiActiveDocument
-            acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using docLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
             Try
                 Dim oTransMgr As TransactionManager = acDoc.TransactionManager
                 Dim oCurTrans As OpenCloseTransaction = oTransMgr.StartOpenCloseTransaction()
@@ -648,6 +651,7 @@ Partial Public Module C3DFuncs
 
                 bRetVal = False
             End Try
+            End Using
         Catch ex2 As Exception
             bRetVal = False
         End Try
@@ -716,9 +720,8 @@ Partial Public Module C3DFuncs
                 AlignmentCoords(j1) = Math.Round(alignmentEntity(0).StartPoint.X, 2)
                 AlignmentCoords(j1 + 1) = Math.Round(alignmentEntity(0).StartPoint.Y, 2)
                 ' Elevation is sampled on the surface at the already rounded X and Y, not at the
-                ' exact entity point. A point off the surface makes FindElevationAtXY throw, and
-                ' the function then returns False.
-                AlignmentCoords(j1 + 2) = Math.Round(SurfaceObj.FindElevationAtXY(AlignmentCoords(j1), AlignmentCoords(j1 + 1)), 2)
+                ' exact entity point. A point off the surface keeps elevation 0.
+                AlignmentCoords(j1 + 2) = ElevationOrZero(SurfaceObj, AlignmentCoords(j1), AlignmentCoords(j1 + 1))
                 AlignmentObj.StationOffset(alignmentEntity(0).StartPoint.X, alignmentEntity(0).StartPoint.Y, station, offset)
                 AlignmentCoords(j1 + 3) = Math.Round(station, 2)
 
@@ -729,7 +732,7 @@ Partial Public Module C3DFuncs
             ' still holds the last sorted entity, and its end point closes the list.
             AlignmentCoords(j1) = Math.Round(alignmentEntity(0).EndPoint.X, 2)
             AlignmentCoords(j1 + 1) = Math.Round(alignmentEntity(0).EndPoint.Y, 2)
-            AlignmentCoords(j1 + 2) = Math.Round(SurfaceObj.FindElevationAtXY(AlignmentCoords(j1), AlignmentCoords(j1 + 1)), 2)
+            AlignmentCoords(j1 + 2) = ElevationOrZero(SurfaceObj, AlignmentCoords(j1), AlignmentCoords(j1 + 1))
             AlignmentObj.StationOffset(alignmentEntity(0).EndPoint.X, alignmentEntity(0).EndPoint.Y, station, offset)
             AlignmentCoords(j1 + 3) = Math.Round(station, 2)
 
@@ -740,6 +743,15 @@ Partial Public Module C3DFuncs
             Dim msg As String
             msg = "GetAlignmentEntityCoords(...) failed - " + ex.Message
             Return False
+        End Try
+    End Function
+
+    ' The surface elevation at X, Y to two decimals; 0 where the reach runs off the surface.
+    Private Function ElevationOrZero(SurfaceObj As Surface, X As Double, Y As Double) As Double
+        Try
+            Return Math.Round(SurfaceObj.FindElevationAtXY(X, Y), 2)
+        Catch ex As Autodesk.Civil.PointNotOnEntityException
+            Return 0.0
         End Try
     End Function
 
@@ -1525,7 +1537,7 @@ Partial Public Module C3DFuncs
                                     ' starting size does not matter.
                                     Dim VertCoords(0) As Double, bIsReversed As Boolean = False
 
-                                    Call GetAlignmentEntityCoords(AlignDb, SurfDb, VertCoords, bIsReversed)
+                                    If GetAlignmentEntityCoords(AlignDb, SurfDb, VertCoords, bIsReversed) Then
 
                                     ExportFuncs.ExportHECRASStreamNetwork(fnum, RiverNameTemp, bIsReversed, SiteName1, VertCoords, AlignDb.StartingStation)
                                     ExportFuncs.ExportHECRASSampleLines(fnum, SampleLineDatas, AlignDb, RiverNameTemp, SiteName1, tr)
@@ -1533,6 +1545,7 @@ Partial Public Module C3DFuncs
                                     CoreStuff.CmdLine("")
 
                                     bRetVal = True
+                                    End If
                                 End If
                             End If
                         Else
@@ -1574,9 +1587,15 @@ Partial Public Module C3DFuncs
             Dim trOpen As OpenCloseTransaction = trMgr.StartOpenCloseTransaction()
             ' bForce is True, so a site named from the bank prefix plus the reach name is created
             ' when missing. Bank alignments built from polylines below are placed in this site.
-            Dim sitedb As Site = GetSiteEntity(label, True, trOpen, OpenMode.ForRead)
+            Dim sitedb As Site = Nothing
+            Try
+                sitedb = GetSiteEntity(label, True, trOpen, OpenMode.ForRead)
 
-            trOpen.Commit()
+                trOpen.Commit()
+            Catch ex As Exception
+                trOpen.Abort()
+                Throw
+            End Try
 
             ' An empty m_Vertices list makes Item(0) throw, which the outer Catch turns into a
             ' False result.
