@@ -193,7 +193,7 @@ Public Module CoreStuff
 
             Try
                 Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
-                acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+                Using acLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
 
                 Try
                     Dim acTransaction As OpenCloseTransaction = acDoc.TransactionManager.StartOpenCloseTransaction
@@ -229,13 +229,18 @@ Public Module CoreStuff
                                                 ' Opened for write because the layer may be changed.
                                                 ' The whole selection shares one transaction, so one
                                                 ' failure aborts every layer change.
-                                                Dim acPolyline As Polyline = acTransaction.GetObject(objId, OpenMode.ForWrite)
+                                                Dim acEnt As Entity = acTransaction.GetObject(objId, OpenMode.ForWrite)
+                                                Dim acPolyline As Polyline = TryCast(acEnt, Polyline)
+                                                If acPolyline Is Nothing Then
+                                                    acPolyline = New Polyline()
+                                                    acPolyline.ConvertFrom(acEnt, False)
+                                                End If
 
                                                 ' If this assignment throws, the transaction aborts
                                                 ' and the function returns False. Entries already
                                                 ' added to Plines stay in the list.
                                                 If bChangeLayer = True Then
-                                                    acPolyline.Layer = NewLayerName
+                                                    acEnt.Layer = NewLayerName
                                                 End If
 
                                                 Dim NewPlineData As PlineData = New PlineData
@@ -284,6 +289,7 @@ Public Module CoreStuff
                     acDoc.LockDocument(DocumentLockMode.NotLocked, Nothing, Nothing, False)
                     SelectPolylines = False
                 End Try
+                End Using
 
             Catch ex As Exception
                 SelectPolylines = False
@@ -346,7 +352,7 @@ Public Module CoreStuff
         Try
             Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
 
-            acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using acLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
 
             Try
                 Dim acTransaction As OpenCloseTransaction = acDoc.TransactionManager.StartOpenCloseTransaction
@@ -412,6 +418,7 @@ Public Module CoreStuff
                 SetCurrentLayer = False
 
             End Try
+            End Using
 
         Catch ex As Exception
             SetCurrentLayer = False
@@ -455,7 +462,7 @@ Public Module CoreStuff
         Try
             Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
 
-            acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using acLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
 
             Try
                 Dim acTransaction As OpenCloseTransaction = acDoc.TransactionManager.StartOpenCloseTransaction
@@ -516,6 +523,7 @@ Public Module CoreStuff
                 EnsureLayer = False
 
             End Try
+            End Using
 
         Catch ex As Exception
             EnsureLayer = False
@@ -646,7 +654,7 @@ Public Module CoreStuff
             acLine = New Line(acStartPt, acEndPt)
 
             Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
-            acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using acLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
 
             Try
 
@@ -678,6 +686,7 @@ Public Module CoreStuff
 
                 AddLine = False
             End Try
+            End Using
 
 
         Catch ex As Exception
@@ -820,7 +829,7 @@ Public Module CoreStuff
 
 
             Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
-            acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using acLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
 
             Try
                 Dim acTransaction As OpenCloseTransaction = acDoc.TransactionManager.StartOpenCloseTransaction
@@ -924,6 +933,7 @@ Public Module CoreStuff
                 CreateTable = False
 
             End Try
+            End Using
 
         Catch ex As Exception
             CreateTable = False
@@ -942,7 +952,7 @@ Public Module CoreStuff
 
 
             Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
-            acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
+            Using acLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.AutoWrite, Nothing, Nothing, False)
 
             Try
 
@@ -1014,6 +1024,7 @@ Public Module CoreStuff
                 GetTableStyleId = ObjectId.Null
 
             End Try
+            End Using
 
         Catch ex As Exception
             GetTableStyleId = ObjectId.Null
