@@ -104,6 +104,18 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub Culvert_under_tailwater_takes_its_inlet_stage_from_the_energy_balance()
+        RunInExpress(Sub(m)
+                         Type(m, "100", "200", "0.1", "", "24", R.ExpressApp_Circular, "", "1", "0.024", "", "", "110", "30", "50", "5", "15", "5", "101.5")
+                         m.RunBut.PerformClick()
+                         ' 5 cfs under a 101.5 tailwater: 200 ft of friction at Sf 0.0018 (0.36 ft) plus the velocity
+                         ' head given back (0.01 ft) put the inlet at 101.87, above the tailwater.
+                         Assert.Equal(5.0F, Q(1).EngValue, 2)
+                         Assert.InRange(HGU(1).EngValue, 101.8F, 101.95F)
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Channel_known_flow_gives_normal_depth()
         RunInExpress(Sub(m)
                          m.TaskBut1.PerformClick()
