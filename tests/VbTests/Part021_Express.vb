@@ -145,6 +145,20 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub Slotted_inlet_on_grade_longer_than_it_needs_captures_all_flow()
+        RunInExpress(Sub(m)
+                         m.TaskBut2.PerformClick()
+                         m.RadioButton11.Checked = True
+                         ' 2 cfs on a 2 % gutter, Sx 0.02, n 0.016 needs a 31 ft slot; this one is 40 ft.
+                         Type(m, "", R.MainMenu_On_grade, "", "", "", "0.15", "40", "", "", "0.02", "", "2", "2", "0.016", R.ExpressApp_Known_Q, "2")
+                         m.RunBut.PerformClick()
+                         Assert.True(InCurrentCalc(Sc))
+                         Assert.Equal(2.0F, InlQC(1).EngValue, 3)
+                         Assert.Equal(0.0F, InlQBY(1).EngValue, 3)
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Rational_peak_is_CiA()
         RunInExpress(Sub(m)
                          IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
