@@ -212,6 +212,25 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub SCS_synthetic_storm_gives_the_runoff_volume_of_its_depth()
+        RunInExpress(Sub(m)
+                         IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
+                         B10.EngValue = 60 : D10.EngValue = 10 : E10.EngValue = 0.8F
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton13.Checked = True
+                         Type(m, "", "20", "80", R.MainMenu_User, "30", R.ExpressApp_Synthetic, "6", "", "10")
+                         m.RunBut.PerformClick()
+                         Assert.True(HydCurrentCalc(Sc))
+                         ' P = 60 / 370^0.8 x 6 = 3.175 in, CN 80: S = 2.5, Q = (3.175 - 0.5)^2 / (3.175 + 2) = 1.383 in,
+                         ' none of it before the first 0.5 in has fallen: 100,385 cuft.
+                         Dim p As Double = TOTP(Sc)
+                         Assert.InRange(p, 3.17, 3.18)
+                         Dim runoffCuft As Double = (p - 0.5) ^ 2 / (p + 2) / 12 * 20 * 43560
+                         Assert.InRange(VOL(Sc).EngValue, 0.999 * runoffCuft, 1.001 * runoffCuft)
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SCS_pick_keeps_the_grid_rows_tall_enough_to_type_in()
         RunInExpress(Sub(m)
                          Dim culvertRow As Integer = m.Grid.RowHeight(1)
