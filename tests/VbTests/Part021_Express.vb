@@ -534,4 +534,30 @@ Public Class Part021_Files
                      End Sub)
     End Sub
 
+    <Fact>
+    Public Sub IDF_row_without_its_5_minute_intensity_is_left_out_of_the_fit()
+        RunInExpress(Sub(m)
+                         Dim f As New IDFCOEFF()
+                         AddHandler f.Shown, Sub(s, e)
+                                                 For i As Integer = 1 To 8
+                                                     MIN5(i).EngValue = If(i = 1, 0, CSng(100 / 15 ^ 0.8))
+                                                     MIN15(i).EngValue = CSng(100 / 25 ^ 0.8)
+                                                     MIN30(i).EngValue = CSng(100 / 40 ^ 0.8)
+                                                     MIN60(i).EngValue = CSng(100 / 70 ^ 0.8)
+                                                 Next i
+                                                 IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
+                                                 f.SSTab1.SelectedIndex = 1
+                                                 Application.DoEvents()
+                                                 f.UPDATETABLE.Enabled = True
+                                                 f.UPDATETABLE.PerformClick()
+                                                 f.Close()
+                                             End Sub
+                         f.ShowDialog()
+                         ' The 1-year row gets no curve; the others are fitted as before.
+                         Assert.Equal(0.0F, B1.EngValue)
+                         Dim fitted As Double = B10.EngValue / (20 + D10.EngValue) ^ E10.EngValue
+                         Assert.InRange(fitted, 0.97 * 100 / 30 ^ 0.8, 1.03 * 100 / 30 ^ 0.8)
+                     End Sub)
+    End Sub
+
 End Class
