@@ -116,6 +116,25 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub Culvert_zoom_button_ends_the_zoom_it_started()
+        RunInExpress(Sub(m)
+                         Culvert(m)
+                         m.ZOOMBUT.PerformClick()
+                         m.ZOOMBUT.PerformClick()
+                         Assert.Equal(Cursors.Default, m.Cursor)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Culvert_range_of_more_than_100_flows_is_refused()
+        RunInExpress(Sub(m)
+                         Type(m, "100", "60", "1", "", "24", R.ExpressApp_Circular, "", "1", "0.012", "", "", "110", "30", "50", "10", "500", "0.01")
+                         m.RunBut.PerformClick()
+                         Assert.False(CurrentCalc(Sc))
+                     End Sub, allowedCaption:=R.ExpressApp_Data_Error)
+    End Sub
+
+    <Fact>
     Public Sub Channel_known_flow_gives_normal_depth()
         RunInExpress(Sub(m)
                          m.TaskBut1.PerformClick()
@@ -361,7 +380,11 @@ Public Class Part021_Calculations
                          Type(m, "", R.ExpressApp_Sharp, "5", "2", "", "", "", R.ExpressApp_Known_Q, "16.65")
                          m.RunBut.PerformClick()
                          Assert.InRange(WeirDepth(1).EngValue, 0.99F, 1.01F)
-                     End Sub)
+                         ' More than the full weir passes: refused, and no result stands.
+                         Type(m, "", "", "", "", "", "", "", "", "100")
+                         m.RunBut.PerformClick()
+                         Assert.False(WeirCurrentCalc(Sc))
+                     End Sub, allowedCaption:=R.ExpressApp_Data_Error)
     End Sub
 
 End Class
