@@ -51,6 +51,12 @@ Public Class Part027_Hydrographs
         Assert.InRange(Vol(2, Ten).EngValue, 80000, 98000)
         Assert.True(QPK(1, Ten).EngValue > 10 And TPK(1, Ten) > 700 And TPK(1, Ten) < 800)
         Assert.True(QPK(2, Ten).EngValue > 5)
+        ' The SBUH Type II rain up to 11.5 hr (345 steps of 2 min) is 28.3 % of the depth.
+        Dim rain As Single
+        For t As Integer = 1 To 345
+            rain += PR(t, Ten)
+        Next
+        Assert.InRange(rain / 4.5, 0.2825, 0.2835)
     End Sub
 
     <Fact> Public Sub Volumes_in_acre_feet_show_under_an_acre_feet_heading()
@@ -104,6 +110,22 @@ Public Class Part027_Hydrographs
         screen.FillGridData_TGrid()
         Assert.Equal("3", screen.Grid.TextMatrix(5, 7))
         Assert.Equal("4", screen.Grid.TextMatrix(6, 7))
+    End Sub
+
+    <Fact> Public Sub Reach_dialog_takes_slope_and_n_of_a_circular_reach_picked_after_known_x_and_m()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        HN = 2
+        Dim f As New REACH()
+        f.Show()
+        Try
+            f.REACHKIND.SelectedItem = Hydrographs.My.Resources.Resources.HydroApp_Known_x___m
+            f.REACHKIND.SelectedItem = Hydrographs.My.Resources.Resources.HydroApp_Circular
+            Assert.True(f.REACHS.Enabled And f.REACHN.Enabled And f.REACHB.Enabled)
+        Finally
+            f.Close()
+        End Try
     End Sub
 
     <Fact> Public Sub Tr55_worksheet_sums_sheet_shallow_and_channel_flow()
@@ -338,6 +360,42 @@ Public Class Part027_Hydrographs
         Finally
             f.Close()
         End Try
+    End Sub
+
+    <Fact> Public Sub Manual_hydrograph_import_reads_every_row_of_the_file()
+        Model()
+        HN = 1 : FIndex = Ten
+        ' A 6 min hydrograph of 1 cfs at each of its PN points, as an export writes it.
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part027_import.csv")
+        Using w As New IO.StreamWriter(file)
+            Curves.HHWriteLine(w, "Time (hr)", "Q (cfs)")
+            For t As Integer = 0 To PN - 1
+                Curves.HHWriteLine(w, t / 10, 1)
+            Next
+        End Using
+        Dim answerer As New Timer With {.Interval = 50}
+        AddHandler answerer.Tick, Sub()
+                                      For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                          If d.GetType().Name = "MessageBoxForm" Then
+                                              d.Close()
+                                          ElseIf d.GetType().Name = "DialogForm" Then
+                                              d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = file
+                                              d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                          End If
+                                      Next
+                                  End Sub
+        Dim f As New ADDMAN()
+        f.Show()
+        answerer.Start()
+        Try
+            f.IMPORTBUT.PerformClick()
+        Finally
+            answerer.Stop()
+            f.Close()
+        End Try
+        Assert.Equal(6, DUR(1))
+        Assert.Equal(1.0!, H(PN - 1, 1, Ten))
+        Assert.Equal(PN * 360.0!, Vol(1, Ten).EngValue)
     End Sub
 
     <Fact> Public Sub Table_rows_refresh_when_the_reach_reservoir_and_divert_dialogs_close()
