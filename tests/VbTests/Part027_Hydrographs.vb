@@ -128,6 +128,22 @@ Public Class Part027_Hydrographs
         End Try
     End Sub
 
+    <Fact> Public Sub Insert_before_a_diversion_keeps_its_inflow_link()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Runoff(2, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        OGR(3) = Enums.EnumOGR.HydroApp_Diversion1 : a(3) = 1 : B(3) = 4 : C(3) = 3
+        OGR(4) = Enums.EnumOGR.HydroApp_Diversion2 : a(4) = 1 : B(4) = 3 : C(4) = 4
+        HN = 2
+        screen.MNUINSERT_Click(screen, EventArgs.Empty)
+        ' The pair moves to 4 and 5 and still diverts hydrograph 1, which did not move.
+        Assert.Equal(Enums.EnumOGR.HydroApp_Diversion1, OGR(4))
+        Assert.Equal(1S, a(4))
+        Assert.Equal(1S, a(5))
+        Assert.Equal(5S, B(4))
+    End Sub
+
     <Fact> Public Sub Tr55_worksheet_sums_sheet_shallow_and_channel_flow()
         Model()
         HN = 1
@@ -427,6 +443,19 @@ Public Class Part027_Hydrographs
         Assert.Equal("Diversion2", screen.Grid.TextMatrix(6, 1))
     End Sub
 
+    <Fact> Public Sub Pond_table_row_refresh_writes_the_row_of_its_own_pond()
+        Model()
+        Dim screen As New mainmen1()
+        screen.Initialize_PGrid()
+        screen.Tab1.SelectedIndex = 2
+        RV(3) = "Basin" : ELE(0, 3).EngValue = 100
+        screen.PondGrid.Row = 4
+        screen.ActivateMainmen1(screen, EventArgs.Empty)
+        ' Pond 3's bottom elevation shows in its own row, pond 1's row stays empty.
+        Assert.Equal("100.00", screen.PondGrid.TextMatrix(4, 6))
+        Assert.Equal("", screen.PondGrid.TextMatrix(2, 6))
+    End Sub
+
     <Fact> Public Sub Culvert_outlet_control_rises_with_the_head()
         Model()
         Dim z As Short
@@ -447,6 +476,25 @@ Public Class Part027_Hydrographs
         Assert.Equal(Enums.EnumREGIME.pondcalc_oc, REGIME(16, 1, 1))
         Assert.True(QCULV(12, 1, 1).EngValue < QCULV(16, 1, 1).EngValue)
         f.Dispose()
+    End Sub
+
+    <Fact> Public Sub Print_preview_zoom_draws_the_pages_again_at_their_new_size()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Run(screen)
+        Preview = True : SumPage = True : ReCap = False : MAINMOD1.Hydrographs = False : PondReport = False : PrintIDF = False
+        Dim f As PrintPreview = Hydrographs.My.MyProject.Forms.PrintPreview
+        f.Show()
+        Try
+            f.ToolStripButton7.PerformClick()
+            Dim page As Drawing.Bitmap = CType(f.PreviewPic(1).Image, Drawing.Bitmap)
+            Assert.Equal(f.PreviewPic(1).Size, page.Size)
+            ' The summary table's rules cross the middle of the page.
+            Assert.True(Enumerable.Range(0, page.Height).Any(Function(y) page.GetPixel(page.Width \ 2, y).GetBrightness() < 0.5))
+        Finally
+            f.Close()
+        End Try
     End Sub
 
     <Fact> Public Sub Print_preview_has_a_summary_page_per_active_return_period_numbered_from_the_start_page()
