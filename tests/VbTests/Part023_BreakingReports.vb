@@ -81,6 +81,15 @@ Public Class Part023_BreakingCheckDialog
         Assert.Contains("Curb" & vbTab & "0.000" & vbTab & "0.000" & vbTab & "10.000" & vbTab & "0.000" & vbTab & "500.000" & vbTab & "10.000" & vbTab & BreakingTools.ProblemLength, text)
     End Sub
 
+    ''' <summary>A report to a folder that does not exist: the dialog says why no report was written.</summary>
+    <Fact>
+    Public Sub CheckSessionSaysWhyNoReportWasWritten()
+        Dim report As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "check.txt")
+        Dim output As String = RunSession("NETLOAD CivilHost.dll", "NETLOAD BreakingReports.dll", "TINSURFACE", "Ground", "0,0,20", "400,0,20", "0,400,40", "",
+            "AeccReportBreaklineCheck", "CLICK Radio_Surface", "CLICK CheckBox1", "SET TextBox_SaveReport " & report, "CLICK Button_CreateReport", "DUMP", "CLICK OK", "CLICK Button_Done")
+        Assert.Contains("Could not find a part of the path", output)
+    End Sub
+
     ''' <summary>In a runner session a refused minimum (50 over the maximum 45) and then a good one (25): the check uses 25.</summary>
     <Fact>
     Public Sub CheckSessionUsesTheMinimumTypedAfterARefusedOne()
