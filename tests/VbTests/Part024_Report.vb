@@ -68,6 +68,29 @@ Public Class Part024_Report
     End Sub
 
     ''' <summary>
+    ''' The HTML report up to the end of the curve (raw 257.08) of tangent, curve, tangent, with an equation at 50 (ahead 10+00):
+    ''' the first tangent is split there and its last 50 given; the alignment's end (13+07.08) lies past the range and is not given.
+    ''' </summary>
+    <Fact>
+    Public Sub HtmlAlignmentReportSplitsATangentAtAnEquationAndStopsAtTheRange()
+        Dim a As Alignment = NewAlignment(0, 0, 100, 0)
+        a.AddArc(100, Math.PI * 50, False)
+        a.AddTangent(100)
+        a.StationEquations.Add(50, 50, 1000, StationEquationType.Increasing)
+        Dim html As String = ReportConverter.GetRandomTempHtmlPath(), txt As String = html & ".txt"
+        Dim rw As New ReportWriter(html)
+        rw.HtmlBegin() : rw.BodyBegin()
+        AcAlignment_ExtractData.ExtractData_Html(CType(a.AcadObject, AeccAlignment), 0, 100 + Math.PI * 50, rw)
+        rw.BodyEnd() : rw.HtmlEnd()
+        ReportConverter.GenerateReportFileFromHTML(html, txt, ReportConverter.FileType.Text)
+        Dim text As String = File.ReadAllText(txt)
+        Assert.Matches("50\.000'\s+N 0\.0000\s+E 50\.0000\s+0\+50\.00\s+\*\*Station Equation\*\*", text)
+        Assert.Matches("Station Ahead: 10\+00\.00\s+N 90°00'00"" E\s+50\.000'\s+N 0\.0000\s+E 100\.0000\s+10\+50\.00\s+Line \(1\)", text)
+        Assert.Matches("EC\s+N 100\.0000\s+E 200\.0000\s+12\+07\.08", text)
+        Assert.DoesNotContain("13+07.08", text)
+    End Sub
+
+    ''' <summary>
     ''' A session's PLINE and ALIGNMENT (radius 200), then the report: the 45° bend at 300,0 takes an arc (tangent 82.843);
     ''' the next 45° bend, 58.579 of tangent left, stays sharp: lines 58.579 to 400,100 and 200 to 400,300.
     ''' </summary>
@@ -113,6 +136,16 @@ Public Class Part024_Report
         Assert.Equal({"High Point", "2+16.67", "103.67"}, {high.pvi, high.station, high.elevation})
     End Sub
 
+    ''' <summary>Equations at raw 100 (back 1+00, ahead 10+00) and raw 200 (back 11+00, ahead 20+00): the rows give each back and ahead station.</summary>
+    <Fact>
+    Public Sub ProfileCriteriaReportGivesTheStationsOfEachEquation()
+        Dim a As Alignment = NewAlignment(0, 0, 400, 0)
+        a.StationEquations.Add(100, 100, 1000, StationEquationType.Increasing)
+        a.StationEquations.Add(200, 1100, 2000, StationEquationType.Increasing)
+        AcProfile_ExtractData.ExtractData(NewProfile(a, {0, 100, 0}, {400, 104, 0}), 0, 400)
+        Assert.Equal("11+00.00<BR>20+00.00", CType(AcProfile_ExtractData.pviList(200.0), AcProfile_ExtractData.PVIData).station)
+    End Sub
+
     ''' <summary>Two parallel alignments 10 apart, every 50.</summary>
     <Fact>
     Public Sub OffsetReportGivesOffsetsAtEachStation()
@@ -124,6 +157,22 @@ Public Class Part024_Report
             offsets.Add(row.Sta1_Raw & " " & row.Sta2_Raw & " " & row.Offset)
         Next
         Assert.Equal({"0+00.00 0+00.00 -10.000'", "0+50.00 0+50.00 -10.000'", "1+00.00 1+00.00 -10.000'"}, offsets)
+    End Sub
+
+    ''' <summary>
+    ''' With geometry points, up to 1+00: the offset alignment runs back from 200,10 to 40,10. Its end gives a row at 0+40,
+    ''' 10 off; the main alignment's end (2+00) lies past the range and gives none.
+    ''' </summary>
+    <Fact>
+    Public Sub OffsetReportGeometryRowsStayInTheRangeAndOnTheOffsetAlignment()
+        Dim a1 As Alignment = NewAlignment(0, 0, 200, 0)
+        Dim a2 As Alignment = NewAlignment(200, 10, 40, 10)
+        AlignOffset_ExtractData.ExtractData(a1.Name, a2.Name, 0, 0, "0+00.00", "1+00.00", 50, True, "+")
+        Dim rows As New List(Of String)
+        For Each row As AlignOffset_ExtractData.AlignmentData In AlignOffset_ExtractData._data.Values
+            rows.Add(row.Sta1_Raw & " " & row.Sta2_Raw & " " & row.Offset)
+        Next
+        Assert.Equal({"0+40.00 1+60.00 -10.000'", "0+50.00 1+50.00 -10.000'", "1+00.00 1+00.00 -10.000'"}, rows)
     End Sub
 
     ''' <summary>
