@@ -136,6 +136,30 @@ Public Class Part036_CoGoEditor
         Assert.Equal(Math.Atan2(3, 4), CType(dlg.g_Traverse.cLegs(1), TraverseLeg).dDirection, 6)
     End Sub
 
+    <Fact> Public Sub ChordLongerThanTheDiameterIsFlaggedOnItsRadius()
+        Editor(Point3d.Origin, Point3d.Origin, {"N 0 E", "100"})
+        Dim r As Integer = dlg.gridTraverseData.Rows.Add()
+        dlg.gridTraverseData.Item(0, r).Value = "Chord Curve"
+        For c As Integer = 1 To 3
+            dlg.gridTraverseData.Item(c, r).Value = {"N 90 E", "250", "100"}(c - 1)
+        Next
+        Assert.Equal(Drawing.Color.Red, dlg.gridTraverseData.Item(3, r).Style.ForeColor)
+        Assert.False(Double.IsNaN(CType(dlg.g_Traverse.cLegs(2), TraverseLegCurve).cPt.X))
+    End Sub
+
+    <Fact> Public Sub TangentCurveFollowsTheEndOfARadialCurve()
+        Editor(Point3d.Origin, Point3d.Origin)
+        ' A radial curve from (0,0) round the centre (100,0) through 90 degrees ends at (100,-100) heading east.
+        For Each curve As String() In {({"Radial Curve", "N 90 E", "", "100", "90"}), ({"Tangent Curve", "", "", "100", "90"})}
+            Dim r As Integer = dlg.gridTraverseData.Rows.Add()
+            For c As Integer = 0 To 4
+                dlg.gridTraverseData.Item(c, r).Value = curve(c)
+            Next
+        Next
+        Near(100, -100, CType(dlg.g_Traverse.cLegs(1), TraverseLeg).ePt)
+        Near(200, 0, CType(dlg.g_Traverse.cLegs(2), TraverseLeg).ePt)
+    End Sub
+
     <Fact> Public Sub TraverseIsDrawnAsPolylineWithCogoPoints()
         Editor(New Point3d(1000, 1000, 0), New Point3d(1000, 1000, 0), Rectangle)
         dlg.AdjustementDropDownList.SelectedItem = "Compass Rule"
@@ -172,6 +196,21 @@ Public Class Part036_CoGoEditor
         Assert.Equal(120, pl.GetPoint2dAt(2).X, 6)
     End Sub
 
+    <Fact> Public Sub TraverseIsReadFromAPicked2dPolyline()
+        Dim db = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
+        Dim pl As New Autodesk.AutoCAD.DatabaseServices.Polyline2d()
+        pl.Vertices.AddRange({New Point3d(0, 0, 0), New Point3d(100, 0, 0), New Point3d(100, 50, 0)})
+        Using tr = db.TransactionManager.StartTransaction()
+            CType(tr.GetObject(db.CurrentSpaceId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.BlockTableRecord).AppendEntity(pl)
+            tr.Commit()
+        End Using
+        Editor(Point3d.Origin, Point3d.Origin)
+        Autodesk.AutoCAD.ApplicationServices.HostInput.Use(New StringReader(pl.Handle.ToString() & vbLf))
+        dlg.CreateFromPolyline.PerformClick()
+        Assert.Equal(2, dlg.g_Traverse.cLegs.Count)
+        Near(100, 50, dlg.g_Traverse.pPOC.pt)
+    End Sub
+
     <Fact> Public Sub GridRowsAreDuplicatedReversedAndDeleted()
         Editor(New Point3d(0, 0, 0), New Point3d(0, 0, 0), {"N 45 E", "10"}, {"S 45 E", "10"})
         dlg.gridTraverseData.CurrentCell = dlg.gridTraverseData.Item(1, 1)
@@ -182,6 +221,14 @@ Public Class Part036_CoGoEditor
         answer = DialogResult.Yes
         dlg.DeleteMenuItem.PerformClick()
         Assert.Equal(2, dlg.g_Traverse.cLegs.Count)
+        Near(14.1421, 0, CType(dlg.g_Traverse.cLegs(2), TraverseLeg).ePt, 0.001)
+    End Sub
+
+    <Fact> Public Sub MoveUpOnTheNewRowKeepsTheLegs()
+        Editor(Point3d.Origin, Point3d.Origin, {"N 45 E", "10"}, {"S 45 E", "10"})
+        dlg.gridTraverseData.CurrentCell = dlg.gridTraverseData.Item(1, dlg.gridTraverseData.NewRowIndex)
+        dlg.GridUpButton.PerformClick()
+        Assert.Equal("S 45 E", dlg.gridTraverseData.Item(1, 1).Value)
         Near(14.1421, 0, CType(dlg.g_Traverse.cLegs(2), TraverseLeg).ePt, 0.001)
     End Sub
 
@@ -243,6 +290,26 @@ Public Class Part036_CoGoEditor
         grid.EndEdit()
     End Sub
 
+    <Fact> Public Sub BlankingAPointNameClearsTheNamedPointOnly()
+        Editor(Point3d.Origin, Point3d.Origin)
+        InteropUtilities.InitCivil3D()
+        InteropUtilities.AeccDoc.Points.Add(New Double() {500, 500, 0}).Name = "CTL-C"
+        Type(dlg.dataGridPoints, 1, 1, "CTL-C")
+        Near(500, 500, dlg.g_Traverse.pPOC.pt)
+        Type(dlg.dataGridPoints, 1, 1, "")
+        Assert.False(dlg.g_Traverse.pPOC.bValid)
+        Assert.Equal("", dlg.dataGridPoints.Item(3, 1).Value)
+        ' A point typed by its coordinates has no name: passing its empty name cell keeps it.
+        Type(dlg.dataGridPoints, 0, 3, "1000")
+        Type(dlg.dataGridPoints, 0, 4, "1000")
+        Type(dlg.dataGridPoints, 1, 3, "1200")
+        Type(dlg.dataGridPoints, 0, 1, "")
+        Type(dlg.dataGridPoints, 1, 4, "1000")
+        Assert.True(dlg.g_Traverse.pPOB.bValid)
+        Assert.Equal("1000.0000", dlg.dataGridPoints.Item(3, 0).Value)
+        Near(1200, 1000, dlg.g_Traverse.pPOC.pt)
+    End Sub
+
     <Fact> Public Sub TypedCellsAreReadWhenCommitted()
         Editor(Point3d.Origin, Point3d.Origin)
         For Each row As Integer In {0, 1}
@@ -287,6 +354,18 @@ Public Class Part036_Rules
         Dim a As Double
         Assert.False(Utilities.GetAngleFromString("U", a))
         Assert.False(Utilities.GetAngleFromString("", a))
+    End Sub
+
+    <Fact> Public Sub DistanceExpressionsReadTheDotAsDecimalPoint()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim d As Double
+            Assert.True(Utilities.GetDistance("100+25.5", d))
+            Assert.Equal(125.5, d, 9)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact> Public Sub AnglesAreWrittenAsBearings()
