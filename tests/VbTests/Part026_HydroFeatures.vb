@@ -103,6 +103,43 @@ Public Class Part026_HydroFeatures
         Assert.Contains(lines, Function(l) l.StartPoint = New Point3d(940, 900, 105.5) AndAlso l.EndPoint = New Point3d(1060, 900, 105.5))
     End Sub
 
+    ''' <summary>A second Browse lists the streams of the new file, each once, also one whose name begins another's.</summary>
+    <Fact> Public Sub BrowseAgainListsEachStreamOfTheNewFile()
+        Dim second As String = Path.Combine(Path.GetTempPath(), "Part026_TwoStreams.sdf")
+        ' Streams P26CreekWest (the last cross-section) and P26Creek (the first two).
+        File.WriteAllText(second, Sdf.Replace(vbLf & " STREAM ID: P26Creek", vbLf & " STREAM ID: P26CreekWest" & vbLf & " STREAM ID: P26Creek").Replace(
+            "P26Creek" & vbLf & "    REACH ID: Upper" & vbLf & "    STATION: 0", "P26CreekWest" & vbLf & "    REACH ID: Upper" & vbLf & "    STATION: 0"))
+        fileToPick = Path.Combine(Path.GetTempPath(), "Part026_Creek.sdf")
+        File.WriteAllText(fileToPick, Sdf)
+        answerer.Start()
+        Dim dlg As New AeccHECRASImport()
+        dlg.Show()
+        Click(dlg, "Browse")
+        fileToPick = second
+        Click(dlg, "Browse")
+        Assert.Equal({"P26Creek", "P26CreekWest"}, CType(dlg.Controls.Find("Streamnames", True).Single(), ComboBox).Items.Cast(Of String)().ToArray())
+        Assert.Equal("2", dlg.Controls.Find("SectCount", True).Single().Text)
+    End Sub
+
+    ''' <summary>The file's period decimals keep their value where the decimal mark is a comma.</summary>
+    <Fact> Public Sub ImportReadsPeriodDecimalsUnderACommaCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        fileToPick = Path.Combine(Path.GetTempPath(), "Part026_Komma.sdf")
+        File.WriteAllText(fileToPick, Sdf.Replace("P26Creek", "P26Komma"))
+        answerer.Start()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim dlg As New AeccHECRASImport()
+            dlg.Show()
+            Click(dlg, "Browse")
+            Click(dlg, "ImportButton")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(400.0, Named(Of Alignment)("P26Komma").EndingStation, 6)
+        Assert.Contains(Db().AllObjects.OfType(Of Line)(), Function(l) l.Layer = "P26Komma-PF2" AndAlso l.StartPoint = New Point3d(940, 900, 105.5))
+    End Sub
+
     <Fact> Public Sub ExportWritesTheReachAndItsSectionsToAGeoFile()
         Dim reach As Alignment = ImportCreek()
         ' The host's part: a V-shaped ground surface and three sample lines across the reach.
@@ -178,6 +215,32 @@ Public Class Part026_HydroFeatures
         text = ExportedGeo(Sdf.Replace(" 1000.0, 500.0, 0.0", " 1120.0, 540.0, 0.0"), "1000,800", "1050,800", "1075,537.5", "995,977.5")
         Assert.Contains("SURFACE LINE:" & vbLf & "      1000.00, 800.00, 100.00" & vbLf & "      1005.00, 800.00, 100.50" & vbLf, text)
         Assert.Contains("      1003.00, 933.50, 100.30" & vbLf & "      995.00, 977.50, 100.50" & vbLf & "  END:", text)
+        ' The reach's downstream end lies off the surface: the points on it keep their elevations.
+        Assert.Contains("    CENTERLINE:" & vbLf & "      1000.00, 900.00, 100.00, 400.00" & vbLf & "      1000.00, 700.00, 100.00, 200.00" & vbLf, text)
+    End Sub
+
+    ''' <summary>A contour drawn as an old-style 2d polyline is picked like a lightweight one.</summary>
+    <Fact> Public Sub DefineBasinTakesAContourDrawnAsA2dPolyline()
+        Dim ms As BlockTableRecord = CType(Db().CurrentSpaceId.GetObject(OpenMode.ForWrite), BlockTableRecord)
+        Dim lw As New Polyline() With {.Elevation = 200}
+        For Each v As Point2d In {New Point2d(0, 0), New Point2d(100, 0), New Point2d(100, 100), New Point2d(0, 100)}
+            lw.AddVertexAt(lw.NumberOfVertices, v, 0, 0, 0)
+        Next
+        lw.Closed = True
+        Dim old As New Polyline2d() With {.Closed = True}
+        old.Vertices.AddRange({New Point3d(-10, -10, 202), New Point3d(110, -10, 202), New Point3d(110, 110, 202), New Point3d(-10, 110, 202)})
+        ms.AppendEntity(lw)
+        ms.AppendEntity(old)
+        HostInput.Use(New StringReader(lw.Handle.ToString() & " " & old.Handle.ToString() & vbLf))
+        Dim staged As New AeccStagedStorage()
+        staged.Show()
+        Click(staged, "BtnDefineBasin")
+        Dim basin As AeccVbFormDefineBasins = Application.OpenForms.OfType(Of AeccVbFormDefineBasins)().Last()
+        CType(basin.Controls.Find("RBUsePolylines", True).Single(), RadioButton).Checked = True
+        Click(basin, "CommandButtonDef")
+        Dim table As ListView = CType(staged.Controls.Find("LVSSTable", True).Single(), ListView)
+        Assert.Equal({"200.00", "202.00"}, table.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        Assert.Equal("14,400.00", table.Items(1).SubItems(1).Text)
     End Sub
 
     <Fact> Public Sub DefineBasinFillsTheStageStorageTableFromPickedContours()
