@@ -249,8 +249,10 @@ Public Class Traverse
                     Try
                         poly = lock.GetObject(DialogBase.g_oidPolyline, OpenMode.ForWrite)
                         If TypeOf poly Is Polyline2d Then
+                            p2d = New Polyline()
                             p2d.ConvertFrom(poly, True)
                         ElseIf TypeOf poly Is Polyline3d Then
+                            p2d = New Polyline()
                             p2d.ConvertFrom(poly, True)
                         Else
                             p2d = poly
@@ -278,10 +280,11 @@ Public Class Traverse
                             tlLeg = cLegs(cLegs.Count)
                             p2d.AddVertexAt(i, New Point2d(tlLeg.ePt.X, tlLeg.ePt.Y), 0.0, dWSi, dWEi)
                         End If
+
+                        lock.Commit()
                     Catch
+                        PrintError("error update polyline")
                     End Try
-                    ' Commit runs whether or not the block above threw.
-                    lock.Commit()
                 End Using
 
                 acApp.UpdateScreen()
