@@ -242,9 +242,9 @@ SkipQuadSearch:
                                 ' deflection is already in radians. A negative deflection brings
                                 ' its own minus sign, so both forms read like "0.785+0.1" or
                                 ' "0.785-0.1" before evaluation.
-                                strBearingDistance = (ptFirst.GetVectorTo(ptSecond).AngleOnPlane(xyz)).ToString + "+" + dDeflAng.ToString
+                                strBearingDistance = (ptFirst.GetVectorTo(ptSecond).AngleOnPlane(xyz)).ToString(System.Globalization.CultureInfo.InvariantCulture) + "+" + dDeflAng.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             Else
-                                strBearingDistance = (ptFirst.GetVectorTo(ptSecond).AngleOnPlane(xyz)).ToString + dDeflAng.ToString
+                                strBearingDistance = (ptFirst.GetVectorTo(ptSecond).AngleOnPlane(xyz)).ToString(System.Globalization.CultureInfo.InvariantCulture) + dDeflAng.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             End If
                             Dim mathApp As New FloatMathApp
 
@@ -1211,9 +1211,9 @@ ValidAngle:
                         If bHasNoTo Then
                             ' Only the "aTOb" part is replaced by the distance. With points 100
                             ' apart, "1TO2+5" evaluates "(100+5)" to 105.
-                            dTemp = dTemp.Replace(sFirstPoint + "TO" + sSecondPoint, ptFirst2d.GetDistanceTo(ptSecond2d).ToString)
+                            dTemp = dTemp.Replace(sFirstPoint + "TO" + sSecondPoint, ptFirst2d.GetDistanceTo(ptSecond2d).ToString(System.Globalization.CultureInfo.InvariantCulture))
                         Else
-                            dTemp = dTemp.Replace(sFirstPoint + My.Resources.AECCTRT_STR_TO + sSecondPoint, ptFirst2d.GetDistanceTo(ptSecond2d).ToString)
+                            dTemp = dTemp.Replace(sFirstPoint + My.Resources.AECCTRT_STR_TO + sSecondPoint, ptFirst2d.GetDistanceTo(ptSecond2d).ToString(System.Globalization.CultureInfo.InvariantCulture))
                         End If
 
                         Dim FM As New FloatMathApp
