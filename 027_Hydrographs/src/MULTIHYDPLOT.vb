@@ -107,7 +107,7 @@ Friend Class MULTIHYDPLOT
             ' This also replaces the form caption. Minor and revision are joined without a
             ' separator. Example: 13, 2 and 5 give 13.25.
             Me.Text = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & _
-            CStr(CDbl(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision))
+            CStr(Val(My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Revision))
             .CurrentX = 75 - TextWidthInPrinter(PRINTMOD.graphics, Me.Text, PRINTMOD.strFormat, MAINMOD1.OPr)
             .CurrentY = 7.5
             .Print(Me.Text)
