@@ -50,7 +50,7 @@ Partial Module Printmod2
         OPr.Print(Title)
         ' Minor and revision are joined without a dot, so major 10, minor 5, revision 3 gives
         ' 10.53.
-        H = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & CStr(CDbl(CStr(My.Application.Info.Version.Major) & "." & CStr(My.Application.Info.Version.Minor) & CStr(My.Application.Info.Version.Revision)))
+        H = My.Resources.HydroApp_Hydraflow_Hydrographs_Extension_for_Civil_3D & My.Resources.HydroApp__by_Autodesk__Inc__v & CStr(Val(CStr(My.Application.Info.Version.Major) & "." & CStr(My.Application.Info.Version.Minor) & CStr(My.Application.Info.Version.Revision)))
         OPr.CurrentX = 4
         OPr.CurrentY = 7.5
         ' Write keeps the same line, so the date lands on it, right-aligned.
