@@ -61,8 +61,6 @@ Partial Friend Class AcAlignment_ExtractData
             'acad editor for the selecting the entity
             Dim oCurEd As Editor = oCurDoc.Editor
 
-            'begin transaction
-            Dim oTr As Transaction = oCurDoc.Database.TransactionManager.StartTransaction
 
 
             ' The COM handle is a hexadecimal string, parsed base 16 into the Int64 that Handle
@@ -81,7 +79,7 @@ Partial Friend Class AcAlignment_ExtractData
             Dim dDirectionBack As Double = 0
             Dim dDirectionAhead As Double = 0
 
-            Using (oTr)
+            Using oTr As Transaction = oCurDoc.Database.TransactionManager.StartTransaction
                 Dim oAlignCivil As Alignment = oTr.GetObject(oObjId, OpenMode.ForRead, False)
 
                 ' When GetObject gives Nothing, no report text is written, yet the transaction
@@ -130,10 +128,10 @@ Partial Friend Class AcAlignment_ExtractData
                     Dim dStaEndAlign As Double = 0 'this stores the ending station of the alignment incase the objects do not reach the end
                     Dim dLastEndStation As Double = 0
                     ' True when the requested start lies past the alignment's start, or the
-                    ' requested end lies past its end, both at station precision. After the loop,
-                    ' this flag chooses between writing sPC1 and writing the alignment's end
-                    ' point.
-                    If Math.Round(oAlign.StartingStation, iDistPrecision) < dStaStart Or Math.Round(oAlign.EndingStation, iDistPrecision) < dStaEnd Then
+                    ' alignment's end lies past the requested end, both at station precision. After
+                    ' the loop, this flag chooses between writing sPC1 and writing the alignment's
+                    ' end point.
+                    If Math.Round(oAlign.StartingStation, iDistPrecision) < dStaStart Or Math.Round(oAlign.EndingStation, iDistPrecision) > Math.Round(dStaEnd, iDistPrecision) Then
                         bCreatePolyline = True
                     End If
 
