@@ -62,6 +62,8 @@ Friend Class ReportForm_ProfPVCurve
             WriteHtmlReport(sHtml)
             ReportConverter.GenerateReportFileFromHTML(sHtml, m_ctlSaveReport.SavePath, m_ctlSaveReport.ReportFileType)
         Catch ex As Exception
+            m_ctlProgressBar.ProgressEnd()
+            ReportUtilities.ACADMsgBox(ex.Message, Nothing, MsgBoxStyle.OkOnly)
             Return
         End Try
         m_ctlProgressBar.ProgressEnd()
