@@ -116,6 +116,7 @@ Friend Class ReportForm_CorridorSlopeStake
             ReportConverter.GenerateReportFileFromHTML(sHtml, m_ctlSaveReport.SavePath, m_ctlSaveReport.ReportFileType)
             m_ctlProgressBar.ProgressEnd()
         Catch ex As Exception
+            m_ctlProgressBar.ProgressEnd()
             ReportUtilities.ACADMsgBox(ex.Message)
             Return
         End Try
