@@ -105,6 +105,24 @@ Public Class Part024_Report
         Assert.Matches("N 0°00'00"" E\s+200\.000'\s+N 300\.0000\s+E 400\.0000\s+6\+32\.82\s+Line \(4\)", text)
     End Sub
 
+    ''' <summary>
+    ''' The text report of tangent, curve, tangent gives the alignment's end point (3+57.08) only when the range reaches it:
+    ''' not up to the end of the curve (2+57.08).
+    ''' </summary>
+    <Fact>
+    Public Sub TextAlignmentReportGivesTheEndPointOnlyWhenTheRangeReachesIt()
+        Dim a As Alignment = NewAlignment(0, 0, 100, 0)
+        a.AddArc(100, Math.PI * 50, False)
+        a.AddTangent(100)
+        For Each dEnd As Double In {a.EndingStation, 100 + Math.PI * 50}
+            Dim path As String = System.IO.Path.GetTempFileName()
+            Using sw As New StreamWriter(path)
+                AcAlignment_ExtractData.ExtractData_Txt(CType(a.AcadObject, AeccAlignment), a.StartingStation, dEnd, sw)
+            End Using
+            Assert.Equal(dEnd = a.EndingStation, File.ReadAllText(path).Contains("3+57.08"))
+        Next
+    End Sub
+
     ''' <summary>Crest at station 200: +2% in, -2% out, a 100 long curve.</summary>
     <Fact>
     Public Sub PviCurveReportGivesCurveData()
