@@ -356,15 +356,20 @@ Public Class Part036_Rules
         Assert.False(Utilities.GetAngleFromString("", a))
     End Sub
 
-    <Fact> Public Sub DistanceExpressionsReadTheDotAsDecimalPoint()
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+    <Fact> Public Sub DistanceExpressionsAreReadUnderACommaCulture()
+        InteropUtilities.InitCivil3D()
+        Dim p1 As Integer = InteropUtilities.AeccDoc.Points.Add(New Double() {0, 0, 0}).Number
+        Dim p2 As Integer = InteropUtilities.AeccDoc.Points.Add(New Double() {100.5, 0, 0}).Number
+        Dim saved As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Try
             Dim d As Double
             Assert.True(Utilities.GetDistance("100+25.5", d))
             Assert.Equal(125.5, d, 9)
+            Assert.True(Utilities.GetDistance(p1 & "TO" & p2 & "+5", d))
+            Assert.Equal(105.5, d, 9)
         Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
+            Threading.Thread.CurrentThread.CurrentCulture = saved
         End Try
     End Sub
 
