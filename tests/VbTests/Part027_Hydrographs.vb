@@ -275,6 +275,38 @@ Public Class Part027_Hydrographs
         Assert.Equal(MEL(2, Ten).EngValue, top, 1)
     End Sub
 
+    <Fact> Public Sub Pond_tools_estimate_the_outflow_step_by_step_up_to_the_target()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff) : AR(1) = 2
+        Run(screen)
+        Dim f As PondForm = PondWithContours(10000, 20000, 30000)
+        Try
+            f.SSTab1.SelectedIndex = 2
+            Dim target As Single = QPK(1, Ten).EngValue / 2
+            f.PToolsGrid.EditCell(Ten, 3, HHVB6.Format(target, "0.00"))
+            f.PToolsComputeBut.PerformClick()
+            ' The estimated outflow (2 min steps) rises without a drop to the target, reached where the inflow falls to it.
+            Dim peak As Integer = 0
+            For t As Integer = 1 To PN
+                If H(t, 0, Ten) > H(peak, 0, Ten) Then peak = t
+            Next
+            Assert.Equal(CDbl(HHVal(HHVB6.Format(target, "0.00"))), H(peak, 0, Ten), 2)
+            Assert.True(peak * 2 > TPK(1, Ten))
+            For t As Integer = 1 To peak
+                Assert.True(H(t, 0, Ten) >= H(t - 1, 0, Ten), "drop at step " & t)
+            Next
+            ' The storage it needs is the inflow above it.
+            Dim need As Single = 0
+            For t As Integer = 0 To PN - 1
+                need += Math.Max(0!, H(t, 1, Ten) - H(t, 0, Ten)) * 2 * 60
+            Next
+            Assert.Equal(HHVB6.Format(need, "#,##0"), f.PToolsGrid.TextMatrix(Ten, 4).TrimEnd("*"c))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub Pond_editor_weir_types_are_named_once_and_each_takes_its_own_length_coefficient_and_flow()
         Model()
         Dim f As PondForm = PondWithContours(10000, 20000, 30000)
