@@ -361,6 +361,30 @@ Public Class Part027_Hydrographs
         End Try
     End Sub
 
+    <Fact> Public Sub Pond_editor_warns_when_the_perforated_riser_tops_the_pond()
+        Model()
+        Dim screen As New mainmen1()
+        Dim f As PondForm = PondWithContours(10000, 20000, 30000)
+        Dim said As String = Nothing
+        Dim answerer As New Timer With {.Interval = 50}
+        AddHandler answerer.Tick, Sub(s, e)
+                                      For Each m As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                          If m.GetType().Name = "MessageBoxForm" Then said = CStr(m.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m)) : m.Close()
+                                      Next
+                                  End Sub
+        Try
+            ' A 6 in perforated riser (Culvert D) 5 ft tall on 100 ft reaches 105 ft, above the pond's top at 102 ft.
+            f.SSTab1.SelectedIndex = 1
+            f.GridCulv.EditCell(1, 4, "6") : f.GridCulv.EditCell(2, 4, "6") : f.GridCulv.EditCell(4, 4, "100") : f.GridCulv.EditCell(5, 4, "5") : f.GridCulv.EditCell(10, 4, "Yes")
+            answerer.Start()
+            f.ComputeBut.PerformClick()
+            Assert.Equal("Perforated riser top cannot exceed top of pond at 102.00 ft", said)
+        Finally
+            answerer.Stop()
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>The pond editor of reservoir 1 with contours typed from 100 ft, a foot apart, as a user does.</summary>
     Private Shared Function PondWithContours(ByVal ParamArray areas() As Integer) As PondForm
         RNO = 1
