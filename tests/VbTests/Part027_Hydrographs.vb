@@ -189,6 +189,38 @@ Public Class Part027_Hydrographs
         Assert.Equal(100 + MSTOR(2, Ten).EngValue / 1000 * 0.05, MEL(2, Ten).EngValue, 2)
     End Sub
 
+    <Fact> Public Sub Connected_ponds_add_the_additional_inflow_once_also_when_it_is_the_inflow()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Runoff(2, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Run(screen)
+        Dim z, p As Short
+        For p = 1 To 2
+            RV(p) = "Pond " & p
+            For z = 0 To PondPts
+                ELE(z, p).EngValue = 100 + z * 0.05 : STAG(z, p).EngValue = z * 0.05
+                ACST(z, p).EngValue = z * 1000 : DIS(z, p).EngValue = z * 0.2
+            Next
+        Next
+        ' Hydrograph 3 routes 1 through pond 1 connected to pond 2, each time from empty ponds, with 2 (the same as 1), then 1 itself, as additional inflow.
+        HN = 3
+        Dim peaks As New List(Of Single)
+        For Each extra As Integer In {2, 1}
+            InMSTOR(3, Ten).EngValue = 0
+            Dim f As New POND()
+            f.Show()
+            f.InterCheck.CheckState = CheckState.Checked
+            f.INFLOW1.SelectedIndex = 0 : f.PONDLIST.SelectedIndex = 0 : f.ConnectPond.SelectedIndex = 1
+            f.WETPOND.SelectedIndex = extra
+            f.Ok.PerformClick()
+            Assert.Equal(Enums.EnumOGR.HydroApp_Reservoir, OGR(3))
+            peaks.Add(QPK(3, Ten).EngValue)
+            f.Close()
+        Next
+        Assert.Equal(peaks(0), peaks(1))
+    End Sub
+
     <Fact> Public Sub Pond_outlets_give_the_stage_discharge_table()
         Model()
         Dim z As Short
