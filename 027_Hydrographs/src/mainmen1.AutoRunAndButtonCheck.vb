@@ -268,7 +268,11 @@ Partial Public Class mainmen1
                                 ' The a(HN) hydrograph is added only when it points to a
                                 ' configured element.
                                 If (a(HN) > 0) And (OGR(a(HN)) <> 0) Then
-                                    H(y, B(HN), J) = H(y, B(HN), J) + H(y, a(HN), J)
+                                    If a(HN) = B(HN) Then
+                                        H(y, B(HN), J) = H(y, B(HN), J) + Qtemp(y, J)
+                                    Else
+                                        H(y, B(HN), J) = H(y, B(HN), J) + H(y, a(HN), J)
+                                    End If
                                 End If
                                 InH(y, HN, J) = H(y, HN, J)
                                 IEvT(y, HN, J) = H(y, 0, J)
