@@ -219,6 +219,10 @@ Public Class Part027_Hydrographs
             f.Close()
         Next
         Assert.Equal(peaks(0), peaks(1))
+        ' RUN routes the model again the same way.
+        InMSTOR(3, Ten).EngValue = 0
+        Run(screen)
+        Assert.Equal(peaks(1), QPK(3, Ten).EngValue)
     End Sub
 
     <Fact> Public Sub Pond_outlets_give_the_stage_discharge_table()
