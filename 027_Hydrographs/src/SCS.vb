@@ -1816,11 +1816,15 @@ Module SCS
                 Do
                     Time = Time + 1
                     If PT(Time, FI) <= 0 Then Exit Do
-                    ' Same curve-number conversion, using d and E as scratch. Here nothing zeroes
-                    ' steps where P is still below 0.2a.
-                    d = (PT(Time, FI) - 0.2 * a) ^ 2
-                    E = PT(Time, FI) + (0.8 * a)
-                    PT(Time, FI) = d / E
+                    ' Same curve-number conversion, using d and E as scratch. Steps where P is
+                    ' still at or below 0.2a give no runoff.
+                    If PT(Time, FI) <= 0.2 * a Then
+                        PT(Time, FI) = 0
+                    Else
+                        d = (PT(Time, FI) - 0.2 * a) ^ 2
+                        E = PT(Time, FI) + (0.8 * a)
+                        PT(Time, FI) = d / E
+                    End If
 
                 Loop While Time <> PN - 1
                 ' For synthetic storms step 1 keeps its value even when step 2 is zero. The ranked
