@@ -40,8 +40,8 @@ Partial Public Class HydroPictureBox
         End If
         Dim fp(w * h - 1) As Integer
         Using fill As New Bitmap(w, h, Imaging.PixelFormat.Format32bppArgb)
-            Using g As Graphics = Graphics.FromImage(fill)
-                g.FillRectangle(box.m_graphicsFactory.CreateFillBrush(), rect)
+            Using g As Graphics = Graphics.FromImage(fill), br As Brush = box.m_graphicsFactory.CreateFillBrush()
+                g.FillRectangle(br, rect)
             End Using
             Dim fd As Imaging.BitmapData = fill.LockBits(rect, Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
             Runtime.InteropServices.Marshal.Copy(fd.Scan0, fp, 0, fp.Length)
