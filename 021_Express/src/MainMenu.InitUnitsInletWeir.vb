@@ -252,7 +252,7 @@ Partial Public Class MainMenu
         GridCR.Clear()
         GridCR.Cols = 6
         GridCR.FixedCols = 0
-        If WeirNPoints < 5 Then
+        If WeirNPoints < 8 Then
             GridCR.Rows = 10
         Else
             GridCR.Rows = WeirNPoints + 2
