@@ -282,7 +282,7 @@ Partial Public Class MainMenu
         Else
             Pic1.ForeColor = PCurveOcColor
         End If
-        If QT(1).EngValue > 0.0# Then Pic1.ForeColor = RGB(&H99&, &H0&, &H0&)
+        If QT(1).EngValue > 0.0# Or HGE(1).EngValue > TOPELEV(Sc).EngValue Then Pic1.ForeColor = RGB(&H99&, &H0&, &H0&)
         Pic1.PSet((H), (K))
         For I As Short = 2 To NPoints
             H = Q(I).EngValue
