@@ -2946,7 +2946,7 @@ I120:
     ''' EngValue, so switching to SI changes only the labels and the display format.
     ''' </summary>
     Sub UpdateUnit()
-        PI = 3.1415925R
+        PI = Math.PI
         g = 32.16
         InchPerFt = 12
         ManEq = 1.486
