@@ -59,6 +59,18 @@ Public Class Part027_Hydrographs
         Assert.InRange(rain / 4.5, 0.2825, 0.2835)
     End Sub
 
+    <Fact> Public Sub Scs_runoff_of_a_small_storm_is_its_curve_number_depth()
+        Model()
+        SCSP(Ten).EngValue = 1
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        TC(1) = 60 : DUR(1) = 15
+        Run(screen)
+        ' 1 in on CN 80: (1 - 0.5)^2 / (1 + 2) = 1/12 in of runoff over 10 ac is 3,025 cuft, none of it
+        ' from the steps before the first 0.5 in has fallen.
+        Assert.InRange(Vol(1, Ten).EngValue, 3000, 3050)
+    End Sub
+
     <Fact> Public Sub Volumes_in_acre_feet_show_under_an_acre_feet_heading()
         Model()
         Dim screen As New mainmen1()
