@@ -126,6 +126,21 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub Culvert_curve_is_dark_red_from_the_first_point_whose_headwater_is_above_the_top()
+        RunInExpress(Sub(m)
+                         Culvert(m)
+                         m.Grid.EditCell(12, 2, "101")
+                         m.PCBut.Checked = True
+                         m.REDRAW.PerformClick()
+                         ' Every headwater is above the lowered top: the segment from the first point is dark red too.
+                         Dim bmp As New Drawing.Bitmap(m.Pic1.Image)
+                         Dim x As Integer = CInt(((Q(1).EngValue + Q(2).EngValue) / 2 - m.Pic1.ScaleLeft) / m.Pic1.ScaleWidth * bmp.Width)
+                         Dim y As Integer = CInt(((HGE(1).EngValue + HGE(2).EngValue) / 2 - m.Pic1.ScaleTop) / m.Pic1.ScaleHeight * bmp.Height)
+                         Assert.Contains(Drawing.Color.FromArgb(153, 0, 0).ToArgb(), From dx In Enumerable.Range(-2, 5) From dy In Enumerable.Range(-2, 5) Select bmp.GetPixel(x + dx, y + dy).ToArgb())
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Culvert_range_of_more_than_100_flows_is_refused()
         RunInExpress(Sub(m)
                          Type(m, "100", "60", "1", "", "24", R.ExpressApp_Circular, "", "1", "0.012", "", "", "110", "30", "50", "10", "500", "0.01")
