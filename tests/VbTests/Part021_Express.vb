@@ -104,6 +104,52 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub Culvert_under_tailwater_takes_its_inlet_stage_from_the_energy_balance()
+        RunInExpress(Sub(m)
+                         Type(m, "100", "200", "0.1", "", "24", R.ExpressApp_Circular, "", "1", "0.024", "", "", "110", "30", "50", "5", "15", "5", "101.5")
+                         m.RunBut.PerformClick()
+                         ' 5 cfs under a 101.5 tailwater: 200 ft of friction at Sf 0.0018 (0.36 ft) plus the velocity
+                         ' head given back (0.01 ft) put the inlet at 101.87, above the tailwater.
+                         Assert.Equal(5.0F, Q(1).EngValue, 2)
+                         Assert.InRange(HGU(1).EngValue, 101.8F, 101.95F)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Culvert_zoom_button_ends_the_zoom_it_started()
+        RunInExpress(Sub(m)
+                         Culvert(m)
+                         m.ZOOMBUT.PerformClick()
+                         m.ZOOMBUT.PerformClick()
+                         Assert.Equal(Cursors.Default, m.Cursor)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Culvert_curve_is_dark_red_from_the_first_point_whose_headwater_is_above_the_top()
+        RunInExpress(Sub(m)
+                         Culvert(m)
+                         m.Grid.EditCell(12, 2, "101")
+                         m.PCBut.Checked = True
+                         m.REDRAW.PerformClick()
+                         ' Every headwater is above the lowered top: the segment from the first point is dark red too.
+                         Dim bmp As New Drawing.Bitmap(m.Pic1.Image)
+                         Dim x As Integer = CInt(((Q(1).EngValue + Q(2).EngValue) / 2 - m.Pic1.ScaleLeft) / m.Pic1.ScaleWidth * bmp.Width)
+                         Dim y As Integer = CInt(((HGE(1).EngValue + HGE(2).EngValue) / 2 - m.Pic1.ScaleTop) / m.Pic1.ScaleHeight * bmp.Height)
+                         Assert.Contains(Drawing.Color.FromArgb(153, 0, 0).ToArgb(), From dx In Enumerable.Range(-2, 5) From dy In Enumerable.Range(-2, 5) Select bmp.GetPixel(x + dx, y + dy).ToArgb())
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Culvert_range_of_more_than_100_flows_is_refused()
+        RunInExpress(Sub(m)
+                         Type(m, "100", "60", "1", "", "24", R.ExpressApp_Circular, "", "1", "0.012", "", "", "110", "30", "50", "10", "500", "0.01")
+                         m.RunBut.PerformClick()
+                         Assert.False(CurrentCalc(Sc))
+                     End Sub, allowedCaption:=R.ExpressApp_Data_Error)
+    End Sub
+
+    <Fact>
     Public Sub Channel_known_flow_gives_normal_depth()
         RunInExpress(Sub(m)
                          m.TaskBut1.PerformClick()
@@ -129,6 +175,20 @@ Public Class Part021_Calculations
                          Dim captured As Single = InlQC(1).EngValue
                          Assert.InRange(captured, 0.1F, 5.0F)
                          Assert.Equal(5.0F - captured, InlQBY(1).EngValue, 2)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Slotted_inlet_on_grade_longer_than_it_needs_captures_all_flow()
+        RunInExpress(Sub(m)
+                         m.TaskBut2.PerformClick()
+                         m.RadioButton11.Checked = True
+                         ' 2 cfs on a 2 % gutter, Sx 0.02, n 0.016 needs a 31 ft slot; this one is 40 ft.
+                         Type(m, "", R.MainMenu_On_grade, "", "", "", "0.15", "40", "", "", "0.02", "", "2", "2", "0.016", R.ExpressApp_Known_Q, "2")
+                         m.RunBut.PerformClick()
+                         Assert.True(InCurrentCalc(Sc))
+                         Assert.Equal(2.0F, InlQC(1).EngValue, 3)
+                         Assert.Equal(0.0F, InlQBY(1).EngValue, 3)
                      End Sub)
     End Sub
 
@@ -181,6 +241,25 @@ Public Class Part021_Calculations
                          ' P = 3.5 in, CN 83: S = 2.048, Q = (3.5 - 0.4096)^2 / (3.5 + 1.6386) = 1.8587 in, all of it
                          ' running off after the storm too: 134,932 cuft.
                          Dim runoffCuft As Double = 1.8587 / 12 * 20 * 43560
+                         Assert.InRange(VOL(Sc).EngValue, 0.999 * runoffCuft, 1.001 * runoffCuft)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SCS_synthetic_storm_gives_the_runoff_volume_of_its_depth()
+        RunInExpress(Sub(m)
+                         IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
+                         B10.EngValue = 60 : D10.EngValue = 10 : E10.EngValue = 0.8F
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton13.Checked = True
+                         Type(m, "", "20", "80", R.MainMenu_User, "30", R.ExpressApp_Synthetic, "6", "", "10")
+                         m.RunBut.PerformClick()
+                         Assert.True(HydCurrentCalc(Sc))
+                         ' P = 60 / 370^0.8 x 6 = 3.175 in, CN 80: S = 2.5, Q = (3.175 - 0.5)^2 / (3.175 + 2) = 1.383 in,
+                         ' none of it before the first 0.5 in has fallen: 100,385 cuft.
+                         Dim p As Double = TOTP(Sc)
+                         Assert.InRange(p, 3.17, 3.18)
+                         Dim runoffCuft As Double = (p - 0.5) ^ 2 / (p + 2) / 12 * 20 * 43560
                          Assert.InRange(VOL(Sc).EngValue, 0.999 * runoffCuft, 1.001 * runoffCuft)
                      End Sub)
     End Sub
@@ -316,7 +395,11 @@ Public Class Part021_Calculations
                          Type(m, "", R.ExpressApp_Sharp, "5", "2", "", "", "", R.ExpressApp_Known_Q, "16.65")
                          m.RunBut.PerformClick()
                          Assert.InRange(WeirDepth(1).EngValue, 0.99F, 1.01F)
-                     End Sub)
+                         ' More than the full weir passes: refused, and no result stands.
+                         Type(m, "", "", "", "", "", "", "", "", "100")
+                         m.RunBut.PerformClick()
+                         Assert.False(WeirCurrentCalc(Sc))
+                     End Sub, allowedCaption:=R.ExpressApp_Data_Error)
     End Sub
 
 End Class
@@ -484,6 +567,32 @@ Public Class Part021_Files
                                                  f.Close()
                                              End Sub
                          f.ShowDialog()
+                         Dim fitted As Double = B10.EngValue / (20 + D10.EngValue) ^ E10.EngValue
+                         Assert.InRange(fitted, 0.97 * 100 / 30 ^ 0.8, 1.03 * 100 / 30 ^ 0.8)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub IDF_row_without_its_5_minute_intensity_is_left_out_of_the_fit()
+        RunInExpress(Sub(m)
+                         Dim f As New IDFCOEFF()
+                         AddHandler f.Shown, Sub(s, e)
+                                                 For i As Integer = 1 To 8
+                                                     MIN5(i).EngValue = If(i = 1, 0, CSng(100 / 15 ^ 0.8))
+                                                     MIN15(i).EngValue = CSng(100 / 25 ^ 0.8)
+                                                     MIN30(i).EngValue = CSng(100 / 40 ^ 0.8)
+                                                     MIN60(i).EngValue = CSng(100 / 70 ^ 0.8)
+                                                 Next i
+                                                 IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
+                                                 f.SSTab1.SelectedIndex = 1
+                                                 Application.DoEvents()
+                                                 f.UPDATETABLE.Enabled = True
+                                                 f.UPDATETABLE.PerformClick()
+                                                 f.Close()
+                                             End Sub
+                         f.ShowDialog()
+                         ' The 1-year row gets no curve; the others are fitted as before.
+                         Assert.Equal(0.0F, B1.EngValue)
                          Dim fitted As Double = B10.EngValue / (20 + D10.EngValue) ^ E10.EngValue
                          Assert.InRange(fitted, 0.97 * 100 / 30 ^ 0.8, 1.03 * 100 / 30 ^ 0.8)
                      End Sub)

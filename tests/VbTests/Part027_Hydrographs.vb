@@ -51,6 +51,24 @@ Public Class Part027_Hydrographs
         Assert.InRange(Vol(2, Ten).EngValue, 80000, 98000)
         Assert.True(QPK(1, Ten).EngValue > 10 And TPK(1, Ten) > 700 And TPK(1, Ten) < 800)
         Assert.True(QPK(2, Ten).EngValue > 5)
+        ' The SBUH Type II rain up to 11.5 hr (345 steps of 2 min) is 28.3 % of the depth.
+        Dim rain As Single
+        For t As Integer = 1 To 345
+            rain += PR(t, Ten)
+        Next
+        Assert.InRange(rain / 4.5, 0.2825, 0.2835)
+    End Sub
+
+    <Fact> Public Sub Scs_runoff_of_a_small_storm_is_its_curve_number_depth()
+        Model()
+        SCSP(Ten).EngValue = 1
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        TC(1) = 60 : DUR(1) = 15
+        Run(screen)
+        ' 1 in on CN 80: (1 - 0.5)^2 / (1 + 2) = 1/12 in of runoff over 10 ac is 3,025 cuft, none of it
+        ' from the steps before the first 0.5 in has fallen.
+        Assert.InRange(Vol(1, Ten).EngValue, 3000, 3050)
     End Sub
 
     <Fact> Public Sub Volumes_in_acre_feet_show_under_an_acre_feet_heading()
@@ -106,6 +124,38 @@ Public Class Part027_Hydrographs
         Assert.Equal("4", screen.Grid.TextMatrix(6, 7))
     End Sub
 
+    <Fact> Public Sub Reach_dialog_takes_slope_and_n_of_a_circular_reach_picked_after_known_x_and_m()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        HN = 2
+        Dim f As New REACH()
+        f.Show()
+        Try
+            f.REACHKIND.SelectedItem = Hydrographs.My.Resources.Resources.HydroApp_Known_x___m
+            f.REACHKIND.SelectedItem = Hydrographs.My.Resources.Resources.HydroApp_Circular
+            Assert.True(f.REACHS.Enabled And f.REACHN.Enabled And f.REACHB.Enabled)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Fact> Public Sub Insert_before_a_diversion_keeps_its_inflow_link()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Runoff(2, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        OGR(3) = Enums.EnumOGR.HydroApp_Diversion1 : a(3) = 1 : B(3) = 4 : C(3) = 3
+        OGR(4) = Enums.EnumOGR.HydroApp_Diversion2 : a(4) = 1 : B(4) = 3 : C(4) = 4
+        HN = 2
+        screen.MNUINSERT_Click(screen, EventArgs.Empty)
+        ' The pair moves to 4 and 5 and still diverts hydrograph 1, which did not move.
+        Assert.Equal(Enums.EnumOGR.HydroApp_Diversion1, OGR(4))
+        Assert.Equal(1S, a(4))
+        Assert.Equal(1S, a(5))
+        Assert.Equal(5S, B(4))
+    End Sub
+
     <Fact> Public Sub Tr55_worksheet_sums_sheet_shallow_and_channel_flow()
         Model()
         HN = 1
@@ -149,6 +199,42 @@ Public Class Part027_Hydrographs
         Assert.True(TPK(2, Ten) > TPK(1, Ten))
         ' The peak storage and its elevation follow from the table: S = 1000 per 0.05 ft.
         Assert.Equal(100 + MSTOR(2, Ten).EngValue / 1000 * 0.05, MEL(2, Ten).EngValue, 2)
+    End Sub
+
+    <Fact> Public Sub Connected_ponds_add_the_additional_inflow_once_also_when_it_is_the_inflow()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Runoff(2, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Run(screen)
+        Dim z, p As Short
+        For p = 1 To 2
+            RV(p) = "Pond " & p
+            For z = 0 To PondPts
+                ELE(z, p).EngValue = 100 + z * 0.05 : STAG(z, p).EngValue = z * 0.05
+                ACST(z, p).EngValue = z * 1000 : DIS(z, p).EngValue = z * 0.2
+            Next
+        Next
+        ' Hydrograph 3 routes 1 through pond 1 connected to pond 2, each time from empty ponds, with 2 (the same as 1), then 1 itself, as additional inflow.
+        HN = 3
+        Dim peaks As New List(Of Single)
+        For Each extra As Integer In {2, 1}
+            InMSTOR(3, Ten).EngValue = 0
+            Dim f As New POND()
+            f.Show()
+            f.InterCheck.CheckState = CheckState.Checked
+            f.INFLOW1.SelectedIndex = 0 : f.PONDLIST.SelectedIndex = 0 : f.ConnectPond.SelectedIndex = 1
+            f.WETPOND.SelectedIndex = extra
+            f.Ok.PerformClick()
+            Assert.Equal(Enums.EnumOGR.HydroApp_Reservoir, OGR(3))
+            peaks.Add(QPK(3, Ten).EngValue)
+            f.Close()
+        Next
+        Assert.Equal(peaks(0), peaks(1))
+        ' RUN routes the model again the same way.
+        InMSTOR(3, Ten).EngValue = 0
+        Run(screen)
+        Assert.Equal(peaks(1), QPK(3, Ten).EngValue)
     End Sub
 
     <Fact> Public Sub Pond_outlets_give_the_stage_discharge_table()
@@ -237,6 +323,38 @@ Public Class Part027_Hydrographs
         Assert.Equal(MEL(2, Ten).EngValue, top, 1)
     End Sub
 
+    <Fact> Public Sub Pond_tools_estimate_the_outflow_step_by_step_up_to_the_target()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff) : AR(1) = 2
+        Run(screen)
+        Dim f As PondForm = PondWithContours(10000, 20000, 30000)
+        Try
+            f.SSTab1.SelectedIndex = 2
+            Dim target As Single = QPK(1, Ten).EngValue / 2
+            f.PToolsGrid.EditCell(Ten, 3, HHVB6.Format(target, "0.00"))
+            f.PToolsComputeBut.PerformClick()
+            ' The estimated outflow (2 min steps) rises without a drop to the target, reached where the inflow falls to it.
+            Dim peak As Integer = 0
+            For t As Integer = 1 To PN
+                If H(t, 0, Ten) > H(peak, 0, Ten) Then peak = t
+            Next
+            Assert.Equal(CDbl(HHVal(HHVB6.Format(target, "0.00"))), H(peak, 0, Ten), 2)
+            Assert.True(peak * 2 > TPK(1, Ten))
+            For t As Integer = 1 To peak
+                Assert.True(H(t, 0, Ten) >= H(t - 1, 0, Ten), "drop at step " & t)
+            Next
+            ' The storage it needs is the inflow above it.
+            Dim need As Single = 0
+            For t As Integer = 0 To PN - 1
+                need += Math.Max(0!, H(t, 1, Ten) - H(t, 0, Ten)) * 2 * 60
+            Next
+            Assert.Equal(HHVB6.Format(need, "#,##0"), f.PToolsGrid.TextMatrix(Ten, 4).TrimEnd("*"c))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub Pond_editor_weir_types_are_named_once_and_each_takes_its_own_length_coefficient_and_flow()
         Model()
         Dim f As PondForm = PondWithContours(10000, 20000, 30000)
@@ -291,6 +409,30 @@ Public Class Part027_Hydrographs
         End Try
     End Sub
 
+    <Fact> Public Sub Pond_editor_warns_when_the_perforated_riser_tops_the_pond()
+        Model()
+        Dim screen As New mainmen1()
+        Dim f As PondForm = PondWithContours(10000, 20000, 30000)
+        Dim said As String = Nothing
+        Dim answerer As New Timer With {.Interval = 50}
+        AddHandler answerer.Tick, Sub(s, e)
+                                      For Each m As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                          If m.GetType().Name = "MessageBoxForm" Then said = CStr(m.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m)) : m.Close()
+                                      Next
+                                  End Sub
+        Try
+            ' A 6 in perforated riser (Culvert D) 5 ft tall on 100 ft reaches 105 ft, above the pond's top at 102 ft.
+            f.SSTab1.SelectedIndex = 1
+            f.GridCulv.EditCell(1, 4, "6") : f.GridCulv.EditCell(2, 4, "6") : f.GridCulv.EditCell(4, 4, "100") : f.GridCulv.EditCell(5, 4, "5") : f.GridCulv.EditCell(10, 4, "Yes")
+            answerer.Start()
+            f.ComputeBut.PerformClick()
+            Assert.Equal("Perforated riser top cannot exceed top of pond at 102.00 ft", said)
+        Finally
+            answerer.Stop()
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>The pond editor of reservoir 1 with contours typed from 100 ft, a foot apart, as a user does.</summary>
     Private Shared Function PondWithContours(ByVal ParamArray areas() As Integer) As PondForm
         RNO = 1
@@ -340,6 +482,42 @@ Public Class Part027_Hydrographs
         End Try
     End Sub
 
+    <Fact> Public Sub Manual_hydrograph_import_reads_every_row_of_the_file()
+        Model()
+        HN = 1 : FIndex = Ten
+        ' A 6 min hydrograph of 1 cfs at each of its PN points, as an export writes it.
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part027_import.csv")
+        Using w As New IO.StreamWriter(file)
+            Curves.HHWriteLine(w, "Time (hr)", "Q (cfs)")
+            For t As Integer = 0 To PN - 1
+                Curves.HHWriteLine(w, t / 10, 1)
+            Next
+        End Using
+        Dim answerer As New Timer With {.Interval = 50}
+        AddHandler answerer.Tick, Sub()
+                                      For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                          If d.GetType().Name = "MessageBoxForm" Then
+                                              d.Close()
+                                          ElseIf d.GetType().Name = "DialogForm" Then
+                                              d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = file
+                                              d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                          End If
+                                      Next
+                                  End Sub
+        Dim f As New ADDMAN()
+        f.Show()
+        answerer.Start()
+        Try
+            f.IMPORTBUT.PerformClick()
+        Finally
+            answerer.Stop()
+            f.Close()
+        End Try
+        Assert.Equal(6, DUR(1))
+        Assert.Equal(1.0!, H(PN - 1, 1, Ten))
+        Assert.Equal(PN * 360.0!, Vol(1, Ten).EngValue)
+    End Sub
+
     <Fact> Public Sub Table_rows_refresh_when_the_reach_reservoir_and_divert_dialogs_close()
         Model()
         Dim screen As New mainmen1()
@@ -369,6 +547,19 @@ Public Class Part027_Hydrographs
         Assert.Equal("Diversion2", screen.Grid.TextMatrix(6, 1))
     End Sub
 
+    <Fact> Public Sub Pond_table_row_refresh_writes_the_row_of_its_own_pond()
+        Model()
+        Dim screen As New mainmen1()
+        screen.Initialize_PGrid()
+        screen.Tab1.SelectedIndex = 2
+        RV(3) = "Basin" : ELE(0, 3).EngValue = 100
+        screen.PondGrid.Row = 4
+        screen.ActivateMainmen1(screen, EventArgs.Empty)
+        ' Pond 3's bottom elevation shows in its own row, pond 1's row stays empty.
+        Assert.Equal("100.00", screen.PondGrid.TextMatrix(4, 6))
+        Assert.Equal("", screen.PondGrid.TextMatrix(2, 6))
+    End Sub
+
     <Fact> Public Sub Culvert_outlet_control_rises_with_the_head()
         Model()
         Dim z As Short
@@ -389,6 +580,25 @@ Public Class Part027_Hydrographs
         Assert.Equal(Enums.EnumREGIME.pondcalc_oc, REGIME(16, 1, 1))
         Assert.True(QCULV(12, 1, 1).EngValue < QCULV(16, 1, 1).EngValue)
         f.Dispose()
+    End Sub
+
+    <Fact> Public Sub Print_preview_zoom_draws_the_pages_again_at_their_new_size()
+        Model()
+        Dim screen As New mainmen1()
+        Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
+        Run(screen)
+        Preview = True : SumPage = True : ReCap = False : MAINMOD1.Hydrographs = False : PondReport = False : PrintIDF = False
+        Dim f As PrintPreview = Hydrographs.My.MyProject.Forms.PrintPreview
+        f.Show()
+        Try
+            f.ToolStripButton7.PerformClick()
+            Dim page As Drawing.Bitmap = CType(f.PreviewPic(1).Image, Drawing.Bitmap)
+            Assert.Equal(f.PreviewPic(1).Size, page.Size)
+            ' The summary table's rules cross the middle of the page.
+            Assert.True(Enumerable.Range(0, page.Height).Any(Function(y) page.GetPixel(page.Width \ 2, y).GetBrightness() < 0.5))
+        Finally
+            f.Close()
+        End Try
     End Sub
 
     <Fact> Public Sub Print_preview_has_a_summary_page_per_active_return_period_numbered_from_the_start_page()
