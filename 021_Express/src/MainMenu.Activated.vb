@@ -26,7 +26,7 @@ Partial Public Class MainMenu
 		
 		' True only while this routine lays out the screen; it is cleared at the end. The printing
 		' exit above returns before it is set.
-		Activate_Renamed = True
+		SettingUpScreen = True
 		Tips.Text = String.Empty
 		
 
@@ -618,7 +618,7 @@ Partial Public Class MainMenu
 		
 		Tips.BorderStyle = System.Windows.Forms.BorderStyle.None
 		
-		Activate_Renamed = False
+		SettingUpScreen = False
 		
 		
 		

@@ -296,13 +296,13 @@ Partial Public Class MainMenu
         If GetChannelData = True Then
             Grid.Row = SaveRow + 1
             GetChannelData = False
-            Activate_Renamed = False
+            SettingUpScreen = False
         End If
         Grid.Col = 2
         Grid.Focus()
 
         '**********************************************************************************    Add tips
-        If Activate_Renamed Then
+        If SettingUpScreen Then
             ' On activation, the selection goes back to row 1 whatever row a case chose above. The
             ' tip sits above the progress bar with a gap of a quarter of the bar's height. For
             ' example, a bar top of 500, bar height 20 and tip height 30 give 500 - 5 - 30 = 465.

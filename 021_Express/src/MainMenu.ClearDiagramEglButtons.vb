@@ -180,8 +180,8 @@ Partial Public Class MainMenu
 
     Private Sub DiagBut_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DiagBut.Click
 
-        ' No redraw while Activate_Renamed is set.
-        If Activate_Renamed = True Then Exit Sub
+        ' No redraw while SettingUpScreen is set.
+        If SettingUpScreen = True Then Exit Sub
         ZoomOn = False ' if zoom had been on, toggle is off
         ImZoomed = False ' if had zoomed, toggle it
         Cursor = System.Windows.Forms.Cursors.Default

@@ -170,7 +170,7 @@ Partial Public Class MainMenu
 			.Focus()
 			' GetTips reads Grid.Row, so the row goes back to 1 before the tip is looked up.
 			.Row = 1 'resets row for tips display
-			If Activate_Renamed = True Then 'prevents activation being fired mult times, esp when grid is loaded and has no click event
+			If SettingUpScreen = True Then 'prevents activation being fired mult times, esp when grid is loaded and has no click event
                 Tips.Text = GetTips(CShort(Grid.Row))
                 'center tips in progress window
                 Tips.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(ProgressBar.Top) - (0.25 * VB6.PixelsToTwipsY(ProgressBar.Height)) - VB6.PixelsToTwipsY(Tips.Height))

@@ -3,7 +3,7 @@ Option Explicit On
 Imports Microsoft.VisualBasic.Compatibility
 Partial Public Class MainMenu
 	Inherits System.Windows.Forms.UserControl
-	'Activate_Renamed is True when form is first activated and reset in main
+	'SettingUpScreen is True when form is first activated and reset in main
 	'Number of points in the culvert profile - 1
 	'True if there is a problem with finding the HGL in the culvert
 
@@ -17,7 +17,7 @@ Partial Public Class MainMenu
 	Private Sub Grid_EnterCell(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Grid.EnterCell
 		' Cell moves raised during the first activation are ignored, so no tip or edit setting is
 		' applied then.
-		If Activate_Renamed = True Then Exit Sub
+		If SettingUpScreen = True Then Exit Sub
 		Dim intTemp As Short
 		Tips.Text = GetTips(CShort(Grid.Row))
 		Tips.Top = ProgressBar.Top - ProgressBar.Height * 0.25 - Tips.Height
@@ -93,7 +93,7 @@ Partial Public Class MainMenu
 	End Sub
 
 	Private Sub Grid_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Grid.Enter
-		If Activate_Renamed = True Then Exit Sub
+		If SettingUpScreen = True Then Exit Sub
 		Tips.Text = GetTips(CShort(Grid.Row))
 		Tips.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(ProgressBar.Top) - VB6.PixelsToTwipsY(ProgressBar.Height) * 0.25 - VB6.PixelsToTwipsY(Tips.Height))
 	End Sub

@@ -182,7 +182,7 @@ Partial Public Class MainMenu
             GetChannelData = False
             ' Clearing the flag keeps the activation branch below from moving the selection back
             ' to row 1.
-            Activate_Renamed = False
+            SettingUpScreen = False
             ' Moves to the next useful input after the saved row. From Tc (row 5), non-SCS types
             ' skip to row 8 because rows 6 and 7 do not apply to them. Any other saved row keeps
             ' row 10, the last row set above.
@@ -201,7 +201,7 @@ Partial Public Class MainMenu
             Grid.Row = 1
         End If
         Grid.Focus()
-        If Activate_Renamed Then
+        If SettingUpScreen Then
             Grid.Row = 1
             Tips.Text = GetTips(CShort(Grid.Row))
             ' Places the tip above the progress bar with a gap of a quarter of the bar's height.

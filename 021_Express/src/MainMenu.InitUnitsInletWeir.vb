@@ -241,7 +241,7 @@ Partial Public Class MainMenu
         Grid.Redraw = RedrawSettings.flexRDDirect
         Grid.Row = 2
         Grid.Col = 2
-        If Activate_Renamed Then Tips.Text = GetTips(CShort(Grid.Row))
+        If SettingUpScreen Then Tips.Text = GetTips(CShort(Grid.Row))
     End Sub
 #End Region
 

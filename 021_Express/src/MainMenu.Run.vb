@@ -24,13 +24,13 @@ Partial Public Class MainMenu
 
         Tips.Text = vbNullString
 
-        ' Activate_Renamed is raised around each change that this routine makes to DiagBut or
+        ' SettingUpScreen is raised around each change that this routine makes to DiagBut or
         ' Grid.Row. Keep that pairing when adding such changes.
-        Activate_Renamed = True
+        SettingUpScreen = True
         ' Diagrams stay disabled until a task finishes with its current-result flag set.
         DiagBut.Checked = False
         DiagBut.Enabled = False
-        Activate_Renamed = False
+        SettingUpScreen = False
 
         Select Case Task
             Case TskCULV
@@ -44,9 +44,9 @@ Partial Public Class MainMenu
 
                     ' Moving Grid.Row makes Grid.Text the value for this row and lets Grid.Focus
                     ' land on the row that failed.
-                    Activate_Renamed = True
+                    SettingUpScreen = True
                     Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = False
 
                     Select Case Row_Renamed
 
@@ -404,7 +404,7 @@ Partial Public Class MainMenu
                 NPoints = J
 
                 ProgressBar.Value = ProgressBar.Minimum
-                Activate_Renamed = True
+                SettingUpScreen = True
                 CulvReport()
                 CulvGridSet()
                 ' Focus and diagrams are given only when at least one row was computed.
@@ -414,7 +414,7 @@ Partial Public Class MainMenu
                     Tips.Text = vbNullString
                     DiagBut.Enabled = True
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskCHAN
 
                 ChCurrentCalc(Sc) = False
@@ -423,9 +423,9 @@ Partial Public Class MainMenu
                 ' Channel input starts at row 2; row 1 is not read here.
                 For Row_Renamed = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
+                    SettingUpScreen = True
                     Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = False
 
                     Select Case Row_Renamed
 
@@ -806,7 +806,7 @@ EndCalc:
                 ChNPoints = J
 
                 ProgressBar.Value = ProgressBar.Minimum
-                Activate_Renamed = True
+                SettingUpScreen = True
                 ChannelReport()
                 ChannelGridSet()
                 If ChCurrentCalc(Sc) Then
@@ -815,7 +815,7 @@ EndCalc:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskINLT
 
                 InCurrentCalc(Sc) = False
@@ -823,9 +823,9 @@ EndCalc:
 
                 For Row_Renamed = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
+                    SettingUpScreen = True
                     Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = False
 
                     Select Case Row_Renamed
 
@@ -1091,7 +1091,7 @@ EndCalc:
                 End If
 EndInCalc:
                 ProgressBar.Value = ProgressBar.Minimum
-                Activate_Renamed = True
+                SettingUpScreen = True
                 InletReport()
                 InletGridSet()
                 If InCurrentCalc(Sc) Then
@@ -1100,7 +1100,7 @@ EndInCalc:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskHYDR
 
                 HydCurrentCalc(Sc) = False
@@ -1111,9 +1111,9 @@ EndInCalc:
 
                 For Row_Renamed = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
+                    SettingUpScreen = True
                     Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = False
 
                     Select Case Row_Renamed
 
@@ -1431,7 +1431,7 @@ EndHyd4:
                 End If
                 ProgressBar.Minimum = 0
                 ProgressBar.Maximum = HydNPoints
-                Activate_Renamed = True
+                SettingUpScreen = True
                 HydReport()
                 ProgressBar.Value = ProgressBar.Minimum
                 HydGridSet()
@@ -1442,7 +1442,7 @@ EndHyd4:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskWEIR
 
                 WeirCurrentCalc(Sc) = False
@@ -1450,9 +1450,9 @@ EndHyd4:
 
                 For Row_Renamed = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
+                    SettingUpScreen = True
                     Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = False
 
                     Select Case Row_Renamed
 
@@ -1690,7 +1690,7 @@ EndWeirCalc:
                 End If
                 ProgressBar.Minimum = 0
                 ProgressBar.Maximum = WeirNPoints
-                Activate_Renamed = True
+                SettingUpScreen = True
                 WeirReport()
                 ProgressBar.Value = ProgressBar.Minimum
                 WeirGridSet()
@@ -1701,7 +1701,7 @@ EndWeirCalc:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
         End Select
         ' This is set only when a task finishes without an input error.
         RunButClicked = True

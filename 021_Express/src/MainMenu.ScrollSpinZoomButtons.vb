@@ -85,7 +85,7 @@ Partial Public Class MainMenu
         Dim Index As Short = Array.IndexOf(SectionBut, eventSender)
         If Index < 0 OrElse Not SectionBut(Index).Checked Then Exit Sub
         'RecoverVariables now brings the grids in sync with calcualated values
-        Activate_Renamed = True
+        SettingUpScreen = True
         DiagBut.Checked = False
         DiagBut.Enabled = False
         ' Indexes 0-5 set the channel type, 6-11 the inlet type, 12, 20 and 13 the hydrograph type
@@ -240,7 +240,7 @@ Partial Public Class MainMenu
         End Select
 
         RunButClicked = False 'SpyGlass Button Clicked  Flag
-        Activate_Renamed = False '2006-02-15 reset Activate_Renamed flag
+        SettingUpScreen = False '2006-02-15 reset SettingUpScreen flag
 
     End Sub
 

@@ -192,8 +192,8 @@ Partial Public Class MainMenu
             End Select
             ' The cursor ends on row 1, column 2, so the tip shown is the one for row 1.
             .Row = 1 : .Focus()
-            ' When Activate_Renamed is False, the tip text and position are left unchanged.
-            If Activate_Renamed Then
+            ' When SettingUpScreen is False, the tip text and position are left unchanged.
+            If SettingUpScreen Then
                 Tips.Text = GetTips(CShort(.Row))
                 ' The bottom of the tip sits a quarter of the bar height above the progress bar,
                 ' e.g. a bar with Top 8000 and Height 400 twips puts it at 7900.

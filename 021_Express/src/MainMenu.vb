@@ -161,7 +161,7 @@ Partial Public Class MainMenu
 
 #Region "Variables"
     Private Task As String
-    Private Activate_Renamed As Boolean
+    Private SettingUpScreen As Boolean
     ''' <summary>
     ''' Dim at class level declares a Private field, the same access as the Private lines around it.
     ''' </summary>

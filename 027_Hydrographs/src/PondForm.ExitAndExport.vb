@@ -22,7 +22,7 @@ Partial Friend Class PondForm
     End Sub
 
     Private Sub EXPORT()
-        Activate_Renamed = True
+        IgnoreEvents = True
         ' Cleared first, so an empty name after the dialog means nothing was chosen and the save
         ' is skipped.
         CMDialog1Save.FileName = String.Empty
@@ -36,7 +36,7 @@ Partial Friend Class PondForm
         Application.DoEvents()
         Pic.Image.Save(CMDialog1Save.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
 100:    On Error GoTo 0
-        Activate_Renamed = False
+        IgnoreEvents = False
     End Sub
 
 End Class

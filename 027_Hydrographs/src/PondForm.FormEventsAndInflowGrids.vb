@@ -30,8 +30,8 @@ Partial Friend Class PondForm
         Call SetLineWidths()
         ' When the flag is set, one call is skipped and the flag is cleared. OPr and the line
         ' widths above are still set on the skipped call.
-        If Activate_Renamed Then
-            Activate_Renamed = False
+        If IgnoreEvents Then
+            IgnoreEvents = False
             Exit Sub
         End If
         ProgressBarS.Minimum = 0
@@ -335,7 +335,7 @@ Partial Friend Class PondForm
 		
 		' The labels are not switched while loading, or while the next activation is to be
 		' skipped.
-		If ImLoading = True Or Activate_Renamed = True Then Exit Sub
+		If ImLoading = True Or IgnoreEvents = True Then Exit Sub
 		' The row labels in column 0 change to match the current column. Column 4 takes holes and
 		' height, the others take barrels, length, slope and n value.
 		If GridCulv.Col = 4 Then
@@ -513,7 +513,7 @@ Partial Friend Class PondForm
 	Private Sub GridIn_EnterCell(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GridIn.EnterCell
 
 
-        If Activate_Renamed = True Then
+        If IgnoreEvents = True Then
             Exit Sub
         End If
         If ImLoading = True Then Exit Sub

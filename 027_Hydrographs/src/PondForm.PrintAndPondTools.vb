@@ -18,7 +18,7 @@ Partial Friend Class PondForm
 			MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.PondForm_Print_Pond_Report)
 			Exit Sub
 		End If
-		Activate_Renamed = True
+		IgnoreEvents = True
 		'Previewing or Printing - the current HTAB DPI value is used(fixed value)
 		On Error GoTo PRINT_ERROR
 		PrinterSelect.SetDefaultPrinter(PrinterSelect.ShowPrinter(Me, 0))
@@ -69,13 +69,13 @@ Partial Friend Class PondForm
             MAINMOD1.Msg = My.Resources.HydroApp_Printing_complete_  'Printing complete!
             MsgBox(Msg, MsgBoxStyle.Information, My.Resources.HydroApp_Hydraflow_Hydrographs_Extension)
 		End If
-' Errors also land here, so the cursor is always reset. Activate_Renamed stays True through the
+' Errors also land here, so the cursor is always reset. IgnoreEvents stays True through the
 ' Activated call and is cleared only after it.
 NORMAL_EXIT: 
         Cursor = Cursors.Default
 		On Error GoTo 0
         PondForm_Activated(Me, New System.EventArgs())
-        Activate_Renamed = False
+        IgnoreEvents = False
         Exit Sub
 PRINT_ERROR:
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.PondForm_Print_Pond_Report)

@@ -297,7 +297,7 @@ Partial Class PondForm
     End Sub
 
     Private Sub ExportFlexGrid()
-        Activate_Renamed = True
+        IgnoreEvents = True
         CMDialog1Save.FileName = String.Empty
         On Error Resume Next
         CMDialog1Save.Title = My.Resources.PondForm_Export_table_as_comma_delimited_file

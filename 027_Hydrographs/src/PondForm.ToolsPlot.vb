@@ -462,7 +462,7 @@ L0:     StartYLabels = My.Resources.HydroApp_Nothing_to_plot_
         Dim Index As Short = Me.ActiveCheck.IndexOf(eventSender)
         ' Changes made while loading or activating the form are ignored. This keeps them from
         ' altering the culvert and weir flags or raising warnings.
-        If ImLoading Or Activate_Renamed Then Exit Sub
+        If ImLoading Or IgnoreEvents Then Exit Sub
         ' Boxes 0 to 3 map to culverts 1 to 4, and boxes 4 to 7 map to weirs 1 to 4.
         If Index <= 3 Then
             If (ActiveCheck.Item(Index).CheckState) = System.Windows.Forms.CheckState.Checked Then ActiveCulv(CShort(Index + 1), RNO) = True Else ActiveCulv(CShort(Index + 1), RNO) = False

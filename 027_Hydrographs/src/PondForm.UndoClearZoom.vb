@@ -187,7 +187,7 @@ Partial Friend Class PondForm
         Dim Index As Short = Structures.IndexOf(eventSender)
 
         ' Set while check states are changed in code, so those changes do not recurse or replot.
-        If Activate_Renamed Then Exit Sub
+        If IgnoreEvents Then Exit Sub
 
         If Index <> -1 Then
 
@@ -195,14 +195,14 @@ Partial Friend Class PondForm
                 TotalPlot(Index) = Structures.Item(Index).CheckState    'MUST STAY WITHIN ACTIVATE CONDITION
                 ' Index 11 sets boxes 1 to 10 to its own state. Box 0 is not part of this group.
                 If Index = 11 Then
-                    Activate_Renamed = True
+                    IgnoreEvents = True
                     Dim I As Short
                     For I = 1 To 10
                         TotalPlot(I) = TotalPlot(Index)
                         Structures.Item(I).CheckState = TotalPlot(Index)
                     Next I
                 ElseIf Structures.Item(Index).CheckState = False Then
-                    Activate_Renamed = True
+                    IgnoreEvents = True
                     Structures.Item(11).CheckState = 0
                 End If
             Else
@@ -214,7 +214,7 @@ Partial Friend Class PondForm
                 End Select
             End If
             ' The guard is released before a single Plot, so one click redraws once.
-            Activate_Renamed = False
+            IgnoreEvents = False
             Plot()
         End If
 

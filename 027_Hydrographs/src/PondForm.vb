@@ -76,7 +76,7 @@ Imports C1.Win.C1FlexGrid.Classic
 	Dim DS() As Single
 	Dim GridOutBColor() As Integer
 	Dim GridOutBackColor As Integer
-	Dim Activate_Renamed As Boolean
+	Dim IgnoreEvents As Boolean
 	Dim SumQ As Single
 	''' <summary>
 	''' Nothing until first set, so compare it in a way that allows for Nothing.

@@ -24,10 +24,10 @@ Partial Public Class mainmen1
         ' The pond tab has its own delete path and returns before any hydrograph arrays are
         ' touched.
         If Tab1.SelectedIndex = 2 Then
-            Activate_Renamed = True
+            SettingUpScreen = True
             DeletePond(PondCopy)
             FillGridData_PGrid()
-            Activate_Renamed = False
+            SettingUpScreen = False
             Exit Sub
         End If
 

@@ -23,7 +23,7 @@ Partial Public Class mainmen1
         Dim Cnt As Short
         Dim i As Short
         Dim DoDraw As Boolean = True
-        Activate_Renamed = True
+        SettingUpScreen = True
 
 
         For Cnt = 1 To MAINMOD1.IDF
@@ -139,7 +139,7 @@ Partial Public Class mainmen1
 
 
         ' The flag stays set only while the layout above runs.
-        Activate_Renamed = 0
+        SettingUpScreen = 0
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
     End Sub
@@ -345,7 +345,7 @@ Partial Public Class mainmen1
             Next k
         Next j
 
-        Activate_Renamed = True
+        SettingUpScreen = True
         ' Both grids are set up before Activated runs, because Activated may fill one of them.
         Initialize_PGrid()
         Initialize_TGrid()

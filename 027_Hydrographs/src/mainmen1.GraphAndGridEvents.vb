@@ -268,7 +268,7 @@ Partial Public Class mainmen1
                 Image1(i).Visible = True
             End If
         Next i
-        If Not Activate_Renamed Then
+        If Not SettingUpScreen Then
             For i = 1 To DX
                 If i = HN Then
                     Image1(i).BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
@@ -283,13 +283,13 @@ Partial Public Class mainmen1
         ' handled.
         If eventSender.Checked Then
             Dim index As Short = Frequency.IndexOf(CType(eventSender, System.Windows.Forms.RadioButton))
-            If Not Activate_Renamed Then
+            If Not SettingUpScreen Then
                 ' Guards against re-entry while the grid is refilled.
-                Activate_Renamed = True
+                SettingUpScreen = True
                 ' FIndex is 1-based, while the list index is 0-based.
                 FIndex = index + 1
                 If GridOn And Tab1.SelectedIndex = 1 Then FillGridData_TGrid()
-                Activate_Renamed = False
+                SettingUpScreen = False
             End If
         End If
     End Sub
@@ -332,7 +332,7 @@ Partial Public Class mainmen1
 
     End Sub
     Private Sub Grid_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Grid.RowColChange
-        If Not Activate_Renamed Then
+        If Not SettingUpScreen Then
             ' Grid rows run one ahead of step numbers, and rows 0 and 1 both map to step 1.
             HN = Grid.Row - 1
             If HN < 1 Then HN = 1
@@ -393,7 +393,7 @@ Partial Public Class mainmen1
             End If
         Next i
         ' Outside a grid refill, a click narrows the print range to this one step.
-        If Not Activate_Renamed Then
+        If Not SettingUpScreen Then
             PRINTMENU.PRINTHYDS.CheckState = System.Windows.Forms.CheckState.Checked
             FromHyd = HN
             ToHyd = HN

@@ -142,9 +142,9 @@ Partial Public Class mainmen1
 		End If
 		GridRowAlt = MNUGridRowAlt.Checked
 		If GridOn = True Then
-			' Activate_Renamed is True only while a grid is refilled. Tab 0 has no grid and is not
+			' SettingUpScreen is True only while a grid is refilled. Tab 0 has no grid and is not
 			' refilled.
-			Activate_Renamed = True
+			SettingUpScreen = True
 			'UPGRADE_WARNING: Couldn't resolve default property of object Tab1.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			'UPGRADE_ISSUE: TabStrip method Tab1.Tabs.Item.Selected was not upgraded. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="CF76D50F-C89E-404B-B51E-63252B565726"'
 			Select Case Tab1.SelectedIndex
@@ -153,7 +153,7 @@ Partial Public Class mainmen1
 				Case 2
 					FillGridData_PGrid()
 			End Select
-			Activate_Renamed = False
+			SettingUpScreen = False
 		End If
 	End Sub
 	

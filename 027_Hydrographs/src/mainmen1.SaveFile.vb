@@ -342,9 +342,9 @@ Oops:
 
     Private Sub Tab1_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles Tab1.SelectedIndexChanged
         Static RTAB As Short = Tab1.SelectedIndex
-        ' Activate_Renamed is set while a grid fills, so tab events raised during the fill return
+        ' SettingUpScreen is set while a grid fills, so tab events raised during the fill return
         ' here without refilling.
-        If Activate_Renamed Then Exit Sub
+        If SettingUpScreen Then Exit Sub
         ' DoEvents lets the newly selected tab paint before the possibly long plot or grid fill.
         Application.DoEvents()
         Select Case Tab1.SelectedIndex
@@ -353,14 +353,14 @@ Oops:
                 GRAPH()
             Case 1 '"Hydrograph Table"
                 GridOn = True
-                Activate_Renamed = True
+                SettingUpScreen = True
                 FillGridData_TGrid()
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case 2
                 GridOn = True
-                Activate_Renamed = True
+                SettingUpScreen = True
                 FillGridData_PGrid()
-                Activate_Renamed = False
+                SettingUpScreen = False
         End Select
         RTAB = Tab1.SelectedIndex
     End Sub

@@ -72,14 +72,14 @@ Partial Public Class mainmen1
 		FillGridHead_TGrid()
 		' Only the tab on screen is refilled: 1 is the hydrograph table and 2 is the pond table.
 		If GridOn Then
-			Activate_Renamed = True
+			SettingUpScreen = True
 			Select Case Tab1.SelectedIndex
 				Case 1
 					Call FillGridData_TGrid()
 				Case 2
 					Call FillGridData_PGrid()
 			End Select
-			Activate_Renamed = False
+			SettingUpScreen = False
 		End If
 	End Sub
 

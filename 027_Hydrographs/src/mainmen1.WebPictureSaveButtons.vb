@@ -86,8 +86,8 @@ Partial Public Class mainmen1
     End Sub
 
     Private Sub PondGrid_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PondGrid.RowColChange
-        ' While Activate_Renamed is True, row changes leave RNO alone and skip BUTNCHECK.
-        If Activate_Renamed = True Then Exit Sub
+        ' While SettingUpScreen is True, row changes leave RNO alone and skip BUTNCHECK.
+        If SettingUpScreen = True Then Exit Sub
         RNO = PondGrid.Row - PondGrid.FixedRows + 1
         If RNO < 1 Then RNO = 1
         BUTNCHECK()

@@ -31,7 +31,7 @@ Partial Public Class mainmen1
     ''' Short, so values are limited to -32768 to 32767.
     ''' </summary>
     Dim CHANGE As Short
-    Dim Activate_Renamed As Boolean
+    Dim SettingUpScreen As Boolean
     Dim GridOn As Boolean
     Dim BASEX As Single
     Dim BASEY As Single
