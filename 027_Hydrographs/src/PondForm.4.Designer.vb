@@ -135,8 +135,8 @@ Partial Class PondForm
 		Me.RtGrid = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic()
 		Me.TPic = New Express.HydroPictureBox()
 		Me._Label1_4 = New System.Windows.Forms.Label()
-		Me.HSCROLL_Renamed = New System.Windows.Forms.HScrollBar()
-		Me.VScroll_Renamed = New System.Windows.Forms.VScrollBar()
+		Me.SCROLLX = New System.Windows.Forms.HScrollBar()
+		Me.SCROLLY = New System.Windows.Forms.VScrollBar()
 		Me.FrameTools = New System.Windows.Forms.GroupBox()
 		Me.PToolsGrid = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic()
 		Me.TableLayoutPanel16 = New System.Windows.Forms.TableLayoutPanel()
@@ -1419,8 +1419,8 @@ Partial Class PondForm
 		Me.TPic.BackColor = System.Drawing.Color.White
 		Me.TPic.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
 		Me.TPic.Controls.Add(Me._Label1_4)
-		Me.TPic.Controls.Add(Me.HSCROLL_Renamed)
-		Me.TPic.Controls.Add(Me.VScroll_Renamed)
+		Me.TPic.Controls.Add(Me.SCROLLX)
+		Me.TPic.Controls.Add(Me.SCROLLY)
 		Me.TPic.CurrentX = 0.0!
 		Me.TPic.CurrentY = 0.0!
 		Me.TPic.Cursor = System.Windows.Forms.Cursors.Default
@@ -1454,15 +1454,15 @@ Partial Class PondForm
 		Me._Label1_4.ForeColor = System.Drawing.SystemColors.WindowText
 		Me._Label1_4.Name = "_Label1_4"
 		'
-		'HSCROLL_Renamed
+		'SCROLLX
 		'
-		resources.ApplyResources(Me.HSCROLL_Renamed, "HSCROLL_Renamed")
-		Me.HSCROLL_Renamed.Name = "HSCROLL_Renamed"
+		resources.ApplyResources(Me.SCROLLX, "SCROLLX")
+		Me.SCROLLX.Name = "SCROLLX"
 		'
-		'VScroll_Renamed
+		'SCROLLY
 		'
-		resources.ApplyResources(Me.VScroll_Renamed, "VScroll_Renamed")
-		Me.VScroll_Renamed.Name = "VScroll_Renamed"
+		resources.ApplyResources(Me.SCROLLY, "SCROLLY")
+		Me.SCROLLY.Name = "SCROLLY"
 		'
 		'FrameTools
 		'

@@ -14,8 +14,8 @@ Partial Class PondForm
     Friend WithEvents SpinCrestElevDown As Button
     Friend WithEvents SpinCrestElevUp As Button
     Friend WithEvents Slider As TrackBar
-    Friend WithEvents VScroll_Renamed As VScrollBar
-    Friend WithEvents HSCROLL_Renamed As HScrollBar
+    Friend WithEvents SCROLLY As VScrollBar
+    Friend WithEvents SCROLLX As HScrollBar
     Friend WithEvents TableLayoutPanel2 As TableLayoutPanel
     Friend WithEvents TableLayoutPanel3 As TableLayoutPanel
     Friend WithEvents TableLayoutPanel5 As TableLayoutPanel

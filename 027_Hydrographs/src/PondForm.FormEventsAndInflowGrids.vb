@@ -172,8 +172,8 @@ Partial Friend Class PondForm
         ToolsPlotType = My.Resources.PondForm_StagevsQ 'do not translate, used in switch statement
         LabelOn = True
         HGLOn = True
-        VScroll_Renamed.Visible = False
-        HSCROLL_Renamed.Visible = False
+        SCROLLY.Visible = False
+        SCROLLX.Visible = False
         Label1(4).Visible = False
 
         Call SetUnit()

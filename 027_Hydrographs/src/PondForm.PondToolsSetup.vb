@@ -99,16 +99,16 @@ Partial Friend Class PondForm
         TPic.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(PondToolsFrame.Height) - VB6Compatability.PixelsToTwipsY(SSPanel1.Height) - VB6Compatability.PixelsToTwipsY(TPic.Top) - VB6Compatability.PixelsToTwipsY(FrameTools.Top) * 1.3)
         FrameTools.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(TPic.Top) + VB6Compatability.PixelsToTwipsY(TPic.Height) - VB6Compatability.PixelsToTwipsY(FrameTools.Top))
         TPic.Scale()
-        VScroll_Renamed.Top = 0
-        VScroll_Renamed.Left = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(TPic.Width) - VB6Compatability.PixelsToTwipsX(VScroll_Renamed.Width) - 50)
-        VScroll_Renamed.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(TPic.Height) - VB6Compatability.PixelsToTwipsY(HSCROLL_Renamed.Height) - 50)
-        HSCROLL_Renamed.Left = 0
-        HSCROLL_Renamed.Top = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(TPic.Height) - VB6Compatability.PixelsToTwipsY(HSCROLL_Renamed.Height) - 50)
-        HSCROLL_Renamed.Width = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(TPic.Width) - VB6Compatability.PixelsToTwipsX(VScroll_Renamed.Width) - 50)
-        Label1(4).Left = VScroll_Renamed.Left
-        Label1(4).Width = VScroll_Renamed.Width
-        Label1(4).Height = HSCROLL_Renamed.Height
-        Label1(4).Top = HSCROLL_Renamed.Top
+        SCROLLY.Top = 0
+        SCROLLY.Left = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(TPic.Width) - VB6Compatability.PixelsToTwipsX(SCROLLY.Width) - 50)
+        SCROLLY.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(TPic.Height) - VB6Compatability.PixelsToTwipsY(SCROLLX.Height) - 50)
+        SCROLLX.Left = 0
+        SCROLLX.Top = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(TPic.Height) - VB6Compatability.PixelsToTwipsY(SCROLLX.Height) - 50)
+        SCROLLX.Width = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(TPic.Width) - VB6Compatability.PixelsToTwipsX(SCROLLY.Width) - 50)
+        Label1(4).Left = SCROLLY.Left
+        Label1(4).Width = SCROLLY.Width
+        Label1(4).Height = SCROLLX.Height
+        Label1(4).Top = SCROLLX.Top
         ' The manual Update and Route buttons are usable only while the matching automatic option
         ' is off.
         If AutoRefreshCheck.CheckState = 0 Then UpdateBut.Enabled = True Else UpdateBut.Enabled = False

@@ -18,8 +18,8 @@ Partial Friend Class PondForm
             SecBut.Enabled = True
             LabelBut.Enabled = True
             HGLBUT.Enabled = True
-            VScroll_Renamed.Visible = True
-            HSCROLL_Renamed.Visible = True
+            SCROLLY.Visible = True
+            SCROLLX.Visible = True
             Label1(4).Visible = True
             ZoomOutToolsBut.Enabled = True
             ZoomInToolsBut.Enabled = True
@@ -35,8 +35,8 @@ Partial Friend Class PondForm
 		SecBut.Enabled = False
 		LabelBut.Enabled = False
 		HGLBUT.Enabled = False
-		VScroll_Renamed.Visible = False
-		HSCROLL_Renamed.Visible = False
+		SCROLLY.Visible = False
+		SCROLLX.Visible = False
 		Label1(4).Visible = False
 		ZoomOutToolsBut.Enabled = False
 		ZoomInToolsBut.Enabled = False

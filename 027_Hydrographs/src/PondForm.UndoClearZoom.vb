@@ -319,7 +319,7 @@ Partial Friend Class PondForm
     End Sub
 
 
-    Private Sub VScroll_Renamed_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub SCROLLY_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         ' CHANGE is 1 while the section is being redrawn, which blocks re-entry from scroll
         ' changes raised during the redraw.
         If CHANGE = 1 Then Exit Sub
@@ -327,7 +327,7 @@ Partial Friend Class PondForm
         H = Y1Z - Y2Z
         ' Keeps the view height H and centres the view on the scroll position, converted from
         ' pixels to picture units.
-        Y2Z = TPic.ScaleY(VScroll_Renamed.Value, VB6Constants.vbPixels, TPic.ScaleMode) + TPic.ScaleTop - 0.5 * H
+        Y2Z = TPic.ScaleY(SCROLLY.Value, VB6Constants.vbPixels, TPic.ScaleMode) + TPic.ScaleTop - 0.5 * H
         Y1Z = Y2Z + H
         TPic.Scale(X1Z, Y2Z, X2Z, Y1Z)
 

@@ -77,7 +77,7 @@ Partial Class PondForm
         CHANGE = 0
     End Sub
 
-    Private Sub HSCROLL_Renamed_Change(ByVal eventSender As System.Object, ByVal eventArgs As EventArgs)
+    Private Sub SCROLLX_Change(ByVal eventSender As System.Object, ByVal eventArgs As EventArgs)
         'pond section window scale
         Dim DXZ As Single
         ' CHANGE is 1 while any redraw is running (HGL, label and scroll handlers all set it
@@ -87,7 +87,7 @@ Partial Class PondForm
         ' Keeps the window width DXZ and centres it on the scroll position, converted from pixels
         ' to TPic units and offset by the current ScaleLeft. Example: DXZ = 100 and a scroll point
         ' of 250 units give X1Z = 200 and X2Z = 300.
-        X1Z = TPic.ScaleX(HSCROLL_Renamed.Value, VB6Constants.vbPixels, TPic.ScaleMode) + TPic.ScaleLeft - 0.5 * DXZ
+        X1Z = TPic.ScaleX(SCROLLX.Value, VB6Constants.vbPixels, TPic.ScaleMode) + TPic.ScaleLeft - 0.5 * DXZ
         X2Z = X1Z + DXZ
         ' Y2Z is passed as the top and Y1Z as the bottom, so swapping them flips the section
         ' vertically.

@@ -133,8 +133,8 @@ Partial Class mainmen1
         Me._Image1_2 = New System.Windows.Forms.PictureBox()
         Me._Image1_1 = New System.Windows.Forms.PictureBox()
         Me._Image1_0 = New System.Windows.Forms.PictureBox()
-        Me.VScroll_Renamed = New System.Windows.Forms.VScrollBar()
-        Me.HSCROLL_Renamed = New System.Windows.Forms.HScrollBar()
+        Me.SCROLLY = New System.Windows.Forms.VScrollBar()
+        Me.SCROLLX = New System.Windows.Forms.HScrollBar()
         Me._Tab1_TabPage1 = New System.Windows.Forms.TabPage()
         Me.TableLayoutPanel3 = New System.Windows.Forms.TableLayoutPanel()
         Me.GridPanel = New System.Windows.Forms.Panel()
@@ -606,8 +606,8 @@ Partial Class mainmen1
         '
         resources.ApplyResources(Me.TableLayoutPanel2, "TableLayoutPanel2")
         Me.TableLayoutPanel2.Controls.Add(Me.Picture1, 0, 0)
-        Me.TableLayoutPanel2.Controls.Add(Me.VScroll_Renamed, 1, 0)
-        Me.TableLayoutPanel2.Controls.Add(Me.HSCROLL_Renamed, 0, 1)
+        Me.TableLayoutPanel2.Controls.Add(Me.SCROLLY, 1, 0)
+        Me.TableLayoutPanel2.Controls.Add(Me.SCROLLX, 0, 1)
         Me.TableLayoutPanel2.Name = "TableLayoutPanel2"
         '
         'Picture1
@@ -1339,15 +1339,15 @@ Partial Class mainmen1
         Me._Image1_0.Name = "_Image1_0"
         Me._Image1_0.TabStop = False
         '
-        'VScroll_Renamed
+        'SCROLLY
         '
-        resources.ApplyResources(Me.VScroll_Renamed, "VScroll_Renamed")
-        Me.VScroll_Renamed.Name = "VScroll_Renamed"
+        resources.ApplyResources(Me.SCROLLY, "SCROLLY")
+        Me.SCROLLY.Name = "SCROLLY"
         '
-        'HSCROLL_Renamed
+        'SCROLLX
         '
-        resources.ApplyResources(Me.HSCROLL_Renamed, "HSCROLL_Renamed")
-        Me.HSCROLL_Renamed.Name = "HSCROLL_Renamed"
+        resources.ApplyResources(Me.SCROLLX, "SCROLLX")
+        Me.SCROLLX.Name = "SCROLLX"
         '
         '_Tab1_TabPage1
         '

@@ -40,8 +40,8 @@ Partial Class mainmen1
     Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents VScroll_Renamed As VScrollBar
-    Friend WithEvents HSCROLL_Renamed As HScrollBar
+    Friend WithEvents SCROLLY As VScrollBar
+    Friend WithEvents SCROLLX As HScrollBar
     Friend WithEvents MNUAPPEARCON As System.Windows.Forms.ContextMenuStrip
     Public WithEvents MNUModelCON As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents MNURECONFIGCON As System.Windows.Forms.ToolStripMenuItem

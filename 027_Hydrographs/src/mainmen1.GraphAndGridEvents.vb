@@ -32,14 +32,14 @@ Partial Public Class mainmen1
         Picture1.Width = VB6Compatability.TwipsToPixelsX(DispW)
         Picture1.Height = VB6Compatability.TwipsToPixelsY(DispH - VB6Compatability.PixelsToTwipsY(SCALEPANEL.Height))
         Picture1.Visible = True
-        VScroll_Renamed.Top = 0
+        SCROLLY.Top = 0
         ' The scroll bars sit 50 twips inside the right and bottom edges of the picture box and
         ' stop short of each other by the other bar's thickness.
-        VScroll_Renamed.Left = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(VScroll_Renamed.Width) - 50)
-        VScroll_Renamed.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(HSCROLL_Renamed.Height) - 50)
-        HSCROLL_Renamed.Left = 0
-        HSCROLL_Renamed.Top = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(HSCROLL_Renamed.Height) - 50)
-        HSCROLL_Renamed.Width = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(VScroll_Renamed.Width) - 50)
+        SCROLLY.Left = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(SCROLLY.Width) - 50)
+        SCROLLY.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(SCROLLX.Height) - 50)
+        SCROLLX.Left = 0
+        SCROLLX.Top = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(SCROLLX.Height) - 50)
+        SCROLLX.Width = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(SCROLLY.Width) - 50)
         Picture1.Refresh()
         GRAPHPLOT()
         ' HN = 0 means no step is selected. The first empty slot is picked, or slot 1 if every
@@ -251,14 +251,14 @@ Partial Public Class mainmen1
         CHANGE = 1
         ' The scroll values are set while CHANGE = 1, so the horizontal change handler does not
         ' rescale the view while the ranges are being built.
-        VScroll_Renamed.Minimum = CInt(Y1)
+        SCROLLY.Minimum = CInt(Y1)
         ' A scroll bar's Value can only reach Maximum - LargeChange + 1, so LargeChange - 1 is
         ' added to let the thumb reach Y2. The thumb then starts at mid-range.
-        VScroll_Renamed.Maximum = CInt(Y2 + VScroll_Renamed.LargeChange - 1)
-        VScroll_Renamed.Value = CInt(Y1 + ((Y2 - Y1) * 0.5))
-        HSCROLL_Renamed.Minimum = CInt(X1)
-        HSCROLL_Renamed.Maximum = CInt(X2 + HSCROLL_Renamed.LargeChange - 1)
-        HSCROLL_Renamed.Value = CInt(X1 + ((X2 - X1) * 0.5))
+        SCROLLY.Maximum = CInt(Y2 + SCROLLY.LargeChange - 1)
+        SCROLLY.Value = CInt(Y1 + ((Y2 - Y1) * 0.5))
+        SCROLLX.Minimum = CInt(X1)
+        SCROLLX.Maximum = CInt(X2 + SCROLLX.LargeChange - 1)
+        SCROLLX.Value = CInt(X1 + ((X2 - X1) * 0.5))
         CHANGE = 0
         If ModelModify Then
             REDRAW_ClickEvent(REDRAW, New System.EventArgs())
@@ -339,7 +339,7 @@ Partial Public Class mainmen1
             BUTNCHECK()
         End If
     End Sub
-    Private Sub HSCROLL_Renamed_Change(ByVal newValue As Integer)
+    Private Sub SCROLLX_Change(ByVal newValue As Integer)
         ' Skipped while CHANGE = 1, that is, while GRAPH and GRAPHPLOT set the ranges.
         If CHANGE <> 1 Then
             ' Keeps the visible width and centres it on the new value. For example, width 7 and
@@ -435,8 +435,8 @@ Partial Public Class mainmen1
                 POND.ShowDialog()
             ' An empty slot opens no dialog; both scroll bars are reset instead.
             Case Enums.EnumOGR.NONE
-                VScroll_Renamed.Value = 0
-                HSCROLL_Renamed.Value = 0
+                SCROLLY.Value = 0
+                SCROLLX.Value = 0
                 Exit Sub
         End Select
     End Sub
@@ -491,8 +491,8 @@ Partial Public Class mainmen1
         ToolTip1.SetToolTip(INSERTBUT, My.Resources.Resources.mainmen1_Insert_new_hydrograph_No__ + HHVB6.Format(HN, "0"))
     End Sub
     Private Sub Label1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        VScroll_Renamed.Value = 0
-        HSCROLL_Renamed.Value = 0
+        SCROLLY.Value = 0
+        SCROLLX.Value = 0
     End Sub
     Public Sub MNUAPPEAR_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUAPPEAR.Click
         ' The check mark is refreshed from AcreFeet each time this menu is clicked.

@@ -324,7 +324,7 @@ Oops:
         If MNUHYDNUMBERS.Checked = True Or MNUHYDDESCR.Checked = True Then LabelPlot()
     End Sub
 
-    Private Sub VScroll_Renamed_Change(ByVal newValue As Integer)
+    Private Sub SCROLLY_Change(ByVal newValue As Integer)
         Dim dWindow As Single
         ' Nothing is redrawn while CHANGE is 1.
         If CHANGE = 1 Then Return

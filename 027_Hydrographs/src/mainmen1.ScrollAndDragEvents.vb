@@ -22,28 +22,28 @@ Partial Public Class mainmen1
         Me.ContextMenuStrip = Nothing
     End Sub
 
-    Private Sub VScroll_Renamed_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScroll_Renamed.Scroll
+    Private Sub SCROLLY_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles SCROLLY.Scroll
         ' Only the final position after scrolling is applied here. ValueChanged handles the other
         ' changes.
         Select Case e.Type
             Case ScrollEventType.EndScroll
-                Call VScroll_Renamed_Change(e.NewValue)
+                Call SCROLLY_Change(e.NewValue)
         End Select
     End Sub
 
-    Private Sub HSCROLL_Renamed_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HSCROLL_Renamed.Scroll
+    Private Sub SCROLLX_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles SCROLLX.Scroll
         Select Case e.Type
             Case ScrollEventType.EndScroll
-                Call HSCROLL_Renamed_Change(e.NewValue)
+                Call SCROLLX_Change(e.NewValue)
         End Select
     End Sub
 
-    Private Sub VScroll_Renamed_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScroll_Renamed.ValueChanged
-        Call VScroll_Renamed_Change(VScroll_Renamed.Value)
+    Private Sub SCROLLY_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SCROLLY.ValueChanged
+        Call SCROLLY_Change(SCROLLY.Value)
     End Sub
 
-    Private Sub HSCROLL_Renamed_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles HSCROLL_Renamed.ValueChanged
-        Call HSCROLL_Renamed_Change(HSCROLL_Renamed.Value)
+    Private Sub SCROLLX_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SCROLLX.ValueChanged
+        Call SCROLLX_Change(SCROLLX.Value)
     End Sub
 
     Private Sub Picture1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Picture1.DragEnter

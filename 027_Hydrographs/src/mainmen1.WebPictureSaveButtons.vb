@@ -230,13 +230,13 @@ Partial Public Class mainmen1
 
         ' A scroll bar only lets the user reach Maximum - LargeChange + 1, so adding LargeChange -
         ' 1 lets Value reach Y2.
-        VScroll_Renamed.Minimum = CInt(Y1)
-        VScroll_Renamed.Maximum = CInt(Y2 + VScroll_Renamed.LargeChange - 1)
-        VScroll_Renamed.Value = CInt(Y1 + (Y2 - Y1) * 1 / 2)
-        HSCROLL_Renamed.Minimum = CInt(X1)
-        HSCROLL_Renamed.Maximum = CInt(X2 + HSCROLL_Renamed.LargeChange - 1)
+        SCROLLY.Minimum = CInt(Y1)
+        SCROLLY.Maximum = CInt(Y2 + SCROLLY.LargeChange - 1)
+        SCROLLY.Value = CInt(Y1 + (Y2 - Y1) * 1 / 2)
+        SCROLLX.Minimum = CInt(X1)
+        SCROLLX.Maximum = CInt(X2 + SCROLLX.LargeChange - 1)
 
-        HSCROLL_Renamed.Value = CInt(X1 + (X2 - X1) * 1 / 2)
+        SCROLLX.Value = CInt(X1 + (X2 - X1) * 1 / 2)
         Picture1.Cls()
         Picture1.Scale(X1, Y1, X2, Y2)
         SCROLLPLOT()
