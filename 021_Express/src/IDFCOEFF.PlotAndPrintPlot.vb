@@ -178,14 +178,14 @@ NextTC1:
 		PADX = XMAXV - XMINV
 
 		' The bottom margin works out to StartY - 0.24 * (YSCALE * YScaleTicks).
-		Bottom_Renamed = StartY - 0.12 * ((StartY + 2 * (YSCALE * YScaleTicks)) - StartY)
+		PlotBottom = StartY - 0.12 * ((StartY + 2 * (YSCALE * YScaleTicks)) - StartY)
 		SX1 = XMINV - 0.14 * PADX
 		' SY1 is greater than SY2, so Y grows upward. The extra 20% on top holds the axis caption,
 		' 14% on the left holds the Y labels and 25% on the right holds the legend. For example,
 		' StartY = 0, YSCALE = 2 and 7 ticks give a top of 16.8 and a bottom of -3.36.
 		SY1 = StartY + 1.2 * (YSCALE * YScaleTicks)
 		SX2 = XMAXV + 0.25 * PADX
-		SY2 = Bottom_Renamed
+		SY2 = PlotBottom
 
 		Pic.Scale(SX1, SY1, SX2, SY2)
 

@@ -42,7 +42,7 @@ Imports System.Runtime.InteropServices
     Dim HT As Single
     Dim Ix As Single
     Dim Iy As Single
-    Dim Bottom_Renamed As Single
+    Dim PlotBottom As Single
     Dim SX1 As Single
     Dim SY1 As Single
     Dim SY2 As Single

@@ -129,7 +129,7 @@ Partial Public Class MainMenu
         InterYScale = 0 '1/29/03
         PADX = 0 '11/21/06
         YScaleTicks = 0 '11/21/06
-        Bottom_Renamed = 0
+        PlotBottom = 0
         DATUM = 0
         HT = 0
         IncV = 0
@@ -255,7 +255,7 @@ Partial Public Class MainMenu
 
         ' The StartY terms cancel, leaving a bottom margin of 0.22 of the depth span for the flow
         ' labels. A 16 ft span puts the bottom 3.52 below StartY.
-        Bottom_Renamed = StartY - 0.11 * (StartY + 2 * (YSCALE * YScaleTicks) - StartY)
+        PlotBottom = StartY - 0.11 * (StartY + 2 * (YSCALE * YScaleTicks) - StartY)
 
         ' While zooming or zoomed, the user's window is kept; only an unzoomed plot resets it. SY1
         ' is the larger value, so depth grows upward on screen.
@@ -264,7 +264,7 @@ Partial Public Class MainMenu
             SY1 = StartY + 1.2 * (YSCALE * YScaleTicks)
             SX2 = XMAXV + 0.18 * PADX
 
-            SY2 = Bottom_Renamed
+            SY2 = PlotBottom
             SetScroll()
         End If
 

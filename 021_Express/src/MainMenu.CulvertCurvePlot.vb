@@ -11,7 +11,7 @@ Partial Public Class MainMenu
         InterYScale = 0
         PADX = 0
         YScaleTicks = 0
-        Bottom_Renamed = 0
+        PlotBottom = 0
         DATUM = 0
         HT = 0
         IncV = 0
@@ -103,7 +103,7 @@ Partial Public Class MainMenu
         ' StartY cancels inside the brackets, leaving StartY minus 0.22 of the grid height. With a
         ' 10 ft grid the window bottom sits 2.2 ft below StartY, which leaves room for the x
         ' labels and legend.
-        Bottom_Renamed = StartY - 0.11 * (StartY + (2.0# * (YSCALE * YScaleTicks)) - StartY)
+        PlotBottom = StartY - 0.11 * (StartY + (2.0# * (YSCALE * YScaleTicks)) - StartY)
         'set initial window boundaries
         'zoom is done by changing window boundaries
         'in response to mouse
@@ -112,7 +112,7 @@ Partial Public Class MainMenu
             SX1 = XMINV - 0.16 * PADX
             SY1 = StartY + (120.0# / 100.0#) * (YSCALE * YScaleTicks)
             SX2 = XMAXV + 0.18 * PADX
-            SY2 = Bottom_Renamed
+            SY2 = PlotBottom
             'pic1 is size of panel or zoom button replaces panel
             SetScroll()
         End If

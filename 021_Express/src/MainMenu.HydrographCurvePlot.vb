@@ -20,7 +20,7 @@ Partial Public Class MainMenu
         Dim I, J As Short
 
         ' Clear values left by the previous plot, because the calculations below build on them.
-        InterYScale = 0 : PADX = 0 : YScaleTicks = 0 : Bottom_Renamed = 0 : DATUM = 0 : HT = 0 : IncV = 0 : LIMIT = 0
+        InterYScale = 0 : PADX = 0 : YScaleTicks = 0 : PlotBottom = 0 : DATUM = 0 : HT = 0 : IncV = 0 : LIMIT = 0
 
         Pic1.CreateHydroGraphics()
         Pic1.Cls()
@@ -101,7 +101,7 @@ Partial Public Class MainMenu
         PADX = XMAXV - XMINV
         ' StartY cancels out, so this leaves a margin below the axis of 22% of the plotted height,
         ' e.g. 2.2 for a height of 10.
-        Bottom_Renamed = StartY - 0.11 * (StartY + 2 * (YSCALE * YScaleTicks) - StartY)
+        PlotBottom = StartY - 0.11 * (StartY + 2 * (YSCALE * YScaleTicks) - StartY)
 
         ' When zoomed, the window set by the zoom is kept.
         If Not ZoomOn And Not ImZoomed Then
@@ -110,7 +110,7 @@ Partial Public Class MainMenu
             SX1 = XMINV - 0.16 * PADX
             SY1 = StartY + 1.2 * (YSCALE * YScaleTicks)
             SX2 = XMAXV + 0.18 * PADX
-            SY2 = Bottom_Renamed
+            SY2 = PlotBottom
             SetScroll()
         End If
 

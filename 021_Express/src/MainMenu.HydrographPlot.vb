@@ -157,11 +157,11 @@ Partial Public Class MainMenu
                     ' and 15% on the right for the second axis. SY1 is the top edge and is larger
                     ' than SY2, so Y grows upward: positive offsets from StartY land above the
                     ' axis and negative ones land below it.
-                    Bottom_Renamed = StartY - 0.33 * (YSCALE * YScaleTicks)
+                    PlotBottom = StartY - 0.33 * (YSCALE * YScaleTicks)
                     SX1 = XMINV - 0.14 * PADX
                     SY1 = CSng(StartY + 1.25 * (YSCALE * YScaleTicks))
                     SX2 = XMAXV + 0.15 * PADX
-                    SY2 = Bottom_Renamed
+                    SY2 = PlotBottom
                 End If
 
                 If Not ImZoomed Then

@@ -155,7 +155,7 @@ Partial Public Class MainMenu
 
         ' The StartY terms cancel, so this is StartY minus 20% of the grid span. Example: a span
         ' of 10 gives a bottom 2 below StartY.
-        Bottom_Renamed = StartY - 0.1 * (StartY + 2 * (YSCALE * YScaleTicks) - StartY)
+        PlotBottom = StartY - 0.1 * (StartY + 2 * (YSCALE * YScaleTicks) - StartY)
         ' When zoomed, the existing view bounds are kept so the zoom and scroll position survive a
         ' redraw.
         If Not ZoomOn And Not ImZoomed Then
@@ -166,7 +166,7 @@ Partial Public Class MainMenu
             SY1 = StartY + 1.2 * (YSCALE * YScaleTicks)
 
             SX2 = XMAXV + 0.16 * PADX
-            SY2 = Bottom_Renamed
+            SY2 = PlotBottom
             ' For a circular section the width is set from the control's twip aspect ratio so the
             ' circle keeps its shape. Scale is applied once so ScaleX can turn 12% of the width
             ' into user units, putting x = 0 that far in from the left.

@@ -239,7 +239,7 @@ Partial Public Class MainMenu
     Private PADX As Single
     Private YScaleTicks As Short
     'MHDraw 
-    Private Bottom_Renamed As Single
+    Private PlotBottom As Single
     Private DATUM As Single
     Private HT As Single
     Private IncV As Single

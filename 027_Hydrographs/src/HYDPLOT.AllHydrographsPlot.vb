@@ -302,11 +302,11 @@ Partial Friend Class HYDPLOT
         PADX = XMAXV - XMINV
 
         'Adjust the borders
-            Bottom_Renamed = StartY - 0.33 * (YSCALE * YScaleTicks)
+            PlotBottom = StartY - 0.33 * (YSCALE * YScaleTicks)
 			SX1 = XMINV - 0.14 * PADX
 			SY1 = StartY + 1.25 * (YSCALE * YScaleTicks)
 			SX2 = XMAXV + 0.15 * PADX
-			SY2 = Bottom_Renamed
+			SY2 = PlotBottom
 		Pic.Scale(SX1, SY1, SX2, SY2)
 
 

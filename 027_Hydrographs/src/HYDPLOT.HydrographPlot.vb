@@ -451,12 +451,12 @@ Partial Friend Class HYDPLOT
         PADX = XMAXV - XMINV
         ' Margins are 14% of the width on the left and 15% on the right. Vertically, the area
         ' spans 25% of the grid height above it for titles and 31% below it for the legend rows.
-        Bottom_Renamed = StartY - 0.31 * (YSCALE * YScaleTicks)
+        PlotBottom = StartY - 0.31 * (YSCALE * YScaleTicks)
 
         SX1 = XMINV - 0.14 * PADX
         SY1 = StartY + 1.25 * (YSCALE * YScaleTicks)
         SX2 = XMAXV + 0.15 * PADX
-        SY2 = Bottom_Renamed
+        SY2 = PlotBottom
 
         Pic.Scale(SX1, SY1, SX2, SY2)
         Pic.ForeColor = QBColor(0)

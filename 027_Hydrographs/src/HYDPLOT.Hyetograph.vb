@@ -175,11 +175,11 @@ Partial Friend Class HYDPLOT
         PADX = XMAXV - XMINV
         ' The margins reserve a third of the y range below for the time labels and titles, a
         ' quarter above for the headings, and side space for the depth labels.
-        Bottom_Renamed = StartY - 0.33 * (YSCALE * YScaleTicks)
+        PlotBottom = StartY - 0.33 * (YSCALE * YScaleTicks)
         SX1 = XMINV - 0.14 * PADX
         SY1 = StartY + 1.25 * (YSCALE * YScaleTicks)
         SX2 = XMAXV + 0.15 * PADX
-        SY2 = Bottom_Renamed
+        SY2 = PlotBottom
         Pic.Scale(SX1, SY1, SX2, SY2)
 
         Pic.ForeColor = VB.QBColor(0)

@@ -150,7 +150,7 @@ Partial Friend Class HYDPLOT
 	Dim HT As Single
 	Dim Ix As Single
 	Dim Iy As Single
-	Dim Bottom_Renamed As Single
+	Dim PlotBottom As Single
 	Dim Iy1 As Single
 	Dim SX1 As Single
 	Dim SY1 As Single

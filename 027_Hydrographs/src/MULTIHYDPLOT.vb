@@ -24,7 +24,7 @@ Friend Class MULTIHYDPLOT
     Dim HT As Single
     Dim Ix As Single
     Dim Iy As Single
-    Dim Bottom_Renamed As Single
+    Dim PlotBottom As Single
     Dim SX1 As Single
     Dim SY1 As Single
     Dim SY2 As Single
@@ -407,11 +407,11 @@ Friend Class MULTIHYDPLOT
             ' World margins leave room for labels: 14% left, 15% right, a third of the axis height
             ' below for time labels and legend, and a quarter above for the titles. SY1 above SY2
             ' makes y increase upward.
-            Bottom_Renamed = StartY - (0.33 * (YSCALE * YScaleTicks))
+            PlotBottom = StartY - (0.33 * (YSCALE * YScaleTicks))
             SX1 = XMINV - (0.14 * PADX)
             SY1 = StartY + (1.25 * (YSCALE * YScaleTicks))
             SX2 = XMAXV + (0.15 * PADX)
-            SY2 = Bottom_Renamed
+            SY2 = PlotBottom
             .Scale(SX1, SY1, SX2, SY2)
             .ForeColor = QBColor(0)
             .DrawWidth = 1

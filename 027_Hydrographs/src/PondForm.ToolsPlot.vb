@@ -207,11 +207,11 @@ Partial Friend Class PondForm
         ' The margins leave 23% of the stage span below and above the grid for labels and legend,
         ' plus 14% and 20% of the discharge span at the left and right. Putting the larger Y first
         ' makes stage increase upward.
-        Bottom_Renamed = CSng(StartY - 0.23 * (YSCALE * YScaleTicks))
+        PlotBottom = CSng(StartY - 0.23 * (YSCALE * YScaleTicks))
         SX1 = CSng(XMINV - 0.14 * PADX)
         SY1 = CSng(StartY + 1.23 * (YSCALE * YScaleTicks))
         SX2 = CSng(XMAXV + 0.2 * PADX)
-        SY2 = Bottom_Renamed
+        SY2 = PlotBottom
         TPic.Scale(SX1, SY1, SX2, SY2)   'SCALE TO XMIN,YMIN-XMAX,YMAX
 
         TPic.ForeColor =  QBColor(0)

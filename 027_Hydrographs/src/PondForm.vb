@@ -29,9 +29,9 @@ Imports C1.Win.C1FlexGrid.Classic
 	''' </summary>
 	Dim X1, X2, Y1, Y2, INCDEPTH, YMAXV, YMINV, XMINV, XMAXV, DATUM, HT As Single
 	''' <summary>
-	''' By the same rule, Ix, Iy and Bottom_Renamed are all Single.
+	''' By the same rule, Ix, Iy and PlotBottom are all Single.
 	''' </summary>
-	Dim Ix, Iy, Bottom_Renamed As Single ' Convert in from Timeconst s file
+	Dim Ix, Iy, PlotBottom As Single ' Convert in from Timeconst s file
 	Dim SX1, SY1, SY2, SX2 As Single
 	Dim IncV As Single
 	Dim YScaleTicks As Single
