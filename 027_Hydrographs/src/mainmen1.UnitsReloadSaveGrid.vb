@@ -175,10 +175,10 @@ Partial Public Class mainmen1
     End Sub
 
     Private Structure RECT
-        Dim Left_Renamed As Integer
-        Dim Top_Renamed As Integer
-        Dim Right_Renamed As Integer
-        Dim Bottom_Renamed As Integer
+        Dim Left As Integer
+        Dim Top As Integer
+        Dim Right As Integer
+        Dim Bottom As Integer
     End Structure
 
 End Class
