@@ -20,7 +20,7 @@ Partial Public Class MainMenu
         Dim I, K, J, NW As Short
         Dim YW As Single
         Dim X4, TL, L, S3, R, DY, SumD, IQ, SL As Single
-        Dim Row_Renamed As Short
+        Dim InputRow As Short
 
         Tips.Text = vbNullString
 
@@ -40,15 +40,15 @@ Partial Public Class MainMenu
                 CurrentCalc(Sc) = False
                 Grid.Col = 2
 
-                For Row_Renamed = 1 To Grid.Rows - 1
+                For InputRow = 1 To Grid.Rows - 1
 
                     ' Moving Grid.Row makes Grid.Text the value for this row and lets Grid.Focus
                     ' land on the row that failed.
                     SettingUpScreen = True
-                    Grid.Row = Row_Renamed
+                    Grid.Row = InputRow
                     SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 1
                             If HHVal(Grid.Text) <= 0 Then
@@ -241,7 +241,7 @@ Partial Public Class MainMenu
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
 
                 ' NPoints is the number of flows in the sweep. Example: Qmin 10, Qmax 50, step 10
                 ' gives 4 + 1 = 5 rows. Row 0 is never filled. With a single flow the step is set
@@ -421,13 +421,13 @@ Partial Public Class MainMenu
                 Grid.Col = 2
 
                 ' Channel input starts at row 2; row 1 is not read here.
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
                     SettingUpScreen = True
-                    Grid.Row = Row_Renamed
+                    Grid.Row = InputRow
                     SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
                             BWidth(Sc).Value = HHVal(Grid.Text)
@@ -578,7 +578,7 @@ Partial Public Class MainMenu
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
 
                 ' For a user-defined channel, the depth and invert come from the station table.
                 ' Elevations of 0 or less count as unused stations. The depth is the highest
@@ -821,13 +821,13 @@ EndCalc:
                 InCurrentCalc(Sc) = False
                 Grid.Col = 2
 
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
                     SettingUpScreen = True
-                    Grid.Row = Row_Renamed
+                    Grid.Row = InputRow
                     SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
 
@@ -959,7 +959,7 @@ EndCalc:
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
                 SaveVariables(CShort(Task), INLET_RADIO)
                 InCurrentCalc(Sc) = False
 
@@ -1109,13 +1109,13 @@ EndInCalc:
                 DUR(Sc) = 1
                 Grid.Col = 2
 
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
                     SettingUpScreen = True
-                    Grid.Row = Row_Renamed
+                    Grid.Row = InputRow
                     SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
                             If HHVal(Grid.Text) <= 0 Then
@@ -1276,7 +1276,7 @@ EndInCalc:
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
                 SaveVariables(CShort(Task), HYD_RADIO)
                 Select Case HydType(Sc)
 
@@ -1448,13 +1448,13 @@ EndHyd4:
                 WeirCurrentCalc(Sc) = False
                 Grid.Col = 2
 
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
                     SettingUpScreen = True
-                    Grid.Row = Row_Renamed
+                    Grid.Row = InputRow
                     SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
                             WeirCrest(Sc) = EnumFuncs.StringToEnum(GetType(ExpressEnums.EnumWeirCrest), Grid.Text, True)
@@ -1597,7 +1597,7 @@ EndHyd4:
                             End Select
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
                 SaveVariables(CShort(Task), WEIR_RADIO)
                 ReDim WeirQ(WeirNPoints)
                 ReDim WeirDepth(WeirNPoints)
