@@ -9,7 +9,7 @@ Partial Class PondForm
     Public WithEvents HELPBUT As System.Windows.Forms.Button
     Public WithEvents PRINTBUT As System.Windows.Forms.Button
     Public WithEvents EXPORTBUT As System.Windows.Forms.Button
-    Public WithEvents EXIT_Renamed As System.Windows.Forms.Button
+    Public WithEvents EXITBUT As System.Windows.Forms.Button
     Public WithEvents TOPPANEL As System.Windows.Forms.Panel
 
 End Class

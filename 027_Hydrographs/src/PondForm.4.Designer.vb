@@ -31,7 +31,7 @@ Partial Class PondForm
 		Me.ZOOMBUT = New System.Windows.Forms.Button()
 		Me.ZOOMOUTBUT = New System.Windows.Forms.Button()
 		Me.PRINTBUT = New System.Windows.Forms.Button()
-		Me.EXIT_Renamed = New System.Windows.Forms.Button()
+		Me.EXITBUT = New System.Windows.Forms.Button()
 		Me._SectionBut_0 = New System.Windows.Forms.RadioButton()
 		Me._SectionBut_1 = New System.Windows.Forms.RadioButton()
 		Me._SectionBut_2 = New System.Windows.Forms.RadioButton()
@@ -438,13 +438,13 @@ Partial Class PondForm
 		Me.PRINTBUT.Name = "PRINTBUT"
 		Me.ToolTip1.SetToolTip(Me.PRINTBUT, resources.GetString("PRINTBUT.ToolTip"))
 		'
-		'EXIT_Renamed
+		'EXITBUT
 		'
-		Me.EXIT_Renamed.FlatAppearance.BorderColor = System.Drawing.SystemColors.ButtonFace
-		Me.EXIT_Renamed.FlatAppearance.BorderSize = 0
-		resources.ApplyResources(Me.EXIT_Renamed, "EXIT_Renamed")
-		Me.EXIT_Renamed.Name = "EXIT_Renamed"
-		Me.ToolTip1.SetToolTip(Me.EXIT_Renamed, resources.GetString("EXIT_Renamed.ToolTip"))
+		Me.EXITBUT.FlatAppearance.BorderColor = System.Drawing.SystemColors.ButtonFace
+		Me.EXITBUT.FlatAppearance.BorderSize = 0
+		resources.ApplyResources(Me.EXITBUT, "EXITBUT")
+		Me.EXITBUT.Name = "EXITBUT"
+		Me.ToolTip1.SetToolTip(Me.EXITBUT, resources.GetString("EXITBUT.ToolTip"))
 		'
 		'_SectionBut_0
 		'
@@ -1818,7 +1818,7 @@ Partial Class PondForm
 		Me.TOPPANEL.Controls.Add(Me.HELPBUT)
 		Me.TOPPANEL.Controls.Add(Me.PRINTBUT)
 		Me.TOPPANEL.Controls.Add(Me.EXPORTBUT)
-		Me.TOPPANEL.Controls.Add(Me.EXIT_Renamed)
+		Me.TOPPANEL.Controls.Add(Me.EXITBUT)
 		resources.ApplyResources(Me.TOPPANEL, "TOPPANEL")
 		Me.TOPPANEL.Name = "TOPPANEL"
 		'

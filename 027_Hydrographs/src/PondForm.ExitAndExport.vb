@@ -4,7 +4,7 @@ Option Explicit On
 Partial Friend Class PondForm
 	Inherits System.Windows.Forms.Form
 
-    Private Sub EXIT_Renamed_ClickEvent(eventSender As Object, eventArgs As EventArgs) Handles EXIT_Renamed.Click
+    Private Sub EXITBUT_ClickEvent(eventSender As Object, eventArgs As EventArgs) Handles EXITBUT.Click
         ' An entry that was started but never given an end row is cleared, leaving no half-defined
         ' range.
         If EndRow(StorageIndex, RNO) = 0 And StorageType(StorageIndex, RNO) Then

@@ -69,7 +69,7 @@ Private Sub Director()
 
 	End Sub
 
-	Private Sub EXIT_Renamed_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripButton1.Click
+	Private Sub EXITBUT_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripButton1.Click
 
 		Preview = True
 		Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
