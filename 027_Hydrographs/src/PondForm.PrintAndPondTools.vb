@@ -418,17 +418,17 @@ PRINT_RESET:
 	'Handles SpinCrestElevDown.Click
 	Private Sub SpinCrestElev_SpinDown(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SpinCrestElevDown.Click
         Dim Z As Short
-        Dim option_Renamed As Short = 0
+        Dim WeirIndex As Short = 0
         ' Find the checked weir among the four options; none checked only beeps.
-        While Not WeirOption.Item(option_Renamed).Checked
-            option_Renamed += 1
-            If option_Renamed > 3 Then Exit While
+        While Not WeirOption.Item(WeirIndex).Checked
+            WeirIndex += 1
+            If WeirIndex > 3 Then Exit While
         End While
-        If option_Renamed > 3 Then
+        If WeirIndex > 3 Then
             Beep()
             Exit Sub
         End If
-        If Not WeirOption.Item(option_Renamed).Enabled Then
+        If Not WeirOption.Item(WeirIndex).Enabled Then
             Msg = My.Resources.PondForm_You_must_first_add_weir_structure_from_the_Outlets_tab_
             MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.PondForm_Data_Requirement)
             Exit Sub
@@ -443,19 +443,19 @@ PRINT_RESET:
 
         ' Snap to a multiple of the step before subtracting, so repeated clicks stay on the step
         ' grid.
-        WSEL(option_Renamed + 1, RNO).EngValue = MultipleofSpin(WSEL(option_Renamed + 1, RNO).EngValue)
+        WSEL(WeirIndex + 1, RNO).EngValue = MultipleofSpin(WSEL(WeirIndex + 1, RNO).EngValue)
 
-        WSEL(option_Renamed + 1, RNO).EngValue = WSEL(option_Renamed + 1, RNO).EngValue - SpinValue
+        WSEL(WeirIndex + 1, RNO).EngValue = WSEL(WeirIndex + 1, RNO).EngValue - SpinValue
 
         ' The crest may not go below the pond bottom. It is clamped with no recompute and no save
         ' flag.
-        If WSEL(option_Renamed + 1, RNO).EngValue < ELE(0, RNO).EngValue Then
-            WSEL(option_Renamed + 1, RNO).EngValue = ELE(0, RNO).EngValue
+        If WSEL(WeirIndex + 1, RNO).EngValue < ELE(0, RNO).EngValue Then
+            WSEL(WeirIndex + 1, RNO).EngValue = ELE(0, RNO).EngValue
             Beep()
-            CrestEl.Text = HHVB6.Format(WSEL(option_Renamed + 1, RNO).Value, "0.00")
+            CrestEl.Text = HHVB6.Format(WSEL(WeirIndex + 1, RNO).Value, "0.00")
             Exit Sub
         End If
-        CrestEl.Text = HHVB6.Format(WSEL(option_Renamed + 1, RNO).Value, "0.00")
+        CrestEl.Text = HHVB6.Format(WSEL(WeirIndex + 1, RNO).Value, "0.00")
         INeedSaved = True
         If AutoRefreshCheck.CheckState = 1 Then
             ' MyOrigin is changed only for the Discharge call, then restored.
