@@ -65,7 +65,7 @@ Partial Public Class MainMenu
         InitializeComponent()
         ' Called after InitializeComponent, so the designer controls are already assigned when it
         ' runs.
-        Form_Initialize_Renamed()
+        InitializeScreen()
     End Sub
 
     'UserControl overrides dispose to clean up the component list.

@@ -21,7 +21,7 @@ Partial Public Class MainMenu
     ''' Fills the VB6 control arrays: the task buttons (0 to 4, and the panel that holds them at 5), the section
     ''' buttons 0 to 20 and the tool buttons. The first task is the one shown.
     ''' </summary>
-    Private Sub Form_Initialize_Renamed()
+    Private Sub InitializeScreen()
         TaskBut(0) = TaskBut0
         TaskBut(1) = TaskBut1
         TaskBut(2) = TaskBut2

@@ -143,7 +143,7 @@ Partial Public Class mainmen1
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
     End Sub
-    Private Sub Form_Initialize_Renamed()
+    Private Sub InitializeScreen()
 
         InitCommonControls()
 

@@ -15,11 +15,11 @@ Partial Public Class mainmen1
     Public Sub New()
 
         ' The shared reference is taken before InitializeComponent, so it is already set while the
-        ' designer code and Form_Initialize_Renamed run. Each new instance replaces the one stored
+        ' designer code and InitializeScreen run. Each new instance replaces the one stored
         ' before.
         _currentInstance = Me
         ' ImLoading stays True for the whole setup and is cleared only after
-        ' Form_Initialize_Renamed returns. If either call throws, it is left True.
+        ' InitializeScreen returns. If either call throws, it is left True.
         ImLoading = True
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
@@ -146,7 +146,7 @@ Partial Public Class mainmen1
 
 
         ' This runs only after both lists are filled, so it can index Frequency and Image1.
-        Form_Initialize_Renamed()
+        InitializeScreen()
         ImLoading = False
     End Sub
 
