@@ -95,12 +95,12 @@ Partial Module Printmod2
 
     Public Sub HHPolygon(ByRef printer As Compatibility.VB6.Printer, ByRef points() As PointF, ByVal color As Integer)
         Dim sleft As Single
-        Dim stop_Renamed As Single
+        Dim scaleTop As Single
         Dim swidth As Single
         Dim sheight As Single
         ' The scale is saved before it is switched to pixels, so it can be restored at the end.
         sleft = printer.ScaleLeft
-        stop_Renamed = printer.ScaleTop
+        scaleTop = printer.ScaleTop
         swidth = printer.ScaleWidth
         sheight = printer.ScaleHeight
         Dim i As Integer
@@ -131,7 +131,7 @@ Partial Module Printmod2
         End Using
 
         ' This must run after drawing, because PaintPicture relies on the pixel scale.
-        printer.Scale(sleft, stop_Renamed, sleft + swidth, stop_Renamed + sheight)
+        printer.Scale(sleft, scaleTop, sleft + swidth, scaleTop + sheight)
     End Sub
 
     Function FormatCode(ByRef Flow As Single) As String
