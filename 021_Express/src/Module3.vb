@@ -210,7 +210,7 @@ Module Module3
         TOTQ = Q
         ' Single division by zero yields Infinity or NaN instead of raising an error, so zero
         ' slopes or widths do not reach this handler.
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
         InletWeirControl(J) = False
         SplashOverVel = 0
 
@@ -974,7 +974,7 @@ Module Module3
 
         ErrorCalcStop = False
         Exit Sub
-Err_Renamed:
+ErrorHandler:
 
 
         Msg = My.Resources.Resources.Module3_An_error_occurred_during_inlet_calculations__Please_check_inlet_data_for_integrity_

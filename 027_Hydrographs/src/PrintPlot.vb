@@ -53,7 +53,7 @@ Module PrintPlot
 
         ' Any error after printer setup goes to the message below, and whatever was already
         ' printed stays on the page.
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Dim DateP As String
         Dim i As Object
@@ -359,7 +359,7 @@ Module PrintPlot
 
         Exit Sub
 
-Err_Renamed:
+ErrorHandler:
         Msg = My.Resources.PrintPlot_Printing_error__Cannot_plot_
 
         MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.HydroApp_Data_Error)
