@@ -411,9 +411,9 @@ Partial Public Class mainmen1
         _Image1_29.DoubleClick, _Image1_28.DoubleClick, _Image1_27.DoubleClick, _Image1_26.DoubleClick, _Image1_25.DoubleClick, _Image1_24.DoubleClick, _Image1_23.DoubleClick, _Image1_22.DoubleClick, _Image1_21.DoubleClick, _Image1_20.DoubleClick, _
         _Image1_19.DoubleClick, _Image1_18.DoubleClick, _Image1_17.DoubleClick, _Image1_16.DoubleClick, _Image1_15.DoubleClick, _Image1_14.DoubleClick, _Image1_13.DoubleClick, _Image1_12.DoubleClick, _Image1_11.DoubleClick, _Image1_10.DoubleClick, _
         _Image1_9.DoubleClick, _Image1_8.DoubleClick, _Image1_7.DoubleClick, _Image1_6.DoubleClick, _Image1_5.DoubleClick, _Image1_4.DoubleClick, _Image1_3.DoubleClick, _Image1_2.DoubleClick, _Image1_1.DoubleClick, _Image1_0.DoubleClick
-        Dim KD_Renamed As Short 'hydrograph #
-        KD_Renamed = CShort(Image1.IndexOf(eventSender))
-        Select Case OGR(KD_Renamed)
+        Dim HydNo As Short 'hydrograph #
+        HydNo = CShort(Image1.IndexOf(eventSender))
+        Select Case OGR(HydNo)
             Case Enums.EnumOGR.HydroApp_SBUH_Runoff
                 ADDSBUH.ShowDialog()
             Case Enums.EnumOGR.HydroApp_SCS_Runoff
