@@ -333,7 +333,7 @@ Partial Friend Class IDFCOEFF
 				' returning.
 				TDBGrid3.EditActive = True
 				TDBGrid3.EditActive = False
-				GoTo Exit_Renamed
+				GoTo ExitOnDataError
 			End If
 		Next 
 		
@@ -355,7 +355,7 @@ Partial Friend Class IDFCOEFF
 						Cursor = System.Windows.Forms.Cursors.Default
 						TDBGrid3.EditActive = True
 						TDBGrid3.EditActive = False
-						GoTo Exit_Renamed
+						GoTo ExitOnDataError
 					End If
 					
 					A1 = System.Math.Log(5 + X)
@@ -431,7 +431,7 @@ Partial Friend Class IDFCOEFF
 		
 		Exit Sub
 		
-Exit_Renamed: 
+ExitOnDataError: 
 		
 		
 	End Sub
