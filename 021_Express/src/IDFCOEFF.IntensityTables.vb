@@ -191,17 +191,14 @@ Partial Friend Class IDFCOEFF
 	''' caption follows the current unit system.
 	''' </summary>
 	Sub EXISTGRID()
-		Dim TRUE_Renamed As Boolean
 		Dim I As Short
 		Dim J As Short
 		Dim Cstyle As Style
 		
-		TRUE_Renamed = True
-		
 		TableArray.Clear()
 		TableArray.Columns.Clear()
 		
-		If UnitConvertersManager.IsSI = TRUE_Renamed Then
+		If UnitConvertersManager.IsSI = True Then
 			TDBGrid3.Caption = My.Resources.idfcoeff_Intermediate_Intensity_Values__Cm_hr_
 		Else
 			TDBGrid3.Caption = My.Resources.idfcoeff_Intermediate_Intensity_Values__In_hr_
