@@ -191,17 +191,14 @@ Partial Friend Class IDFCOEFF
 	''' caption follows the current unit system.
 	''' </summary>
 	Sub EXISTGRID()
-		Dim TRUE_Renamed As Boolean
 		Dim I As Short
 		Dim J As Short
 		Dim Cstyle As Style
 		
-		TRUE_Renamed = True
-		
 		TableArray.Clear()
 		TableArray.Columns.Clear()
 		
-		If UnitConvertersManager.IsSI = TRUE_Renamed Then
+		If UnitConvertersManager.IsSI = True Then
 			TDBGrid3.Caption = My.Resources.idfcoeff_Intermediate_Intensity_Values__Cm_hr_
 		Else
 			TDBGrid3.Caption = My.Resources.idfcoeff_Intermediate_Intensity_Values__In_hr_
@@ -333,7 +330,7 @@ Partial Friend Class IDFCOEFF
 				' returning.
 				TDBGrid3.EditActive = True
 				TDBGrid3.EditActive = False
-				GoTo Exit_Renamed
+				GoTo ExitOnDataError
 			End If
 		Next 
 		
@@ -355,7 +352,7 @@ Partial Friend Class IDFCOEFF
 						Cursor = System.Windows.Forms.Cursors.Default
 						TDBGrid3.EditActive = True
 						TDBGrid3.EditActive = False
-						GoTo Exit_Renamed
+						GoTo ExitOnDataError
 					End If
 					
 					A1 = System.Math.Log(5 + X)
@@ -431,7 +428,7 @@ Partial Friend Class IDFCOEFF
 		
 		Exit Sub
 		
-Exit_Renamed: 
+ExitOnDataError: 
 		
 		
 	End Sub

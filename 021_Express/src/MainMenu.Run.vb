@@ -20,17 +20,17 @@ Partial Public Class MainMenu
         Dim I, K, J, NW As Short
         Dim YW As Single
         Dim X4, TL, L, S3, R, DY, SumD, IQ, SL As Single
-        Dim Row_Renamed As Short
+        Dim InputRow As Short
 
         Tips.Text = vbNullString
 
-        ' Activate_Renamed is raised around each change that this routine makes to DiagBut or
+        ' SettingUpScreen is raised around each change that this routine makes to DiagBut or
         ' Grid.Row. Keep that pairing when adding such changes.
-        Activate_Renamed = True
+        SettingUpScreen = True
         ' Diagrams stay disabled until a task finishes with its current-result flag set.
         DiagBut.Checked = False
         DiagBut.Enabled = False
-        Activate_Renamed = False
+        SettingUpScreen = False
 
         Select Case Task
             Case TskCULV
@@ -40,15 +40,15 @@ Partial Public Class MainMenu
                 CurrentCalc(Sc) = False
                 Grid.Col = 2
 
-                For Row_Renamed = 1 To Grid.Rows - 1
+                For InputRow = 1 To Grid.Rows - 1
 
                     ' Moving Grid.Row makes Grid.Text the value for this row and lets Grid.Focus
                     ' land on the row that failed.
-                    Activate_Renamed = True
-                    Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = True
+                    Grid.Row = InputRow
+                    SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 1
                             If HHVal(Grid.Text) <= 0 Then
@@ -241,7 +241,7 @@ Partial Public Class MainMenu
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
 
                 ' NPoints is the number of flows in the sweep. Example: Qmin 10, Qmax 50, step 10
                 ' gives 4 + 1 = 5 rows. Row 0 is never filled. With a single flow the step is set
@@ -404,7 +404,7 @@ Partial Public Class MainMenu
                 NPoints = J
 
                 ProgressBar.Value = ProgressBar.Minimum
-                Activate_Renamed = True
+                SettingUpScreen = True
                 CulvReport()
                 CulvGridSet()
                 ' Focus and diagrams are given only when at least one row was computed.
@@ -414,20 +414,20 @@ Partial Public Class MainMenu
                     Tips.Text = vbNullString
                     DiagBut.Enabled = True
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskCHAN
 
                 ChCurrentCalc(Sc) = False
                 Grid.Col = 2
 
                 ' Channel input starts at row 2; row 1 is not read here.
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
-                    Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = True
+                    Grid.Row = InputRow
+                    SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
                             BWidth(Sc).Value = HHVal(Grid.Text)
@@ -578,7 +578,7 @@ Partial Public Class MainMenu
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
 
                 ' For a user-defined channel, the depth and invert come from the station table.
                 ' Elevations of 0 or less count as unused stations. The depth is the highest
@@ -806,7 +806,7 @@ EndCalc:
                 ChNPoints = J
 
                 ProgressBar.Value = ProgressBar.Minimum
-                Activate_Renamed = True
+                SettingUpScreen = True
                 ChannelReport()
                 ChannelGridSet()
                 If ChCurrentCalc(Sc) Then
@@ -815,19 +815,19 @@ EndCalc:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskINLT
 
                 InCurrentCalc(Sc) = False
                 Grid.Col = 2
 
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
-                    Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = True
+                    Grid.Row = InputRow
+                    SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
 
@@ -959,7 +959,7 @@ EndCalc:
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
                 SaveVariables(CShort(Task), INLET_RADIO)
                 InCurrentCalc(Sc) = False
 
@@ -1091,7 +1091,7 @@ EndCalc:
                 End If
 EndInCalc:
                 ProgressBar.Value = ProgressBar.Minimum
-                Activate_Renamed = True
+                SettingUpScreen = True
                 InletReport()
                 InletGridSet()
                 If InCurrentCalc(Sc) Then
@@ -1100,7 +1100,7 @@ EndInCalc:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskHYDR
 
                 HydCurrentCalc(Sc) = False
@@ -1109,13 +1109,13 @@ EndInCalc:
                 DUR(Sc) = 1
                 Grid.Col = 2
 
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
-                    Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = True
+                    Grid.Row = InputRow
+                    SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
                             If HHVal(Grid.Text) <= 0 Then
@@ -1276,7 +1276,7 @@ EndInCalc:
 
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
                 SaveVariables(CShort(Task), HYD_RADIO)
                 Select Case HydType(Sc)
 
@@ -1431,7 +1431,7 @@ EndHyd4:
                 End If
                 ProgressBar.Minimum = 0
                 ProgressBar.Maximum = HydNPoints
-                Activate_Renamed = True
+                SettingUpScreen = True
                 HydReport()
                 ProgressBar.Value = ProgressBar.Minimum
                 HydGridSet()
@@ -1442,19 +1442,19 @@ EndHyd4:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
             Case TskWEIR
 
                 WeirCurrentCalc(Sc) = False
                 Grid.Col = 2
 
-                For Row_Renamed = 2 To Grid.Rows - 1
+                For InputRow = 2 To Grid.Rows - 1
 
-                    Activate_Renamed = True
-                    Grid.Row = Row_Renamed
-                    Activate_Renamed = False
+                    SettingUpScreen = True
+                    Grid.Row = InputRow
+                    SettingUpScreen = False
 
-                    Select Case Row_Renamed
+                    Select Case InputRow
 
                         Case 2
                             WeirCrest(Sc) = EnumFuncs.StringToEnum(GetType(ExpressEnums.EnumWeirCrest), Grid.Text, True)
@@ -1597,7 +1597,7 @@ EndHyd4:
                             End Select
                     End Select
 
-                Next Row_Renamed
+                Next InputRow
                 SaveVariables(CShort(Task), WEIR_RADIO)
                 ReDim WeirQ(WeirNPoints)
                 ReDim WeirDepth(WeirNPoints)
@@ -1690,7 +1690,7 @@ EndWeirCalc:
                 End If
                 ProgressBar.Minimum = 0
                 ProgressBar.Maximum = WeirNPoints
-                Activate_Renamed = True
+                SettingUpScreen = True
                 WeirReport()
                 ProgressBar.Value = ProgressBar.Minimum
                 WeirGridSet()
@@ -1701,7 +1701,7 @@ EndWeirCalc:
                     Application.DoEvents()
                     Tips.Text = vbNullString
                 End If
-                Activate_Renamed = False
+                SettingUpScreen = False
         End Select
         ' This is set only when a task finishes without an input error.
         RunButClicked = True

@@ -161,7 +161,7 @@ Partial Public Class MainMenu
 
 #Region "Variables"
     Private Task As String
-    Private Activate_Renamed As Boolean
+    Private SettingUpScreen As Boolean
     ''' <summary>
     ''' Dim at class level declares a Private field, the same access as the Private lines around it.
     ''' </summary>
@@ -239,7 +239,7 @@ Partial Public Class MainMenu
     Private PADX As Single
     Private YScaleTicks As Short
     'MHDraw 
-    Private Bottom_Renamed As Single
+    Private PlotBottom As Single
     Private DATUM As Single
     Private HT As Single
     Private IncV As Single

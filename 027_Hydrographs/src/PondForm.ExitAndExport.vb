@@ -4,7 +4,7 @@ Option Explicit On
 Partial Friend Class PondForm
 	Inherits System.Windows.Forms.Form
 
-    Private Sub EXIT_Renamed_ClickEvent(eventSender As Object, eventArgs As EventArgs) Handles EXIT_Renamed.Click
+    Private Sub EXITBUT_ClickEvent(eventSender As Object, eventArgs As EventArgs) Handles EXITBUT.Click
         ' An entry that was started but never given an end row is cleared, leaving no half-defined
         ' range.
         If EndRow(StorageIndex, RNO) = 0 And StorageType(StorageIndex, RNO) Then
@@ -22,7 +22,7 @@ Partial Friend Class PondForm
     End Sub
 
     Private Sub EXPORT()
-        Activate_Renamed = True
+        IgnoreEvents = True
         ' Cleared first, so an empty name after the dialog means nothing was chosen and the save
         ' is skipped.
         CMDialog1Save.FileName = String.Empty
@@ -36,7 +36,7 @@ Partial Friend Class PondForm
         Application.DoEvents()
         Pic.Image.Save(CMDialog1Save.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
 100:    On Error GoTo 0
-        Activate_Renamed = False
+        IgnoreEvents = False
     End Sub
 
 End Class

@@ -18,8 +18,8 @@ Partial Friend Class PondForm
             SecBut.Enabled = True
             LabelBut.Enabled = True
             HGLBUT.Enabled = True
-            VScroll_Renamed.Visible = True
-            HSCROLL_Renamed.Visible = True
+            SCROLLY.Visible = True
+            SCROLLX.Visible = True
             Label1(4).Visible = True
             ZoomOutToolsBut.Enabled = True
             ZoomInToolsBut.Enabled = True
@@ -35,8 +35,8 @@ Partial Friend Class PondForm
 		SecBut.Enabled = False
 		LabelBut.Enabled = False
 		HGLBUT.Enabled = False
-		VScroll_Renamed.Visible = False
-		HSCROLL_Renamed.Visible = False
+		SCROLLY.Visible = False
+		SCROLLX.Visible = False
 		Label1(4).Visible = False
 		ZoomOutToolsBut.Enabled = False
 		ZoomInToolsBut.Enabled = False
@@ -207,11 +207,11 @@ Partial Friend Class PondForm
         ' The margins leave 23% of the stage span below and above the grid for labels and legend,
         ' plus 14% and 20% of the discharge span at the left and right. Putting the larger Y first
         ' makes stage increase upward.
-        Bottom_Renamed = CSng(StartY - 0.23 * (YSCALE * YScaleTicks))
+        PlotBottom = CSng(StartY - 0.23 * (YSCALE * YScaleTicks))
         SX1 = CSng(XMINV - 0.14 * PADX)
         SY1 = CSng(StartY + 1.23 * (YSCALE * YScaleTicks))
         SX2 = CSng(XMAXV + 0.2 * PADX)
-        SY2 = Bottom_Renamed
+        SY2 = PlotBottom
         TPic.Scale(SX1, SY1, SX2, SY2)   'SCALE TO XMIN,YMIN-XMAX,YMAX
 
         TPic.ForeColor =  QBColor(0)
@@ -462,7 +462,7 @@ L0:     StartYLabels = My.Resources.HydroApp_Nothing_to_plot_
         Dim Index As Short = Me.ActiveCheck.IndexOf(eventSender)
         ' Changes made while loading or activating the form are ignored. This keeps them from
         ' altering the culvert and weir flags or raising warnings.
-        If ImLoading Or Activate_Renamed Then Exit Sub
+        If ImLoading Or IgnoreEvents Then Exit Sub
         ' Boxes 0 to 3 map to culverts 1 to 4, and boxes 4 to 7 map to weirs 1 to 4.
         If Index <= 3 Then
             If (ActiveCheck.Item(Index).CheckState) = System.Windows.Forms.CheckState.Checked Then ActiveCulv(CShort(Index + 1), RNO) = True Else ActiveCulv(CShort(Index + 1), RNO) = False

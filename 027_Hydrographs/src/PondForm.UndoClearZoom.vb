@@ -187,7 +187,7 @@ Partial Friend Class PondForm
         Dim Index As Short = Structures.IndexOf(eventSender)
 
         ' Set while check states are changed in code, so those changes do not recurse or replot.
-        If Activate_Renamed Then Exit Sub
+        If IgnoreEvents Then Exit Sub
 
         If Index <> -1 Then
 
@@ -195,14 +195,14 @@ Partial Friend Class PondForm
                 TotalPlot(Index) = Structures.Item(Index).CheckState    'MUST STAY WITHIN ACTIVATE CONDITION
                 ' Index 11 sets boxes 1 to 10 to its own state. Box 0 is not part of this group.
                 If Index = 11 Then
-                    Activate_Renamed = True
+                    IgnoreEvents = True
                     Dim I As Short
                     For I = 1 To 10
                         TotalPlot(I) = TotalPlot(Index)
                         Structures.Item(I).CheckState = TotalPlot(Index)
                     Next I
                 ElseIf Structures.Item(Index).CheckState = False Then
-                    Activate_Renamed = True
+                    IgnoreEvents = True
                     Structures.Item(11).CheckState = 0
                 End If
             Else
@@ -214,7 +214,7 @@ Partial Friend Class PondForm
                 End Select
             End If
             ' The guard is released before a single Plot, so one click redraws once.
-            Activate_Renamed = False
+            IgnoreEvents = False
             Plot()
         End If
 
@@ -319,7 +319,7 @@ Partial Friend Class PondForm
     End Sub
 
 
-    Private Sub VScroll_Renamed_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub SCROLLY_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         ' CHANGE is 1 while the section is being redrawn, which blocks re-entry from scroll
         ' changes raised during the redraw.
         If CHANGE = 1 Then Exit Sub
@@ -327,7 +327,7 @@ Partial Friend Class PondForm
         H = Y1Z - Y2Z
         ' Keeps the view height H and centres the view on the scroll position, converted from
         ' pixels to picture units.
-        Y2Z = TPic.ScaleY(VScroll_Renamed.Value, VB6Constants.vbPixels, TPic.ScaleMode) + TPic.ScaleTop - 0.5 * H
+        Y2Z = TPic.ScaleY(SCROLLY.Value, VB6Constants.vbPixels, TPic.ScaleMode) + TPic.ScaleTop - 0.5 * H
         Y1Z = Y2Z + H
         TPic.Scale(X1Z, Y2Z, X2Z, Y1Z)
 

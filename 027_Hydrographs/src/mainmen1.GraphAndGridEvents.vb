@@ -32,14 +32,14 @@ Partial Public Class mainmen1
         Picture1.Width = VB6Compatability.TwipsToPixelsX(DispW)
         Picture1.Height = VB6Compatability.TwipsToPixelsY(DispH - VB6Compatability.PixelsToTwipsY(SCALEPANEL.Height))
         Picture1.Visible = True
-        VScroll_Renamed.Top = 0
+        SCROLLY.Top = 0
         ' The scroll bars sit 50 twips inside the right and bottom edges of the picture box and
         ' stop short of each other by the other bar's thickness.
-        VScroll_Renamed.Left = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(VScroll_Renamed.Width) - 50)
-        VScroll_Renamed.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(HSCROLL_Renamed.Height) - 50)
-        HSCROLL_Renamed.Left = 0
-        HSCROLL_Renamed.Top = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(HSCROLL_Renamed.Height) - 50)
-        HSCROLL_Renamed.Width = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(VScroll_Renamed.Width) - 50)
+        SCROLLY.Left = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(SCROLLY.Width) - 50)
+        SCROLLY.Height = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(SCROLLX.Height) - 50)
+        SCROLLX.Left = 0
+        SCROLLX.Top = VB6Compatability.TwipsToPixelsY(VB6Compatability.PixelsToTwipsY(Picture1.Height) - VB6Compatability.PixelsToTwipsY(SCROLLX.Height) - 50)
+        SCROLLX.Width = VB6Compatability.TwipsToPixelsX(VB6Compatability.PixelsToTwipsX(Picture1.Width) - VB6Compatability.PixelsToTwipsX(SCROLLY.Width) - 50)
         Picture1.Refresh()
         GRAPHPLOT()
         ' HN = 0 means no step is selected. The first empty slot is picked, or slot 1 if every
@@ -251,14 +251,14 @@ Partial Public Class mainmen1
         CHANGE = 1
         ' The scroll values are set while CHANGE = 1, so the horizontal change handler does not
         ' rescale the view while the ranges are being built.
-        VScroll_Renamed.Minimum = CInt(Y1)
+        SCROLLY.Minimum = CInt(Y1)
         ' A scroll bar's Value can only reach Maximum - LargeChange + 1, so LargeChange - 1 is
         ' added to let the thumb reach Y2. The thumb then starts at mid-range.
-        VScroll_Renamed.Maximum = CInt(Y2 + VScroll_Renamed.LargeChange - 1)
-        VScroll_Renamed.Value = CInt(Y1 + ((Y2 - Y1) * 0.5))
-        HSCROLL_Renamed.Minimum = CInt(X1)
-        HSCROLL_Renamed.Maximum = CInt(X2 + HSCROLL_Renamed.LargeChange - 1)
-        HSCROLL_Renamed.Value = CInt(X1 + ((X2 - X1) * 0.5))
+        SCROLLY.Maximum = CInt(Y2 + SCROLLY.LargeChange - 1)
+        SCROLLY.Value = CInt(Y1 + ((Y2 - Y1) * 0.5))
+        SCROLLX.Minimum = CInt(X1)
+        SCROLLX.Maximum = CInt(X2 + SCROLLX.LargeChange - 1)
+        SCROLLX.Value = CInt(X1 + ((X2 - X1) * 0.5))
         CHANGE = 0
         If ModelModify Then
             REDRAW_ClickEvent(REDRAW, New System.EventArgs())
@@ -268,7 +268,7 @@ Partial Public Class mainmen1
                 Image1(i).Visible = True
             End If
         Next i
-        If Not Activate_Renamed Then
+        If Not SettingUpScreen Then
             For i = 1 To DX
                 If i = HN Then
                     Image1(i).BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
@@ -283,13 +283,13 @@ Partial Public Class mainmen1
         ' handled.
         If eventSender.Checked Then
             Dim index As Short = Frequency.IndexOf(CType(eventSender, System.Windows.Forms.RadioButton))
-            If Not Activate_Renamed Then
+            If Not SettingUpScreen Then
                 ' Guards against re-entry while the grid is refilled.
-                Activate_Renamed = True
+                SettingUpScreen = True
                 ' FIndex is 1-based, while the list index is 0-based.
                 FIndex = index + 1
                 If GridOn And Tab1.SelectedIndex = 1 Then FillGridData_TGrid()
-                Activate_Renamed = False
+                SettingUpScreen = False
             End If
         End If
     End Sub
@@ -332,14 +332,14 @@ Partial Public Class mainmen1
 
     End Sub
     Private Sub Grid_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Grid.RowColChange
-        If Not Activate_Renamed Then
+        If Not SettingUpScreen Then
             ' Grid rows run one ahead of step numbers, and rows 0 and 1 both map to step 1.
             HN = Grid.Row - 1
             If HN < 1 Then HN = 1
             BUTNCHECK()
         End If
     End Sub
-    Private Sub HSCROLL_Renamed_Change(ByVal newValue As Integer)
+    Private Sub SCROLLX_Change(ByVal newValue As Integer)
         ' Skipped while CHANGE = 1, that is, while GRAPH and GRAPHPLOT set the ranges.
         If CHANGE <> 1 Then
             ' Keeps the visible width and centres it on the new value. For example, width 7 and
@@ -393,7 +393,7 @@ Partial Public Class mainmen1
             End If
         Next i
         ' Outside a grid refill, a click narrows the print range to this one step.
-        If Not Activate_Renamed Then
+        If Not SettingUpScreen Then
             PRINTMENU.PRINTHYDS.CheckState = System.Windows.Forms.CheckState.Checked
             FromHyd = HN
             ToHyd = HN
@@ -411,9 +411,9 @@ Partial Public Class mainmen1
         _Image1_29.DoubleClick, _Image1_28.DoubleClick, _Image1_27.DoubleClick, _Image1_26.DoubleClick, _Image1_25.DoubleClick, _Image1_24.DoubleClick, _Image1_23.DoubleClick, _Image1_22.DoubleClick, _Image1_21.DoubleClick, _Image1_20.DoubleClick, _
         _Image1_19.DoubleClick, _Image1_18.DoubleClick, _Image1_17.DoubleClick, _Image1_16.DoubleClick, _Image1_15.DoubleClick, _Image1_14.DoubleClick, _Image1_13.DoubleClick, _Image1_12.DoubleClick, _Image1_11.DoubleClick, _Image1_10.DoubleClick, _
         _Image1_9.DoubleClick, _Image1_8.DoubleClick, _Image1_7.DoubleClick, _Image1_6.DoubleClick, _Image1_5.DoubleClick, _Image1_4.DoubleClick, _Image1_3.DoubleClick, _Image1_2.DoubleClick, _Image1_1.DoubleClick, _Image1_0.DoubleClick
-        Dim KD_Renamed As Short 'hydrograph #
-        KD_Renamed = CShort(Image1.IndexOf(eventSender))
-        Select Case OGR(KD_Renamed)
+        Dim HydNo As Short 'hydrograph #
+        HydNo = CShort(Image1.IndexOf(eventSender))
+        Select Case OGR(HydNo)
             Case Enums.EnumOGR.HydroApp_SBUH_Runoff
                 ADDSBUH.ShowDialog()
             Case Enums.EnumOGR.HydroApp_SCS_Runoff
@@ -435,8 +435,8 @@ Partial Public Class mainmen1
                 POND.ShowDialog()
             ' An empty slot opens no dialog; both scroll bars are reset instead.
             Case Enums.EnumOGR.NONE
-                VScroll_Renamed.Value = 0
-                HSCROLL_Renamed.Value = 0
+                SCROLLY.Value = 0
+                SCROLLX.Value = 0
                 Exit Sub
         End Select
     End Sub
@@ -491,8 +491,8 @@ Partial Public Class mainmen1
         ToolTip1.SetToolTip(INSERTBUT, My.Resources.Resources.mainmen1_Insert_new_hydrograph_No__ + HHVB6.Format(HN, "0"))
     End Sub
     Private Sub Label1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        VScroll_Renamed.Value = 0
-        HSCROLL_Renamed.Value = 0
+        SCROLLY.Value = 0
+        SCROLLX.Value = 0
     End Sub
     Public Sub MNUAPPEAR_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MNUAPPEAR.Click
         ' The check mark is refreshed from AcreFeet each time this menu is clicked.
