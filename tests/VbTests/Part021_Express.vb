@@ -569,7 +569,7 @@ Public Class Part021_Files
                          f.ShowDialog()
                          Dim fitted As Double = B10.EngValue / (20 + D10.EngValue) ^ E10.EngValue
                          Assert.InRange(fitted, 0.97 * 100 / 30 ^ 0.8, 1.03 * 100 / 30 ^ 0.8)
-                     End Sub)
+                     End Sub, answer:=Function(f) TypeOf f Is IDFCOEFF)
     End Sub
 
     <Fact>
@@ -595,7 +595,7 @@ Public Class Part021_Files
                          Assert.Equal(0.0F, B1.EngValue)
                          Dim fitted As Double = B10.EngValue / (20 + D10.EngValue) ^ E10.EngValue
                          Assert.InRange(fitted, 0.97 * 100 / 30 ^ 0.8, 1.03 * 100 / 30 ^ 0.8)
-                     End Sub)
+                     End Sub, answer:=Function(f) TypeOf f Is IDFCOEFF)
     End Sub
 
 End Class
