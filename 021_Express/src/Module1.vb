@@ -2928,12 +2928,9 @@ I120:
                 If T > 6.28 Then
                     KN = 1
                     T = Best
-                    Method = ExpressEnums.EnumResetT_HGUPMethod.ResetHGUP_T
-                    ITemp = T
-                Else
-                    Method = ExpressEnums.EnumResetT_HGUPMethod.ResetHGUP_T
-                    ITemp = T
                 End If
+                Method = ExpressEnums.EnumResetT_HGUPMethod.ResetHGUP_T
+                ITemp = T
             End If
         Loop
 
