@@ -213,18 +213,20 @@ PRINT_RESET:
                     H(B + DECRAT, 0, RFIndex) = H(B, Inflow, RFIndex) * TOTHYDR
                 Next
                 'APPENDIX
-                For B = CShort(Tdur / DUR(Inflow)) To 0 Step -1
+                ' The crossing step, where the estimated outflow reaches the target.
+                Dim CrossStep As Short = CShort(Tdur / DUR(Inflow))
+                For B = CrossStep To 0 Step -1
                     ' Rebuild the rising limb so the shift tapers linearly from DECRAT at time
                     ' zero to none at Tdur, letting the estimated outflow rise from the start. B
                     ' runs downward, so ABCREST runs upward and each read at ABCREST + PKCRE lands
                     ' on a slot not yet rewritten.
                     PKCRE = (DECRAT / Tdur) * B * DUR(Inflow)
-                    ABCREST = CShort(Tdur / DUR(Inflow)) - B
+                    ABCREST = CrossStep - B
                     H(ABCREST, 0, RFIndex) = H(ABCREST + PKCRE, 0, RFIndex)
                 Next B
                 ' Integer shifts can repeat a value; averaging with the next step removes these
                 ' flat spots.
-                For B = 1 To CShort(Tdur / DUR(Inflow)) - 1
+                For B = 1 To CrossStep - 1
                     If H(B, 0, RFIndex) = H(B - 1, 0, RFIndex) Then
                         H(B, 0, RFIndex) = (H(B + 1, 0, RFIndex) + H(B, 0, RFIndex)) / 2
                     End If
