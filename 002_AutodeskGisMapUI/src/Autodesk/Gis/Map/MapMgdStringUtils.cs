@@ -58,10 +58,9 @@ namespace Autodesk.Gis.Map
             return new string(s1);
         }
         /// <summary>
-        /// Strings are immutable and s1 is passed by value, so the caller's string is left
-        /// unchanged.
+        /// s1 is passed by reference, so the caller's string gets s2 appended.
         /// </summary>
-        public static void Append(string s1, string s2)
+        public static void Append(ref string s1, string s2)
         {
             s1 = s1 + s2;
         }
