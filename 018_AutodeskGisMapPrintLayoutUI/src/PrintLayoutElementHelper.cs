@@ -901,53 +901,43 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
             {
                 // AutoCAD fetches its built-in table styles from a working database.
                 DWGDatabase destDB = HostApplicationServices.WorkingDatabase;
+                ObjectId id1 = LegendHelper.GetLegendStyleId(destDB, bldStyle);
+                //
+                ObjectIdCollection idsStyle = new ObjectIdCollection();
+                idsStyle.Add(id1);
                 try
                 {
-                    ObjectId id1 = LegendHelper.GetLegendStyleId(destDB, bldStyle);
-                    //
-                    ObjectIdCollection idsStyle = new ObjectIdCollection();
-                    idsStyle.Add(id1);
+                    // A fresh database holds the sample table used for the preview, so the
+                    // working drawing gets no table.
+                    DWGDatabase sourceDB = new DWGDatabase();
                     try
                     {
-                        // A fresh database holds the sample table used for the preview, so the
-                        // working drawing gets no table.
-                        DWGDatabase sourceDB = new DWGDatabase();
-                        try
+                        ObjectId insertedTableId = GetInsertedTableId(idsStyle, sourceDB);
+                        ObjectId sourceTableStyleId = LegendStyleParser.GetTableStyleId(bldStyle, insertedTableId);
+                        // A style that could not be cloned, or whose table could not be
+                        // created, is left out of the previews.
+                        if (insertedTableId.IsNull || sourceTableStyleId.IsNull)
                         {
-                            ObjectId insertedTableId = GetInsertedTableId(idsStyle, sourceDB);
-                            ObjectId sourceTableStyleId = LegendStyleParser.GetTableStyleId(bldStyle, insertedTableId);
-                            // A style that could not be cloned, or whose table could not be
-                            // created, is left out of the previews.
-                            if (insertedTableId.IsNull || sourceTableStyleId.IsNull)
-                            {
-                                continue;
-                            }
-
-                            PrintLayoutElementViewModel newPLE = GenerateLegendPreview(
-                                sourceTableStyleId, insertedTableId, id1);
-                            if (null != newPLE)
-                            {
-                                pleViewModels.Add(newPLE);
-                            }
+                            continue;
                         }
-                        finally
+
+                        PrintLayoutElementViewModel newPLE = GenerateLegendPreview(
+                            sourceTableStyleId, insertedTableId, id1);
+                        if (null != newPLE)
                         {
-                            if (null != sourceDB)
-                            {
-                                sourceDB.Dispose();
-                            }
+                            pleViewModels.Add(newPLE);
                         }
                     }
-                    catch (System.Exception)
+                    finally
                     {
+                        if (null != sourceDB)
+                        {
+                            sourceDB.Dispose();
+                        }
                     }
                 }
-                finally
+                catch (System.Exception)
                 {
-                    if (null != destDB)
-                    {
-                        destDB.Dispose();
-                    }
                 }
             }
             return pleViewModels;
