@@ -171,5 +171,13 @@ namespace CsTests
                 Assert.Null(validator.Connection);
             }
         }
+
+        [Fact]
+        public void MapMgdStringUtils_AppendAddsToTheCallersString()
+        {
+            string s = "id";
+            Autodesk.Gis.Map.MapMgdStringUtils.Append(ref s, "3");
+            Assert.Equal("id3", s);
+        }
     }
 }
