@@ -130,7 +130,14 @@ namespace AeccEarthWorkPlan
 			double step=0.1;
 			while (true)
 			{
-				oDgnSurface.IntersectWith(oLightPoly,AcExtendOption.acExtendBoth);
+				// The first segment that meets no edge of the surface lies past it: its start is the
+				// base point, and the probe segments are removed.
+				if (((double[])oDgnSurface.IntersectWith(oLightPoly,AcExtendOption.acExtendBoth)).Length==0)
+				{
+					oLightPoly.Delete();
+					oLightPoly2.Delete();
+					return basePoint;
+				}
 				// (sin a, -cos a) is the unit normal to the rotated segment, so each pass moves
 				// the start sideways. The step grows by 0.1 each pass, so the total offset runs
 				// 0.1, 0.3, 0.6, and so on.
