@@ -99,9 +99,10 @@ namespace AeccEarthWorkPlan
 				{
                     if (oEntity.Layer == m_oSetting.GridLineLayerName)
                     {
-                        // Every entity on the grid-line layer is expected to carry at least two
-                        // XData values, in the order SetXData writes them.
+                        // A plan's grid line carries at least two XData values, in the order SetXData
+                        // writes them. Any other entity on the layer (one the user drew) is skipped.
                         oEntity.GetXData(string.Empty, out _varDataType, out _varDataValue);
+                        if (_varDataValue == null || ((object[])_varDataValue).Length < 2) continue;
                         var varDataValueTem = (object[])_varDataValue;
                         var varDataValue = new string[2];
                         varDataValue[0] = varDataValueTem[0].ToString();
@@ -111,8 +112,8 @@ namespace AeccEarthWorkPlan
                         varDataType[0] = Convert.ToDouble(varDataTypeTem[0]);
                         varDataType[1] = Convert.ToDouble(varDataTypeTem[1]);
 
-                        int nBdIndexDataType = varDataValue.Length - 1;
-                        int nBdIndexDataValue = varDataType.Length - 1;
+                        int nBdIndexDataType = varDataTypeTem.Length - 1;
+                        int nBdIndexDataValue = varDataValueTem.Length - 1;
                         if ((nBdIndexDataType == nBdIndexDataValue & (nBdIndexDataType >= 1)))
                         {
                             // This prefix match is case-sensitive, unlike the bAll match in
