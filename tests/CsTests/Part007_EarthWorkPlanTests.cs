@@ -76,14 +76,32 @@ namespace CsTests
             {
                 ProgressBar cur = new ProgressBar(), total = new ProgressBar();
                 plan.DrawEarthWorkSurf("EG", "FG", ref setting, 0, 0, ref cur, ref total);
+                // A line the user drew on the grid-line layer carries no XData: the dialog passes it by.
+                var own = EWPApplication.AcadXApplication.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { 0, 0, 10, 10 });
+                own.Layer = setting.GridLineLayerName;
                 using (var remove = new RemoveDialog(setting))
                 {
                     Assert.Equal(new[] { "EG", "FG" }, remove.EarthListView.Items.Cast<ListViewItem>().Single().SubItems.Cast<ListViewItem.ListViewSubItem>().Skip(1).Select(s => s.Text));
                 }
+                own.Delete();
                 plan.DeleteThisEarthWorkEntities(ref setting, "EG@FG");
             }
             var layers = new[] { setting.GridLineLayerName, setting.VolumeFillLayerName, setting.VolumeCutLayerName, setting.PointGrdLayerName, setting.StatAxisLayerName, setting.StatTableLayerName };
             Assert.DoesNotContain(AcadApp.DocumentManager.MdiActiveDocument.Database.AllObjects.OfType<Autodesk.AutoCAD.DatabaseServices.Entity>(), e => layers.Contains(e.Layer));
+        }
+
+        [Fact]
+        public void FindBasePoint_GivesTheFirstOffsetWhoseSegmentMissesTheSurface()
+        {
+            NewDrawingWithSurfaces();
+            using (var plan = new EarthWorkConstructionPlanUI(1))
+            {
+                var find = System.Threading.Tasks.Task.Run(() => plan.FindBasePoint("EG"));
+                Assert.True(find.Wait(20000));
+                // From EG's middle point (40,40) the segment steps down by 0.1, 0.2, ...: at y = -0.6 it first misses.
+                Assert.Equal(40, find.Result[0], 6);
+                Assert.Equal(-0.6, find.Result[1], 6);
+            }
         }
 
         [Fact]
