@@ -1619,6 +1619,8 @@ Partial Public Module C3DFuncs
 
                 If (LeftRight = 0) Then
                     CurName = My.Resources.AeccHFL_LeftBankDash
+                Else
+                    CurName = My.Resources.AeccHFL_RightBankDash
                 End If
 
                 Dim LeftRightSss As SelectionSet = CoreStuff.m_SelectionSets(LeftRight)
@@ -1695,8 +1697,8 @@ Partial Public Module C3DFuncs
                                         Dim CurTrans1 As OpenCloseTransaction = trMgr1.StartOpenCloseTransaction()
                                         Dim sampleLineObj As SampleLine = CurTrans1.GetObject(sampLine.m_SampleLineObjectId, OpenMode.ForRead)
 
-                                        ' For pass 1, CurName stays empty, so the lookup name is
-                                        ' the reach display name alone.
+                                        ' The bank's name is its side's prefix plus the reach
+                                        ' display name, so it never takes the reach's own name.
                                         Dim bankName As String = CurName + Reach.DisplayName()
 
                                         Select Case LeftRight

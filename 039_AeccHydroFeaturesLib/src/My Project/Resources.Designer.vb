@@ -153,6 +153,12 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property AeccHFL_RightBankDash() As String
+            Get
+                Return ResourceManager.GetString("AeccHFL_RightBankDash", resourceCulture)
+            End Get
+        End Property
+
         Friend ReadOnly Property AeccHFL_StageStorageTable() As String
             Get
                 Return ResourceManager.GetString("AeccHFL_StageStorageTable", resourceCulture)
