@@ -182,6 +182,19 @@ Public Class Part026_HydroFeatures
         Assert.Contains("1050.00, 800.00, 105.00", text)
     End Sub
 
+    ''' <summary>A siteless reach keeps its sample line group for a second export after its banks were made into alignments.</summary>
+    <Fact> Public Sub ExportSessionFindsASitelessReachAgainAfterItsBanks()
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim geo As String = Path.Combine(dir, "again.geo")
+        ' Handles: alignment 115 (drawn on polyline 110), bank polylines 119 and 11A.
+        RunSession(CreekSession(dir).Take(3).Concat({"PLINE", "1000,900", "1000,500", "", "ALIGNMENT", "Creek", "LAST", ""}).Concat(CreekSession(dir).Skip(9)).Concat({
+            "SAMPLELINES", "115", "Sections", "950,800", "1050,800", "", "PLINE", "980,950", "980,450", "", "PLINE", "1030,950", "1030,450", "",
+            "AeccExportHECRAS", "CLICK CHKBanks", "CLICK TB_LeftBank", "119", "CLICK TB_RightBank", "11A", "CLICK Export", "FILE " & Path.Combine(dir, "banks.geo"), "CLICK Button_OK",
+            "AeccExportHECRAS", "SET SiteCB <None>", "CLICK Export", "FILE " & geo, "CLICK Button_OK"}).ToArray())
+        Assert.Contains("BANK POSITIONS: 0.3000, 0.8000", File.ReadAllText(Path.Combine(dir, "banks.geo")))
+        Assert.Contains("NODE NAME: Sample Line-1", File.ReadAllText(geo))
+    End Sub
+
     ''' <summary>The first lines of a session: the creek imported from dir's creek.sdf and a V-shaped ground "EG" 100 + |x - 1000| / 10.</summary>
     Private Shared Function CreekSession(ByVal dir As String) As String()
         Return {"NETLOAD CivilHost.dll", "NETLOAD AeccHydroFeatures.dll", "SAVEAS " & Path.Combine(dir, "creek.dwg"),
