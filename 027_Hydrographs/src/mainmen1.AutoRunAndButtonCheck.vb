@@ -30,7 +30,6 @@ Partial Public Class mainmen1
     Private Sub AUTOBUT_ClickEvent(eventSender As Object, eventArgs As EventArgs) Handles AUTOBUT.Click
 
         Dim Z, AA As Object
-        Dim KirpichTc As Object = Nothing
 
         Dim Isteep, y, I, J As Short
         Dim TCBAK, Lagbak, SCSCAL As Single
@@ -111,8 +110,8 @@ Partial Public Class mainmen1
 
                 Case Enums.EnumOGR.HydroApp_SCS_Runoff
 
-                    ' Saves LAG and TC because the lag branch overwrites them. They are restored
-                    ' if the duration check fails.
+                    ' Saves LAG and TC because the lag and Kirpich branches overwrite them. They are
+                    ' restored if the duration check fails.
                     Lagbak = LAG(HN)
                     TCBAK = TC(HN)
                     ' Potential retention from the curve number. For example, CN = 80 gives 1000 /
@@ -141,7 +140,7 @@ Partial Public Class mainmen1
                         ' step snaps TPU to a whole multiple of DUR.
                         TPU = (TC(HN) + DUR(HN)) / 1.7
 
-                    ElseIf KirpichTc = True Then
+                    ElseIf TcMethod(HN) = Enums.EnumTcMethod.HydroApp_KIRPICH Then
 
                         TC(HN) = 0.0078 * (HYL(HN).EngValue ^ 0.77) * (BS(HN) * 0.01) ^ -0.385
                         LAG(HN) = 0.6 * TC(HN)
