@@ -69,7 +69,7 @@ Partial Friend Class STORM
                 ' 1, depending on the comparison with PTIME, the end of the last old interval
                 ' used.
                 If (((X(A) = 0) And (X(A - 1) > 0)) And (X(A - 2) > 0)) Then
-                    If A - 1 * HALL >= PTIME Then
+                    If (A - 1) * HALL >= PTIME Then
                         X(A - 1) = 1
                         Exit For
                     Else
