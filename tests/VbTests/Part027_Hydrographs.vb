@@ -45,7 +45,10 @@ Public Class Part027_Hydrographs
         Dim screen As New mainmen1()
         Runoff(1, Enums.EnumOGR.HydroApp_SCS_Runoff)
         Runoff(2, Enums.EnumOGR.HydroApp_SBUH_Runoff)
+        ' A Kirpich basin's Tc comes from its 1000 ft at 0.5 %, not from the 15 min it holds.
+        Runoff(3, Enums.EnumOGR.HydroApp_SCS_Runoff) : TcMethod(3) = Enums.EnumTcMethod.HydroApp_KIRPICH : HYL(3).EngValue = 1000 : BS(3) = 0.5
         Run(screen)
+        Assert.Equal(0.0078 * 1000 ^ 0.77 * 0.005 ^ -0.385, TC(3), 2)
         ' 4.5 in on CN 80: 2.46 in of runoff over 10 ac is 89,300 cuft.
         Assert.InRange(Vol(1, Ten).EngValue, 80000, 98000)
         Assert.InRange(Vol(2, Ten).EngValue, 80000, 98000)
@@ -154,6 +157,21 @@ Public Class Part027_Hydrographs
         Assert.Equal(1S, a(4))
         Assert.Equal(1S, a(5))
         Assert.Equal(5S, B(4))
+    End Sub
+
+    <Fact> Public Sub Custom_storm_converted_to_a_new_step_ends_where_the_old_one_did()
+        Model()
+        ' A 24 hr storm of 6 min steps rising evenly to 1, taken to 5 min steps: 1 at point 288 (24 hr), none after.
+        PCUST(0) = 6
+        For p As Integer = 1 To 240
+            PCUST(p) = p / 240
+        Next
+        Dim f As New STORM()
+        f.TIM2.Text = "5"
+        GetType(STORM).GetMethod("CONVERT", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Assert.Equal(1.0!, PCUST(288), 4)
+        Assert.Equal(0.0!, PCUST(289))
+        f.Dispose()
     End Sub
 
     <Fact> Public Sub Tr55_worksheet_sums_sheet_shallow_and_channel_flow()
