@@ -45,6 +45,7 @@ Partial Class ColumnSettingsForm
         '
         'buttonOK
         '
+        Me.buttonOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.buttonOK.Location = New System.Drawing.Point(168, 221)
         Me.buttonOK.Name = "buttonOK"
         Me.buttonOK.Size = New System.Drawing.Size(75, 23)

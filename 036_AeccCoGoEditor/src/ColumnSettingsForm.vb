@@ -116,6 +116,21 @@ Public Class ColumnSettingsForm
     Private Sub SetRow(ByVal orow As DataGridViewRow, ByVal oSetting As ColumnSettings)
         orow.Cells(1).Value = oSetting.displayName
         orow.Cells(2).Value = oSetting.show
+        orow.Tag = oSetting
+    End Sub
+
+    ''' <summary>
+    ''' Writes each row's display name and Display check back into the setting it was filled from;
+    ''' rows filled without one are skipped. The button's DialogResult then closes the form.
+    ''' </summary>
+    Private Sub buttonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOK.Click
+        Me.dgColumns.EndEdit()
+        For Each orow As DataGridViewRow In Me.dgColumns.Rows
+            Dim oSetting As ColumnSettings = TryCast(orow.Tag, ColumnSettings)
+            If oSetting Is Nothing Then Continue For
+            oSetting.displayName = CStr(orow.Cells(1).Value)
+            oSetting.show = CBool(orow.Cells(2).Value)
+        Next
     End Sub
 
     Private Sub ColumnSettingsForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
