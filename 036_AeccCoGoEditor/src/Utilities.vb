@@ -1357,23 +1357,26 @@ InvalidString:
             Dim db As Database = doc.MdiActiveDocument.Database
             Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
 
-            ' Returns the id of the named layer, adding a layer of that name when the lookup gives
-            ' an invalid id. An exception makes the function end without a Return and so give a
-            ' default ObjectId.
+            ' Returns the id of the named layer, adding a layer of that name when the table has
+            ' none. An exception makes the function end without a Return and so give a default
+            ' ObjectId.
             Using tr As Transaction = tm.StartTransaction()
 
                 Dim lyrTbl As LayerTable
                 lyrTbl = DirectCast(tm.GetObject(db.LayerTableId, OpenMode.ForRead, False), LayerTable)
                 Dim allIds As ObjectIdCollection = New ObjectIdCollection()
 
-                Dim lyrId As ObjectId = lyrTbl.Item(sLayer)
+                Dim lyrId As ObjectId = If(lyrTbl.Has(sLayer), lyrTbl.Item(sLayer), ObjectId.Null)
                 If Not lyrId.IsValid Then
                     Dim lyrTblRec As LayerTableRecord = New LayerTableRecord()
                     ' Assign the layer a name
                     lyrTblRec.Name = sLayer
+                    lyrTbl.UpgradeOpen()
                     lyrId = lyrTbl.Add(lyrTblRec)
+                    tr.AddNewlyCreatedDBObject(lyrTblRec, True)
                 End If
 
+                tr.Commit()
                 Return lyrId
             End Using
 
