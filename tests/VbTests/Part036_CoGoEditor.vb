@@ -327,6 +327,32 @@ Public Class Part036_CoGoEditor
         Assert.Equal(4, dlg.g_Traverse.cLegs.Count)
         Near(999.97, 999.95, CType(dlg.g_Traverse.cLegs(4), TraverseLeg).ePt)
     End Sub
+
+    <Fact> Public Sub ColumnSettingsAreKeptOnOK()
+        Dim settings As New Microsoft.VisualBasic.Collection()
+        For Each key As String In {"closureLength", "closureError", "closurePart", "closureNorth", "closureEast", "closureDirection"}
+            settings.Add(New ColumnSettings(key, True), key)
+        Next
+        Using form As New ColumnSettingsForm(0, settings)
+            form.Show()
+            Type(form.dgColumns, 0, 1, "Length of Traverse")
+            form.dgColumns.Item(2, 1).Value = False
+            form.buttonOK.PerformClick()
+            Assert.Equal(DialogResult.OK, form.DialogResult)
+        End Using
+        Assert.Equal("Length of Traverse", CType(settings("closureLength"), ColumnSettings).displayName)
+        Assert.False(CType(settings("closureError"), ColumnSettings).show)
+    End Sub
+
+    <Fact> Public Sub SetLayerAddsAMissingLayer()
+        Dim db = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
+        Dim id = Utilities.SetLayer("Part036 traverse")
+        Assert.True(id.IsValid)
+        Using tr = db.TransactionManager.StartTransaction()
+            Assert.Equal(id, CType(tr.GetObject(db.LayerTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.LayerTable).Item("Part036 traverse"))
+        End Using
+        Assert.Equal(id, Utilities.SetLayer("Part036 traverse"))
+    End Sub
 End Class
 
 ''' <summary>Runs the part's tests alone: their dialogs answer the message boxes that are open.</summary>
