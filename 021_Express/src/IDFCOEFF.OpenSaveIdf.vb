@@ -12,8 +12,13 @@ Partial Friend Class IDFCOEFF
 		Dim TESTER As String = String.Empty
 		Dim EXITTER As String = String.Empty
 
+		' The IDF set held before the read, put back by OpenFailed, so a failed read changes none of it.
+		Dim Kept() As IntensityInhr2Cmhr = {B1, B2, B3, B5, B10, B25, B50, B100, D1, D2, D3, D5, D10, D25, D50, D100, E1, E2, E3, E5, E10, E25, E50, E100, F1, F2, F3, F5, F10, F25, F50, F100}
+		Dim KeptMin()() As IntensityInhr2Cmhr = {MIN5.Clone(), MIN15.Clone(), MIN30.Clone(), MIN60.Clone()}
+		Dim KeptType As ExpressEnums.EnumIDFType = IDFType
+		Dim KeptFile() As String = {IDFFILN, IDFTITLE}
 		' From here to On Error GoTo 0 a failing FileOpen or Input jumps to OpenFailed,
-		' which closes the file, restores the unit mode and reports the error.
+		' which closes the file, restores the unit mode and the IDF set and reports the error.
 		On Error GoTo OpenFailed
 		CMDialog1Open.InitialDirectory = LocalRootFolderIDF
 		CMDialog1Open.Filter = My.Resources.idfcoeff__IDF_Files____IDF
@@ -296,6 +301,12 @@ Partial Friend Class IDFCOEFF
 OpenFailed:
 		FileClose()
 		UnitConvertersManager.IsSI = BBB
+		B1 = Kept(0) : B2 = Kept(1) : B3 = Kept(2) : B5 = Kept(3) : B10 = Kept(4) : B25 = Kept(5) : B50 = Kept(6) : B100 = Kept(7)
+		D1 = Kept(8) : D2 = Kept(9) : D3 = Kept(10) : D5 = Kept(11) : D10 = Kept(12) : D25 = Kept(13) : D50 = Kept(14) : D100 = Kept(15)
+		E1 = Kept(16) : E2 = Kept(17) : E3 = Kept(18) : E5 = Kept(19) : E10 = Kept(20) : E25 = Kept(21) : E50 = Kept(22) : E100 = Kept(23)
+		F1 = Kept(24) : F2 = Kept(25) : F3 = Kept(26) : F5 = Kept(27) : F10 = Kept(28) : F25 = Kept(29) : F50 = Kept(30) : F100 = Kept(31)
+		MIN5 = KeptMin(0) : MIN15 = KeptMin(1) : MIN30 = KeptMin(2) : MIN60 = KeptMin(3)
+		IDFType = KeptType : IDFFILN = KeptFile(0) : IDFTITLE = KeptFile(1)
 		MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.idfcoeff_Open_IDF_File)
 	End Sub
 
