@@ -573,6 +573,36 @@ Public Class Part021_Files
     End Sub
 
     <Fact>
+    Public Sub IDF_file_cut_short_is_reported_and_leaves_the_coefficients_as_they_were()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part021_cut.idf")
+        IO.File.WriteAllText(file, """Hydraflow Storm Sewers 2000 IDF Curves""" & vbCrLf & "#FALSE#" & vbCrLf & """FHA""" & vbCrLf & "99, 99, 99, 99, 99, 99, 99, 99" & vbCrLf & "5, 5, 5" & vbCrLf)
+        Dim told As Boolean = False
+        RunInExpress(Sub(m)
+                         IDFType = ExpressEnums.EnumIDFType.ExpressApp_FHA
+                         B1.EngValue = 60 : D1.EngValue = 10 : E1.EngValue = 0.8F
+                         Dim f As New IDFCOEFF()
+                         AddHandler f.Shown, Sub(s, e)
+                                                 f.OPENIDF.PerformClick()
+                                                 f.Close()
+                                             End Sub
+                         f.ShowDialog()
+                         Assert.True(told)
+                         Assert.Equal({60.0F, 10.0F}, {B1.EngValue, D1.EngValue})
+                     End Sub, answer:=Function(f)
+                                          If TypeOf f Is IDFCOEFF Then Return True
+                                          If f.Text = R.idfcoeff_Open_IDF_File Then
+                                              told = True
+                                              Press(f, "OK")
+                                          Else
+                                              ' The open dialog: the file name typed, then Open.
+                                              Inside(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                              Press(f, "Open")
+                                          End If
+                                          Return True
+                                      End Function)
+    End Sub
+
+    <Fact>
     Public Sub IDF_row_without_its_5_minute_intensity_is_left_out_of_the_fit()
         RunInExpress(Sub(m)
                          Dim f As New IDFCOEFF()
