@@ -278,7 +278,16 @@ namespace Autodesk.Gis.Map.Workflow.Activities
             if (globalCommandName == "_OPEN" || globalCommandName == "OPEN")
             {
                 // Parameters is used as the drawing path and opened for editing, not read-only.
-                AcMapApplication.DocumentManager.Open(Parameters, false);
+                // Without it the drawing is asked for, as the command itself does; cancel opens none.
+                string path = Parameters;
+                if (string.IsNullOrEmpty(path))
+                    using (System.Windows.Forms.OpenFileDialog dialog = new System.Windows.Forms.OpenFileDialog())
+                    {
+                        dialog.Filter = LocalizedStrings.GetString("DrawingFileFilter");
+                        path = dialog.ShowDialog() == System.Windows.Forms.DialogResult.OK ? dialog.FileName : null;
+                    }
+                if (!string.IsNullOrEmpty(path))
+                    AcMapApplication.DocumentManager.Open(path, false);
             }
             else if (globalCommandName == "_NEW" || globalCommandName == "NEW" || globalCommandName == "_QNEW" || globalCommandName == "QNEW")
             {
