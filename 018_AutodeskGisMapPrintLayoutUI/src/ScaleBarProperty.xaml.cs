@@ -291,11 +291,11 @@ namespace Autodesk.Gis.Map.PrintLayout.UI
         {
             // The command line is built with the invariant culture so numbers use a period
             // separator regardless of user locale; the trailing newline submits the command. The
-            // unit label goes last and unquoted, so a label containing spaces would be split into
-            // extra arguments.
+            // unit label goes last, in double quotes, so a label containing spaces stays one
+            // argument.
             try
             {
-                string cmdString = string.Format(CultureInfo.InvariantCulture, "-MAPSETSCALEBARPROPERTIES {0} {1} {2} {3} {4} {5}\n",
+                string cmdString = string.Format(CultureInfo.InvariantCulture, "-MAPSETSCALEBARPROPERTIES {0} {1} {2} {3} {4} \"{5}\"\n",
                                 _scaleBar.LinkedEntity.OldIdPtr.ToInt64(),
                                 (int)_viewModel.InteractiveMode,
                                 _viewModel.ScaleRatio,

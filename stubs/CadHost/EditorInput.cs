@@ -311,7 +311,8 @@ namespace Autodesk.AutoCAD.EditorInput
             var line = Ask(options.Message);
             if (line == null) return new PromptResult(PromptStatus.Cancel, "");
             if (line.Length == 0 && options.UseDefaultValue) line = options.DefaultValue;
-            return new PromptResult(PromptStatus.OK, options.AllowSpaces ? line : line.Split(' ')[0]);
+            // A string in double quotes is taken whole, spaces and all, as the host's command line takes it.
+            return new PromptResult(PromptStatus.OK, options.AllowSpaces ? line : line.StartsWith("\"") ? line.Substring(1).Split('"')[0] : line.Split(' ')[0]);
         }
 
         public PromptResult GetKeywords(string message, params string[] globalKeywords)
