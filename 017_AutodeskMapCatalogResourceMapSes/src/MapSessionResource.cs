@@ -93,13 +93,12 @@ namespace Autodesk.Map.Catalog.Resource.MapSession
                 ResourceURI u = new ResourceURI(_identifer.Protocol, _identifer.Host, ConstantValue.FEATURERESOURCES, _identifer.LocalPath);
                 FeatureSourceResource ds = new FeatureSourceResource(_storage, u);
                 ds.DisplayName = ConstantValue.FEATURERESOURCES;
-                // Only the feature source gets its parent set here. The object class set is added
-                // without a parent.
                 ds.Parent = this;
                 _items.Add(ds);
 
                 ResourceURI cu = new ResourceURI(_identifer.Protocol, _identifer.Host, ConstantValue.OBJECTCLASSES, _identifer.LocalPath);
                 ClassificationSetResource csr = new ClassificationSetResource(_storage, cu);
+                csr.Parent = this;
                 _classificationSet = csr;
                 _items.Add(csr);
             }

@@ -592,6 +592,7 @@ namespace Autodesk.Map.Catalog.Resource.MapSession
                     identifier = new ResourceURI(this._storageType, RootResource.Identifer.Host, ConstantValue.OBJECTCLASSES + "/" + new String(pszClassName), RootResource.Identifer.LocalPath);
                     ClassificationResource classRes = new ClassificationResource(this, identifier);
                     classRes.DisplayName = new String(pszClassName);
+                    classRes.Parent = found;
                     found.Items.Add(classRes);
                 }
                 else

@@ -97,6 +97,7 @@ namespace Autodesk.Map.Catalog.Resource.MapSession
                 ResourceURI u = new ResourceURI(_identifer.Protocol, _identifer.Host, _identifer.Path + "/" + name, _identifer.LocalPath);
                 ClassificationResource cls = new ClassificationResource(_storage, u);
                 cls.MetadataField = MapSessionResourceStorage.LoadMetadata(_storage, cls);
+                cls.Parent = this;
                 _items.Add(cls);
             }
         }
