@@ -66,17 +66,20 @@ namespace CsTests
             var added = new List<string>();
             storage.ResourceAdded += (s, e) => added.Add(e.Source.Identifer.Path);
             var classes = Child(storage.RootResource, ConstantValue.OBJECTCLASSES);
+            Assert.Same(storage.RootResource, classes.Parent);
             // A class the drawing holds before the set is opened is read when it opens.
             var db = HostApplicationServices.WorkingDatabase;
             CatalogFramework.ObjectClasses(db).Add("Hydrants");
             try { classes.Initialize(); }
             finally { CatalogFramework.ObjectClasses(db).Remove("Hydrants"); }
             Assert.Equal(new[] { "Hydrants" }, classes.Items.Cast<CatalogResource>().Select(r => r.DisplayName));
+            Assert.Same(classes, classes.Items[0].Parent);
             classes.Items.Clear();
 
             fixed (char* file = "", name = "Roads")
                 storage.FeatureClassDefinitionCreated(file, name);
             Assert.Equal(new[] { "Roads" }, classes.Items.Cast<CatalogResource>().Select(r => r.DisplayName));
+            Assert.Same(classes, classes.Items[0].Parent);
             Assert.Contains("Object classes/Roads", added);
 
             fixed (char* file = "", name = "Roads")

@@ -198,6 +198,10 @@ namespace CsTests
             Assert.Equal("m", scaleBar.DisplayUnitsLabel);
             Assert.Equal(0.5, ((Viewport)vp.GetObject(OpenMode.ForRead)).CustomScale, 9);
 
+            // The properties dialog sends the label in double quotes: one with a space stays whole.
+            Run(commands.MapSetScaleBarPropertiesNoUI, Id(bar), "1", "0.0005", "100", ((int)UnitsValue.Meters).ToString(), "\"map units\"");
+            Assert.Equal("map units", scaleBar.DisplayUnitsLabel);
+
             // A missing argument stops the command before anything is applied.
             Run(commands.MapSetScaleBarPropertiesNoUI, Id(bar), "0", "0.001", "abc");
             Assert.Equal(AcMapScaleBar.ScaleBarInteractiveMode.ManualDrag, scaleBar.InteractiveMode);
