@@ -152,10 +152,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
             SetPropertiesFrom(entity);
         }
 
-        /// <summary>Drops the vertices; with reuse the polyline keeps room for that many.</summary>
+        /// <summary>Drops the vertices; with reuse the first <paramref name="vertices"/> stay, as in the host.</summary>
         public void Reset(bool reuse, int vertices)
         {
-            while (NumberOfVertices > 0) RemoveVertexAt(NumberOfVertices - 1);
+            while (NumberOfVertices > (reuse ? vertices : 0)) RemoveVertexAt(NumberOfVertices - 1);
         }
     }
 
