@@ -336,9 +336,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public Extents3d(Point3d min, Point3d max) { MinPoint = min; MaxPoint = max; hasPoints = true; }
         public Point3d MinPoint { get; private set; }
         public Point3d MaxPoint { get; private set; }
+        /// <summary>As in the host, a new extents spans the origin alone, and each point widens it from there.</summary>
         public void AddPoint(Point3d p)
         {
-            if (!hasPoints) { MinPoint = MaxPoint = p; hasPoints = true; return; }
             MinPoint = new Point3d(Math.Min(MinPoint.X, p.X), Math.Min(MinPoint.Y, p.Y), Math.Min(MinPoint.Z, p.Z));
             MaxPoint = new Point3d(Math.Max(MaxPoint.X, p.X), Math.Max(MaxPoint.Y, p.Y), Math.Max(MaxPoint.Z, p.Z));
         }
@@ -346,7 +346,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void TransformBy(Matrix3d m) { MinPoint = m.Apply(MinPoint); MaxPoint = m.Apply(MaxPoint); }
         public static Extents3d Of(IEnumerable<Point3d> points)
         {
-            var e = new Extents3d(); foreach (var p in points) e.AddPoint(p); return e;
+            var e = new Extents3d(); foreach (var p in points) if (e.hasPoints) e.AddPoint(p); else e = new Extents3d(p, p); return e;
         }
     }
 

@@ -164,6 +164,7 @@ namespace Autodesk.Gis.StyleConversion
                 if (e is Line l) { points.Add(l.StartPoint); points.Add(l.EndPoint); }
                 else if (e is Polyline p) { for (int i = 0; i < p.NumberOfVertices; i++) points.Add(p.GetPoint3dAt(i)); if (p.Closed && points.Count > 0) points.Add(points[0]); }
                 if (points.Count < 2) continue;
+                if (symbol.Paths.Count == 0) extents = new Extents3d(points[0], points[0]);
                 points.ForEach(extents.AddPoint);
                 symbol.Paths.Add("M " + string.Join(" L ", points.Select(pt => pt.X.ToString(CultureInfo.InvariantCulture) + "," + pt.Y.ToString(CultureInfo.InvariantCulture))));
             }
