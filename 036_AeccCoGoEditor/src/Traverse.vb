@@ -268,7 +268,7 @@ Public Class Traverse
                         End If
 
                         ' set to new values
-                        p2d.Reset(True, iVertexCount3DPoly)
+                        p2d.Reset(False, iVertexCount3DPoly)
                         Dim i As Integer = 0
                         Dim tlLeg As TraverseLeg
                         ' n legs give n + 1 vertices.
