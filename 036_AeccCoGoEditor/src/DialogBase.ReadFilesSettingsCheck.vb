@@ -119,8 +119,8 @@ Partial Public Class DialogBase
             ' check for end of file, only one leg in file?
             If UBound(recordBreakData) > 0 Then
                 FromPoint = recordBreakData(1)
-                values = recordBreakData(2)
-                vSuffix = recordBreakData(3)
+                values = If(UBound(recordBreakData) > 1, recordBreakData(2), "")
+                vSuffix = If(UBound(recordBreakData) > 2, recordBreakData(3), "")
             Else
                 FromPoint = ""
                 values = ""
