@@ -52,6 +52,7 @@ Partial Public Class DialogBase
 
                     ' Extents3d orders the corners, so either diagonal gives the right minimum and
                     ' maximum.
+                    CurrentExtents = New Autodesk.AutoCAD.DatabaseServices.Extents3d(firstCorner, firstCorner)
                     CurrentExtents.AddPoint(firstCorner)
                     CurrentExtents.AddPoint(secondCorner)
                     bZoom = True
@@ -331,15 +332,21 @@ Partial Public Class DialogBase
         Try
             If gridTraverseData.RowCount > 0 Then
                 If gridTraverseData.SelectedCells.Count > 0 Then
+                    Dim bFirstPoint As Boolean = True
                     For Each oneCell As System.Windows.Forms.DataGridViewCell In gridTraverseData.SelectedCells
                         ' cLegs is indexed one above the grid row index. Several selected cells in
                         ' one row add the same points again, which leaves the extents unchanged.
                         Dim newLeg As TraverseLeg = g_Traverse.cLegs(oneCell.RowIndex + 1)
+                        If bFirstPoint Then
+                            CurrentExtents = New Autodesk.AutoCAD.DatabaseServices.Extents3d(newLeg.sPt, newLeg.sPt)
+                            bFirstPoint = False
+                        End If
                         CurrentExtents.AddPoint(newLeg.sPt)
                         CurrentExtents.AddPoint(newLeg.ePt)
                     Next
                 Else
                     Dim newLeg As TraverseLeg = g_Traverse.cLegs(gridTraverseData.CurrentRow.Index + 1)
+                    CurrentExtents = New Autodesk.AutoCAD.DatabaseServices.Extents3d(newLeg.sPt, newLeg.sPt)
                     CurrentExtents.AddPoint(newLeg.sPt)
                     CurrentExtents.AddPoint(newLeg.ePt)
                 End If
