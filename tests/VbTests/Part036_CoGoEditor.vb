@@ -194,6 +194,7 @@ Public Class Part036_CoGoEditor
         dlg.UpdatePolyline.Checked = True
         Assert.Equal(120, pl.GetPoint2dAt(1).X, 6)
         Assert.Equal(120, pl.GetPoint2dAt(2).X, 6)
+        Assert.Equal(3, pl.NumberOfVertices)
     End Sub
 
     <Fact> Public Sub TraverseIsReadFromAPicked2dPolyline()
@@ -230,6 +231,24 @@ Public Class Part036_CoGoEditor
         dlg.GridUpButton.PerformClick()
         Assert.Equal("S 45 E", dlg.gridTraverseData.Item(1, 1).Value)
         Near(14.1421, 0, CType(dlg.g_Traverse.cLegs(2), TraverseLeg).ePt, 0.001)
+    End Sub
+
+    <Fact> Public Sub ZoomAndPanFitTheLegsAwayFromTheOrigin()
+        Editor(New Point3d(5000, 5000, 0), New Point3d(5000, 5000, 0), {"N 90 E", "100"}, {"N 0 E", "50"})
+        Dim ed = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
+        Dim viewAt = Sub(x As Double, y As Double) Near(x, y, New Point3d(ed.GetCurrentView().CenterPoint.X, ed.GetCurrentView().CenterPoint.Y, 0))
+        dlg.ZoomExtentsToolStripMenuItem.PerformClick()
+        viewAt(5050, 5025)
+        Assert.Equal(55, ed.GetCurrentView().Height, 3)
+        dlg.gridTraverseData.CurrentCell = dlg.gridTraverseData.Item(1, 1)
+        dlg.ZoomRowToolStripMenuItem.PerformClick()
+        viewAt(5100, 5025)
+        ed.SetCurrentView(New Autodesk.AutoCAD.DatabaseServices.ViewTableRecord())
+        dlg.PanButton.PerformClick()
+        viewAt(5100, 5025)
+        Autodesk.AutoCAD.ApplicationServices.HostInput.Use(New StringReader("5200,5200" & vbLf & "5300,5250" & vbLf))
+        dlg.ZoomInDrawingToolStripMenuItem.PerformClick()
+        viewAt(5250, 5225)
     End Sub
 
     Private Function Reopen(path As String) As DialogBase
@@ -280,6 +299,11 @@ Public Class Part036_CoGoEditor
         Assert.Equal("1.0005", d2.ScaleRotateDataGridView.Item(1, 0).Value)
         Assert.Equal("10.05", d2.ScaleRotateDataGridView.Item(6, 0).Value)
         Near(640, 610, d2.g_Traverse.pPOC.pt)
+        ' A record may end before its fourth field.
+        Dim lines As String() = IO.File.ReadAllLines(path)
+        lines(7) = lines(7).Remove(lines(7).LastIndexOf(","c))
+        IO.File.WriteAllLines(path, lines)
+        Assert.Equal(4, Reopen(path).g_Traverse.cLegs.Count)
     End Sub
 
     ''' <summary>Types into a cell as a user does: the cell is edited, the text typed and the edit ended.</summary>
