@@ -175,7 +175,7 @@ Partial Module FileModule
 
             HHWriteLine(w, "Composite CN/C data")
             For j As Int16 = 1 To 6
-                HHWriteLine(w, CompA(Sc, j).Value, HYD_CompCN(Hyd, j))
+                HHWriteLine(w, HYD_CompA(Hyd, j).Value, HYD_CompCN(Hyd, j))
             Next
 
             HHWriteLine(w, "TR55 Tc data")
