@@ -384,6 +384,12 @@ Public Class Part021_Calculations
                          Assert.True(WeirCurrentCalc(Sc))
                          Assert.InRange(WeirQ(1).EngValue, 16.6F, 16.7F)
                          Assert.Equal("1.00", m.GridCR.TextMatrix(2, 0))
+                         ' A typed coefficient is kept when the weir type is switched away and back.
+                         Type(m, "", "", "", "", "", "", "3.5")
+                         m.RadioButton15.Checked = True
+                         m.RadioButton14.Checked = True
+                         m.RunBut.PerformClick()
+                         Assert.InRange(WeirQ(1).EngValue, 17.4F, 17.6F)
                      End Sub)
     End Sub
 
@@ -411,21 +417,46 @@ Public Class Part021_Files
     Public Sub Project_saved_and_opened_again_gives_the_same_results()
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part021_roundtrip.hxp")
         Dim first As String = Nothing
+        Dim typed()() As String = {New String() {"0.5", "10", "0.9", "2"}, New String() {"80", "30"}}
+        Dim composites As Integer = 0
         RunInExpress(Sub(m)
                          Culvert(m)
                          first = m.GridCR.TextMatrix(4, 9)
+                         ' A composite C for the rational hydrograph, another composite CN for the SCS one.
+                         m.TaskBut3.PerformClick()
+                         For Each radio As RadioButton In {m.RadioButton12, m.RadioButton13}
+                             radio.Checked = True
+                             Type(m, "", "0")
+                             CellButton(m, 3)
+                         Next
                          FILN = file
                          FileModule.SaveFile()
-                     End Sub, R.ExpressApp_Hydraflow_Express)
+                     End Sub, R.ExpressApp_Hydraflow_Express, Function(f)
+                                                                   If TypeOf f IsNot COMPC Then Return False
+                                                                   Dim b As List(Of TextBox) = Boxes(f)
+                                                                   For i As Integer = 0 To typed(composites).Length - 1
+                                                                       b(i).Focus()
+                                                                       b(i).Text = typed(composites)(i)
+                                                                   Next i
+                                                                   composites += 1
+                                                                   CType(f, COMPC).OKCOMP.Focus()
+                                                                   CType(f, COMPC).OKCOMP.PerformClick()
+                                                                   Return True
+                                                               End Function)
         RunInExpress(Sub(m)
                          FILN = file
                          FileModule.OpenFile()
+                         m.SetSectionBut() ' as File > Open does after the read
                          m.TaskBut1.PerformClick()
                          m.TaskBut0.PerformClick()
                          Assert.Equal(100.0F, INVD(Sc).EngValue, 2)
                          Assert.Equal(ExpressEnums.EnumLType.ExpressApp_Circular, LType(Sc))
                          m.RunBut.PerformClick()
                          Assert.Equal(first, m.GridCR.TextMatrix(4, 9))
+                         ' Each hydrograph reads back its own composite areas.
+                         m.TaskBut3.PerformClick()
+                         m.RadioButton12.Checked = True
+                         Assert.Equal({10.0F, 2.0F}, {CompA(Sc, 1).EngValue, CompA(Sc, 2).EngValue})
                      End Sub)
     End Sub
 
@@ -473,6 +504,29 @@ Public Class Part021_Files
                 If Convert.ToInt32(v) <> 0 Then Assert.Equal(v, EnumFuncs.StringToEnum(t, EnumFuncs.EnumToString(t, v, False), False))
             Next
         Next
+    End Sub
+
+    <Fact>
+    Public Sub Comma_export_to_a_file_that_cannot_be_written_says_so()
+        Dim told As Boolean = False
+        RunInExpress(Sub(m)
+                         Culvert(m)
+                         m.MNUExportCom.PerformClick()
+                         Assert.True(told)
+                         Assert.Equal(Cursors.Default, m.Cursor)
+                     End Sub, answer:=Function(f)
+                                          If f.Text = R.MainMenu_Export_results_as_comma_delimited_file Then
+                                              ' No file can be made in /proc.
+                                              Inside(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = "/proc/part021.txt"
+                                              Press(f, "Save")
+                                          ElseIf f.Text = R.MainMenu_Cannot_export Then
+                                              told = True
+                                              Press(f, "OK")
+                                          Else
+                                              Return False
+                                          End If
+                                          Return True
+                                      End Function)
     End Sub
 
     <Fact>
