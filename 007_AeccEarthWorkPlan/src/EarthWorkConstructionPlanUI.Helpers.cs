@@ -471,6 +471,39 @@ namespace AeccEarthWorkPlan
 						nCutVolume = nMulSpace*(2*nH2 + nH1 + 2*nH3 - nTemp)/6 + nFillVolume;
 						break;
 					case 2:
+						// Fill corners diagonally opposite (1 and 3, or 2 and 4). The mean height, that of
+						// the middle of the cell, tells which pair joins across the middle: each corner of
+						// the other sign is cut off alone, its triangle taken as in case 1, and the joined
+						// pair takes the rest, so fill less cut is the area times the mean height.
+						if (arElev[1] >= 0 == arElev[3] >= 0)
+						{
+							nFillVolume = 0.0;
+							nCutVolume = 0.0;
+							nH1 = (arElev[1] + arElev[2] + arElev[3] + arElev[4])/4;
+							for (i = 1; i <= 4; i++)
+							{
+								nTemp = System.Math.Abs(arElev[i]);
+								nH2 = System.Math.Abs(arElev[5-i]);
+								nH3 = System.Math.Abs(arElev[5-TF1(i)]);
+								if (arElev[i] >= 0 & nH1 < 0)
+								{
+									nFillVolume += nMulSpace*System.Math.Pow(nTemp, 3)/(6*(nH2 + nTemp)*(nH3 + nTemp));
+								}
+								else if (arElev[i] < 0 & nH1 >= 0)
+								{
+									nCutVolume += nMulSpace*System.Math.Pow(nTemp, 3)/(6*(nH2 + nTemp)*(nH3 + nTemp));
+								}
+							}
+							if (nH1 >= 0)
+							{
+								nFillVolume = nCutVolume + nMulSpace*nH1;
+							}
+							else
+							{
+								nCutVolume = nFillVolume - nMulSpace*nH1;
+							}
+							break;
+						}
 						// Only pairs 1-2, 2-3 and 3-4 are tried, with no break, so the last
 						// matching pair wins. TF2 gives the corner before i, and 10 minus the
 						// other three indexes gives the last one. For i = 2: 10-2-2-1-1 = 4.
