@@ -531,11 +531,12 @@ namespace AeccEarthWorkPlan
 						break;
 					case 3:
 						// Negates the caller's arElev in place, up to and including the first cut
-						// corner. The single-fill formulas then apply with cut and fill swapped.
+						// corner (the first above 0 once negated: a fill corner of 0 turns to -0).
+						// The single-fill formulas then apply with cut and fill swapped.
 						for (i = 1; i <= 4; i++)
 						{
 							arElev[i] = -arElev[i];
-							if (arElev[i] >= 0)
+							if (arElev[i] > 0)
 							{
 								nTemp = System.Math.Abs(arElev[i]);
 								nH1 = System.Math.Abs(arElev[TF1(i)]);
