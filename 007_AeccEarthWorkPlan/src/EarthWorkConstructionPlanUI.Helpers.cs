@@ -629,8 +629,7 @@ namespace AeccEarthWorkPlan
 				{
 					GetParameter(arElev, ref nTemp1, ref nTemp2, ref nTemp3, ref nFlag);
 					double nA = 0.0;
-					// Flag 0, meaning some corner within 1e-6 of zero, writes nothing. For flags 1
-					// and -1 only one output is written.
+					// For flags 1 and -1 only one output is written.
 					if (nFlag == 1 | nFlag == -1)
 					{
 						nA = System.Math.Abs(nSpace*nSpace*(nTemp1 + nTemp2 + nTemp3)/6);
@@ -667,43 +666,43 @@ namespace AeccEarthWorkPlan
 
 			/// <summary>
 			/// Orders the three heights so nH3 is the odd-signed corner. Flag 2 means nH3 is the
-			/// only cut, -2 means it is the only fill, and 1 or -1 mean no sign change. Outputs are
-			/// made absolute at the end.
+			/// only cut, -2 means it is the only fill, and 1 or -1 mean no sign change. A height within
+			/// 1e-6 of zero goes with the other two, or counts as fill. Outputs are made absolute at the end.
 			/// </summary>
 			private static void GetParameter(double[] arElev, ref double nH1, ref double nH2, ref double nH3, ref short nFlag)
 			{
 				double temp1 = arElev[1];
 				double temp2 = arElev[2];
 				double temp3 = arElev[3];
-				if (EO_General.IsLargerThan(temp1, 0) & EO_General.IsLargerThan(temp2, 0) & EO_General.IsLargerThan(temp3, 0))
+				if (!EO_General.IsLessThan(temp1, 0) & !EO_General.IsLessThan(temp2, 0) & !EO_General.IsLessThan(temp3, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp2;
 					nH3 = temp3;
 					nFlag = 1;
 				}
-				else if (EO_General.IsLessThan(temp1, 0) & EO_General.IsLessThan(temp2, 0) & EO_General.IsLessThan(temp3, 0))
+				else if (!EO_General.IsLargerThan(temp1, 0) & !EO_General.IsLargerThan(temp2, 0) & !EO_General.IsLargerThan(temp3, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp2;
 					nH3 = temp3;
 					nFlag = -1;
 				}
-				else if (EO_General.IsLessThan(temp1, 0) && EO_General.IsLargerThan(temp2, 0) && EO_General.IsLargerThan(temp3, 0))
+				else if (EO_General.IsLessThan(temp1, 0) && !EO_General.IsLessThan(temp2, 0) && !EO_General.IsLessThan(temp3, 0))
 				{
 					nH1 = temp3;
 					nH2 = temp2;
 					nH3 = temp1;
 					nFlag = 2;
 				}
-				else if (EO_General.IsLessThan(temp2, 0) && EO_General.IsLargerThan(temp1, 0) && EO_General.IsLargerThan(temp3, 0))
+				else if (EO_General.IsLessThan(temp2, 0) && !EO_General.IsLessThan(temp1, 0) && !EO_General.IsLessThan(temp3, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp3;
 					nH3 = temp2;
 					nFlag = 2;
 				}
-				else if (EO_General.IsLessThan(temp3, 0) && EO_General.IsLargerThan(temp1, 0) && EO_General.IsLargerThan(temp2, 0))
+				else if (EO_General.IsLessThan(temp3, 0) && !EO_General.IsLessThan(temp1, 0) && !EO_General.IsLessThan(temp2, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp2;
