@@ -33,6 +33,7 @@ namespace AeccEarthWorkPlan
         public RemoveDialog()
         {
             InitializeComponent();
+            m_oSetting = Utilities.EarthWorkSetting;
             UserForm_Initialize();
         }
 
