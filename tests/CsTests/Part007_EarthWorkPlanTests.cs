@@ -83,6 +83,11 @@ namespace CsTests
                 {
                     Assert.Equal(new[] { "EG", "FG" }, remove.EarthListView.Items.Cast<ListViewItem>().Single().SubItems.Cast<ListViewItem.ListViewSubItem>().Skip(1).Select(s => s.Text));
                 }
+                // Built without a setting, the dialog reads the plug-in's own.
+                using (var remove = new RemoveDialog())
+                {
+                    Assert.Single(remove.EarthListView.Items);
+                }
                 own.Delete();
                 plan.DeleteThisEarthWorkEntities(ref setting, "EG@FG");
             }
@@ -133,8 +138,23 @@ namespace CsTests
             EarthWorkConstructionPlanUI.EO_Arithmetic.FourPrismNearArithmetic(10, 10, new double[] { 0, -2, 0, 0, -2 }, ref fill, ref cut);
             Assert.Equal(0, fill, 6);
             Assert.Equal(100, cut, 6);
+            // Fill at corners 1 and 3, cut at 2 and 4, mean height 0.25: the cut corners are cut off
+            // alone, the fill is 100 x 0.25 more than the cut.
+            EarthWorkConstructionPlanUI.EO_Arithmetic.FourPrismNearArithmetic(10, 10, new double[] { 0, 3, -1, 1, -2 }, ref fill, ref cut);
+            Assert.Equal(100 * (1.0 / 48 + 8.0 / 90), cut, 6);
+            Assert.Equal(cut + 25, fill, 6);
+            EarthWorkConstructionPlanUI.EO_Arithmetic.FourPrismNearArithmetic(10, 10, new double[] { 0, 1, -3, 2, -1 }, ref fill, ref cut);
+            Assert.Equal(100 * (1.0 / 48 + 8.0 / 90), fill, 6);
+            Assert.Equal(fill + 25, cut, 6);
+            // Corner 1 on grade counts as fill: corner 3 is the one cut corner.
+            EarthWorkConstructionPlanUI.EO_Arithmetic.FourPrismNearArithmetic(10, 10, new double[] { 0, 0, 1, -1, 1 }, ref fill, ref cut);
+            Assert.Equal(100.0 / 24, cut, 6);
+            Assert.Equal(50 + 100.0 / 24, fill, 6);
             EarthWorkConstructionPlanUI.EO_Arithmetic.ThreePrismNearArithmetic(10, new double[] { 0, -1, -1, -1, -1 }, 3, ref fill, ref cut);
             Assert.Equal(100, cut, 6);
+            // A corner on grade still bounds its triangles: the mean of the two splits, 250/3 and 200/3.
+            EarthWorkConstructionPlanUI.EO_Arithmetic.ThreePrismNearArithmetic(10, new double[] { 0, 0, 1, 1, 1 }, 3, ref fill, ref cut);
+            Assert.Equal(75, fill, 6);
             // A 2.5 x 2.5 cell, all corners 1 ft of fill: 6.25 ft3, not the area truncated to 6.
             EarthWorkConstructionPlanUI.EO_Arithmetic.FourPrismNearArithmetic(2.5, 2.5, new double[] { 0, 1, 1, 1, 1 }, ref fill, ref cut);
             Assert.Equal(6.25, fill, 6);
