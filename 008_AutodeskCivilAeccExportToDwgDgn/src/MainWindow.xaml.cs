@@ -187,7 +187,7 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
             for (int index = 1; index > 0; index++)
             {
                 result = folder + "\\" + name + "(" + index.ToString() + ")" + extension;
-                if (!File.Exists(result))
+                if (!File.Exists(result) && !Utils.OriginalNameResolvedName_Map.ContainsValue(result))
                 {
                     break;
                 }
@@ -222,14 +222,20 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
             foreach (string fileName in outputFileNames)
             {
                 // A name conflicts if the file already exists on disk or an earlier layout in this
-                // run already claimed the same name.
-                if (!File.Exists(fileName) && !Utils.OriginalNameResolvedName_Map.ContainsValue(fileName))
+                // run already claimed the same name. Each layout gets its own key, in the order
+                // ExportCommand takes them: the name, then the name with a "|" for each earlier one.
+                string key = fileName;
+                while (Utils.OriginalNameResolvedName_Map.ContainsKey(key) || conflictFileNames.Contains(key))
                 {
-                    Utils.OriginalNameResolvedName_Map[fileName] = fileName;
+                    key += "|";
+                }
+                if (!File.Exists(fileName) && key == fileName)
+                {
+                    Utils.OriginalNameResolvedName_Map[key] = fileName;
                 }
                 else
                 {
-                    conflictFileNames.Add(fileName);
+                    conflictFileNames.Add(key);
                 }
             }
 
@@ -239,12 +245,14 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
             FileConflictsTaskDialog.FileConflictsOption optionForAll = FileConflictsTaskDialog.FileConflictsOption.ExportAndReplace;
             foreach (string conflictFileName in conflictFileNames)
             {
+                string fileName = conflictFileName.TrimEnd('|');
                 FileConflictsTaskDialog.FileConflictsOption option = optionForAll;
                 if (!applyToAll)
                 {
-                    string keepBothFileName = getKeepBothFileName(conflictFileName);
-                    FileInfo fileInfo = new FileInfo(conflictFileName);
-                    FileConflictsTaskDialog dialog = new FileConflictsTaskDialog(conflictFileName, fileInfo.Length.ToString() + "Byte", fileInfo.LastWriteTime.ToString(), keepBothFileName, true);
+                    string keepBothFileName = getKeepBothFileName(fileName);
+                    // A name that only an earlier layout of this run takes is not on disk yet.
+                    FileInfo fileInfo = new FileInfo(fileName);
+                    FileConflictsTaskDialog dialog = new FileConflictsTaskDialog(fileName, fileInfo.Exists ? fileInfo.Length.ToString() + "Byte" : string.Empty, fileInfo.Exists ? fileInfo.LastWriteTime.ToString() : string.Empty, keepBothFileName, true);
                     option = dialog.ShowDialog(out applyToAll);
                     if (applyToAll)
                     {
@@ -260,12 +268,12 @@ namespace Autodesk.Civil.AeccExportToDwgDgn
                         Utils.OriginalNameResolvedName_Map[conflictFileName] = string.Empty;
                         break;
                     case FileConflictsTaskDialog.FileConflictsOption.ExportAndReplace:
-                        Utils.OriginalNameResolvedName_Map[conflictFileName] = conflictFileName;
+                        Utils.OriginalNameResolvedName_Map[conflictFileName] = fileName;
                         break;
                     case FileConflictsTaskDialog.FileConflictsOption.ExportKeepBoth:
-                        // Keep-both maps to the first free "name(n)" file on disk. For example, if
-                        // a.dgn and a(1).dgn exist, this gives a(2).dgn.
-                        Utils.OriginalNameResolvedName_Map[conflictFileName] = getKeepBothFileName(conflictFileName);
+                        // Keep-both maps to the first "name(n)" file free on disk and in this run. For
+                        // example, if a.dgn and a(1).dgn exist, this gives a(2).dgn.
+                        Utils.OriginalNameResolvedName_Map[conflictFileName] = getKeepBothFileName(fileName);
                         break;
                 }
             }

@@ -162,11 +162,18 @@ namespace Autodesk.Civil.AeccExportToDwgDgn.Source
                         }
                         // An empty mapped name means this output is skipped. Any other mapped name
                         // replaces the destination, and the matching DWG or DGN path must follow
-                        // it.
+                        // it. Layouts that share a name hold an entry each, in their order (the
+                        // name, then the name with "|", "||", ...): a layout takes the first, the
+                        // others move up.
                         if (Utils.OriginalNameResolvedName_Map.ContainsKey(dest_file_name))
                         {
-                            if (Utils.OriginalNameResolvedName_Map[dest_file_name] == string.Empty) continue;
-                            dest_file_name = Utils.OriginalNameResolvedName_Map[dest_file_name];
+                            string resolved = Utils.OriginalNameResolvedName_Map[dest_file_name];
+                            string key = dest_file_name;
+                            for (; Utils.OriginalNameResolvedName_Map.ContainsKey(key + "|"); key += "|")
+                                Utils.OriginalNameResolvedName_Map[key] = Utils.OriginalNameResolvedName_Map[key + "|"];
+                            Utils.OriginalNameResolvedName_Map.Remove(key);
+                            if (resolved == string.Empty) continue;
+                            dest_file_name = resolved;
                             if (dgn)
                             {
                                 destDgnFile = dest_file_name;
