@@ -98,6 +98,15 @@ namespace CsTests
             new ExportCommand(vm).Execute(null);
             Assert.False(File.Exists(keepBoth));
             Assert.Equal("old", File.ReadAllText(dest));
+
+            // Two layouts of one output name, the second kept apart: each has its own entry.
+            vm.ExportLayoutsRawData.ExportLayouts.Add(Utils.GetCurDocLayouts(vm, true).ExportLayouts[0]);
+            vm.NotifyExportLayoutsForBindChanged();
+            Utils.OriginalNameResolvedName_Map[dest] = dest;
+            Utils.OriginalNameResolvedName_Map[dest + "|"] = keepBoth;
+            new ExportCommand(vm).Execute(null);
+            Assert.StartsWith("drawing stand-in", File.ReadAllText(dest));
+            Assert.True(File.Exists(keepBoth));
         }
 
         [Fact]
