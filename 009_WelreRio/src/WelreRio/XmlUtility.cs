@@ -5,12 +5,12 @@ using System.Xml.Serialization;
 namespace WelreRio
 {
 	/// <summary>
-	/// Both methods swallow every exception. Serialize can fail silently, and Deserialize returns
-	/// null for a missing or malformed file.
+	/// Neither method throws. Serialize returns false when the file could not be written (it may
+	/// then be missing or partly written), and Deserialize returns null for a missing or malformed file.
 	/// </summary>
 	public class XmlUtility<T> where T:class 
 	{
-		public static void Serialize(T rootDocument, string outputXmlFileName)
+		public static bool Serialize(T rootDocument, string outputXmlFileName)
 		{
 			try
 			{
@@ -23,7 +23,9 @@ namespace WelreRio
 			}
 			catch (Exception)
 			{
+				return false;
 			}
+			return true;
 		}
 
 		public static T Deserialize(string inputXmlFileName)
