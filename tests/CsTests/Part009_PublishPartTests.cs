@@ -57,6 +57,15 @@ namespace CsTests
         }
 
         [Fact]
+        public void XmlUtility_SerializeTellsWhetherTheFileWasWritten()
+        {
+            string file = Path.Combine(Path.GetTempPath(), "part009_" + Path.GetRandomFileName() + ".xml");
+            Assert.True(XmlUtility<RootDocument>.Serialize(new RootDocument("Acme", new System.Collections.Generic.List<Part>()), file));
+            Assert.Equal("Acme", XmlUtility<RootDocument>.Deserialize(file).Vendor);
+            Assert.False(XmlUtility<RootDocument>.Serialize(new RootDocument(), Path.Combine(file + ".missing", "part.xml")));
+        }
+
+        [Fact]
         public void CreateContentFile_WritesWellFormedXmlUnderAnyCulture()
         {
             string folder = PublishPartUtils.CreateTempFolder(Guid.Empty);
