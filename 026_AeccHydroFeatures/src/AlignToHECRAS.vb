@@ -194,9 +194,12 @@ Public Class AlignToHECRAS
     End Sub
     ''' <summary>
     ''' The list is rebuilt every time it opens, so surfaces added to the drawing meanwhile appear.
-    ''' With no surfaces left, the dialog closes.
+    ''' With no surfaces left, the dialog closes. The surface chosen stays chosen (the first where it is gone), without
+    ''' the reach reload that would clear the picked banks.
     ''' </summary>
     Private Sub SurfaceCB_DropDown(sender As Object, e As EventArgs) Handles SurfaceCB.DropDown
+        Dim Current As String = SurfaceCB.Text
+        RemoveHandler SurfaceCB.SelectedIndexChanged, AddressOf SurfaceCB_SelectedIndexChanged
         SurfaceCB.Items.Clear()
         Dim SurfList() As String = LoadC3DObjectList(eC3DObjectType.kSurfaces, Nothing, Nothing)
         If SurfList.Length = 0 Then
@@ -205,7 +208,8 @@ Public Class AlignToHECRAS
             Exit Sub
         End If
         SurfaceCB.Items.AddRange(SurfList)
-        SurfaceCB.SelectedIndex = 0
+        SurfaceCB.SelectedIndex = Math.Max(0, SurfaceCB.Items.IndexOf(Current))
+        AddHandler SurfaceCB.SelectedIndexChanged, AddressOf SurfaceCB_SelectedIndexChanged
     End Sub
     Private Sub SiteCB_DropDown(sender As Object, e As EventArgs) Handles SiteCB.DropDown
     End Sub
