@@ -163,6 +163,18 @@ Public Class Part026_HydroFeatures
         Assert.Contains("REACH LENGTHS: 200.00, 200.00, 200.00", firstSection)
         Assert.Contains("1000.00, 900.00, 109.00", firstSection)
         Assert.Contains("950.00, 900.00, 115.00", firstSection)
+
+        ' In the dialog, the last surface and a bank (the reach) picked stay when the surface list is opened.
+        TinSurface.Create(Db(), "P26Other")
+        Dim dlg As New AlignToHECRAS()
+        dlg.Show()
+        Dim surfaces As ComboBox = CType(dlg.Controls.Find("SurfaceCB", True).Single(), ComboBox), left As CheckBox = CType(dlg.Controls.Find("TB_LeftBank", True).Single(), CheckBox)
+        surfaces.SelectedIndex = surfaces.Items.Count - 1
+        CType(dlg.Controls.Find("CHKBanks", True).Single(), CheckBox).Checked = True
+        HostInput.Use(New StringReader(reach.Handle.ToString() & vbLf))
+        left.Checked = True
+        surfaces.DroppedDown = True
+        Assert.Equal({"P26Other", "True"}, {surfaces.Text, left.Checked.ToString()})
     End Sub
 
     ''' <summary>The export in a runner session: the dialog hides itself for the save dialog and for each bank pick (the first one cancelled).</summary>
