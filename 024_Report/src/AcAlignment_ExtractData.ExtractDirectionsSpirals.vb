@@ -278,7 +278,8 @@ cNext:
         sw.WriteLine("        Ys                " & FormatDistance(spiral.TotalY, ""))
         sw.WriteLine("        p                 " & FormatDistance(spiral.P, ""))
         sw.WriteLine("        k                 " & FormatDistance(spiral.K, ""))
-        sw.WriteLine("        k'                " & FormatDistance(spiral.P, ""))
+        ' k' is the spiral's parameter A, the square root of radius times length.
+        sw.WriteLine("        k'                " & FormatDistance(spiral.A, ""))
         Dim tmpX, tmpY As Double
         align.StationOffset(spiral.SPIPoint.X, spiral.SPIPoint.Y, tmpX, tmpY)
     End Sub
@@ -310,7 +311,7 @@ cNext:
         rw.RenderLine("        Ys                " & FormatDistance(spiral.TotalY, ""), False)
         rw.RenderLine("        p                 " & FormatDistance(spiral.P, ""), False)
         rw.RenderLine("        k                 " & FormatDistance(spiral.K, ""), False)
-        rw.RenderLine("        k'                " & FormatDistance(spiral.P, ""), False)
+        rw.RenderLine("        k'                " & FormatDistance(spiral.A, ""), False)
         Dim tmpX, tmpY As Double
         align.StationOffset(spiral.SPIPoint.X, spiral.SPIPoint.Y, tmpX, tmpY)
     End Sub
