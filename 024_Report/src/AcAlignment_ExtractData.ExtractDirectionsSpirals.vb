@@ -84,8 +84,8 @@ Partial Friend Class AcAlignment_ExtractData
         Dim bTmp As Boolean = False
         Try
 
-            ' Only the sub-entity's end station is tested, exclusive at both bounds.
-            If (se.EndStation > m_dStaStart And se.EndStation < m_dStaEnd) Then
+            ' Only the sub-entity's end station is tested: after the range's start, up to and with its end.
+            If (se.EndStation > m_dStaStart And se.EndStation <= m_dStaEnd) Then
                 bTmp = True
             End If
         Catch
