@@ -65,6 +65,14 @@ Public Class Part024_Report
         Assert.Matches("Radius\s+100\.000", text)
         Assert.Matches("Delta\s+90°00'00""\(LT\)", text)
         Assert.Matches("EC\s+N 100\.0000\s+E 200\.0000\s+2\+57\.08", text)
+
+        ' Spirals of 50 into and out of a radius of 100, the second ending the alignment and the range: p, k, and k' the spiral's A = √(100 · 50).
+        a = NewAlignment(0, 0, 100, 0)
+        a.AddSpiralCurveSpiral(50, 100, 50, 50, False)
+        Using sw As New StreamWriter(path)
+            AcAlignment_ExtractData.ExtractData_Txt(CType(a.AcadObject, AeccAlignment), a.StartingStation, a.EndingStation, sw)
+        End Using
+        Assert.Matches("Spiral-Out[\s\S]+p\s+1\.039.\s+k\s+24\.948.\s+k'\s+70\.711", File.ReadAllText(path))
     End Sub
 
     ''' <summary>
@@ -88,6 +96,16 @@ Public Class Part024_Report
         Assert.Matches("Station Ahead: 10\+00\.00\s+N 90°00'00"" E\s+50\.000'\s+N 0\.0000\s+E 100\.0000\s+10\+50\.00\s+Line \(1\)", text)
         Assert.Matches("EC\s+N 100\.0000\s+E 200\.0000\s+12\+07\.08", text)
         Assert.DoesNotContain("13+07.08", text)
+
+        ' Spirals of 50 into and out of a radius of 100, the second ending the alignment and the range: k' is the spiral's A = √(100 · 50).
+        a = NewAlignment(0, 0, 100, 0)
+        a.AddSpiralCurveSpiral(50, 100, 50, 50, False)
+        rw = New ReportWriter(html)
+        rw.HtmlBegin() : rw.BodyBegin()
+        AcAlignment_ExtractData.ExtractData_Html(CType(a.AcadObject, AeccAlignment), a.StartingStation, a.EndingStation, rw)
+        rw.BodyEnd() : rw.HtmlEnd()
+        ReportConverter.GenerateReportFileFromHTML(html, txt, ReportConverter.FileType.Text)
+        Assert.Matches("Spiral-Out[\s\S]+k\s+24\.948.\s+k'\s+70\.711", File.ReadAllText(txt))
     End Sub
 
     ''' <summary>
