@@ -1770,6 +1770,8 @@ Public Module C3DFuncs
                 Select Case loopCnt
                     Case 0
                         AName = My.Resources.AeccHFL_LeftBankDash
+                    Case 1
+                        AName = My.Resources.AeccHFL_RightBankDash
 
                 End Select
 
