@@ -342,7 +342,7 @@ Friend Class EVENTMGR
         CMDialog1Save.FilterIndex = 1
         CMDialog1Open.DefaultExt = "pcp"
         CMDialog1Save.DefaultExt = "pcp"
-        CMDialog1Open.ShowDialog()
+        If CMDialog1Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         If Err.Number = 32755 Then
         Else
             ' An empty file name ends the handler before any file is opened or any value is read.
@@ -420,7 +420,7 @@ Friend Class EVENTMGR
         CMDialog1Save.Filter = My.Resources.EVENTMGR__pcp_Files____pcp
         CMDialog1Save.FilterIndex = 1
         CMDialog1Save.DefaultExt = "pcp"
-        CMDialog1Save.ShowDialog()
+        If CMDialog1Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         If Err.Number = 32755 Then
         Else
             If CMDialog1Save.FileName = String.Empty Then Exit Sub
