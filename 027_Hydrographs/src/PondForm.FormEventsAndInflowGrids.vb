@@ -271,7 +271,7 @@ Partial Friend Class PondForm
                     Me.GridCulv.ComboList = String.Empty
                     If MAINMOD1.HHVal(GridCulv.Text) <= 0 Then
                         If CSR(eventArgs.Col, MAINMOD1.RNO).EngValue > 0 Then
-                            GridCulv.Text = CStr(CSR(eventArgs.Col, MAINMOD1.RNO).EngValue) 'restores original value if user inputs 0 or neg. number
+                            GridCulv.Text = CStr(CSR(eventArgs.Col, MAINMOD1.RNO).Value) 'restores original value if user inputs 0 or neg. number
                         Else
                             GridCulv.Text = String.Empty
                         End If
@@ -286,7 +286,7 @@ Partial Friend Class PondForm
                     ' The first column's invert elevation defaults to the pond's lowest elevation
                     ' when it is empty or not positive.
                     If MAINMOD1.HHVal(GridCulv.Text) <= 0 And eventArgs.Col = 1 Then
-                        GridCulv.Text = HHVB6.Format(ELE(0, MAINMOD1.RNO).EngValue, UnitFormat)
+                        GridCulv.Text = HHVB6.Format(ELE(0, MAINMOD1.RNO).Value, UnitFormat)
                     End If
                 Case 5 'Length
                     Me.GridCulv.ComboList = String.Empty
