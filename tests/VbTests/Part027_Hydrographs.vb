@@ -190,6 +190,35 @@ Public Class Part027_Hydrographs
         f.Dispose()
     End Sub
 
+    <Fact> Public Sub Precipitation_manager_open_and_save_cancelled_read_and_write_no_file()
+        Model()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part027_cancel.pcp")
+        IO.File.Delete(file)
+        Dim canceller As New Timer With {.Interval = 50}
+        AddHandler canceller.Tick, Sub()
+                                       For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If d.GetType().Name = "DialogForm" Then d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
+                                       Next
+                                   End Sub
+        Dim f As New EVENTMGR()
+        f.Show()
+        canceller.Start()
+        Try
+            ' Save, cancelled, writes nothing to the last file's name.
+            PRECIPFILN = file
+            f.SAVEBUT.PerformClick()
+            Assert.False(IO.File.Exists(file))
+            ' Open, cancelled after an earlier open of a file of 1 in depths, keeps the 4.5 in.
+            IO.File.WriteAllText(file, """Hydraflow Hydrographs 2007 Precipitation Data""" & String.Concat(Enumerable.Repeat(vbCrLf & "1, 1, 1, 1, 1, 1, 1, 1, #TRUE#", IDF)))
+            f.CMDialog1Open.FileName = file
+            f.OPENBUT.PerformClick()
+            Assert.Equal(4.5!, SCSP(Ten).EngValue)
+        Finally
+            canceller.Stop()
+            f.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub File_dialogs_take_the_filters()
         For Each filter As String In New String() {Hydrographs.My.Resources.Resources.mainmen1__gpw_Files____gpw, Hydrographs.My.Resources.Resources.HydroApp__csv_Files____csv, Hydrographs.My.Resources.Resources.EVENTMGR__pcp_Files____pcp, Hydrographs.My.Resources.Resources.storm__cds_Files____cds, Hydrographs.My.Resources.Resources.HydroApp__CDS_Files____CDS, Hydrographs.My.Resources.Resources.PondForm__txt_Files____txt, Hydrographs.My.Resources.Resources.addman__csv_Files____csv__txt_Files____txt, Hydrographs.My.Resources.Resources.HydroApp_Bitmap____bmp____bmp}
             Using d As New SaveFileDialog()
@@ -422,7 +451,15 @@ Public Class Part027_Hydrographs
             Assert.Equal(Enums.EnumWeirRegime.pondcalc_s, WeirRegime(z, 1, 1))
             ' Below the crest nothing enters the riser, so nothing leaves through the culvert.
             Assert.Equal(0.0!, DIS(z - 25S, 1).EngValue)
+            ' In SI an empty span offers the rise and a zero invert the pond's bottom, each in the grid's own units.
+            Express.UnitConvertersManager.IsSI = True
+            f.GridCulv.EditCell(1, 2, "600") : f.GridCulv.EditCell(4, 1, "0")
+            f.GridCulv.StartEdit(2, 2, Nothing) : f.GridCulv.FinishEdit(True)
+            f.GridCulv.StartEdit(4, 1, Nothing) : f.GridCulv.FinishEdit(True)
+            Assert.Equal(600.0!, CSS(2, 1).Value, 1)
+            Assert.Equal(30.48, HHVal(f.GridCulv.TextMatrix(4, 1)), 2)
         Finally
+            Express.UnitConvertersManager.IsSI = False
             f.Close()
         End Try
     End Sub
