@@ -471,6 +471,39 @@ namespace AeccEarthWorkPlan
 						nCutVolume = nMulSpace*(2*nH2 + nH1 + 2*nH3 - nTemp)/6 + nFillVolume;
 						break;
 					case 2:
+						// Fill corners diagonally opposite (1 and 3, or 2 and 4). The mean height, that of
+						// the middle of the cell, tells which pair joins across the middle: each corner of
+						// the other sign is cut off alone, its triangle taken as in case 1, and the joined
+						// pair takes the rest, so fill less cut is the area times the mean height.
+						if (arElev[1] >= 0 == arElev[3] >= 0)
+						{
+							nFillVolume = 0.0;
+							nCutVolume = 0.0;
+							nH1 = (arElev[1] + arElev[2] + arElev[3] + arElev[4])/4;
+							for (i = 1; i <= 4; i++)
+							{
+								nTemp = System.Math.Abs(arElev[i]);
+								nH2 = System.Math.Abs(arElev[5-i]);
+								nH3 = System.Math.Abs(arElev[5-TF1(i)]);
+								if (arElev[i] >= 0 & nH1 < 0)
+								{
+									nFillVolume += nMulSpace*System.Math.Pow(nTemp, 3)/(6*(nH2 + nTemp)*(nH3 + nTemp));
+								}
+								else if (arElev[i] < 0 & nH1 >= 0)
+								{
+									nCutVolume += nMulSpace*System.Math.Pow(nTemp, 3)/(6*(nH2 + nTemp)*(nH3 + nTemp));
+								}
+							}
+							if (nH1 >= 0)
+							{
+								nFillVolume = nCutVolume + nMulSpace*nH1;
+							}
+							else
+							{
+								nCutVolume = nFillVolume - nMulSpace*nH1;
+							}
+							break;
+						}
 						// Only pairs 1-2, 2-3 and 3-4 are tried, with no break, so the last
 						// matching pair wins. TF2 gives the corner before i, and 10 minus the
 						// other three indexes gives the last one. For i = 2: 10-2-2-1-1 = 4.
@@ -498,11 +531,12 @@ namespace AeccEarthWorkPlan
 						break;
 					case 3:
 						// Negates the caller's arElev in place, up to and including the first cut
-						// corner. The single-fill formulas then apply with cut and fill swapped.
+						// corner (the first above 0 once negated: a fill corner of 0 turns to -0).
+						// The single-fill formulas then apply with cut and fill swapped.
 						for (i = 1; i <= 4; i++)
 						{
 							arElev[i] = -arElev[i];
-							if (arElev[i] >= 0)
+							if (arElev[i] > 0)
 							{
 								nTemp = System.Math.Abs(arElev[i]);
 								nH1 = System.Math.Abs(arElev[TF1(i)]);
@@ -595,8 +629,7 @@ namespace AeccEarthWorkPlan
 				{
 					GetParameter(arElev, ref nTemp1, ref nTemp2, ref nTemp3, ref nFlag);
 					double nA = 0.0;
-					// Flag 0, meaning some corner within 1e-6 of zero, writes nothing. For flags 1
-					// and -1 only one output is written.
+					// For flags 1 and -1 only one output is written.
 					if (nFlag == 1 | nFlag == -1)
 					{
 						nA = System.Math.Abs(nSpace*nSpace*(nTemp1 + nTemp2 + nTemp3)/6);
@@ -633,43 +666,43 @@ namespace AeccEarthWorkPlan
 
 			/// <summary>
 			/// Orders the three heights so nH3 is the odd-signed corner. Flag 2 means nH3 is the
-			/// only cut, -2 means it is the only fill, and 1 or -1 mean no sign change. Outputs are
-			/// made absolute at the end.
+			/// only cut, -2 means it is the only fill, and 1 or -1 mean no sign change. A height within
+			/// 1e-6 of zero goes with the other two, or counts as fill. Outputs are made absolute at the end.
 			/// </summary>
 			private static void GetParameter(double[] arElev, ref double nH1, ref double nH2, ref double nH3, ref short nFlag)
 			{
 				double temp1 = arElev[1];
 				double temp2 = arElev[2];
 				double temp3 = arElev[3];
-				if (EO_General.IsLargerThan(temp1, 0) & EO_General.IsLargerThan(temp2, 0) & EO_General.IsLargerThan(temp3, 0))
+				if (!EO_General.IsLessThan(temp1, 0) & !EO_General.IsLessThan(temp2, 0) & !EO_General.IsLessThan(temp3, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp2;
 					nH3 = temp3;
 					nFlag = 1;
 				}
-				else if (EO_General.IsLessThan(temp1, 0) & EO_General.IsLessThan(temp2, 0) & EO_General.IsLessThan(temp3, 0))
+				else if (!EO_General.IsLargerThan(temp1, 0) & !EO_General.IsLargerThan(temp2, 0) & !EO_General.IsLargerThan(temp3, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp2;
 					nH3 = temp3;
 					nFlag = -1;
 				}
-				else if (EO_General.IsLessThan(temp1, 0) && EO_General.IsLargerThan(temp2, 0) && EO_General.IsLargerThan(temp3, 0))
+				else if (EO_General.IsLessThan(temp1, 0) && !EO_General.IsLessThan(temp2, 0) && !EO_General.IsLessThan(temp3, 0))
 				{
 					nH1 = temp3;
 					nH2 = temp2;
 					nH3 = temp1;
 					nFlag = 2;
 				}
-				else if (EO_General.IsLessThan(temp2, 0) && EO_General.IsLargerThan(temp1, 0) && EO_General.IsLargerThan(temp3, 0))
+				else if (EO_General.IsLessThan(temp2, 0) && !EO_General.IsLessThan(temp1, 0) && !EO_General.IsLessThan(temp3, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp3;
 					nH3 = temp2;
 					nFlag = 2;
 				}
-				else if (EO_General.IsLessThan(temp3, 0) && EO_General.IsLargerThan(temp1, 0) && EO_General.IsLargerThan(temp2, 0))
+				else if (EO_General.IsLessThan(temp3, 0) && !EO_General.IsLessThan(temp1, 0) && !EO_General.IsLessThan(temp2, 0))
 				{
 					nH1 = temp1;
 					nH2 = temp2;
