@@ -164,12 +164,12 @@ Public Class Part026_HydroFeatures
         Assert.Contains("1000.00, 900.00, 109.00", firstSection)
         Assert.Contains("950.00, 900.00, 115.00", firstSection)
 
-        ' In the dialog, the last surface and a bank (the reach) picked stay when the surface list is opened.
+        ' In the dialog, a surface other than the first and a bank (the reach) picked stay when the surface list is opened.
         TinSurface.Create(Db(), "P26Other")
         Dim dlg As New AlignToHECRAS()
         dlg.Show()
         Dim surfaces As ComboBox = CType(dlg.Controls.Find("SurfaceCB", True).Single(), ComboBox), left As CheckBox = CType(dlg.Controls.Find("TB_LeftBank", True).Single(), CheckBox)
-        surfaces.SelectedIndex = surfaces.Items.Count - 1
+        surfaces.SelectedIndex = surfaces.Items.IndexOf("P26Other")
         CType(dlg.Controls.Find("CHKBanks", True).Single(), CheckBox).Checked = True
         HostInput.Use(New StringReader(reach.Handle.ToString() & vbLf))
         left.Checked = True
