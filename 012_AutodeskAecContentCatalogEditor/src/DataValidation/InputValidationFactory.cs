@@ -77,8 +77,8 @@ namespace Autodesk.Aec.Content.CatalogEditor.DataValidation
                             break;
 
                         case CaMgdMeasuringUnit.eRadian:
-                            limitLower = -pi;
-                            limitUpper = pi;
+                            limitLower = -2 * pi;
+                            limitUpper = 2 * pi;
                             break;
 
                         case CaMgdMeasuringUnit.eMil6400:
