@@ -71,19 +71,24 @@ namespace CsTests
         }
 
         [Fact]
-        public void AngleColumnInMils_TakesAQuarterTurn()
+        public void AngleColumns_InMilsAndRadians_TakeAFullCircle()
         {
             string file;
             CaMgdCatalog catalog = NewCatalog(out file);
             CaMgdCatalogService.Instance.ReleaseCatalog(catalog);
             string face = "<Column ColumnName=\"Length\" DisplayName=\"Face to Face\"";
-            File.WriteAllText(file, File.ReadAllText(file).Replace(face, "<Column ColumnName=\"BendAngle\" DisplayName=\"Bend Angle\" Type=\"2\" Unit=\"11\" UnitType=\"2\" IsRequired=\"false\" IsReadOnly=\"false\" IsReferenceKey=\"false\"><DefaultValue t=\"null\" /></Column>" + face));
+            string column = "<Column ColumnName=\"{0}\" DisplayName=\"{0}\" Type=\"2\" Unit=\"{1}\" UnitType=\"2\" IsRequired=\"false\" IsReadOnly=\"false\" IsReferenceKey=\"false\"><DefaultValue t=\"null\" /></Column>";
+            File.WriteAllText(file, File.ReadAllText(file).Replace(face, string.Format(column, "BendAngle", 11) + string.Format(column, "TurnAngle", 6) + face));
             catalog = CaMgdCatalogService.Instance.LoadCatalog(file, false);
             try
             {
-                IInputValidation angle = InputValidationFactory.CreateInputValidator(Column(new CatalogMediator(catalog).GetPartDefinition("Piping", "Valve"), "BendAngle"));
+                var defs = new CatalogMediator(catalog).GetPartDefinition("Piping", "Valve");
+                IInputValidation angle = InputValidationFactory.CreateInputValidator(Column(defs, "BendAngle"));
                 Assert.True(angle.Validate("1600"));   // 6400 mils to a full circle
                 Assert.False(angle.Validate("7000"));
+                IInputValidation radians = InputValidationFactory.CreateInputValidator(Column(defs, "TurnAngle"));
+                Assert.True(radians.Validate("4"));    // 2 pi radians to a full circle
+                Assert.False(radians.Validate("7"));
             }
             finally
             {
