@@ -162,8 +162,8 @@ Partial Public Class DialogBase
 #Region "Read new File"
 
     ''' <summary>
-    ''' Reads the labelled new format. Any error is reported through PrintError, and the grid keeps
-    ''' the rows added so far.
+    ''' Reads the labelled new format. Any error is reported through PrintError, and the grid and
+    ''' the traverse keep the rows added so far.
     ''' </summary>
     Private Sub ReadNewFile()
 
@@ -384,6 +384,10 @@ Partial Public Class DialogBase
         Catch
 
             Utilities.PrintError("read new")
+            ' The rows read so far make the traverse, and later edits update it again.
+            g_bSuspendUpdate = False
+            UpdateFullTraverse(True)
+            gridTraverseData.ResumeLayout()
 
         Finally
             ' Also runs after Return and after the early Exit Sub, where the reader was already
