@@ -267,6 +267,16 @@ Public Class Part036_CoGoEditor
         Assert.Equal(4, d2.g_Traverse.cLegs.Count)
         Near(999.97, 999.95, CType(d2.g_Traverse.cLegs(4), TraverseLeg).ePt)
         Near(1000, 1000, d2.g_Traverse.pPOC.pt)
+        ' A row short of its fields ends the load: the rows read so far are the traverse, and the
+        ' legs typed after them are read.
+        Dim lines As String() = IO.File.ReadAllLines(path)
+        lines(15) = String.Join(",", lines(15).Split(","c).Take(3))
+        IO.File.WriteAllLines(path, lines)
+        d2 = Reopen(path)
+        Assert.Equal(3, d2.g_Traverse.cLegs.Count)
+        Type(d2.gridTraverseData, 3, 1, "S 90 W")
+        Type(d2.gridTraverseData, 3, 2, "200.03")
+        Near(999.97, 999.95, CType(d2.g_Traverse.cLegs(4), TraverseLeg).ePt)
     End Sub
 
     <Fact> Public Sub TrvKeepsTheLegsCurvesScaleAndRotation()
