@@ -1887,7 +1887,7 @@ Public Class Traverse
                         MsgBox(My.Resources.AECCTRT_STR_POB_NOT_WRITTEN_TO_FILE, MsgBoxStyle.Information, My.Resources.AECCTRT_STR_COORDINATE_GEOMETRY_EDITOR)
                     End If
                 End If
-                If pPOB.bValid AndAlso pPOC.sName <> "" Then
+                If pPOC.bValid AndAlso pPOC.sName <> "" Then
                     sw.WriteLine("""" + pPOC.sName + """")
                 Else
                     sw.WriteLine("""" + """")
