@@ -1260,7 +1260,8 @@ Public Class Traverse
                     Dim bulge As Double = (CType(tlLeg, TraverseLegCurve)).dBulge
                     ppl.SetBulge(i, bulge)
                 End If
-                i = i + 1
+                ' Side shots have no vertex in the polyline.
+                If Not TypeOf tlLeg Is TraverseLegSideShot Then i = i + 1
             Next
             ' set the layer
             ppl.Layer = My.Settings.TraverseLayer
