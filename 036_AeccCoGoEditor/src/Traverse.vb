@@ -701,14 +701,18 @@ Public Class Traverse
             Dim A(M) As Double, AVGX As Double
             Dim j As Integer = 0
 
+            ' A side shot starts where the next leg starts, so it adds no point.
             For Each tlLeg In cLegs
-                XPTS(j) = tlLeg.sPt.X
-                YPTS(j) = tlLeg.sPt.Y
-                j = j + 1
+                If tlLeg.eSideType <> SideType.eSideShot Then
+                    XPTS(j) = tlLeg.sPt.X
+                    YPTS(j) = tlLeg.sPt.Y
+                    j = j + 1
+                End If
             Next
             tlLeg = cLegs(cLegs.Count)
             XPTS(j) = tlLeg.ePt.X
             YPTS(j) = tlLeg.ePt.Y
+            N = j + 1
 
             ' AVGX must be 0 on entry because LeastSquares adds onto it; a fresh Dim gives 0.
             LeastSquares(XPTS, YPTS, N, A, M, AVGX)
