@@ -115,6 +115,15 @@ Public Class Part036_CoGoEditor
         Assert.Contains("Least Squares", report)
     End Sub
 
+    <Fact> Public Sub LeastSquaresLeavesASideShotOutOfTheFit()
+        Editor(New Point3d(1000, 1000, 0), New Point3d(1590, 1000, 0),
+               {"N 80 E", "100"}, {"S 85 E", "100"}, {"N 0 E", "20"}, {"N 75 E", "100"}, {"S 80 E", "100"}, {"N 85 E", "100"}, {"S 75 E", "100"})
+        dlg.gridTraverseData.Item(0, 2).Value = "Side Shot"
+        Check("Least Squares")
+        Near(1098.480775, 1013.767805, EndA(1))
+        Near(1589.385655, 1000.624656, EndA(7))
+    End Sub
+
     <Fact> Public Sub ScaleAndRotateBringsTheEndOntoTheClosingPoint()
         Editor(New Point3d(1000, 1000, 0), New Point3d(1300, 1000.3, 0), {"N 90 E", "100"}, {"N 90 E", "200"})
         Check("Rotate and Scale to Known Line")
@@ -172,6 +181,20 @@ Public Class Part036_CoGoEditor
         Dim points As Integer = db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.CogoPoint)().Count()
         dlg.AddCOGOPointsButton.PerformClick()
         Assert.Equal(points + 5, db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.CogoPoint)().Count())
+    End Sub
+
+    <Fact> Public Sub SideShotBeforeACurveLeavesTheBulgeOnTheCurve()
+        Editor(New Point3d(5000, 5000, 0), New Point3d(5000, 5000, 0), {"N 90 E", "100"}, {"N 0 E", "20"}, {"N 0 E", "100"}, {"N 90 W", "50"})
+        dlg.gridTraverseData.Item(0, 1).Value = "Side Shot"
+        dlg.gridTraverseData.Item(0, 2).Value = "Chord Curve"
+        dlg.gridTraverseData.Item(3, 2).Value = "-100"
+        Dim db = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
+        Dim before = db.AllObjects.OfType(Of Autodesk.AutoCAD.DatabaseServices.Polyline)().ToList()
+        dlg.AddTraverseAsPolylineButton.PerformClick()
+        Dim pl = db.AllObjects.OfType(Of Autodesk.AutoCAD.DatabaseServices.Polyline)().Except(before).Single()
+        Assert.Equal(4, pl.NumberOfVertices)
+        Assert.NotEqual(0.0, pl.GetBulgeAt(1))
+        Assert.Equal(0.0, pl.GetBulgeAt(2))
     End Sub
 
     <Fact> Public Sub TraverseIsReadFromAPickedPolylineAndKeepsItUpdated()
@@ -314,6 +337,11 @@ Public Class Part036_CoGoEditor
         lines(7) = lines(7).Remove(lines(7).LastIndexOf(","c))
         IO.File.WriteAllLines(path, lines)
         Assert.Equal(4, Reopen(path).g_Traverse.cLegs.Count)
+        ' A closing point cleared by blanking its name is not written.
+        Type(dlg.dataGridPoints, 1, 1, "TRV-C")
+        Type(dlg.dataGridPoints, 1, 1, "")
+        dlg.g_Traverse.Save(path)
+        Assert.Equal("""""", IO.File.ReadAllLines(path)(2))
     End Sub
 
     ''' <summary>Types into a cell as a user does: the cell is edited, the text typed and the edit ended.</summary>
