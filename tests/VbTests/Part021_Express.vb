@@ -530,6 +530,28 @@ Public Class Part021_Files
     End Sub
 
     <Fact>
+    Public Sub Tab_export_to_a_file_that_cannot_be_written_says_so()
+        Dim told As Boolean = False
+        RunInExpress(Sub(m)
+                         Culvert(m)
+                         m.MNUExportTab.PerformClick()
+                         Assert.True(told)
+                         Assert.Equal(Cursors.Default, m.Cursor)
+                     End Sub, answer:=Function(f)
+                                          If f.Text = R.MainMenu_Export_grid_as_tab_delimited_file Then
+                                              Inside(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = "/proc/part021.txt"
+                                              Press(f, "Save")
+                                          ElseIf f.Text = R.MainMenu_Cannot_export Then
+                                              told = True
+                                              Press(f, "OK")
+                                          Else
+                                              Return False
+                                          End If
+                                          Return True
+                                      End Function)
+    End Sub
+
+    <Fact>
     Public Sub Toolbar_New_Open_and_Save_do_what_the_File_menu_items_do()
         Dim seen As New List(Of String)
         RunInExpress(Sub(m)
