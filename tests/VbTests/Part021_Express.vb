@@ -165,6 +165,19 @@ Public Class Part021_Calculations
     End Sub
 
     <Fact>
+    Public Sub Channel_switched_to_Q_vs_Depth_takes_at_most_50_increments()
+        RunInExpress(Sub(m)
+                         m.TaskBut1.PerformClick()
+                         m.RadioButton2.Checked = True
+                         m.Grid.EditCell(8, 2, R.ExpressApp_Known_Q)
+                         m.Grid.EditCell(9, 2, "75")
+                         m.Grid.EditCell(8, 2, R.MainMenu_Q_vs_Depth)
+                         Assert.Equal("50", m.Grid.TextMatrix(9, 2))
+                         Assert.Equal(50.0F, CHANNEL_ChQINCR(CHANNEL_RADIO))
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Inlet_on_grade_splits_flow_into_captured_and_bypass()
         RunInExpress(Sub(m)
                          m.TaskBut2.PerformClick()
@@ -189,6 +202,23 @@ Public Class Part021_Calculations
                          Assert.True(InCurrentCalc(Sc))
                          Assert.Equal(2.0F, InlQC(1).EngValue, 3)
                          Assert.Equal(0.0F, InlQBY(1).EngValue, 3)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Inlet_length_or_grate_length_typed_as_zero_is_designed_and_the_old_one_is_not_kept()
+        RunInExpress(Sub(m)
+                         m.TaskBut2.PerformClick()
+                         m.RadioButton6.Checked = True
+                         m.Grid.EditCell(3, 2, "10")
+                         m.Grid.EditCell(3, 2, "0")
+                         Assert.Equal(R.MainMenu_Design, m.Grid.TextMatrix(3, 2))
+                         Assert.Equal(0.0F, INLET_INL(0).EngValue)
+                         m.RadioButton7.Checked = True
+                         m.Grid.EditCell(7, 2, "3")
+                         m.Grid.EditCell(7, 2, "0")
+                         Assert.Equal(R.MainMenu_Design, m.Grid.TextMatrix(7, 2))
+                         Assert.Equal(0.0F, INLET_GTL(0).EngValue)
                      End Sub)
     End Sub
 
