@@ -406,6 +406,7 @@ Friend Class EVENTMGR
         Exit Sub
 100:    Msg = My.Resources.EVENTMGR_There_was_an_error_trying_to_open_the_file___ & CMDialog1Open.FileName & My.Resources._Period + vbCrLf + vbCrLf + My.Resources.HydroApp_The_error_number_is____ & Err.Number & My.Resources._Period
         MsgBox(Msg, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Resources.HydroApp_File_Error)
+        FileClose()
         Err.Clear()
         Resume 201
 
