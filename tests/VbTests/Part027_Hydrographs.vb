@@ -190,14 +190,23 @@ Public Class Part027_Hydrographs
         f.Dispose()
     End Sub
 
-    <Fact> Public Sub Precipitation_manager_open_and_save_cancelled_read_and_write_no_file()
+    <Fact> Public Sub Precipitation_manager_open_and_save_cancelled_read_and_write_no_file_and_a_short_file_blocks_no_later_open()
         Model()
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part027_cancel.pcp")
+        Dim truncated As String = IO.Path.Combine(IO.Path.GetTempPath(), "part027_short.pcp")
+        Dim pick As String = Nothing
         IO.File.Delete(file)
         Dim canceller As New Timer With {.Interval = 50}
         AddHandler canceller.Tick, Sub()
                                        For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If d.GetType().Name = "DialogForm" Then d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
+                                           If d.GetType().Name = "MessageBoxForm" Then
+                                               d.Close()
+                                           ElseIf d.GetType().Name = "DialogForm" AndAlso pick Is Nothing Then
+                                               d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
+                                           ElseIf d.GetType().Name = "DialogForm" Then
+                                               d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = pick
+                                               d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                           End If
                                        Next
                                    End Sub
         Dim f As New EVENTMGR()
@@ -213,6 +222,13 @@ Public Class Part027_Hydrographs
             f.CMDialog1Open.FileName = file
             f.OPENBUT.PerformClick()
             Assert.Equal(4.5!, SCSP(Ten).EngValue)
+            ' A file cut short fails on its second line; a good file opened next is still read.
+            IO.File.WriteAllText(truncated, """Hydraflow Hydrographs 2007 Precipitation Data""" & vbCrLf & "2, 2")
+            pick = truncated
+            f.OPENBUT.PerformClick()
+            pick = file
+            f.OPENBUT.PerformClick()
+            Assert.Equal(1.0!, SCSP(Ten).EngValue)
         Finally
             canceller.Stop()
             f.Close()
