@@ -414,6 +414,7 @@ Friend Class EVENTMGR
 
     Private Sub SAVEBUT_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SAVEBUT.Click
         Dim temp As Short
+        Dim lStream As System.IO.StreamWriter = Nothing
 
         ' The save dialog starts from the last precipitation file that was loaded or saved.
         CMDialog1Save.FileName = PRECIPFILN
@@ -428,8 +429,8 @@ Friend Class EVENTMGR
             PRECIPFILN = CMDialog1Save.FileName
             PRECIPTITLE = CMDialog1Save.FileName
             ' PRECIPFILN and PRECIPTITLE are updated before the file is written, so they hold the
-            ' new name even if writing then fails.
-            Dim lStream = My.Computer.FileSystem.OpenTextFileWriter(PRECIPFILN, False, System.Text.Encoding.ASCII)
+            ' new name even if writing then fails; the failure is reported at 100.
+            lStream = My.Computer.FileSystem.OpenTextFileWriter(PRECIPFILN, False, System.Text.Encoding.ASCII)
 
             ' This header matches none of the named headers in OPENBUT_ClickEvent, so these files
             ' are read by its final Else branch. Each line must keep the same nine fields in the
@@ -441,7 +442,13 @@ Friend Class EVENTMGR
 
             lStream.Close()
         End If
-100:    On Error GoTo 0
+100:    If Err.Number <> 0 Then
+            ' If the error occurred before the file was opened, lStream is still Nothing here.
+            If Not (lStream Is Nothing) Then lStream.Close()
+            Msg = My.Resources.mainmen1_An_error_occurred_while_saving_this_file__Please_check_all_data_and_try_again_
+            MsgBox(Msg, MsgBoxStyle.Exclamation, My.Resources.mainmen1_File_Saving_Error)
+        End If
+        On Error GoTo 0
 
         Me.Text = My.Resources.EVENTMGR_Precipitation_Manager___ & PRECIPTITLE
 
