@@ -190,22 +190,24 @@ Public Class Part027_Hydrographs
         f.Dispose()
     End Sub
 
-    <Fact> Public Sub Precipitation_manager_open_and_save_cancelled_read_and_write_no_file_and_a_short_file_blocks_no_later_open()
+    <Fact> Public Sub Precipitation_manager_open_and_save_cancelled_read_and_write_no_file_a_short_file_blocks_no_later_open_and_a_failed_save_is_told()
         Model()
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "part027_cancel.pcp")
         Dim truncated As String = IO.Path.Combine(IO.Path.GetTempPath(), "part027_short.pcp")
         Dim pick As String = Nothing
+        Dim shown As String = Nothing
         IO.File.Delete(file)
         Dim canceller As New Timer With {.Interval = 50}
         AddHandler canceller.Tick, Sub()
                                        For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                            If d.GetType().Name = "MessageBoxForm" Then
+                                               shown = d.Text
                                                d.Close()
                                            ElseIf d.GetType().Name = "DialogForm" AndAlso pick Is Nothing Then
                                                d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
                                            ElseIf d.GetType().Name = "DialogForm" Then
                                                d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = pick
-                                               d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                               d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
                                            End If
                                        Next
                                    End Sub
@@ -229,6 +231,11 @@ Public Class Part027_Hydrographs
             pick = file
             f.OPENBUT.PerformClick()
             Assert.Equal(1.0!, SCSP(Ten).EngValue)
+            ' A save to a name that no one may write (even root) tells the user that it failed.
+            pick = "/proc/part027.pcp"
+            shown = Nothing
+            f.SAVEBUT.PerformClick()
+            Assert.Equal(Hydrographs.My.Resources.Resources.mainmen1_File_Saving_Error, shown)
         Finally
             canceller.Stop()
             f.Close()
