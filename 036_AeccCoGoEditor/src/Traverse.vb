@@ -701,14 +701,18 @@ Public Class Traverse
             Dim A(M) As Double, AVGX As Double
             Dim j As Integer = 0
 
+            ' A side shot starts where the next leg starts, so it adds no point.
             For Each tlLeg In cLegs
-                XPTS(j) = tlLeg.sPt.X
-                YPTS(j) = tlLeg.sPt.Y
-                j = j + 1
+                If tlLeg.eSideType <> SideType.eSideShot Then
+                    XPTS(j) = tlLeg.sPt.X
+                    YPTS(j) = tlLeg.sPt.Y
+                    j = j + 1
+                End If
             Next
             tlLeg = cLegs(cLegs.Count)
             XPTS(j) = tlLeg.ePt.X
             YPTS(j) = tlLeg.ePt.Y
+            N = j + 1
 
             ' AVGX must be 0 on entry because LeastSquares adds onto it; a fresh Dim gives 0.
             LeastSquares(XPTS, YPTS, N, A, M, AVGX)
@@ -1260,7 +1264,8 @@ Public Class Traverse
                     Dim bulge As Double = (CType(tlLeg, TraverseLegCurve)).dBulge
                     ppl.SetBulge(i, bulge)
                 End If
-                i = i + 1
+                ' Side shots have no vertex in the polyline.
+                If Not TypeOf tlLeg Is TraverseLegSideShot Then i = i + 1
             Next
             ' set the layer
             ppl.Layer = My.Settings.TraverseLayer
@@ -1887,7 +1892,7 @@ Public Class Traverse
                         MsgBox(My.Resources.AECCTRT_STR_POB_NOT_WRITTEN_TO_FILE, MsgBoxStyle.Information, My.Resources.AECCTRT_STR_COORDINATE_GEOMETRY_EDITOR)
                     End If
                 End If
-                If pPOB.bValid AndAlso pPOC.sName <> "" Then
+                If pPOC.bValid AndAlso pPOC.sName <> "" Then
                     sw.WriteLine("""" + pPOC.sName + """")
                 Else
                     sw.WriteLine("""" + """")
