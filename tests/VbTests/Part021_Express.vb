@@ -537,42 +537,23 @@ Public Class Part021_Files
     End Sub
 
     <Fact>
-    Public Sub Comma_export_to_a_file_that_cannot_be_written_says_so()
-        Dim told As Boolean = False
+    Public Sub Comma_and_tab_export_to_a_file_that_cannot_be_written_say_so()
+        Dim told As Integer = 0
         RunInExpress(Sub(m)
                          Culvert(m)
                          m.MNUExportCom.PerformClick()
-                         Assert.True(told)
+                         Assert.Equal(1, told)
+                         Assert.Equal(Cursors.Default, m.Cursor)
+                         m.MNUExportTab.PerformClick()
+                         Assert.Equal(2, told)
                          Assert.Equal(Cursors.Default, m.Cursor)
                      End Sub, answer:=Function(f)
-                                          If f.Text = R.MainMenu_Export_results_as_comma_delimited_file Then
+                                          If f.Text = R.MainMenu_Export_results_as_comma_delimited_file OrElse f.Text = R.MainMenu_Export_grid_as_tab_delimited_file Then
                                               ' No file can be made in /proc.
                                               Inside(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = "/proc/part021.txt"
                                               Press(f, "Save")
                                           ElseIf f.Text = R.MainMenu_Cannot_export Then
-                                              told = True
-                                              Press(f, "OK")
-                                          Else
-                                              Return False
-                                          End If
-                                          Return True
-                                      End Function)
-    End Sub
-
-    <Fact>
-    Public Sub Tab_export_to_a_file_that_cannot_be_written_says_so()
-        Dim told As Boolean = False
-        RunInExpress(Sub(m)
-                         Culvert(m)
-                         m.MNUExportTab.PerformClick()
-                         Assert.True(told)
-                         Assert.Equal(Cursors.Default, m.Cursor)
-                     End Sub, answer:=Function(f)
-                                          If f.Text = R.MainMenu_Export_grid_as_tab_delimited_file Then
-                                              Inside(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = "/proc/part021.txt"
-                                              Press(f, "Save")
-                                          ElseIf f.Text = R.MainMenu_Cannot_export Then
-                                              told = True
+                                              told += 1
                                               Press(f, "OK")
                                           Else
                                               Return False
